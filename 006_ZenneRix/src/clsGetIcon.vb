@@ -1,0 +1,125 @@
+Imports FirebirdSql.Data.Firebird
+Imports System.Runtime.InteropServices
+Imports System.ComponentModel
+''' <summary>
+''' Builds shell file-type icons and can draw a check-out or routing overlay on them.
+''' </summary>
+Public Class clsGetIcon
+    Private Structure SHFILEINFO
+        Public hIcon As IntPtr
+        Public iIcon As Integer
+        Public dwAttributes As Integer
+        ''' <summary>
+        ''' The fixed sizes match the Win32 SHFILEINFO layout, with 260 characters for the name and
+        ''' 80 for the type.
+        ''' </summary>
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=260)> Public szDisplayName As String
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String
+    End Structure
+    Const SHGFI_ICON As Integer = &H100
+    Const SHGFI_SMALLICON As Integer = &H1
+    Const SHGFI_LARGEICON As Integer = &H0
+    ''' <summary>
+    ''' With this flag only the extension is used, so the file does not have to exist on disk.
+    ''' </summary>
+    Const SHGFI_UseFileAttributes As Integer = &H10
+
+    Private Declare Auto Function SHGetFileInfo Lib "shell32.dll" (ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
+
+    Dim nIndex As Integer = 0
+    ''' <summary>
+    ''' Returns Nothing if any step fails.
+    ''' </summary>
+    Public Function GetDefaultIcon(ByVal extension As String, ByVal flgMode As Int16, Optional ByVal UseSmallIcon As Boolean = True) As Icon
+        Try
+            Dim hImg As IntPtr
+            Dim shfi As New SHFILEINFO()
+            shfi.szDisplayName = New String(ControlChars.NullChar, 260)
+            shfi.szTypeName = New String(ControlChars.NullChar, 80)
+            If UseSmallIcon Then
+
+                hImg = SHGetFileInfo(extension, 0, shfi, Marshal.SizeOf(shfi), SHGFI_ICON Or SHGFI_SMALLICON Or SHGFI_UseFileAttributes)
+            Else
+                hImg = SHGetFileInfo(extension, 0, shfi, Marshal.SizeOf(shfi), SHGFI_ICON Or SHGFI_LARGEICON Or SHGFI_UseFileAttributes)
+            End If
+            GetDefaultIcon = System.Drawing.Icon.FromHandle(shfi.hIcon)
+            ' flgMode 0 means no overlay. 1 means checked out, 2 means checked out by another
+            ' user, and 3 means routed.
+            If flgMode <> 0 Then GetDefaultIcon = CustomizeImage(GetDefaultIcon, flgMode)
+        Catch ex As Exception
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Function
+
+
+    Public Function CustomizeImage(ByVal ExistingIcon As Icon, ByVal flgMode As Int16) As Icon
+        Dim mstype As String
+        ' Any other value leaves mstype unset, so loading the resource fails and Nothing is
+        ' returned.
+        If flgMode = 1 Then
+            mstype = "Checkout.ico"
+        ElseIf flgMode = 2 Then
+            mstype = "CheckbyOther.ico"
+        ElseIf flgMode = 3 Then
+            mstype = "Route.ico"
+        End If
+        Try
+
+
+            Dim mainAsm As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name.ToString()
+            ' The resource name is looked up under this class's namespace, so the .ico files must
+            ' be embedded there.
+            Dim CheckOutImage As Icon = New Icon(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(Me.GetType(), mstype))
+            Dim curBitDepth As Integer = Image.GetPixelFormatSize(Imaging.PixelFormat.Format32bppArgb)
+            Dim myImage As Bitmap = CType(ExistingIcon.ToBitmap(), Bitmap)
+
+            Dim g As Graphics = Graphics.FromImage(myImage)
+
+            ' The overlay is drawn unscaled into the top-left 16×16 area of the base icon.
+            g.DrawIconUnstretched(CheckOutImage, New Rectangle(0, 0, 16, 16))
+            CustomizeImage = Icon.FromHandle(myImage.GetHicon)
+
+        Catch ex As Exception
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
+
+    End Function
+    ''' <summary>
+    ''' Returns True only when checkoutflg is 1. A missing row or an error gives False.
+    ''' </summary>
+    Public Function IsCheckOut(ByVal FileID As String) As Boolean
+        Try
+            Dim fbcmd As New FbCommand("select checkoutflg from container where fileid=@fileid", fbcon)
+            fbcmd.Parameters.Add("@fileid", FileID)
+            Dim checkout As Int16 = fbcmd.ExecuteScalar
+            fbcmd.Dispose()
+            If checkout = 1 Then
+                Return True
+            Else
+                Return False
+            End If
+
+        Catch ex As Exception
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Function
+    ''' <summary>
+    ''' Returns True when exactly one container row has this id. The query does not filter by user.
+    ''' </summary>
+    Public Function IsCheckOutbyMe(ByVal FileID As String) As Boolean
+        Try
+            Dim fbcmd As New FbCommand("select count(*) from container where   fileid=@fileid", fbcon)
+            fbcmd.Parameters.Add("@fileid", FileID)
+            Dim checkout As Int16 = fbcmd.ExecuteScalar
+            fbcmd.Dispose()
+            If checkout = 1 Then
+                Return True
+            Else
+                Return False
+            End If
+
+        Catch ex As Exception
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
+    End Function
+End Class

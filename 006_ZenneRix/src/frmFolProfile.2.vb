@@ -1,0 +1,4 @@
+Partial Public Class frmFolProfile
+    Inherits DevExpress.XtraEditors.XtraForm
+
+End Class

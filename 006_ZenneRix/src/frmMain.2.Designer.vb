@@ -1,0 +1,51 @@
+Partial Public Class frmMain
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents imPopupGV_UndoCheckout As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents imPopupGV_BurnCD As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents imPopupGV_Scan As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents imPopupGVB_NewCabinet As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarSubArrangeIcon As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents BarSubByName As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents im_Byname As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents im_ByType As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents im_BySize As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents im_ByDate As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents imPopupGVB_Paste As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents imPopupGVB_Refresh As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miPopupGVB_Customise As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miPopupGVB_Search As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miPopupGVB_CloseTab As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents imPopupGVB_AddDocs As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miPopupGVB_Scan As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents PopupTabPage As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents mi_NewTab As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents mi_Refresh As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents mi_CloseAll As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents mi_CloseTab As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents mi_PopCheckinOut As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents mi_popCheckin As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents imPopupGV_newFolder As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miPopup_Property As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents tmrReminder As System.Windows.Forms.Timer
+    Friend WithEvents tmrCheckNewTasks As System.Windows.Forms.Timer
+    Friend WithEvents mmFile As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents mmEdit As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents mmView As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents BarSubHelp As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents BarSubItem6 As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents miHelp As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miSuggetion As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miAbout As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miStatusbar As DevExpress.XtraBars.BarCheckItem
+    Friend WithEvents miToolbar As DevExpress.XtraBars.BarCheckItem
+    Friend WithEvents miByname As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miByType As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miBySize As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miByDate As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miRefresh As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miAuditTrail As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miRecycle_Bin As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miCustomField As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miVersionHistory As DevExpress.XtraBars.BarButtonItem
+End Class

@@ -1,0 +1,56 @@
+Partial Class frmMain
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents miReportBug As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnEditTask As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnDeleteTask As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnPriority As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnMarkDone As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnFileTask As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnNew As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnAddDocs As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnScanner As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnCut As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnCopy As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnPaste As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnDelete As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnRecyclebin As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnTask As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnSearch As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnSS As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnNewTask As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnOpenwith As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents mitask As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents imSearch As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miMelranexonWeb As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents PanelControl2 As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents PanelControl3 As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents Lblx1 As System.Windows.Forms.Label
+    Friend WithEvents misvCloseSV As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents barTrialInfo As DevExpress.XtraBars.BarStaticItem
+    Public WithEvents miSubSendto_Search As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents btnExplorer As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents miActivateMelranex As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarEditActive As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemTextEdit4 As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents BarEditItem6 As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemTextEdit5 As DevExpress.XtraEditors.Repository.RepositoryItemTextEdit
+    Friend WithEvents BarEditItem7 As DevExpress.XtraBars.BarEditItem
+    Friend WithEvents RepositoryItemHyperLinkEdit1 As DevExpress.XtraEditors.Repository.RepositoryItemHyperLinkEdit
+    Friend WithEvents BarLinkContainerItem1 As DevExpress.XtraBars.BarLinkContainerItem
+    Friend WithEvents btnActivateNow As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miArchive1 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miArchive As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents miArchiveCDDVD As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miArciveHarddrive As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miRepository As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents miRepDesc As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents miRepMan As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents b As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents p As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents PopupMenu2 As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents imglstThumbnail As DevExpress.Utils.ImageCollection
+    Friend WithEvents btnThumbnail As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents pnlPrevNext As System.Windows.Forms.Panel
+End Class

@@ -1,0 +1,490 @@
+Imports System.Management
+Imports DevExpress.XtraTreeList.Nodes
+
+Partial Public Class frmOpenDesk
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    ''' <summary>
+    ''' Fills the detail list with the folders and files directly under strflname, folders first.
+    ''' </summary>
+    Private Sub tr(ByVal strflname As String)
+        Me.Cursor = Cursors.WaitCursor
+
+        Dim subdir As String
+        Dim files As String
+        Dim strFileType As String
+        Dim flsize As Integer
+        'This is decleration section
+        Dim arrayStringfile As System.Collections.ArrayList
+        Dim arrayStringdir As System.Collections.ArrayList
+        Dim lvi As ListViewItem
+        Dim objfile As System.IO.FileInfo
+        Dim ilist As ListViewItem
+        Dim ilist1 As ListViewItem
+        Dim ils As ListViewItem
+        Dim obSIn As String
+        'end of the decleration
+
+        Try
+            'looking for files and directory
+            arrayStringdir = New System.Collections.ArrayList()
+            arrayStringfile = New System.Collections.ArrayList()
+            arrayStringdir.AddRange(System.IO.Directory.GetDirectories(strflname))
+            arrayStringfile.AddRange(System.IO.Directory.GetFiles(strflname))
+            ' Clear removes the columns as well as the items, which is why the four columns are
+            ' added again after every listing. If an exception fires before then, the list is left
+            ' without columns.
+            lvdrfl.Clear()
+
+            ' Only a value of 2 applies the hidden-entry filters; every other value lists every
+            ' folder and file returned.
+            Select Case ShowHiddenFolder
+                Case 2
+                    For Each obSIn In arrayStringdir
+                        ' The filter compares the whole attribute value for equality, so a folder
+                        ' is dropped only when its attributes are exactly
+                        ' ReadOnly+Hidden+Directory, Hidden+System+Directory or Hidden+Directory.
+                        ' Any other combination, even one that includes Hidden, is listed.
+                        If FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.Directory Then
+                            ilist = New ListViewItem(obSIn.Substring(obSIn.LastIndexOf("\") + 1))
+                            ilist.ImageIndex = 0
+
+                            ilist.Tag = obSIn
+                            ilist.SubItems.Add("")
+                            ilist.SubItems.Add("File Folder")
+                            ilist.SubItems.Add(System.IO.Directory.GetCreationTime(obSIn).ToString)
+                            lvdrfl.Items.Add(ilist)
+                        End If
+                    Next
+
+                    For Each obSIn In arrayStringfile
+                        ' The same exact-value rule applies to files: only Hidden,
+                        ' ReadOnly+Hidden+System+Archive, Hidden+System+Archive and Hidden+System
+                        ' are left out.
+                        If FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System Then
+                            files = obSIn.Substring(obSIn.LastIndexOf("\") + 1)
+                            ilist1 = New ListViewItem(files)
+                            ilist1.Tag = obSIn
+
+                            objfile = New System.IO.FileInfo(obSIn)
+                            ' Assigning the Double quotient to an Integer rounds to nearest, with
+                            ' halves going to the even number. For example, 1536 bytes gives 1.5
+                            ' and shows 2 KB, 2560 bytes gives 2.5 and shows 2 KB, and 400 bytes
+                            ' gives 0.
+                            flsize = (objfile.Length / 1024)
+                            ' A zero from rounding or from an empty file is shown as 1 KB, so no
+                            ' file reads as 0 KB.
+                            If flsize = 0 Then
+                                flsize = 1
+                            End If
+                            ilist1.SubItems.Add(flsize.ToString + " KB")
+
+                            If (InStr(obSIn, ".") > 0) Then
+                                strFileType = GetExtensionInfo(obSIn.Substring(obSIn.LastIndexOf(".")))
+                                ilist1.SubItems.Add(strFileType)
+                            Else
+                                ilist1.SubItems.Add("File")
+                            End If
+                            ilist1.SubItems.Add(objfile.CreationTime.ToString)
+                            filliconitem(ilist1, files)
+                            lvdrfl.Items.Add(ilist1)
+                        End If
+                    Next
+
+                Case Else
+                    For Each obSIn In arrayStringdir
+                        ils = New ListViewItem(obSIn.Substring(obSIn.LastIndexOf("\") + 1))
+                        ils.ImageIndex = 0
+
+                        ils.Tag = obSIn
+                        ils.SubItems.Add("")
+                        ils.SubItems.Add("File Folder")
+                        ils.SubItems.Add(System.IO.Directory.GetCreationTime(obSIn).ToString)
+                        lvdrfl.Items.Add(ils)
+                    Next
+
+                    For Each obSIn In arrayStringfile
+                        files = obSIn.Substring(obSIn.LastIndexOf("\") + 1)
+                        ilist = New ListViewItem(files)
+                        ilist.Tag = obSIn
+
+                        objfile = New System.IO.FileInfo(obSIn)
+                        flsize = (objfile.Length / 1024)
+                        If flsize = 0 Then
+                            flsize = 1
+                        End If
+                        ilist.SubItems.Add(flsize.ToString + " KB")
+
+                        If (InStr(obSIn, ".") > 0) Then
+                            strFileType = GetExtensionInfo(obSIn.Substring(obSIn.LastIndexOf(".")))
+                            ilist.SubItems.Add(strFileType)
+                        Else
+                            ilist.SubItems.Add("File")
+                        End If
+                        ilist.SubItems.Add(objfile.CreationTime.ToString)
+                        filliconitem(ilist, files)
+                        lvdrfl.Items.Add(ilist)
+                    Next
+            End Select
+
+            ' Column order must match the sub-item order above: name, size, type, date.
+            lvdrfl.Columns.Add("Name", 200, HorizontalAlignment.Left)
+            lvdrfl.Columns.Add("Size", 75, HorizontalAlignment.Right)
+            lvdrfl.Columns.Add("Type", 100, HorizontalAlignment.Left)
+            lvdrfl.Columns.Add("Modified", 150, HorizontalAlignment.Left)
+
+        Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ' Any failure in the listing, such as an unreadable or missing path, sets this flag,
+            ' and nothing here sets it back.
+            blnfloppy = True
+        Finally
+            Me.Cursor = Cursors.Arrow
+        End Try
+
+    End Sub
+
+    'Portion added to show mycomputer files in listview
+    Private Sub fillmycomputer()
+        ' Lists every logical drive with its type, total size and free space.
+        Try
+            Dim objdrives As ManagementObject
+            Dim logicaldrivecollection As String()
+            Dim objss As Int16
+            Dim strdrType As String
+            Dim lvittem As ListViewItem
+            logicaldrivecollection = System.IO.Directory.GetLogicalDrives()
+
+            lvdrfl.Clear()
+
+            ' The whole loop sits in one Try, so a failure on one drive skips the remaining drives
+            ' and the column headers.
+            For objss = 0 To logicaldrivecollection.Length - 1
+                ' Win32_LogicalDisk is keyed by DeviceID in the form "C:", so the trailing
+                ' backslash of "C:\" is cut off.
+                objdrives = New ManagementObject("win32_logicaldisk.deviceid=" & "'" + logicaldrivecollection(objss).Substring(0, 2) + "'")
+                objdrives.Get()
+                strdrType = objdrives("DriveType").ToString()
+
+                lvittem = New ListViewItem(logicaldrivecollection(objss))
+                lvittem.ImageIndex = 4
+
+                ' These are the Win32_LogicalDisk DriveType codes; a code outside 2 to 6 adds no
+                ' Type sub-item.
+                If strdrType = 2 Then
+                    lvittem.SubItems.Add("Removable Disk")
+                ElseIf strdrType = 3 Then
+                    lvittem.SubItems.Add("Local Disk")
+                ElseIf strdrType = 4 Then
+                    lvittem.SubItems.Add("Network Drive")
+                ElseIf strdrType = 5 Then
+                    lvittem.SubItems.Add("Compact Disk")
+                ElseIf strdrType = 6 Then
+                    lvittem.SubItems.Add("RAM Disk")
+                End If
+                lvittem.Tag = logicaldrivecollection(objss)
+                ' Bytes are divided by 2^30 (1,073,741,824) and rounded to two places, so
+                ' 500,107,862,016 bytes shows as 465.76 GB.
+                lvittem.SubItems.Add((Math.Round((CType(CType(objdrives("Size"), ULong).ToString(), Long) / 1.073741824E+09), 2)).ToString + "  GB")
+                lvittem.SubItems.Add((Math.Round((CType(CType(objdrives("FreeSpace"), ULong).ToString(), Long) / 1.073741824E+09), 2)).ToString + "  GB")
+                lvdrfl.Items.Add(lvittem)
+            Next
+            lvdrfl.Columns.Add("Name", 200, HorizontalAlignment.Left)
+            lvdrfl.Columns.Add("Type", 100, HorizontalAlignment.Left)
+            lvdrfl.Columns.Add("Total Size", 100, HorizontalAlignment.Left)
+            lvdrfl.Columns.Add("Free Size", 100, HorizontalAlignment.Left)
+        Catch ex As Exception
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    Private Sub fillMycomputerFolder(ByVal strpath As String)
+        Dim arrayStringdir As New System.Collections.ArrayList
+        Dim ilist1 As ListViewItem
+        Dim obSIn As String
+
+        Try
+
+            ' Folders are added before files, so they appear first, and each item shows the full
+            ' path.
+            arrayStringdir.AddRange(System.IO.Directory.GetDirectories(strpath))
+            arrayStringdir.AddRange(System.IO.Directory.GetFiles(strpath))
+
+            lvdrfl.Clear()
+            For Each obSIn In arrayStringdir
+                ilist1 = New ListViewItem(obSIn)
+                ilist1.Tag = obSIn
+                ilist1.SubItems.Add(obSIn)
+                lvdrfl.Items.Add(ilist1)
+            Next
+
+        Catch ex As Exception
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    Public Sub IntiDesktopFolder(ByVal dtfnode As TreeListNode)
+
+        Try
+            Dim drivearray As String()
+            Dim desktopnode As TreeListNode
+            Dim desktopFolder As String
+            Dim st As String
+            ' Level-1 nodes are read from the desktop folder, while deeper nodes read the full
+            ' path kept in column 1 of the node.
+            If dtfnode.Level = 1 Then
+
+                desktopFolder = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+                drivearray = System.IO.Directory.GetDirectories(desktopFolder)
+            Else
+                drivearray = System.IO.Directory.GetDirectories(dtfnode(1))
+            End If
+
+            trvFold.BeginUnboundLoad()
+            For Each st In drivearray
+                ' Column 0 shows only the last path segment; Tag and column 1 both keep the full
+                ' path that later expansion reads.
+                desktopnode = trvFold.AppendNode(New Object() {st.Substring(st.LastIndexOf("\") + 1)}, dtfnode.Id, -1, 0, 0)
+
+                desktopnode.Tag = st
+                desktopnode(1) = st
+            Next
+
+            trvFold.EndUnboundLoad()
+        Catch ex As Exception
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+
+
+    End Sub
+
+    Public Sub InitMycomputer(ByVal mcnode As TreeListNode)
+
+        Try
+
+            Dim drivearray As String()
+            Dim dvnode As TreeListNode
+            Dim dvStr As String
+            trvFold.BeginUnboundLoad()
+            drivearray = System.IO.Directory.GetLogicalDrives()
+
+            For Each dvStr In drivearray
+                dvnode = trvFold.AppendNode(New Object() {dvStr}, mcnode.Id, 4, -1, 4)
+                ' HasChildren shows the expand button before any subfolders are loaded.
+                dvnode.HasChildren = True
+                ' The "MC" tag marks drive nodes, while folder nodes carry their path as Tag.
+                dvnode.Tag = "MC"
+                dvnode(1) = dvStr
+
+            Next
+
+            trvFold.EndUnboundLoad()
+        Catch ex As Exception
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+
+    End Sub
+
+    'Fill the list with image collection
+    Private Sub filliconitem(ByVal listitem As ListViewItem, ByVal filename As String)
+        Dim fltype As String
+        Try
+            If (InStr(filename, ".") > 0) Then
+                fltype = filename.Substring(filename.LastIndexOf("."))
+            Else
+                ' Names without a dot all share this one key, and therefore one icon.
+                fltype = "Dirgh"
+            End If
+
+            ' The extension lookup runs only when idx is -1. Otherwise the item takes whatever
+            ' nidx holds, which a completed earlier call set back to idx.
+            If idx = -1 Then
+
+                ' IconArray and folImagelist grow together, one entry each, so an extension's
+                ' position in IconArray is its image index. The icon combo gets a matching item at
+                ' the same index.
+                nidx = IconArray.IndexOf(fltype)
+                If nidx = -1 Then
+
+                    folImagelist.Images.Add(objmyimg.GetDefaultIcon(fltype, 0, True))
+                    objMain.iconCombo.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", folImagelist.Images.Count - 1, folImagelist.Images.Count - 1)})
+
+                    IconArray.Add(fltype)
+                    nidx = IconArray.IndexOf(fltype)
+
+                End If
+            End If
+
+            listitem.ImageIndex = nidx
+            nidx = idx
+
+        Catch ex As Exception
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    'Following is for to can fill the empty string into acollectionIcon 
+    Private Sub fillIconCollection(ByVal i As Int16)
+        ' fltype always starts with "." or is "Dirgh", so this empty entry never matches a lookup;
+        ' it only takes up one position in IconArray.
+        IconArray.Add("")
+    End Sub
+
+    Private Sub cmbSelectOpen_ButtonPressed(ByVal sender As System.Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles cmbSelectOpen.ButtonPressed
+        Try
+            If trvFold.Visible = False Then
+
+                trvFold.Visible = True
+                ' The tree is fully expanded each time it is shown.
+                trvFold.ExpandAll()
+                trvFold.Select()
+            Else
+
+                trvFold.Visible = False
+
+            End If
+        Catch ex As Exception
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills the detail list with the folders and files directly under strflname, folders first.
+    ''' </summary>
+    Private Sub Childfolder(ByVal strflname As String)
+
+        Me.Cursor = Cursors.WaitCursor
+
+        Dim subdir As String
+        Dim files As String
+        Dim strFileType As String
+        Dim flsize As Integer
+        'This is decleration section
+        Dim arrayStringfile As System.Collections.ArrayList
+        Dim arrayStringdir As System.Collections.ArrayList
+        Dim lvi As ListViewItem
+        Dim objfile As System.IO.FileInfo
+        Dim ilist As ListViewItem
+        Dim ilist1 As ListViewItem
+        Dim ils As ListViewItem
+        Dim obSIn As String
+        'end of the decleration
+
+        Try
+            'looking for files and directory
+            arrayStringdir = New System.Collections.ArrayList()
+            arrayStringfile = New System.Collections.ArrayList()
+            arrayStringdir.AddRange(System.IO.Directory.GetDirectories(strflname))
+            arrayStringfile.AddRange(System.IO.Directory.GetFiles(strflname))
+            lvdrfl.Clear()
+
+            Select Case ShowHiddenFolder
+                Case 2
+                    For Each obSIn In arrayStringdir
+                        ' This is the same exact-match rule as in tr, with one more raw attribute
+                        ' value excluded.
+                        If FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> &H2416 Then
+                            ilist = New ListViewItem(obSIn.Substring(obSIn.LastIndexOf("\") + 1))
+                            ilist.ImageIndex = 0
+
+                            ilist.Tag = obSIn
+                            ilist.SubItems.Add("")
+                            ilist.SubItems.Add("File Folder")
+                            ilist.SubItems.Add(System.IO.Directory.GetCreationTime(obSIn).ToString)
+                            lvdrfl.Items.Add(ilist)
+                        End If
+                    Next
+
+                    For Each obSIn In arrayStringfile
+                        If FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System Then
+                            files = obSIn.Substring(obSIn.LastIndexOf("\") + 1)
+                            ilist1 = New ListViewItem(files)
+                            ilist1.Tag = obSIn
+
+                            objfile = New System.IO.FileInfo(obSIn)
+                            flsize = (objfile.Length / 1024)
+                            If flsize = 0 Then
+                                flsize = 1
+                            End If
+                            ilist1.SubItems.Add(flsize.ToString + " KB")
+
+                            If (InStr(obSIn, ".") > 0) Then
+                                strFileType = GetExtensionInfo(obSIn.Substring(obSIn.LastIndexOf(".")))
+                                ilist1.SubItems.Add(strFileType)
+                            Else
+                                ilist1.SubItems.Add("File")
+                            End If
+                            ilist1.SubItems.Add(objfile.CreationTime.ToString)
+                            filliconitem(ilist1, files)
+                            lvdrfl.Items.Add(ilist1)
+                        End If
+                    Next
+
+                ' Unlike tr, this branch applies the same folder and file filters as Case 2.
+                Case Else
+                    For Each obSIn In arrayStringdir
+                        If FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> &H2416 Then
+                            ils = New ListViewItem(obSIn.Substring(obSIn.LastIndexOf("\") + 1))
+                            ils.ImageIndex = 0
+
+                            ils.Tag = obSIn
+                            ils.SubItems.Add("")
+                            ils.SubItems.Add("File Folder")
+                            ils.SubItems.Add(System.IO.Directory.GetCreationTime(obSIn).ToString)
+                            lvdrfl.Items.Add(ils)
+                        End If
+                    Next
+
+                    For Each obSIn In arrayStringfile
+                        If FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System Then
+                            files = obSIn.Substring(obSIn.LastIndexOf("\") + 1)
+                            ilist = New ListViewItem(files)
+                            ilist.Tag = obSIn
+
+                            objfile = New System.IO.FileInfo(obSIn)
+                            flsize = (objfile.Length / 1024)
+                            If flsize = 0 Then
+                                flsize = 1
+                            End If
+                            ilist.SubItems.Add(flsize.ToString + " KB")
+
+                            If (InStr(obSIn, ".") > 0) Then
+                                strFileType = GetExtensionInfo(obSIn.Substring(obSIn.LastIndexOf(".")))
+                                ilist.SubItems.Add(strFileType)
+                            Else
+                                ilist.SubItems.Add("File")
+                            End If
+                            ilist.SubItems.Add(objfile.CreationTime.ToString)
+                            filliconitem(ilist, files)
+                            lvdrfl.Items.Add(ilist)
+                        End If
+                    Next
+            End Select
+
+            lvdrfl.Columns.Add("Name", 200, HorizontalAlignment.Left)
+            lvdrfl.Columns.Add("Size", 75, HorizontalAlignment.Right)
+            lvdrfl.Columns.Add("Type", 100, HorizontalAlignment.Left)
+            lvdrfl.Columns.Add("Modified", 150, HorizontalAlignment.Left)
+
+        Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            blnfloppy = True
+        Finally
+            Me.Cursor = Cursors.Arrow
+        End Try
+
+    End Sub
+
+End Class
