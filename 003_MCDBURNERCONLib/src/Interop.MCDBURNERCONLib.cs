@@ -179,7 +179,7 @@ namespace MCDBURNERCONLib
     /// </summary>
     [TypeLibType((short)38), Guid("03F8C5EE-1B04-4BAB-A82E-B8CF7BED05ED"), ComSourceInterfaces("MCDBURNERCONLib._DMCDBurnerEvents\0\0"), ClassInterface((short)0)]
     [ComImport]
-    public class MCDBurnerClass : _DMCDBurner, MCDBurner, _DMCDBurnerEvents_Event
+    public partial class MCDBurnerClass : _DMCDBurner, MCDBurner, _DMCDBurnerEvents_Event
     {
         /// <summary>
         /// With PreserveSig, a failing call does not become an exception. Callers must check the

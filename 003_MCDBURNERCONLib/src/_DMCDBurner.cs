@@ -13,7 +13,7 @@ namespace MCDBURNERCONLib
 	[InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
 	[TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDispatchable)]
 	[ComImport]
-	public interface _DMCDBurner
+	public partial interface _DMCDBurner
 	{
 		/// <summary>
 		/// PreserveSig means a failing HRESULT is not turned into an exception here; check the

@@ -5,7 +5,6 @@ namespace MCDBURNERCONLib
 	/// <summary>
 	/// Handler signature for the erase-complete event; Failed reports whether the erase went wrong.
 	/// </summary>
-	[TypeLibType(TypeLibTypeFlags.FHidden)]
 	[ComVisible(false)]
 	public delegate void _DMCDBurnerEvents_OnEraseDoneEventHandler(bool Failed);
 }

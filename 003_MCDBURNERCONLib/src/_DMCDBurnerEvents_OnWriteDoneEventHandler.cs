@@ -5,7 +5,6 @@ namespace MCDBURNERCONLib
 	/// <summary>
 	/// Handler signature for the write-complete event; Failed reports whether the write went wrong.
 	/// </summary>
-	[TypeLibType(TypeLibTypeFlags.FHidden)]
 	[ComVisible(false)]
 	public delegate void _DMCDBurnerEvents_OnWriteDoneEventHandler(bool Failed);
 }

@@ -1,0 +1,135 @@
+// Stand-in for COM/ActiveX hosting (System.Windows.Forms.AxHost), which Mono does not implement.
+// It is compiled into each wrapper's own namespace, so the wrapper binds it before the WinForms
+// one. The "ActiveX control" is the class of a loaded assembly whose Guid is the wrapper's CLSID;
+// events reach the wrapper's sink through that object's IConnectionPointContainer.
+using System;
+using System.ComponentModel;
+using System.Reflection;
+using System.Runtime.InteropServices.ComTypes;
+using System.Windows.Forms;
+
+namespace AxMCDBXLib
+{
+   public abstract class AxHost : Control, ISupportInitialize
+   {
+      private readonly Guid clsid;
+      private object instance;
+
+      protected AxHost(string clsid)
+      {
+         this.clsid = new Guid(clsid);
+      }
+
+      /// <summary>The designer's saved state of the control; kept, not read.</summary>
+      [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+      public System.Windows.Forms.AxHost.State OcxState { get; set; }
+
+      public void BeginInit()
+      {
+      }
+
+      public void EndInit()
+      {
+         CreateOcx();
+      }
+
+      protected override void OnCreateControl()
+      {
+         CreateOcx();
+         base.OnCreateControl();
+      }
+
+      /// <summary>Makes the control's object once, then lets the wrapper attach to it.</summary>
+      private void CreateOcx()
+      {
+         if (instance != null)
+            return;
+         foreach (AssemblyName name in GetType().Assembly.GetReferencedAssemblies())
+         {
+            Assembly assembly = Assembly.Load(name);
+            if (assembly.GlobalAssemblyCache)
+               continue;
+            foreach (Type type in assembly.GetTypes())
+               if (type.IsClass && !type.IsAbstract && type.GUID == clsid)
+                  instance = Activator.CreateInstance(type);
+         }
+         if (instance == null)
+            throw new InvalidActiveXStateException(clsid.ToString(), ActiveXInvokeKind.MethodInvoke);
+         AttachInterfaces();
+         CreateSink();
+      }
+
+      protected object GetOcx()
+      {
+         return instance;
+      }
+
+      protected virtual void AttachInterfaces()
+      {
+      }
+
+      protected virtual void CreateSink()
+      {
+      }
+
+      protected virtual void DetachSink()
+      {
+      }
+
+      protected override void Dispose(bool disposing)
+      {
+         if (disposing && instance != null)
+         {
+            DetachSink();
+            (instance as IDisposable)?.Dispose();
+            instance = null;
+         }
+         base.Dispose(disposing);
+      }
+
+      [AttributeUsage(AttributeTargets.Class)]
+      public sealed class ClsidAttribute : Attribute
+      {
+         public ClsidAttribute(string clsid)
+         {
+            Value = clsid;
+         }
+
+         public string Value { get; }
+      }
+
+      public enum ActiveXInvokeKind
+      {
+         MethodInvoke,
+         PropertyGet,
+         PropertySet
+      }
+
+      public class InvalidActiveXStateException : Exception
+      {
+         public InvalidActiveXStateException(string name, ActiveXInvokeKind kind)
+            : base("The control is not created: " + kind + " " + name)
+         {
+         }
+      }
+
+      /// <summary>An advised connection of a sink to the control's outgoing interface.</summary>
+      public class ConnectionPointCookie
+      {
+         private readonly IConnectionPoint point;
+         private readonly int cookie;
+
+         public ConnectionPointCookie(object source, object sink, Type eventInterface)
+         {
+            Guid iid = eventInterface.GUID;
+            ((IConnectionPointContainer)source).FindConnectionPoint(ref iid, out point);
+            point.Advise(sink, out cookie);
+         }
+
+         public void Disconnect()
+         {
+            point.Unadvise(cookie);
+         }
+      }
+   }
+}
