@@ -102,7 +102,7 @@ Imports Lucene.Net.Search
       myStream = assembly.GetManifestResourceStream(Me.GetType, "Save.ico")
       myBitmap = Image.FromStream(myStream)
       'Get the DataObject from the clipboard.
-      Dim dataObj As IDataObject = Clipboard.GetDataObject()
+      Dim dataObj As IDataObject = If(Clipboard.GetDataObject(), New DataObject())
       'Get the list of data formats in the DataObject.
       Dim formats As String() = dataObj.GetFormats()
       ' Create a new DataObject.
@@ -664,7 +664,7 @@ Imports Lucene.Net.Search
       '-----------------------------------------
       ' get extention of filename 
       '-----------------------------------------
-      If InStr(strExt, ".", 1) Then
+      If InStr(strExt, ".", CompareMethod.Text) Then
         ' The extension comes from the last dot of the stored name, so plan.v2.doc gives .doc.
         strExt = strExt.Substring(strExt.LastIndexOf("."))
       End If
@@ -743,7 +743,7 @@ Imports Lucene.Net.Search
     Dim EventValue As Integer
     Dim strCommand As String
     Dim cmdEvent As FbCommand
-    If InStr(fileid, "FD", 1) > 0 Then Exit Sub
+    If InStr(fileid, "FD", CompareMethod.Text) > 0 Then Exit Sub
     ' The stored codes are not the enum ordinals. For example, Move is ordinal 3 but is stored as
     ' 6, or as 17 for an overwrite. Keep this table when adding events rather than casting Ev.
     Select Case Ev
@@ -1153,7 +1153,7 @@ Imports Lucene.Net.Search
   ''' and files them into the chosen vault folder. It prompts once per duplicate name unless Yes All
   ''' was chosen.
   ''' </summary>
-  Public Sub SaveButtonPROC(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean)
+  Public Sub SaveButtonPROC(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles SaveButton.Click, mnuSaveButton.Click
     Dim SavePath As String
     Dim lnLenFile As Long
     Dim MyCommand As FbCommand
@@ -1816,7 +1816,7 @@ Imports Lucene.Net.Search
         doc.Add(Field.Text("versionnote", versionNotes))
         'Add the file size field of the file
         strFolder = CStr(fs.Length)
-        strFolder = strFolder.PadLeft(10 - strFolder.Length, "0")
+        strFolder = strFolder.PadLeft(10, "0")
         doc.Add(Field.Keyword("size", strFolder))
         ' This must equal the term CreateIndexing deletes by: strDestPath, "Docs\", the folder and
         ' the stored name. A re-save then replaces the old entry instead of adding a second one.

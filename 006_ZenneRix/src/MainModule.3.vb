@@ -76,6 +76,13 @@ Partial Module MainModule
         End Try
 
     End Function
+    ''' <summary>
+    ''' The inverse of Decrypt, with the same parameters: the UTF-8 text encrypted and given as
+    ''' Base64.
+    ''' </summary>
+    Public Function Encrypt(ByVal plainText As String, ByVal passPhrase As String, ByVal saltValue As String, ByVal hashAlgorithm As String, ByVal passwordIterations As Integer, ByVal initVector As String, ByVal keySize As Integer) As String
+        Return System.Convert.ToBase64String(EncryptFile(System.Text.Encoding.UTF8.GetBytes(plainText), passPhrase, saltValue, hashAlgorithm, passwordIterations, initVector, keySize))
+    End Function
     Public Function IsCheckOut(ByVal FileID As String, Optional ByRef bolcheck As Boolean = False) As Boolean
         Dim fbcomcheckout As FbCommand
         Try
@@ -342,6 +349,10 @@ Partial Module MainModule
         VersionChanged
         Viewed
         AuditTrail
+        ' Other names the callers use, each given the number of the event it logs.
+        AddFile = Add : Created = Add : Checkin = CheckedIn : Checkout = CheckedOut : Copied = Copy
+        Modified = Move : PermanentOverWrite = Move : PermanentDelete = PermanentDeleted : Rename = Renamed : ModifyFolderName = Renamed
+        Scaned = Scanned : Version = VersionChanged : View = Viewed : ViewFile = Viewed : opened = Viewed : FileOpened = Viewed : FileExport = Viewed
     End Enum
     Public Sub AddEvent(ByVal fileid As String, ByVal Ev As AuditEvent, Optional ByVal myTran As FbTransaction = Nothing, Optional ByRef OverWrite As Boolean = False)
         Dim flag As Integer

@@ -301,7 +301,7 @@ Partial Module MainModule
         End If
     End Function
 
-    Public Function SecureFile(ByVal strFileName As String, ByVal EngryptFlag As Boolean, Optional ByVal NewPassword As String = "") As Byte()
+    Public Function SecureFile(ByVal strFileName As String, Optional ByVal blnEncr As Boolean = True, Optional ByVal NewPassword As String = "") As Byte()
         Dim saltValue As String = "s@1tValue"
         Dim hashAlgorithm As String = "MD5"
         Dim passwordIterations As Integer = 2
@@ -319,7 +319,7 @@ Partial Module MainModule
                 GoTo Label
             End If
 
-            If EngryptFlag = True Then
+            If blnEncr = True Then
                 If NewPassword = "" Then
                     Buffer = EncryptFile(Buffer, passPhrase, saltValue, hashAlgorithm, passwordIterations, initVector, keySize)
                 Else

@@ -14,7 +14,6 @@ Imports DevExpress.XtraEditors
 Imports DevExpress.XtraEditors.Repository
 Imports DevExpress.XtraGrid.Columns
 Imports DevExpress.XtraGrid.Views.Base
-Imports System.IO.FileInfo
 Imports System.Security.Cryptography
 Partial Module MainModule
     Public Function SafeLogin() As Boolean
@@ -263,7 +262,7 @@ Partial Module MainModule
             End If
         End Try
     End Sub
-    Private Sub cdi_EnabledPre()
+    Private Sub cdi_EnabledPre() Handles cdi.EnabledPre
         Try
             cdi.EnablePrinter("Example Licensee", "YOUR_ACTIVATION_CODE")
             cdi.CaptureEvents(1)
@@ -284,7 +283,7 @@ Partial Module MainModule
     ''' frmAddFileFolder. The move must come before fillList, because the form receives the renamed
     ''' path.
     ''' </summary>
-    Private Sub cdi_EndDocPost(ByVal JobID As Integer, ByVal hDC As Integer)
+    Private Sub cdi_EndDocPost(ByVal JobID As Integer, ByVal hDC As Integer) Handles cdi.EndDocPost
         Try
             blnPDF = False
             If Not blnOpendialog Then
@@ -330,7 +329,7 @@ Partial Module MainModule
     ''' Runs when a print job starts and asks where in the vault to save it. The name and folder are
     ''' kept for EndDocPost. A cancel sets blnOpendialog, so EndDocPost discards the output.
     ''' </summary>
-    Private Sub cdi_StartDocPost(ByVal JobID As Integer, ByVal hDC As Integer)
+    Private Sub cdi_StartDocPost(ByVal JobID As Integer, ByVal hDC As Integer) Handles cdi.StartDocPost
         Try
             Dim objOpen As New frmOpenVault(False)
             objOpen.blnscan = True
@@ -432,11 +431,9 @@ Partial Module MainModule
             Else
                 Dim mydate As String
                 Dim STRFLAG As String
-                ' Registry value names are not case-sensitive, so "InstallDate" reads the
-                ' "INSTALLDATE" value written above.
-                mydate = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\SYSDK", False).GetValue("InstallDate"))
+                mydate = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\SYSDK", False).GetValue("INSTALLDATE"))
                 mydate = Decrypt(mydate, "1m22vvv5", "s@1tValue", "MD5", 9, "@1B2c3D4e5F6g7H8", 192)
-                STRFLAG = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\SYSDK", False).GetValue("InstallFlag"))
+                STRFLAG = CStr(Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\SYSDK", False).GetValue("INSTALLFLAG"))
                 STRFLAG = Decrypt(STRFLAG, "1m22vvv5", "s@1tValue", "MD5", 9, "@1B2c3D4e5F6g7H8", 192)
                 ' Either value coming back as Nothing counts as expired.
                 If mydate Is Nothing OrElse STRFLAG Is Nothing Then

@@ -173,29 +173,6 @@ Partial Module MainModule
             End If
         End Try
     End Sub
-    ''' <summary>
-    ''' Every member has an explicit value, so reordering or inserting members does not renumber the
-    ''' existing ones.
-    ''' </summary>
-    Enum AuditEvent
-        Add = 0
-        Copy = 1
-        Delete = 2
-        Move = 3
-        ChangedOwner = 4
-        CheckedIn = 5
-        CheckedOut = 6
-        Restore = 7
-        PermanentDeleted = 8
-        ProfileChanged = 9
-        Renamed = 10
-        Routed = 11
-        Scanned = 12
-        ChangedSecurity = 13
-        VersionChanged = 14
-        Viewed = 15
-        AuditTrail = 16
-    End Enum
 
 
     ''' <summary>

@@ -259,6 +259,7 @@ Partial Module MainModule
                 DefaultEntry()
             End If
             xmlDocsRepo = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\DVP.xml"
+            PromptForDataFolder()
 
             ' The stored location is joined to "Docs" with no separator, so it must end in a
             ' backslash: "D:\Data\" gives "D:\Data\Docs". Path.GetDirectoryName then yields
@@ -487,5 +488,124 @@ Partial Module MainModule
         End Try
 
     End Sub
+
+    Public Enum FileIconSize
+        Large = 0 ' the plain icon, with no overlay (GetDefaultIcon's flgMode 0)
+    End Enum
+    Public Enum IconType
+        select_file = 0 : Selectedcheck = 1 : CheckoutOthers = 2 ' GetDefaultIcon's flgMode: plain, checked out by me, by another
+    End Enum
+
+    ''' <summary>
+    ''' Opens fbcon on the data folder's Tab\DVPSDB.FDB with the decrypted dbPwd. An open
+    ''' connection is left as it is.
+    ''' </summary>
+    Public Sub OpenDB()
+        If fbcon Is Nothing Then fbcon = New FbConnection
+        If fbcon.State = ConnectionState.Closed Then
+            fbcon.ConnectionString = "Local Server=" & Environment.MachineName & ";Database=" & getXml("docslocation") & "Tab\DVPSDB.FDB;User=SYSDBA;Password=" & dbPwd
+            fbcon.Open()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The text of a setting in DVP.xml; tags are kept in lower case. A missing tag gives "".
+    ''' </summary>
+    Public Function getXml(ByVal tag As String) As String
+        Dim doc As New XmlDocument
+        doc.Load(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\DVP.xml")
+        Dim node As XmlNode = doc.DocumentElement("DVP")(tag.ToLower)
+        If node Is Nothing Then Return ""
+        Return node.InnerText
+    End Function
+
+    ''' <summary>
+    ''' Sets a setting in DVP.xml, adding its tag when it is not there yet.
+    ''' </summary>
+    Public Sub editXml(ByVal tag As String, ByVal value As String)
+        Dim doc As New XmlDocument
+        doc.Load(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\DVP.xml")
+        Dim node As XmlNode = doc.DocumentElement("DVP")(tag.ToLower)
+        If node Is Nothing Then node = doc.DocumentElement("DVP").AppendChild(doc.CreateElement(tag.ToLower))
+        node.InnerText = value
+        doc.Save(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\DVP.xml")
+    End Sub
+
+    ''' <summary>
+    ''' Creates DVP.xml as the data set the program reads: the DVP row of settings (and later the
+    ''' tbRep rows of repositories).
+    ''' </summary>
+    Public Sub xmlWriteFirst()
+        Dim doc As New XmlDocument
+        doc.LoadXml("<NewDataSet><DVP /></NewDataSet>")
+        doc.Save(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\DVP.xml")
+    End Sub
+
+    ''' <summary>
+    ''' Writes the default settings into a new DVP.xml, with the data folder the installer or
+    ''' frmDocsLocation put in the registry as the current repository.
+    ''' </summary>
+    Public Sub DefaultEntry()
+        Dim strDocs As String = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser").GetValue("DocsLocation", "C:\Melranex Data\")
+        Dim strMy As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\Melranex"
+        Dim strEntry() As String = {"docslocation", strDocs, "checkoutpath", strMy & "\Melranex Checked Out Files", "backuplocation", strMy, "restorelocation", "", _
+            "burningdevice", "-1", "cdwritespeed", "", "dvdwritespeed", "", "showcdform", "True", "verifydisk", "False", "skin", "0", "showcolor", "False", _
+            "showprofile", "True", "previewimage", "True", "previewsize", "630,700", "usedvpdfview", "True", "opencheckout", "False", "checkoutopen", "N", _
+            "checkoutsubfld", "N", "showcheckout", "N", "checkinnewversion", "N", "checkindelete", "N", "checkinupdate", "N", "checkoptimize", "False", _
+            "optdate", "", "optmonth", "", "applicationclosetime", "", "donotpopupreminder", "False", "filetaskduration", "0", "startdocs", "False", _
+            "dvaddins", "False", "safevaultpassword", "False", "wia", "False", "scanmode", "Black & White", "scanquality", "Normal                    150 DPI", _
+            "scanpapersize", "Paper A4 Letter", "scanfileformat", "PDF File (*.pdf)", "multipagefile", "True", "makenewfile", "False", "noofpages", "0", _
+            "scanthreashold", "0", "scanbright", "0", "scancontrast", "0", "skipblankpages", "False", "correctcrookedpages", "True", "duplexscan", "False"}
+        Dim doc As New XmlDocument
+        doc.Load(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\DVP.xml")
+        For i As Integer = 0 To strEntry.Length - 1 Step 2
+            doc.DocumentElement("DVP").AppendChild(doc.CreateElement(strEntry(i))).InnerText = strEntry(i + 1)
+        Next
+        Dim rep As XmlNode = doc.DocumentElement.AppendChild(doc.CreateElement("tbRep"))
+        rep.AppendChild(doc.CreateElement("CURR")).InnerText = "1"
+        rep.AppendChild(doc.CreateElement("LOCATION")).InnerText = Path.GetDirectoryName(Path.GetDirectoryName(strDocs))
+        rep.AppendChild(doc.CreateElement("DESCRIPTION")).InnerText = "Default Repository"
+        doc.Save(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\DVP.xml")
+    End Sub
+
+    ''' <summary>
+    ''' The text of a message id from message.xml, which main loads into xmldoc:
+    ''' &lt;messages&gt;&lt;message id="A10"&gt;text&lt;/message&gt;...&lt;/messages&gt;. An unknown id gives "".
+    ''' </summary>
+    Public Function Message(ByVal id As String) As String
+        For Each node As XmlNode In xmldoc.DocumentElement.ChildNodes
+            If node.Attributes IsNot Nothing AndAlso node.Attributes("id") IsNot Nothing AndAlso node.Attributes("id").Value = id Then Return node.InnerText
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' The next id for fld in table tb: PFix and the number after the highest one, padded with
+    ''' zeros to IntIdLength ("FD" and 10 give FD00000042). An id still in the recycle bin is taken.
+    ''' </summary>
+    Public Function GetMaxNo(ByVal fld As String, ByVal tb As String, ByVal PFix As String, ByVal IntIdLength As Short, ByVal myTran As FbTransaction) As String
+        Dim cmd As New FbCommand("select max(" & fld & ") from " & tb & " where " & fld & " like @PFIX", fbcon, myTran)
+        cmd.Parameters.Add("@PFIX", PFix & "%")
+        Dim lngNo As Long = Val(Mid(cmd.ExecuteScalar & "", PFix.Length + 1))
+        cmd = New FbCommand("select count(*) from recyclebin where file_folderid = @ID", fbcon, myTran)
+        cmd.Parameters.Add("@ID", "")
+        Do
+            lngNo += 1
+            GetMaxNo = PFix & lngNo.ToString.PadLeft(IntIdLength - PFix.Length, "0"c)
+            cmd.Parameters("@ID").Value = GetMaxNo
+        Loop While CInt(cmd.ExecuteScalar) > 0
+        cmd.Dispose()
+    End Function
+
+    ''' <summary>
+    ''' The display texts from the tree's root down to node, joined by "\" (Melranex\Cabinet\Folder).
+    ''' </summary>
+    Public Function GetDisplayTextPath(ByVal node As DevExpress.XtraTreeList.Nodes.TreeListNode) As String
+        GetDisplayTextPath = node.GetDisplayText(0)
+        Do While node.ParentNode IsNot Nothing
+            node = node.ParentNode
+            GetDisplayTextPath = node.GetDisplayText(0) & "\" & GetDisplayTextPath
+        Loop
+    End Function
 
 End Module

@@ -18,7 +18,6 @@ Imports DevExpress.XtraGrid
 Imports DevExpress.XtraGrid.Views.Grid
 Imports System.Management
 Imports DevExpress.XtraNavBar
-Imports System.Windows.Forms.TreeView
 Imports Microsoft.Win32
 
 Partial Public Class clsExplorer

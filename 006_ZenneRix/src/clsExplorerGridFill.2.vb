@@ -8,7 +8,6 @@ Imports System.Management
 Partial Public Class clsExplorerGridFill
 
 #Region "Grid Fill"
-    Dim nidx As Integer
 
     ''' <summary>
     ''' Lists one folder: a ".." row, then subfolders, then files, in a fresh grid table bound to

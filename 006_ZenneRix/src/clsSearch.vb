@@ -1508,9 +1508,9 @@ Public Class clsSearch
                 ' Errors 32002 and 32011 switch to Outlook: a new mail item gets every file in the
                 ' export folder attached and is displayed.
                 Case 32002, 32011
-                    Dim appOutlook As New Outlook.ApplicationClass
-                    Dim msgMessage As Outlook.MailItem
-                    msgMessage = appOutlook.CreateItem(Outlook.OlItemType.olMailItem)
+                    Dim appOutlook As New Microsoft.Office.Interop.Outlook.ApplicationClass
+                    Dim msgMessage As Microsoft.Office.Interop.Outlook.MailItem
+                    msgMessage = appOutlook.CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olMailItem)
                     Dim di As DirectoryInfo = New DirectoryInfo(strEmptyFolderPath)
                     Dim aryFi As FileInfo() = di.GetFiles()
                     Dim Fi As FileInfo

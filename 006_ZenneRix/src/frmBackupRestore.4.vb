@@ -59,7 +59,7 @@ Partial Public Class frmBackupRestore
 
         Catch ex As Exception
             If TypeOf ex Is System.Threading.ThreadAbortException Then
-                XtraMessageBox.Show(Me, Message("A150"), strDPETitle, Messagebuttons.OK, MessageBoxIcon.Warning)
+                XtraMessageBox.Show(Me, Message("A150"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Me.lblmessage.Text = "Backup aborted by user"
 
             Else
@@ -116,11 +116,11 @@ Partial Public Class frmBackupRestore
         Catch ex As Exception
             ' A Firebird error with exactly this message text is handled as a user abort.
             If TypeOf ex Is System.Threading.ThreadAbortException Or ex.Message = "Exception of type FirebirdSql.Data.Common.IscException was thrown." Then
-                XtraMessageBox.Show(Message("A172"), strDPETitle, Messagebuttons.OK, MessageBoxIcon.Warning)
+                XtraMessageBox.Show(Message("A172"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 strLabelMessage = "Restore aborted by user."
                 Me.Invoke(wl)
             ElseIf TypeOf ex Is System.IO.IOException And ex.Message.IndexOf("access") >= 0 Or ex.Message.IndexOf("Access") >= 0 Then
-                XtraMessageBox.Show(Message("A201"), strDPETitle, Messagebuttons.OK, MessageBoxIcon.Warning)
+                XtraMessageBox.Show(Message("A201"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 strLabelMessage = "Restore failed due to errors."
                 Me.Invoke(wl)
             ElseIf TypeOf ex Is System.IO.IOException And ex.Message.IndexOf("network") >= 0 Or ex.Message.IndexOf("Network") >= 0 Then
@@ -302,7 +302,7 @@ Partial Public Class frmBackupRestore
             ' The date is written in a fixed US form, for example "03/14/2024 09:05 PM".
             strBackupFile.WriteLine(Format(Now, "MM/dd/yyyy hh:mm tt"))
             strBackupFile.WriteLine(backupsize)
-            strBackupFile.WriteLine(Registry.LocalMachine.OpenSubKey("SOFTWARE\Melranex\DVSingleUser").GetValue("version"))
+            strBackupFile.WriteLine(Registry.LocalMachine.OpenSubKey("SOFTWARE\Melranex\DVSingleUser").GetValue("Version"))
             strBackupFile.Close()
 
 
@@ -397,7 +397,7 @@ Partial Public Class frmBackupRestore
                     If intImport = -1 Then
                         Exit Do
                     Else
-                        XtraMessageBox.Show(Me, Message("A149"), strDPETitle, Messagebuttons.OK, MessageBoxIcon.Information)
+                        XtraMessageBox.Show(Me, Message("A149"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 Else
                     Exit Do
@@ -450,7 +450,7 @@ Partial Public Class frmBackupRestore
                     strLabelMessage = ""
 
                     MCDBurner.EjectMedium()
-                    If XtraMessageBox.Show(Me, Message("A164"), strDPETitle, Messagebuttons.OKCancel, Windows.Forms.MessageBoxIcon.Information) = Windows.Forms.DialogResult.OK Then
+                    If XtraMessageBox.Show(Me, Message("A164"), strDPETitle, MessageBoxButtons.OKCancel, Windows.Forms.MessageBoxIcon.Information) = Windows.Forms.DialogResult.OK Then
                         MCDBurner.LoadMedium()
                         Application.DoEvents()
                         ' Waits without pausing until the drive reports ready after loading.
@@ -478,7 +478,7 @@ Partial Public Class frmBackupRestore
 
                         End If
                     Else
-                        If XtraMessageBox.Show(Me, Message("A153"), strDPETitle, Messagebuttons.YesNo, Windows.Forms.MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+                        If XtraMessageBox.Show(Me, Message("A153"), strDPETitle, MessageBoxButtons.YesNo, Windows.Forms.MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Exit Do
                         End If
                     End If
@@ -539,7 +539,7 @@ Partial Public Class frmBackupRestore
                 Else
                     If MCDBurner.FreeBlocksOnDisc <> 0 Then
                         MCDBurner.EjectMedium()
-                        XtraMessageBox.Show(Me, Message("A151"), strDPETitle, Messagebuttons.OK, MessageBoxIcon.Information)
+                        XtraMessageBox.Show(Me, Message("A151"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Continue Do
                     Else
                         Exit Do
@@ -581,7 +581,7 @@ Partial Public Class frmBackupRestore
         Try
 
             If Not File.Exists(sFilename) Then
-                XtraMessageBox.Show(Me, Message("A154"), strDPETitle, Messagebuttons.OK, MessageBoxIcon.Information)
+                XtraMessageBox.Show(Me, Message("A154"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
             Dim strStream As StreamReader
@@ -642,7 +642,7 @@ Partial Public Class frmBackupRestore
 
             Next
             If cmbBackupFolder.Properties.Items.Count = 0 Then
-                XtraMessageBox.Show(Me, Message("A155"), strDPETitle, Messagebuttons.OK, MessageBoxIcon.Information)
+                XtraMessageBox.Show(Me, Message("A155"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Function
             Else
                 Me.cmbBackupFolder.Enabled = True

@@ -233,7 +233,7 @@ Public Class frmEventViewer
                         ' GetPath's result is split on ">". The first part begins with the 10
                         ' character drawer id, and the second part is the full path including the
                         ' file name.
-                        aryTemp = Split(MainModule.GetPath(dsEvent.Tables("Container").Rows(intI).Item("Filepath"), dsEvent.Tables("Container").Rows(intI).Item("filename")), ">")
+                        aryTemp = Split(MainModule.GetPath(dsEvent.Tables("Container").Rows(intI).Item("Filepath"), dsEvent.Tables("Container").Rows(intI).Item("filename"), 0), ">")
                         path = aryTemp(1)
                         aryPath1.Add(dsEvent.Tables("Container").Rows(intI).Item("Filepath"))
                         aryRowIndex.Add(intI)

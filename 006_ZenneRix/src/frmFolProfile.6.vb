@@ -235,7 +235,7 @@ Partial Public Class frmFolProfile
             End If
 
             If bolSecurity Then
-                AddEvent(fileFolderid, 13, myTrans, False)
+                AddEvent(fileFolderid, AuditEvent.ChangedSecurity, myTrans, False)
             End If
 
             If bolAudit Then

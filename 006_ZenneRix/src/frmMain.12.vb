@@ -17,19 +17,6 @@ Imports System.ComponentModel
 Imports ZenneRix.UDF
 Partial Public Class frmMain
     Inherits DevExpress.XtraEditors.XtraForm
-    Public gvActiveView As DevExpress.XtraGrid.Views.Grid.GridView
-    Private bolnode As Boolean
-    Public strTaskId As String
-    Public cutCopyFlag As String
-    Private strCopyPath As String
-    Public blnFlagDragDrop As Boolean
-    Public refreshNode, preNode As TreeListNode
-
-    Friend WithEvents trvExplorer As DevExpress.XtraTreeList.TreeList
-    Friend WithEvents tabcMain As DevExpress.XtraTab.XtraTabControl
-    Friend WithEvents trvTask As DevExpress.XtraTreeList.TreeList
-    Friend WithEvents tlbMain As DevExpress.XtraBars.Bar
-    Friend WithEvents btnNewTask As DevExpress.XtraBars.BarLargeButtonItem
 
 #Region "CodeToOpenTask"
     Private Sub btnEditTask_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles miEditTask.ItemClick, btnEditTask.ItemClick
@@ -481,11 +468,8 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Dim copyStr() As String
 #End Region
 
-    Private objTrvFill As clsTreeviewMain
-    Private blnPastDone As Boolean
 
 End Class
 #End If

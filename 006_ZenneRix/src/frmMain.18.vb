@@ -457,7 +457,7 @@ SafeVaultFolderOther:
 
 #End Region
 
-    Private Sub miNSearch_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub miNSearch_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles miPopupGVB_Search.ItemClick
         Try
             ' The last tab page is selected first. With no tab pages the index is -1 and the catch
             ' ends the search.

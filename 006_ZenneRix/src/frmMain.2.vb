@@ -72,23 +72,23 @@ Partial Public Class frmMain
     Dim ResizeFlag As Boolean = False
     Dim pt As Point = New Point
     Dim objGrid As ArrayList = New ArrayList
-    Dim dtSearch As DataSet = New DataSet
+    Friend dtSearch As DataSet = New DataSet
     Dim bolnode As Boolean = False 'grid condition variable grid deletion
     ''' <summary>
     ''' This command is created without a connection or command text, so both must be assigned
     ''' before it is executed.
     ''' </summary>
     Dim fbcomTaskAlert As FbCommand = New FbCommand
-    Dim blnOpenFilwithCheckout As Boolean = True
+    Friend blnOpenFilwithCheckout As Boolean = True
 
     Dim HitPoint As Point = New Point
 
 
     Dim blnFirstActive As Boolean = True
-    Dim iconCombo As DevExpress.XtraEditors.Repository.RepositoryItemImageComboBox = New DevExpress.XtraEditors.Repository.RepositoryItemImageComboBox
+    Friend iconCombo As DevExpress.XtraEditors.Repository.RepositoryItemImageComboBox = New DevExpress.XtraEditors.Repository.RepositoryItemImageComboBox
     Dim blnActive As Boolean = True
     Dim trvExpandMode As Integer = 0
-    Dim intNoOfPages As Integer = 0
+    Friend intNoOfPages As Integer = 0
     ''' <summary>
     ''' copyStr(0) declares a one-element array whose only index is 0, not an empty array, so
     ''' copyStr.Length is 1 from the start.

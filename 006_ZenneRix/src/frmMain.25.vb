@@ -413,13 +413,13 @@ Partial Public Class frmMain
                 Dim strRect As RectangleF = New RectangleF(b.Left + 23, b.Top, b.Width - 23, b.Height)
                 sf.LineAlignment = StringAlignment.Center
                 sf.Alignment = StringAlignment.Center
-                Dim Linear As Drawing.Drawing2D.LinearGradientBrush
+                Dim Linear As System.Drawing.Drawing2D.LinearGradientBrush
                 If e.ObjectInfo.State = ObjectState.Hot Then
-                    Linear = New Drawing.Drawing2D.LinearGradientBrush(b, Color.WhiteSmoke, Color.WhiteSmoke, Drawing.Drawing2D.LinearGradientMode.Horizontal)
+                    Linear = New System.Drawing.Drawing2D.LinearGradientBrush(b, Color.WhiteSmoke, Color.WhiteSmoke, System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
                     shotrect.Offset(0, -1)
                     strRect.Offset(0, -1)
                 Else
-                    Linear = New Drawing.Drawing2D.LinearGradientBrush(b, Color.WhiteSmoke, Color.WhiteSmoke, Drawing.Drawing2D.LinearGradientMode.Horizontal)
+                    Linear = New System.Drawing.Drawing2D.LinearGradientBrush(b, Color.WhiteSmoke, Color.WhiteSmoke, System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
                 End If
 
                 e.Graphics.FillRectangle(New SolidBrush(Color.Brown), e.RealBounds)

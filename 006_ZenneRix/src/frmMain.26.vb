@@ -101,9 +101,9 @@ Partial Public Class frmMain
                     ' For these two MAPI error numbers the mail is built in Outlook instead.
                     ' Display opens it without sending.
                     Case 32011, 32002
-                        Dim oApp As New Outlook.ApplicationClass
-                        Dim mail As Outlook.MailItem
-                        mail = oApp.CreateItem(Outlook.OlItemType.olMailItem)
+                        Dim oApp As New Microsoft.Office.Interop.Outlook.ApplicationClass
+                        Dim mail As Microsoft.Office.Interop.Outlook.MailItem
+                        mail = oApp.CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olMailItem)
                         Dim dirEmail As New DirectoryInfo(strCopiedFile)
                         'Gets a FileInfo array containing the files in the directory.
                         Dim h As Integer

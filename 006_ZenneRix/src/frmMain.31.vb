@@ -6,7 +6,7 @@ Imports VB = Microsoft.VisualBasic
 Imports System.IO
 Imports System.Security
 Imports DevExpress.Utils.Drawing
-Imports Interop.CDIntfEx
+Imports CDIntfEx
 Imports FirebirdSql.Data.Firebird
 Imports System.Management
 Imports System.Runtime.InteropServices

@@ -162,7 +162,7 @@ Partial Public Class frmOpenDesk
 #End Region
 
 #Region "Back Button ship"
-    Private Sub txtPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPath.Click
         trvFold.Visible = False
     End Sub
 #End Region

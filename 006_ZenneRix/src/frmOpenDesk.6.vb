@@ -4,7 +4,7 @@ Partial Public Class frmOpenDesk
     Inherits DevExpress.XtraEditors.XtraForm
 
 
-    Private Sub btnList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnList.Click
         Try
             lvdrfl.BeginUpdate()
             lvdrfl.View = View.List
@@ -14,7 +14,7 @@ Partial Public Class frmOpenDesk
         End Try
     End Sub
 
-    Private Sub btnDet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDet.Click
         Try
             lvdrfl.BeginUpdate()
             lvdrfl.View = View.Details
@@ -24,7 +24,7 @@ Partial Public Class frmOpenDesk
         End Try
     End Sub
 
-    Private Sub imgCmbdrfl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub imgCmbdrfl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles imgCmbdrfl.Click
         Try
 
             If trvFold.Visible = False Then
@@ -37,7 +37,7 @@ Partial Public Class frmOpenDesk
             If Show_Error = True Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
-    Private Sub lvdrfl_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lvdrfl_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvdrfl.MouseUp
         Try
 
 
@@ -389,10 +389,10 @@ Partial Public Class frmOpenDesk
         End Try
     End Sub
 
-    Private Sub lvdrfl_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lvdrfl_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lvdrfl.MouseMove
     End Sub
 
-    Private Sub imgCmbdrfl_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub imgCmbdrfl_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles imgCmbdrfl.KeyUp
         ' Up, Down and Space open the folder tree with every node expanded, and Escape hides it.
         If e.KeyCode = Keys.Up Or e.KeyCode = Keys.Space Or e.KeyCode = Keys.Down Then
             trvFold.Visible = True
@@ -404,7 +404,7 @@ Partial Public Class frmOpenDesk
         End If
     End Sub
 
-    Private Sub trvFold_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub trvFold_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles trvFold.KeyUp
         Try
             If e.KeyCode = Keys.Enter Then
 
@@ -416,7 +416,7 @@ Partial Public Class frmOpenDesk
         End Try
     End Sub
 
-    Private Sub lvdrfl_ColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
+    Private Sub lvdrfl_ColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvdrfl.ColumnClick
         ' Get the new sorting column.
         Dim new_sorting_column As ColumnHeader = lvdrfl.Columns(e.Column)
 
@@ -461,7 +461,7 @@ Partial Public Class frmOpenDesk
         lvdrfl.Sort()
     End Sub
 
-    Private Sub lvdrfl_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub lvdrfl_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvdrfl.KeyDown
         Try
             If e.KeyCode = Keys.Enter Then
                 setfolders()

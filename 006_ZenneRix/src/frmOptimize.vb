@@ -26,6 +26,11 @@ Partial Public Class frmoptimize
         AddHandler Me.Load, AddressOf frmoptimize_Load
     End Sub
 
+    Private Sub frmoptimize_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        Me.Text = strDPETitle.Trim & " - Optimize Repository"
+        LoadApplicationIcon(Me)
+    End Sub
+
     Private Sub StartOptmize()
 
         Dim bkFile As FbBackupFile

@@ -253,7 +253,7 @@ Partial Public Class frmPref
                 ' The Alluser value decides whether the Run entry goes under LocalMachine (all
                 ' users) or CurrentUser.
                 rReg1 = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True)
-                Dim aa As String = rReg1.GetValue("Alluser")
+                Dim aa As String = rReg1.GetValue("AllUser")
                 If aa = "True" Then
                     Dim rReg As RegistryKey
                     rReg = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\currentversion\run", True)
@@ -270,7 +270,7 @@ Partial Public Class frmPref
             Else
                 Dim rReg1 As RegistryKey
                 rReg1 = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True)
-                Dim aa As String = rReg1.GetValue("Alluser")
+                Dim aa As String = rReg1.GetValue("AllUser")
                 If aa = "True" Then
                     Dim rReg As RegistryKey
                     rReg = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\currentversion\run", True)

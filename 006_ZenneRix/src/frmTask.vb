@@ -287,6 +287,45 @@ Public Class frmTask
         nidx = idx
         withicon.Tag = fileid
     End Sub
+    ''' <summary>
+    ''' Saves the task through TASKMANIPULATION: a new task gets the next TK id, an existing one is
+    ''' updated. Linked documents are stored as a comma-separated list of their file ids.
+    ''' </summary>
+    Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Try
+            If txtTaskTitle.Text.Trim = "" Then
+                txtTaskTitle.Focus()
+                Exit Sub
+            End If
+            Dim strFileIds As String = ""
+            If cbxDocuments.Checked Then
+                For Each strDoc As String In documents
+                    strFileIds &= "," & Mid(strDoc, strDoc.LastIndexOf("\") + 2, 10)
+                Next
+            End If
+            If blnNewTask Then strTaskId = GetMaxNo("TASKID", "TASKS", "TK", 10, Nothing)
+            With fbcomTask
+                .CommandText = "TASKMANIPULATION"
+                .CommandType = CommandType.StoredProcedure
+                .Connection = fbcon
+                .Parameters.Clear()
+                .Parameters.Add("@command", IIf(blnNewTask, "INSERT", "UPDATE"))
+                .Parameters.Add("@taskid", strTaskId.Trim)
+                .Parameters.Add("@tasktitle", txtTaskTitle.Text.Trim)
+                .Parameters.Add("@duedate", IIf(dtpDueDate.EditValue Is Nothing, DBNull.Value, dtpDueDate.EditValue))
+                .Parameters.Add("@priority", IIf(rbtnPriority.SelectedIndex = 0, "H", "N"))
+                .Parameters.Add("@reminderdate", IIf(cbxReminder.Checked, dtpReminderDate.EditValue, DBNull.Value))
+                .Parameters.Add("@remindertime", IIf(cbxReminder.Checked, Format(dtpReminderTime.EditValue, "HH:mm"), DBNull.Value))
+                .Parameters.Add("@recurrence", IIf(cbxRepeatTask.Checked And rbtnTaskRecurrence.SelectedIndex >= 0, Mid("DWMY", rbtnTaskRecurrence.SelectedIndex + 1, 1), DBNull.Value))
+                .Parameters.Add("@fileid", IIf(strFileIds = "", DBNull.Value, Mid(strFileIds, 2)))
+                .Parameters.Add("@status", IIf(cbxDone.Checked, "D", "C"))
+                .ExecuteNonQuery()
+            End With
+            Me.DialogResult = DialogResult.OK
+        Catch ex As Exception
+            If Show_Error Then MessageBox.Show(ex.ToString)
+        End Try
+    End Sub
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         Me.Close()
     End Sub

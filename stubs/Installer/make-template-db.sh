@@ -6,7 +6,8 @@
 set -e
 [ $# -eq 1 ] || { echo "usage: $0 <path.fdb>" >&2; exit 2; }
 here=$(cd "$(dirname "$0")" && pwd)
-script="$here/../../006_ZenneRix/src/NewDataScript.sql"
+script="$here/NewDataScript.sql"
+[ -f "$script" ] || script="$here/../../006_ZenneRix/src/NewDataScript.sql"
 mkdir -p "$(dirname "$1")"
 db=$(cd "$(dirname "$1")" && pwd)/$(basename "$1")
 rm -f "$db"

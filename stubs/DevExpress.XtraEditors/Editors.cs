@@ -1,0 +1,302 @@
+// Stand-in for the DevExpress.XtraEditors text-based editors (TextEdit, ButtonEdit, MemoEdit,
+// HyperLinkEdit, SpinEdit, TimeEdit, DateEdit, PopupContainerEdit) over TextBox, NumericUpDown and
+// DateTimePicker.
+using System;
+using System.ComponentModel;
+using System.Drawing;
+using System.Windows.Forms;
+using DevExpress.Utils;
+using DevExpress.XtraEditors.Controls;
+using DevExpress.XtraEditors.Repository;
+
+namespace DevExpress.XtraEditors
+{
+    public class TextEdit : BaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTextEdit();
+        protected override Control CreateInner()
+        {
+            var t = new TextBox();
+            t.TextChanged += (s, e) => { if (updating == 0) OnInnerTextChanged(); };
+            return t;
+        }
+        public new RepositoryItemTextEdit Properties => (RepositoryItemTextEdit)base.Properties;
+        protected TextBox TextBox => inner as TextBox;
+        /// <summary>The user typed: the text becomes the value.</summary>
+        protected virtual void OnInnerTextChanged()
+        {
+            OnTextChanged(EventArgs.Empty);
+            SetEditValue(inner.Text, false);
+        }
+        protected override void UpdateInner(object value)
+        {
+            if (inner == null) return;
+            string t = value == null || value is DBNull ? "" : (value is string s ? s : Properties.GetDisplayText(value));
+            if (inner.Text != t) { inner.Text = t; OnTextChanged(EventArgs.Empty); }
+        }
+        public override string Text
+        {
+            get => inner != null ? inner.Text : "";
+            set => EditValue = value;
+        }
+        protected override void ApplyProperties()
+        {
+            base.ApplyProperties();
+            var t = TextBox;
+            if (t == null) return;
+            t.ReadOnly = Properties.ReadOnly;
+            t.MaxLength = Properties.MaxLength > 0 ? Properties.MaxLength : 32767;
+            t.PasswordChar = Properties.PasswordChar;
+            t.CharacterCasing = Properties.CharacterCasing;
+            t.BorderStyle = Properties.BorderStyle == BorderStyles.NoBorder ? BorderStyle.None : Properties.BorderStyle == BorderStyles.Simple || Properties.BorderStyle == BorderStyles.Flat ? BorderStyle.FixedSingle : BorderStyle.Fixed3D;
+            t.HideSelection = Properties.HideSelection;
+            if (Properties.ReadOnly && !Properties.Appearance.Options.UseBackColor) t.BackColor = SystemColors.Window;
+        }
+        public override void SelectAll() => TextBox?.SelectAll();
+        public int SelectionStart { get => TextBox?.SelectionStart ?? 0; set { if (TextBox != null) TextBox.SelectionStart = value; } }
+        public int SelectionLength { get => TextBox?.SelectionLength ?? 0; set { if (TextBox != null) TextBox.SelectionLength = value; } }
+        public string SelectedText { get => TextBox?.SelectedText ?? ""; set { if (TextBox != null) TextBox.SelectedText = value; } }
+        public void Select(int start, int length) => TextBox?.Select(start, length);
+        public void DeselectAll() => TextBox?.DeselectAll();
+        public void Copy() => TextBox?.Copy();
+        public void Cut() => TextBox?.Cut();
+        public void Paste() => TextBox?.Paste();
+        public void Undo() => TextBox?.Undo();
+        public void ScrollToCaret() => TextBox?.ScrollToCaret();
+        public bool CanUndo => TextBox?.CanUndo ?? false;
+        public int MaskBoxSelectionStart => SelectionStart;
+    }
+
+    public class MemoEdit : TextEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemMemoEdit();
+        protected override Control CreateInner()
+        {
+            var t = (TextBox)base.CreateInner();
+            t.Multiline = true;
+            t.ScrollBars = ScrollBars.Vertical;
+            t.AcceptsReturn = true;
+            return t;
+        }
+        public new RepositoryItemMemoEdit Properties => (RepositoryItemMemoEdit)base.Properties;
+        protected override void ApplyProperties()
+        {
+            base.ApplyProperties();
+            if (TextBox == null) return;
+            TextBox.ScrollBars = Properties.ScrollBars;
+            TextBox.WordWrap = Properties.WordWrap;
+            TextBox.AcceptsReturn = Properties.AcceptsReturn;
+            TextBox.AcceptsTab = Properties.AcceptsTab;
+        }
+        public string[] Lines { get => TextBox.Lines; set => EditValue = string.Join(Environment.NewLine, value); }
+    }
+
+    /// <summary>A text box with buttons on its right that raise ButtonClick.</summary>
+    public class ButtonEdit : TextEdit
+    {
+        readonly FlowLayoutPanel buttonPanel = new FlowLayoutPanel { Dock = DockStyle.Right, AutoSize = true, AutoSizeMode = AutoSizeMode.GrowAndShrink, WrapContents = false, Margin = Padding.Empty, Padding = Padding.Empty };
+        public ButtonEdit()
+        {
+            Controls.Add(buttonPanel);
+            buttonPanel.SendToBack();
+            inner?.BringToFront();
+            BuildButtons();
+        }
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemButtonEdit();
+        public new RepositoryItemButtonEdit Properties => (RepositoryItemButtonEdit)base.Properties;
+        /// <summary>Whether the buttons are drawn as WinForms buttons (a combo box draws its own arrow).</summary>
+        protected virtual bool ShowButtons => true;
+        protected override void ApplyProperties()
+        {
+            base.ApplyProperties();
+            if (TextBox != null)
+            {
+                TextBox.Visible = Properties.TextEditStyle != TextEditStyles.HideTextEditor;
+                if (Properties.TextEditStyle == TextEditStyles.DisableTextEditor) TextBox.ReadOnly = true;
+            }
+            BuildButtons();
+        }
+        void BuildButtons()
+        {
+            if (buttonPanel == null) return;
+            buttonPanel.Controls.Clear();
+            if (!ShowButtons) { buttonPanel.Visible = false; return; }
+            foreach (var b in Properties.Buttons)
+            {
+                if (!b.Visible) continue;
+                var eb = b;
+                var btn = new Button
+                {
+                    Text = eb.Face(), Image = eb.Image, Enabled = eb.Enabled && !Properties.ReadOnly, Margin = Padding.Empty,
+                    Width = eb.Width > 0 ? eb.Width : (string.IsNullOrEmpty(eb.Caption) ? 20 : TextRenderer.MeasureText(eb.Caption, Font).Width + 10),
+                    Height = 20, TabStop = false, FlatStyle = FlatStyle.System
+                };
+                btn.MouseDown += (s, e) => { if (e.Button == MouseButtons.Left) Properties.RaiseButtonPressed(this, new ButtonPressedEventArgs(eb)); };
+                btn.Click += (s, e) => PerformClick(eb);
+                buttonPanel.Controls.Add(btn);
+            }
+            buttonPanel.Visible = buttonPanel.Controls.Count > 0;
+        }
+        protected override void OnResize(EventArgs e)
+        {
+            base.OnResize(e);
+            if (buttonPanel != null) foreach (Control c in buttonPanel.Controls) c.Height = Math.Max(16, ClientSize.Height);
+        }
+        public event ButtonPressedEventHandler ButtonClick, ButtonPressed;
+        public virtual void PerformClick(EditorButton button)
+        {
+            var e = new ButtonPressedEventArgs(button);
+            ButtonPressed?.Invoke(this, e);
+            ButtonClick?.Invoke(this, e);
+            Properties.RaiseButtonClick(this, e);
+        }
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            base.OnKeyDown(e);
+            if (e.Handled) return;
+            foreach (var b in Properties.Buttons)
+                if (b.Shortcut != null && b.Shortcut.IsExist && b.Shortcut.Key == e.KeyData) { PerformClick(b); e.Handled = true; return; }
+        }
+    }
+
+    public class HyperLinkEdit : ButtonEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemHyperLinkEdit();
+        public new RepositoryItemHyperLinkEdit Properties => (RepositoryItemHyperLinkEdit)base.Properties;
+        public event OpenLinkEventHandler OpenLink;
+        protected override void ApplyProperties()
+        {
+            base.ApplyProperties();
+            if (TextBox == null) return;
+            TextBox.ForeColor = Properties.LinkColor;
+            TextBox.Font = new Font(Properties.Appearance.Font, FontStyle.Underline);
+            TextBox.Cursor = Cursors.Hand;
+            TextBox.ReadOnly = true;
+            if (!string.IsNullOrEmpty(Properties.Caption) && (EditValue == null || EditValue is DBNull)) TextBox.Text = Properties.Caption;
+        }
+        protected override void OnClick(EventArgs e) { base.OnClick(e); ShowBrowser(); }
+        /// <summary>Raises OpenLink; unless handled, opens the link with the system.</summary>
+        public void ShowBrowser()
+        {
+            var a = new OpenLinkEventArgs(EditValue ?? Text);
+            OpenLink?.Invoke(this, a);
+            if (Properties.RaiseOpenLink(this, a)) return;
+            if (!a.Handled && a.EditValue != null && a.EditValue.ToString().Length > 0)
+                try { System.Diagnostics.Process.Start(a.EditValue.ToString()); } catch (Exception) { }
+        }
+    }
+
+    public class SpinEdit : BaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemSpinEdit();
+        protected override Control CreateInner()
+        {
+            var n = new NumericUpDown { Minimum = decimal.MinValue, Maximum = decimal.MaxValue };
+            n.ValueChanged += (s, e) => { if (updating == 0) SetEditValue(n.Value, false); };
+            return n;
+        }
+        public new RepositoryItemSpinEdit Properties => (RepositoryItemSpinEdit)base.Properties;
+        NumericUpDown Spin => (NumericUpDown)inner;
+        protected override void ApplyProperties()
+        {
+            base.ApplyProperties();
+            if (Spin == null) return;
+            updating++;
+            try
+            {
+                bool limited = Properties.MinValue != 0 || Properties.MaxValue != 0;
+                Spin.Minimum = limited ? Properties.MinValue : decimal.MinValue;
+                Spin.Maximum = limited ? Properties.MaxValue : decimal.MaxValue;
+                Spin.Increment = Properties.Increment;
+                string m = Properties.Mask.EditMask ?? "";
+                Spin.DecimalPlaces = Properties.IsFloatValue && !m.StartsWith("N0") && !m.StartsWith("d") && Spin.Value != decimal.Truncate(Spin.Value) ? 2 : 0;
+                Spin.ReadOnly = Properties.ReadOnly;
+                Spin.InterceptArrowKeys = !Properties.ReadOnly;
+            }
+            finally { updating--; }
+        }
+        protected override void UpdateInner(object value)
+        {
+            decimal d = 0;
+            if (value != null && !(value is DBNull)) decimal.TryParse(Convert.ToString(value), out d);
+            if (d != decimal.Truncate(d) && Properties.IsFloatValue) Spin.DecimalPlaces = 2;
+            Spin.Value = Math.Max(Spin.Minimum, Math.Min(Spin.Maximum, d));
+        }
+        public decimal Value
+        {
+            get => EditValue == null || EditValue is DBNull ? 0m : Convert.ToDecimal(EditValue);
+            set => EditValue = value;
+        }
+        public override object EditValue { get => base.EditValue ?? 0m; set => base.EditValue = value; }
+        public override string Text
+        {
+            get => inner.Text;
+            set { decimal d; EditValue = decimal.TryParse(value, out d) ? d : 0m; }
+        }
+    }
+
+    public class DateEdit : BaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemDateEdit();
+        protected virtual DateTimePickerFormat PickerFormat => DateTimePickerFormat.Short;
+        protected override Control CreateInner()
+        {
+            var d = new DateTimePicker { Format = DateTimePickerFormat.Custom, CustomFormat = " " };
+            d.ValueChanged += (s, e) => { if (updating == 0) { ShowFormat(true); SetEditValue(d.Value, false); } };
+            return d;
+        }
+        public new RepositoryItemDateEdit Properties => (RepositoryItemDateEdit)base.Properties;
+        DateTimePicker Picker => (DateTimePicker)inner;
+        void ShowFormat(bool hasValue)
+        {
+            if (!hasValue) { Picker.Format = DateTimePickerFormat.Custom; Picker.CustomFormat = " "; return; }
+            string f = Properties.DisplayFormat.FormatString;
+            if (!string.IsNullOrEmpty(f) && Properties.DisplayFormat.FormatType == FormatType.DateTime && !f.Contains("{")) { Picker.Format = DateTimePickerFormat.Custom; Picker.CustomFormat = f.Length == 1 ? null : f; if (f.Length == 1) Picker.Format = PickerFormat; }
+            else Picker.Format = PickerFormat;
+        }
+        protected override void ApplyProperties()
+        {
+            base.ApplyProperties();
+            if (Picker == null) return;
+            Picker.Enabled = Properties.Enabled && !Properties.ReadOnly;
+            ShowFormat(base.EditValue is DateTime);
+        }
+        protected override void UpdateInner(object value)
+        {
+            if (value is DateTime d || (value is string s && DateTime.TryParse(s, out d)))
+            {
+                if (d < Picker.MinDate) d = Picker.MinDate;
+                if (d > Picker.MaxDate) d = Picker.MaxDate;
+                Picker.Value = d;
+                ShowFormat(true);
+            }
+            else ShowFormat(false);
+        }
+        public override object EditValue
+        {
+            get => base.EditValue;
+            set => base.EditValue = value is string s ? (DateTime.TryParse(s, out var d) ? d : (object)null) : value;
+        }
+        public DateTime DateTime
+        {
+            get => base.EditValue is DateTime d ? d : DateTime.MinValue;
+            set => EditValue = value;
+        }
+        public override string Text
+        {
+            get => base.EditValue is DateTime d ? Properties.GetDisplayText(d) : "";
+            set => EditValue = value;
+        }
+        public void ShowPopup() { Picker.Focus(); SendKeys.Send("%{DOWN}"); }
+        public void ClosePopup() { }
+    }
+
+    public class TimeEdit : DateEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTimeEdit();
+        protected override DateTimePickerFormat PickerFormat => DateTimePickerFormat.Time;
+        protected override Control CreateInner() { var d = (DateTimePicker)base.CreateInner(); d.ShowUpDown = true; return d; }
+        public new RepositoryItemTimeEdit Properties => (RepositoryItemTimeEdit)base.Properties;
+        public DateTime Time { get => DateTime; set => EditValue = value; }
+    }
+}

@@ -1,0 +1,185 @@
+Imports System.Reflection
+Imports System.Runtime.CompilerServices
+Imports System.Windows.Forms
+Imports DevExpress.XtraEditors
+Imports Extensibility
+Imports FirebirdSql.Data.Firebird
+Imports FirebirdSql.Data.Firebird.Isql
+Imports Lucene.Net.Analysis.Standard
+Imports Lucene.Net.QueryParsers
+Imports Lucene.Net.Search
+Imports Microsoft.Office.Core
+Imports Microsoft.Win32
+
+''' <summary>
+''' A vault as the add-in finds it: a data folder with Tab\DVPSDB.FDB made from
+''' 006_ZenneRix/src/NewDataScript.sql (as tests/ZenneRix.Tests' VaultDb makes it, then
+''' DEFAULTCABINET as the program's first start runs it), DVP.xml in %APPDATA%\Melranex with its
+''' docslocation and checkoutpath, and the installer's registry key.
+''' </summary>
+Public Class Vault
+    Implements IDisposable
+
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "garvedex-" & Guid.NewGuid().ToString("N")) & "/"
+    Public ReadOnly Connection As FbConnection
+
+    Public Sub New()
+        Directory.CreateDirectory(Folder & "Tab")
+        ' Mono's registry and %APPDATA% go under the vault folder, not the user's own.
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Folder & "registry")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Folder & "config")
+        ' The add-in can't read the installer's password (its key is not in the source): the
+        ' database client takes SYSDBA's from the environment, as Firebird's own client does.
+        Environment.SetEnvironmentVariable("ISC_PASSWORD", "masterkey")
+        Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSingleUser").SetValue("DataFolder", Folder)
+        Directory.CreateDirectory(Folder & "config/Melranex")
+        File.WriteAllText(Folder & "config/Melranex/DVP.xml", "<NewDataSet><DVP><docslocation>" & Folder & "</docslocation><checkoutpath>" & Folder & "Checked Out</checkoutpath></DVP></NewDataSet>")
+
+        Dim cs = "Local Server=" & Environment.MachineName & ";Database=" & Folder & "Tab\DVPSDB.FDB;User=SYSDBA;Password=masterkey"
+        FbConnection.CreateDatabase(cs)
+        Dim script As New FbScript(Path.Combine(RepoRoot(), "006_ZenneRix", "src", "NewDataScript.sql"))
+        script.Parse()
+        Connection = New FbConnection(cs)
+        Connection.Open()
+        Dim batch As New FbBatchExecution(Connection)
+        For Each st In script.Results
+            batch.SqlStatements.Add(st)
+        Next
+        batch.Execute()
+        Using cmd As New FbCommand With {.CommandText = "DEFAULTCABINET", .CommandType = CommandType.StoredProcedure, .Connection = Connection}
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    Private Shared Function RepoRoot(<CallerFilePath> Optional source As String = "") As String
+        Dim d = Path.GetDirectoryName(source)
+        While Not Directory.Exists(Path.Combine(d, "006_ZenneRix"))
+            d = Path.GetDirectoryName(d)
+        End While
+        Return d
+    End Function
+
+    Public Function Scalar(sql As String, ParamArray values As Object()) As Object
+        Using cmd As New FbCommand(sql, Connection)
+            For i = 0 To values.Length - 1
+                cmd.Parameters.Add("@p" & i, values(i))
+            Next
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Connection.Close()
+        FbConnection.ClearAllPools()
+        Try
+            Directory.Delete(Folder, True)
+        Catch
+        End Try
+    End Sub
+End Class
+
+Public Class SaveFromOfficeTests
+    Implements IClassFixture(Of Vault)
+
+    Private ReadOnly vault As Vault
+
+    Public Sub New(fixture As Vault)
+        vault = fixture
+    End Sub
+
+    ''' <summary>The COM add-in object Office passes as AddInInst.</summary>
+    Public Class AddIn
+        Public ReadOnly Property ProgId As String = "GarveDex.Connect"
+    End Class
+
+    ''' <summary>
+    ''' Clicks the button and answers the add-in's dialogs as a user would, in order: each answer
+    ''' runs once its form is open (a timer ticks inside the dialogs' own message loops).
+    ''' </summary>
+    Private Shared Sub ClickAndAnswer(button As CommandBarButton, ParamArray answers As Action(Of Form)())
+        Dim pending As New Queue(Of Action(Of Form))(answers)
+        Dim unexpected As New List(Of String)
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   Dim f = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(o) o.Visible AndAlso o.Modal)
+                                   If f Is Nothing Then Return
+                                   Try
+                                       If pending.Count = 0 Then Throw New InvalidOperationException("not expected")
+                                       pending.Dequeue()(f)
+                                   Catch ex As Exception
+                                       ' A dialog no answer fits (a message box, say) is closed, and the test fails.
+                                       unexpected.Add(f.Text & ": " & ex.Message)
+                                       f.Close()
+                                   End Try
+                               End Sub
+        timer.Start()
+        button.Execute()
+        timer.Dispose()
+        Assert.Empty(unexpected)
+        Assert.Empty(pending)
+    End Sub
+
+    Private Shared Function Find(Of T As Control)(f As Form, name As String) As T
+        Return DirectCast(f.Controls.Find(name, True).Single(), T)
+    End Function
+
+    ''' <summary>frmOpenVault: click the cabinet in the list, then Save.</summary>
+    Private Shared Sub PickCabinet(f As Form, name As String)
+        Dim list = Find(Of ListView)(f, "lvdrfl")
+        list.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = name).Selected = True
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list, {EventArgs.Empty})
+        Find(Of Button)(f, "btnOk").PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub NewDocumentIsSavedIntoTheVaultAndSavedAgainAsVersion()
+        Dim document = vault.Folder & "Report.doc"
+        File.WriteAllText(document, "Quarterly figures for the northern region")
+        Dim word As New OfficeHost.WordApplication()
+        word.OpenFile(document)
+        Dim connect As New GarveDex.Connect()
+        Dim custom As Array = New Object() {}
+        connect.OnConnection(word, ext_ConnectMode.ext_cm_Startup, New AddIn(), custom)
+        connect.OnStartupComplete(custom)
+        Dim save = word.CommandBars("File").Controls.OfType(Of CommandBarButton)().Single(Function(b) b.Caption = "Save to Melranex")
+
+        ' Save: My Cabinet, the proposed name, a description.
+        ClickAndAnswer(save,
+            Sub(f) PickCabinet(f, "My Cabinet"),
+            Sub(f)
+                Find(Of TextEdit)(f, "txtDesc").Text = "northern figures"
+                Find(Of Button)(f, "btnOk").PerformClick()
+            End Sub)
+
+        Dim fileId = CStr(vault.Scalar("select fileid from container where filename = @p0 and folderid = @p1", "Report.doc", "FD00000002"))
+        Assert.Equal("FL00000001", fileId)
+        Assert.Equal("northern figures", CStr(vault.Scalar("select filedesc from container where fileid = @p0", fileId)))
+        Dim stored = vault.Folder & "Docs/FD00000002/" & fileId & ".doc"
+        Assert.Equal("Quarterly figures for the northern region", File.ReadAllText(stored))
+        Assert.Equal(vault.Folder & "Checked Out/My Cabinet/Report.doc", word.ActiveDocument.FullName)
+        Dim searcher As New IndexSearcher(vault.Folder & "Idx Data")
+        Dim hits = searcher.Search(QueryParser.Parse("quarterly", "text", New StandardAnalyzer()))
+        Assert.Equal(1, hits.Length())
+        Assert.Equal(fileId, hits.Doc(0).Get("fileid"))
+        searcher.Close()
+
+        ' The saved document stays checked out to the user; checking it in (as the program does)
+        ' lets the add-in save it over the vault's copy.
+        vault.Scalar("update container set checkoutflg = '0' where fileid = @p0", fileId)
+        ClickAndAnswer(save,
+            Sub(f) PickCabinet(f, "My Cabinet"),
+            Sub(f) Find(Of Button)(f, "btnOk").PerformClick(),
+            Sub(f)
+                Find(Of RadioGroup)(f, "rbtnVersion").SelectedIndex = 0
+                Find(Of TextEdit)(f, "txtVersionNote").Text = "first draft"
+                Find(Of Button)(f, "btnYes").PerformClick()
+            End Sub)
+
+        Dim versionId = fileId & "00001"
+        Assert.Equal(1, CInt(vault.Scalar("select version from fileversion where fileid = @p0", versionId)))
+        Assert.Equal("first draft", CStr(vault.Scalar("select versionnote from container where fileid = @p0", fileId)))
+        Assert.True(File.Exists(vault.Folder & "Docs/FD00000002/" & versionId & ".doc"), "the old copy")
+        Assert.True(File.Exists(stored))
+        connect.OnBeginShutdown(custom)
+    End Sub
+End Class
