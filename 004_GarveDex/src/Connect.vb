@@ -606,7 +606,7 @@ Imports Lucene.Net.Search
       strCommand = strCommand & " filesize = " & lenFile & ",filecreateddate ='" & Format(dtModify, "MM/dd/yyyy H:mm:ss") & "',filemodifieddate='" & Format(dtModify, "MM/dd/yyyy H:mm:ss") & "'"
       strCommand = strCommand & ",filedesc=@filedesc"
       strCommand = strCommand & ",fileaccesseddate='" & Format(dtModify, "MM/dd/yyyy H:mm:ss") & "'"
-      strCommand = strCommand & ",filemodifieddate = '" & Format(dtModify, "MM/dd/yyyy H:mm:ss") & "', versionnote=@versionnote"
+      strCommand = strCommand & ", versionnote=@versionnote"
       strCommand = strCommand & " where fileid = @fileid"
       With cmdCont
         .CommandText = strCommand

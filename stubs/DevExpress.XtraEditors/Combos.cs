@@ -74,7 +74,18 @@ namespace DevExpress.XtraEditors
             }
         }
         /// <summary>The user typed text that is no item.</summary>
-        protected virtual void OnTypedText(string text) { OnTextChanged(EventArgs.Empty); SetEditValue(text, false); }
+        protected virtual void OnTypedText(string text)
+        {
+            var c = Combo;
+            if (c.SelectedIndex >= 0)
+            {
+                updating++;
+                try { int ss = c.SelectionStart; c.SelectedIndex = -1; c.Text = text; c.SelectionStart = Math.Min(ss, text.Length); }
+                finally { updating--; }
+            }
+            OnTextChanged(EventArgs.Empty);
+            SetEditValue(text, false);
+        }
         /// <summary>The value an item stands for (the item itself for a plain combo).</summary>
         protected virtual object ItemValue(int index) => Properties.Items[index];
         protected virtual IList SourceItems => Properties.Items;

@@ -3,24 +3,29 @@
 ' Tab/DVPSDB.FDB beside ZenneRix.exe (made by make-template-db.sh) and the default data folder's
 ' parent. It writes no licence or trial value.
 ' Usage: mono Installer.exe [<folder of ZenneRix.exe>] [<data folder>]
-Module Installer
+Public Module Installer
     Sub Main(ByVal args() As String)
-        Dim appPath As String = IO.Path.GetFullPath(If(args.Length > 0, args(0), AppDomain.CurrentDomain.BaseDirectory)).TrimEnd("/"c) & "/"
-        Dim dataFolder As String = If(args.Length > 1, args(1), Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "/Melranex Data").TrimEnd("/"c) & "/"
+        Environment.Exit(Install(If(args.Length > 0, args(0), AppDomain.CurrentDomain.BaseDirectory), _
+            If(args.Length > 1, args(1), Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "/Melranex Data")))
+    End Sub
+
+    ''' <summary>Installs for the program in appPath, with its data folder to be dataFolder; returns the exit code.</summary>
+    Public Function Install(ByVal appPath As String, ByVal dataFolder As String) As Integer
+        appPath = IO.Path.GetFullPath(appPath).TrimEnd("/"c) & "/"
         Dim key As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSingleUser")
         key.SetValue("FirstRun", "True")
         key.SetValue("AllUser", "False")
         key.SetValue("DataFolder", "True")
-        key.SetValue("DocsLocation", dataFolder)
+        key.SetValue("DocsLocation", dataFolder.TrimEnd("/"c) & "/")
         key.SetValue("AppPath", appPath)
         key.SetValue("Version", "2.0")
         key.SetValue("RegHandle", "Nothing")
         key.SetValue("DBpwd", ZenneRix.MainModule.Encrypt("masterkey", "1m22vvv5", "s@1tValue", "MD5", 9, "@1B2c3D4e5F6g7H8", 192))
         Registry.CurrentUser.CreateSubKey("Software\Melranex").SetValue("Addins", "False")
         Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Advanced").SetValue("Hidden", 2)
-        Dim script As String = IO.Path.Combine(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location), "make-template-db.sh")
+        Dim script As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "make-template-db.sh")
         Dim make As Process = Process.Start("sh", """" & script & """ """ & appPath & "Tab/DVPSDB.FDB""")
         make.WaitForExit()
-        Environment.Exit(make.ExitCode)
-    End Sub
+        Return make.ExitCode
+    End Function
 End Module

@@ -539,8 +539,8 @@ namespace DevExpress.XtraGrid.Views.Base {
             col.HeaderText = c.Caption;
             col.Name = c.Name;
             col.Tag = c;
-            col.Width = Math.Max(c.Width, 2);
             col.MinimumWidth = 2;
+            col.Width = Math.Max(c.Width, 2);
             col.ReadOnly = !c.OptionsColumn.AllowEdit || c.OptionsColumn.ReadOnly;
             col.Resizable = c.OptionsColumn.AllowSize && !c.OptionsColumn.FixedWidth ? DataGridViewTriState.True : DataGridViewTriState.False;
             col.SortMode = DataGridViewColumnSortMode.Programmatic;
