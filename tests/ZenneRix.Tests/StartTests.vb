@@ -8,37 +8,40 @@ Imports DevExpress.XtraTreeList.Nodes
 ''' <summary>
 ''' A first start on a fresh machine: the installer stand-in, then what main does after
 ''' ProductRegistration, with the user accepting the data folder frmDocsLocation proposes.
+''' Other tests start the program the same way.
 ''' </summary>
-Public Class StartTests
+Public NotInheritable Class Vault
+    Public Shared Property DataFolder As String
+
     Private Shared Sub RunPrivate(name As String)
         GetType(MainModule).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
     End Sub
 
-    Private Shared Function AllNodes(nodes As TreeListNodes) As IEnumerable(Of TreeListNode)
-        Return nodes.Cast(Of TreeListNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
-    End Function
+    ''' <summary>Clicks the named button of the first open form of type T once it shows (from a modal loop too).</summary>
+    Public Shared Sub ClickWhenShown(Of T As Form)(button As Func(Of T, Button))
+        Dim wait As New Timer With {.Interval = 100}
+        AddHandler wait.Tick, Sub()
+                                  For Each f In Application.OpenForms.OfType(Of T)().ToList()
+                                      wait.Stop()
+                                      button(f).PerformClick()
+                                  Next
+                              End Sub
+        wait.Start()
+    End Sub
 
-    <Fact>
-    Public Sub FirstStartOpensTheMainWindowWithTheDefaultCabinet()
-        Dim data = Path.Combine(Path.GetTempPath(), "vault-" & Guid.NewGuid().ToString("N"))
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", data & "-config")
-        Assert.Equal(0, Installer.Install(Application.StartupPath, data))
+    ''' <summary>Installs into a fresh data folder and starts the program behind the registration check.</summary>
+    Public Shared Function Start() As frmMain
+        DataFolder = Path.Combine(Path.GetTempPath(), "vault-" & Guid.NewGuid().ToString("N"))
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", DataFolder & "-config")
+        Assert.Equal(0, Installer.Install(Application.StartupPath, DataFolder))
 
         xmldoc.Load(Assembly.GetAssembly(GetType(MainModule)).GetManifestResourceStream(GetType(MainModule), "message.xml"))
         dbPwd = Decrypt(CStr(Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser").GetValue("DBpwd")), "1m22vvv5", "s@1tValue", "MD5", 9, "@1B2c3D4e5F6g7H8", 192)
         Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex")
         xmlWriteFirst()
         DefaultEntry()
-        Dim accept As New Timer With {.Interval = 100}
-        AddHandler accept.Tick, Sub()
-                                    For Each f In Application.OpenForms.OfType(Of frmDocsLocation)().ToList()
-                                        accept.Stop()
-                                        f.btnNext.PerformClick()
-                                    Next
-                                End Sub
-        accept.Start()
+        ClickWhenShown(Of frmDocsLocation)(Function(f) f.btnNext)
         PromptForDataFolder()
-        Assert.True(File.Exists(Path.Combine(data, "Tab", "DVPSDB.FDB")))
 
         strMainPath = getXml("docslocation") & "Docs"
         strIdxPath = getXml("docslocation") & "Idx data"
@@ -50,7 +53,25 @@ Public Class StartTests
         LoadImages(objMain)
         objMain.Show()
         Application.DoEvents()
-        Assert.Contains("My Cabinet", AllNodes(objMain.trvExplorer.Nodes).Select(Function(n) CStr(n.GetValue(0))))
+        Return objMain
+    End Function
+
+    Public Shared Sub [Stop]()
         objMain.Dispose()
+        fbcon.Close()
+    End Sub
+End Class
+
+Public Class StartTests
+    Private Shared Function AllNodes(nodes As TreeListNodes) As IEnumerable(Of TreeListNode)
+        Return nodes.Cast(Of TreeListNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
+    End Function
+
+    <Fact>
+    Public Sub FirstStartOpensTheMainWindowWithTheDefaultCabinet()
+        Dim main = Vault.Start()
+        Assert.True(File.Exists(Path.Combine(Vault.DataFolder, "Tab", "DVPSDB.FDB")))
+        Assert.Contains("My Cabinet", AllNodes(main.trvExplorer.Nodes).Select(Function(n) CStr(n.GetValue(0))))
+        Vault.Stop()
     End Sub
 End Class
