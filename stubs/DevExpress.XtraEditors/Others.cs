@@ -395,6 +395,7 @@ namespace DevExpress.XtraEditors
         public PanelControl()
         {
             SetStyle(ControlStyles.SupportsTransparentBackColor | ControlStyles.ResizeRedraw, true);
+            base.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
             Appearance.Changed += (s, e) => Appearance.ApplyTo(this);
         }
         public new BorderStyles BorderStyle
@@ -411,7 +412,6 @@ namespace DevExpress.XtraEditors
         protected override void OnCreateControl()
         {
             base.OnCreateControl();
-            if (borderStyle == BorderStyles.Default) base.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
             Appearance.ApplyTo(this);
         }
         protected override void OnPaint(PaintEventArgs e)

@@ -24,6 +24,9 @@ namespace FirebirdSql.Data.Firebird
             }
             if (!outp.ContainsKey("data source") && !outp.ContainsKey("datasource") && !outp.ContainsKey("server"))
                 outp["DataSource"] = "localhost";
+            // No password given: Firebird's client library takes ISC_PASSWORD from the environment.
+            if (!outp.ContainsKey("password") || string.IsNullOrEmpty(Convert.ToString(outp["password"])))
+                outp["Password"] = Environment.GetEnvironmentVariable("ISC_PASSWORD") ?? "";
             return outp.ConnectionString;
         }
 

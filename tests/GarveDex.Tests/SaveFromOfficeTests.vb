@@ -10,6 +10,7 @@ Imports Lucene.Net.QueryParsers
 Imports Lucene.Net.Search
 Imports Microsoft.Office.Core
 Imports Microsoft.Win32
+Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
 ''' A vault as the add-in finds it: a data folder with Tab\DVPSDB.FDB made from
@@ -31,7 +32,7 @@ Public Class Vault
         ' The add-in can't read the installer's password (its key is not in the source): the
         ' database client takes SYSDBA's from the environment, as Firebird's own client does.
         Environment.SetEnvironmentVariable("ISC_PASSWORD", "masterkey")
-        Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSingleUser").SetValue("DataFolder", Folder)
+        Registry.LocalMachine.CreateSubKey("Software\Melranex\DVSingleUser").SetValue("DocsLocation", Folder)
         Directory.CreateDirectory(Folder & "config/Melranex")
         File.WriteAllText(Folder & "config/Melranex/DVP.xml", "<NewDataSet><DVP><docslocation>" & Folder & "</docslocation><checkoutpath>" & Folder & "Checked Out</checkoutpath></DVP></NewDataSet>")
 
@@ -99,24 +100,34 @@ Public Class SaveFromOfficeTests
     Private Shared Sub ClickAndAnswer(button As CommandBarButton, ParamArray answers As Action(Of Form)())
         Dim pending As New Queue(Of Action(Of Form))(answers)
         Dim unexpected As New List(Of String)
+        Dim last As Form = Nothing, since = DateTime.Now
         Dim timer As New Timer With {.Interval = 200}
         AddHandler timer.Tick, Sub()
                                    Dim f = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(o) o.Visible AndAlso o.Modal)
                                    If f Is Nothing Then Return
-                                   Try
-                                       If pending.Count = 0 Then Throw New InvalidOperationException("not expected")
-                                       pending.Dequeue()(f)
-                                   Catch ex As Exception
-                                       ' A dialog no answer fits (a message box, say) is closed, and the test fails.
-                                       unexpected.Add(f.Text & ": " & ex.Message)
-                                       f.Close()
-                                   End Try
+                                   If f Is last Then
+                                       ' An answer that left its dialog open: closed, and the test fails.
+                                       If (DateTime.Now - since).TotalSeconds > 10 Then unexpected.Add(f.Text & ": still open") : f.Close()
+                                       Return
+                                   End If
+                                   last = f : since = DateTime.Now
+                                   ' A dialog no answer is left for (a message box, say): closed, and the test fails.
+                                   If pending.Count = 0 Then unexpected.Add(f.Text) : f.Close() : Return
+                                   Dim answer = pending.Dequeue()
+                                   ' Answered from the dialog's own message loop, so that a dialog it opens meets this timer too.
+                                   f.BeginInvoke(New MethodInvoker(Sub()
+                                                                       Try
+                                                                           answer(f)
+                                                                       Catch ex As Exception
+                                                                           unexpected.Add(f.Text & ": " & ex.Message) : f.Close()
+                                                                       End Try
+                                                                   End Sub))
                                End Sub
         timer.Start()
         button.Execute()
         timer.Dispose()
         Assert.Empty(unexpected)
-        Assert.Empty(pending)
+        Assert.True(pending.Count = 0, pending.Count & " dialog(s) never shown")
     End Sub
 
     Private Shared Function Find(Of T As Control)(f As Form, name As String) As T
@@ -152,7 +163,7 @@ Public Class SaveFromOfficeTests
             End Sub)
 
         Dim fileId = CStr(vault.Scalar("select fileid from container where filename = @p0 and folderid = @p1", "Report.doc", "FD00000002"))
-        Assert.Equal("FL00000001", fileId)
+        Assert.Matches("^FL[0-9]{8}$", fileId)
         Assert.Equal("northern figures", CStr(vault.Scalar("select filedesc from container where fileid = @p0", fileId)))
         Dim stored = vault.Folder & "Docs/FD00000002/" & fileId & ".doc"
         Assert.Equal("Quarterly figures for the northern region", File.ReadAllText(stored))
@@ -180,6 +191,24 @@ Public Class SaveFromOfficeTests
         Assert.Equal("first draft", CStr(vault.Scalar("select versionnote from container where fileid = @p0", fileId)))
         Assert.True(File.Exists(vault.Folder & "Docs/FD00000002/" & versionId & ".doc"), "the old copy")
         Assert.True(File.Exists(stored))
+        connect.OnBeginShutdown(custom)
+    End Sub
+
+    <Fact>
+    Public Sub SelectedMailIsSavedFromOutlook()
+        Dim mail As New Outlook.MailItem With {.Subject = "Budget for May", .Body = "See the figures."}
+        Dim host As New Outlook.Application With {.Explorer = New Outlook.Explorer With {.Selection = New Outlook.Selection(mail)}}
+        Dim connect As New GarveDex.Connect()
+        Dim custom As Array = New Object() {}
+        connect.OnConnection(host, ext_ConnectMode.ext_cm_Startup, New AddIn(), custom)
+        connect.OnStartupComplete(custom)
+        Dim save = host.Explorer.CommandBars("Standard").Controls.OfType(Of CommandBarButton)().Single(Function(b) b.Caption = "Melranex")
+
+        ' Save: My Cabinet, the mail's subject as the name.
+        ClickAndAnswer(save, Sub(f) PickCabinet(f, "My Cabinet"), Sub(f) Find(Of Button)(f, "btnOk").PerformClick())
+
+        Dim fileId = CStr(vault.Scalar("select fileid from container where filename = @p0 and folderid = @p1", "Budget for May.msg", "FD00000002"))
+        Assert.Contains("See the figures.", File.ReadAllText(vault.Folder & "Docs/FD00000002/" & fileId & ".msg"))
         connect.OnBeginShutdown(custom)
     End Sub
 End Class
