@@ -25,8 +25,8 @@ Public Class frmRecyclebin
         ' An empty FILESIZE stays empty.
         strSql = "select file_folderid,FILEFOLDERNAME,NAMEPATH,NAMEPATH AS LN,"
         strSql = strSql + "DELETEDDATE,CASE FILESIZE WHEN '' THEN '' ELSE "
-        strSql = strSql + "case cast((FILESIZE/1024) as integer) when 0 then 1 else "
-        strSql = strSql + "cast((FILESIZE/1024) as integer) end || ' KB' end "
+        strSql = strSql + "case cast((cast(FILESIZE as double precision)/1024) as integer) when 0 then 1 else "
+        strSql = strSql + "cast((cast(FILESIZE as double precision)/1024) as integer) end || ' KB' end "
         strSql = strSql + "FILESIZE,FOLDERFLAG,IDPATH,FDESC from recyclebin "
         ' Only rows with fileflag '0' are listed, with folderflag '0' or '1'. Folders come first,
         ' newest deletion first.

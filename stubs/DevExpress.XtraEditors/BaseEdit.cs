@@ -87,7 +87,7 @@ namespace DevExpress.XtraEditors
         {
             if (inner == null) return;
             Properties.Appearance.ApplyTo(inner);
-            if (Properties.Appearance.Options.UseBackColor && Properties.Appearance.BackColor == Color.Transparent && inner.GetType() != typeof(TextBox)) inner.BackColor = Color.Transparent;
+            if (Properties.Appearance.Options.UseBackColor && Properties.Appearance.BackColor == Color.Transparent && inner.GetType() != typeof(TextBox)) try { inner.BackColor = Color.Transparent; } catch (ArgumentException) { } // a ComboBox can't be transparent
             inner.Enabled = Properties.Enabled;
         }
 

@@ -268,10 +268,16 @@ namespace DevExpress.XtraTreeList {
         object stateImageList, selectImageList;
         bool quiet;
 
+        DevExpress.XtraEditors.Controls.BorderStyles borderStyle;
+        public new DevExpress.XtraEditors.Controls.BorderStyles BorderStyle {
+            get => borderStyle;
+            set { borderStyle = value; base.BorderStyle = value == DevExpress.XtraEditors.Controls.BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.Fixed3D; }
+        }
+
         public TreeList() {
             Columns = new TreeListColumnCollection(this);
             Nodes = new TreeListNodes(this, null);
-            View = new TreeView { Dock = DockStyle.Fill, HideSelection = false, BorderStyle = BorderStyle.None, FullRowSelect = true };
+            View = new TreeView { Dock = DockStyle.Fill, HideSelection = false, BorderStyle = System.Windows.Forms.BorderStyle.None, FullRowSelect = true };
             Controls.Add(View);
             View.AfterSelect += (s, e) => CheckFocusChanged();
             View.BeforeExpand += (s, e) => {

@@ -40,11 +40,13 @@ Public NotInheritable Class Vault
         Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex")
         xmlWriteFirst()
         DefaultEntry()
+        xmlDocsRepo = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\DVP.xml"
         ClickWhenShown(Of frmDocsLocation)(Function(f) f.btnNext)
         PromptForDataFolder()
 
         strMainPath = getXml("docslocation") & "Docs"
         strIdxPath = getXml("docslocation") & "Idx data"
+        PreviewSize = getXml("previewsize")
         OpenDB()
         RunPrivate("CheckLatestVersion")
         GetServerPathLength()
