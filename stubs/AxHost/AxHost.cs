@@ -15,9 +15,11 @@ namespace AxMCDBXLib
       private readonly Guid clsid;
       private object instance;
 
+      // The control is made at once: the forms' handlers call it while InitializeComponent runs.
       protected AxHost(string clsid)
       {
          this.clsid = new Guid(clsid);
+         CreateOcx();
       }
 
       /// <summary>The designer's saved state of the control; kept, not read.</summary>
@@ -30,13 +32,6 @@ namespace AxMCDBXLib
 
       public void EndInit()
       {
-         CreateOcx();
-      }
-
-      protected override void OnCreateControl()
-      {
-         CreateOcx();
-         base.OnCreateControl();
       }
 
       /// <summary>Makes the control's object once, then lets the wrapper attach to it.</summary>
