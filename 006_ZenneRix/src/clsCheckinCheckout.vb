@@ -543,14 +543,15 @@ Public Class clsCheckinCheckout
 
     ''' <summary>
     ''' Both paths are resolved to full form before comparing, so ".." segments cannot escape the
-    ''' base. The base always ends in "\" so that "C:\Out" does not match "C:\OutOther\x". For
-    ''' example, base "C:\Out" with target "C:\Out\..\Other\a.txt" resolves to "C:\Other\a.txt" and
-    ''' returns False. The comparison ignores case.
+    ''' base. The base always ends in the directory separator ("\" on Windows) so that "C:\Out"
+    ''' does not match "C:\OutOther\x". For example, base "C:\Out" with target
+    ''' "C:\Out\..\Other\a.txt" resolves to "C:\Other\a.txt" and returns False. The comparison
+    ''' ignores case.
     ''' </summary>
     Private Function IsInsideFolder(ByVal strBase As String, ByVal strTarget As String) As Boolean
-        Dim strFullBase As String = System.IO.Path.GetFullPath(strBase & "\")
-        If Not strFullBase.EndsWith("\") Then strFullBase &= "\"
-        Return System.IO.Path.GetFullPath(strTarget).StartsWith(strFullBase, StringComparison.OrdinalIgnoreCase)
+        Dim strFullBase As String = System.IO.Path.GetFullPath((strBase & "\").Replace("\", System.IO.Path.DirectorySeparatorChar))
+        If Not strFullBase.EndsWith(System.IO.Path.DirectorySeparatorChar) Then strFullBase &= System.IO.Path.DirectorySeparatorChar
+        Return System.IO.Path.GetFullPath(strTarget.Replace("\", System.IO.Path.DirectorySeparatorChar)).StartsWith(strFullBase, StringComparison.OrdinalIgnoreCase)
     End Function
 
     Public Sub New()

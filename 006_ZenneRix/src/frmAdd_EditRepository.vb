@@ -180,7 +180,6 @@ Public Class frmAdd_EditRepository
             ds.Dispose()
             ds2.Dispose()
             da.Dispose()
-            cn.Open()
             cmd = New FbCommand
             With cmd
                 .CommandText = "update setting set dbversion = '2.0'"

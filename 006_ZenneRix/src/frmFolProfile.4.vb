@@ -76,14 +76,14 @@ Partial Public Class frmFolProfile
                 Dim cmd As New FbCommand("Select FOLDERID,PROFILEID,DEFAULTPROFILE FROM FOLDERPROFILE WHERE FOLDERID = @FOLDERID", fbcon)
                 cmd.Parameters.Add("@FOLDERID", strTag.Trim())
                 Dim fbread1 As FbDataReader = cmd.ExecuteReader()
-                If fbread1.Read() Then
+                While fbread1.Read()
                     For i As Integer = 0 To dgridviewprof.RowCount - 1
-                        dgridviewprof.SetRowCellValue(i, dgridviewprof.Columns("Add"), "1")
-                        If (dgridviewprof.GetRowCellValue(i, dgridviewprof.Columns("ProfileID")) = fbread1("PROFILEID")) AndAlso fbread1("DEFAULTPROFILE") = "1" Then
-                            dgridviewprof.SetRowCellValue(i, dgridviewprof.Columns("Default"), "1")
+                        If dgridviewprof.GetRowCellValue(i, dgridviewprof.Columns("ProfileID")) = fbread1("PROFILEID") Then
+                            dgridviewprof.SetRowCellValue(i, dgridviewprof.Columns("Add"), "1")
+                            If fbread1("DEFAULTPROFILE") = "1" Then dgridviewprof.SetRowCellValue(i, dgridviewprof.Columns("Default"), "1")
                         End If
                     Next
-                End If
+                End While
 
                 fbread1.Close()
                 cmd.Dispose()

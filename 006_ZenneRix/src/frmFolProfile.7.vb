@@ -324,6 +324,7 @@ Partial Public Class frmFolProfile
                     End If
                 Next
                 ncmd.Dispose()
+                savedata()
             Else
                 ' All existing values for the file are deleted first, so the grid rows become the
                 ' complete set of values stored for it.

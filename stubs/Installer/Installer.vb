@@ -1,7 +1,7 @@
 ' Stand-in for the Windows installer's part: the registry values under
 ' HKLM\Software\Melranex\DVSingleUser that the program reads, the template database
 ' Tab/DVPSDB.FDB beside ZenneRix.exe (made by make-template-db.sh) and the default data folder's
-' parent. It writes no licence or trial value.
+' parent, and the Windows start-up Run key. It writes no licence or trial value.
 ' Usage: mono Installer.exe [<folder of ZenneRix.exe>] [<data folder>]
 Public Module Installer
     Sub Main(ByVal args() As String)
@@ -23,6 +23,8 @@ Public Module Installer
         key.SetValue("DBpwd", ZenneRix.MainModule.Encrypt("masterkey", "1m22vvv5", "s@1tValue", "MD5", 9, "@1B2c3D4e5F6g7H8", 192))
         Registry.CurrentUser.CreateSubKey("Software\Melranex").SetValue("Addins", "False")
         Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Advanced").SetValue("Hidden", 2)
+        ' Windows has the start-up Run key; Preferences opens it under this spelling.
+        Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\currentversion\run")
         Dim script As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "make-template-db.sh")
         Dim make As Process = Process.Start("sh", """" & script & """ """ & appPath & "Tab/DVPSDB.FDB""")
         make.WaitForExit()

@@ -51,6 +51,7 @@ Public NotInheritable Class Vault
         RunPrivate("CheckLatestVersion")
         GetServerPathLength()
         RunPrivate("AutoFileTasks")
+        If copyTable.Columns.Count = 0 Then RunPrivate("ExportTable") ' main runs it once a process
         objMain = New frmMain
         LoadImages(objMain)
         objMain.Show()

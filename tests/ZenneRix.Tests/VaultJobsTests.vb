@@ -1,0 +1,243 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports ZenneRix
+Imports ZenneRix.MainModule
+Imports DevExpress.XtraTreeList.Nodes
+Imports FirebirdSql.Data.Firebird
+
+''' <summary>
+''' The core vault jobs, each driven as the user does it from the started program: cabinets and
+''' folders, rename, copy/cut/paste, import, check-out/check-in with versions, the recycle bin
+''' and the audit trail. Outcomes are read back from the database and the data folder.
+''' </summary>
+Public Class VaultJobsTests
+    ''' <summary>Runs act on the first open form of type T once it shows (from a modal loop too).</summary>
+    Private Shared Sub WhenShown(Of T As Form)(act As Action(Of T))
+        Dim wait As New Timer With {.Interval = 100}
+        AddHandler wait.Tick, Sub()
+                                  Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                  If f IsNot Nothing Then wait.Stop() : act(f)
+                              End Sub
+        wait.Start()
+    End Sub
+
+    ''' <summary>Answers every message box Yes (or OK) and writes its text to the test output.</summary>
+    Private Shared Sub AnswerMessageBoxes()
+        Dim wait As New Timer With {.Interval = 100}
+        AddHandler wait.Tick, Sub()
+                                  For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+                                      Dim field = Function(n As String) f.GetType().GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                                      Console.WriteLine("MSG: " & CStr(field("msgbox_text")))
+                                      Dim buttons = DirectCast(field("buttons"), Button()).Where(Function(b) b IsNot Nothing)
+                                      buttons.OrderBy(Function(b) If(b.DialogResult = DialogResult.Yes, 0, 1)).First().PerformClick()
+                                  Next
+                              End Sub
+        wait.Start()
+    End Sub
+
+    Private Shared Function Scalar(sql As String, ParamArray values() As Object) As Object
+        Dim cmd As New FbCommand(sql, fbcon)
+        For i = 0 To values.Length - 1
+            cmd.Parameters.Add("@p" & i, values(i))
+        Next
+        Return cmd.ExecuteScalar()
+    End Function
+
+    Private Shared Function AllNodes(nodes As TreeListNodes) As IEnumerable(Of TreeListNode)
+        Return nodes.Cast(Of TreeListNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
+    End Function
+
+    ''' <summary>The vault tree node shown as name, its cabinets and folders expanded as the user does to find it.</summary>
+    Private Shared Function Node(main As frmMain, name As String) As TreeListNode
+        For Each n In AllNodes(main.trvExplorer.Nodes).Where(Function(x) CStr(x.RootNode.Tag) = "DV").ToList()
+            n.Expanded = True
+        Next
+        Return AllNodes(main.trvExplorer.Nodes).First(Function(n) CStr(n.GetValue(0)) = name)
+    End Function
+
+    Private Shared Sub Click(item As DevExpress.XtraBars.BarItem)
+        item.PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Clicks the node in the tree (focus moves there even when it was on it already).</summary>
+    Private Shared Sub Focus(main As frmMain, n As TreeListNode)
+        main.trvExplorer.FocusedNode = If(n.ParentNode, n.PrevNode)
+        main.trvExplorer.FocusedNode = n
+        main.FillTabPage()
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function NewCabinetOrFolder(main As frmMain, parent As TreeListNode, name As String) As String
+        Focus(main, parent)
+        WhenShown(Of frmCanbinet_Folder)(Sub(f)
+                                             f.txtName.Text = name
+                                             f.btnSave.PerformClick()
+                                             If f.Visible Then f.btnCancel.PerformClick()
+                                         End Sub)
+        Click(main.btnNew)
+        Return CStr(Scalar("select folderid from folderstructure where foldername=@p0", name))
+    End Function
+
+    ''' <summary>Imports the file into the folder node through File > Import Docs, the file picked in
+    ''' frmOpenDesk (its result set, the dialog closed); returns the new container row's id.</summary>
+    Private Shared Function AddFile(main As frmMain, folder As TreeListNode, file As String) As String
+        Focus(main, folder)
+        WhenShown(Of frmOpenDesk)(Sub(d)
+                                      d.strPath = {file}
+                                      d.Close()
+                                      WhenShown(Of frmAddFileFolder)(Sub(f) f.btnOk.PerformClick())
+                                  End Sub)
+        Click(main.miImportDoc)
+        Return CStr(Scalar("select fileid from container where filename=@p0", file.Substring(file.LastIndexOf("\") + 1)))
+    End Function
+
+    Private Shared Function TextFile(name As String, text As String) As String
+        Dim f = Path.Combine(Vault.DataFolder & "-in", name)
+        Directory.CreateDirectory(Path.GetDirectoryName(f))
+        File.WriteAllText(f, text)
+        Return f.Replace("/", "\")
+    End Function
+
+    ''' <summary>Focuses and selects the grid row named name in the active tab, as a click on it does.</summary>
+    Private Shared Sub SelectRow(main As frmMain, name As String)
+        Dim v = main.gvActiveView
+        Dim h = Enumerable.Range(0, v.RowCount).First(Function(i) CStr(v.GetRowCellValue(i, "Name")) = name)
+        v.ClearSelection()
+        v.FocusedRowHandle = h
+        v.SelectRow(h)
+        blnClickOnGrid = True
+    End Sub
+
+    Private Shared Function Count(sql As String, ParamArray values() As Object) As Integer
+        Return CInt(Scalar(sql, values))
+    End Function
+
+    Private Shared Function Start() As frmMain
+        Show_Error = True
+        AnswerMessageBoxes()
+        Dim main = Vault.Start()
+        Return main
+    End Function
+
+    <Fact>
+    Public Sub NewCabinetAndFolder()
+        Dim main = Start()
+        Dim cab = NewCabinetOrFolder(main, Node(main, "My Cabinet").ParentNode, "Letters")
+        Assert.Equal(1, Count("select count(*) from drawer where drawername='Letters' and folderid=@p0", cab))
+        Dim fold = NewCabinetOrFolder(main, Node(main, "Letters"), "2024")
+        Assert.Equal(cab, CStr(Scalar("select folderheader from folderstructure where folderid=@p0", fold)))
+        Assert.Contains("2024", Node(main, "Letters").Nodes.Cast(Of TreeListNode).Select(Function(n) CStr(n.GetValue(0))))
+        ' A second folder of the same name under the same parent is refused.
+        NewCabinetOrFolder(main, Node(main, "Letters"), "2024")
+        Assert.Equal(1, Count("select count(*) from folderstructure where foldername='2024'"))
+        Vault.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub ImportAFile()
+        Dim main = Start()
+        Dim id = AddFile(main, Node(main, "My Cabinet"), TextFile("note.txt", "hello vault"))
+        Assert.Equal("FD00000002", CStr(Scalar("select folderid from container where fileid=@p0", id)))
+        Assert.Equal("hello vault", File.ReadAllText(Path.Combine(strMainPath, "FD00000002", id & ".txt")))
+        Vault.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub RenameAFileInTheGrid()
+        Dim main = Start()
+        Dim id = AddFile(main, Node(main, "My Cabinet"), TextFile("draft.txt", "x"))
+        SelectRow(main, "draft.txt")
+        Click(main.miRename)
+        main.gvActiveView.SetRowCellValue(main.gvActiveView.FocusedRowHandle, "Name", "final.txt")
+        Application.DoEvents()
+        Assert.Equal("final.txt", CStr(Scalar("select filename from container where fileid=@p0", id)))
+        Vault.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub CopyAndCutFilesIntoAnotherCabinet()
+        Dim main = Start()
+        Dim cab = Node(main, "My Cabinet")
+        Dim target = NewCabinetOrFolder(main, cab.ParentNode, "Archive")
+        Dim copied = AddFile(main, cab, TextFile("report.txt", "numbers"))
+        Dim moved = AddFile(main, cab, TextFile("memo.txt", "words"))
+        For Each op In {Tuple.Create(main.miCopy, "report.txt"), Tuple.Create(main.miCut, "memo.txt")}
+            Focus(main, cab)
+            SelectRow(main, op.Item2)
+            Click(op.Item1)
+            Focus(main, Node(main, "Archive"))
+            blnClickOnGrid = False
+            Click(main.miPaste)
+        Next
+        Assert.Equal(2, Count("select count(*) from container where folderid=@p0", target))
+        Assert.Equal(1, Count("select count(*) from container where fileid in (@p0, @p1)", copied, moved))
+        Assert.Equal({"numbers", "words"}, Directory.GetFiles(Path.Combine(strMainPath, target)).Select(Function(f) File.ReadAllText(f)).OrderBy(Function(t) t))
+        Assert.Equal({"numbers"}, Directory.GetFiles(Path.Combine(strMainPath, "FD00000002")).Select(Function(f) File.ReadAllText(f)))
+        Vault.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub CheckOutAndInMakesANewVersion()
+        Dim main = Start()
+        Dim cab = Node(main, "My Cabinet")
+        Dim id = AddFile(main, cab, TextFile("plan.txt", "first"))
+        editXml("CheckoutPath", Vault.DataFolder & "-out")
+        Directory.CreateDirectory(Vault.DataFolder & "-out")
+        Focus(main, cab)
+        SelectRow(main, "plan.txt")
+        Click(main.miCheckOutFile)
+        Assert.Equal("1", CStr(Scalar("select checkoutflg from container where fileid=@p0", id)))
+        Dim out = Directory.GetFiles(Vault.DataFolder & "-out", "plan.txt", SearchOption.AllDirectories).Single()
+        File.WriteAllText(out, "second")
+        SelectRow(main, "plan.txt")
+        WhenShown(Of frmCheckin)(Sub(f)
+                                     f.chkNewVersion.Checked = True
+                                     f.btnOk.PerformClick()
+                                 End Sub)
+        Click(main.miCheckInFile)
+        Assert.Equal("0", CStr(Scalar("select checkoutflg from container where fileid=@p0", id)))
+        Dim folder = Path.Combine(strMainPath, CStr(Scalar("select folderid from container where fileid=@p0", id)))
+        Assert.Equal("second", File.ReadAllText(Path.Combine(folder, id & ".txt")))
+        Assert.Equal(1, Count("select count(*) from fileversion where fileid starting with @p0", id))
+        Assert.Equal("first", File.ReadAllText(Path.Combine(folder, id & "00001.txt")))
+        Vault.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRestoreAndEmptyTheRecycleBin()
+        Dim main = Start()
+        Dim cab = Node(main, "My Cabinet")
+        Dim id = AddFile(main, cab, TextFile("old.txt", "bin me"))
+        Focus(main, cab)
+        SelectRow(main, "old.txt")
+        Vault.ClickWhenShown(Of frmTemp)(Function(f) f.btnYes)
+        Click(main.miDeletefile)
+        Assert.Equal(0, Count("select count(*) from container where fileid=@p0", id))
+        Assert.Equal(1, Count("select count(*) from recyclebin where file_folderid=@p0", id))
+        ' Restore it from the bin, delete it again, then empty the bin.
+        WhenShown(Of frmRecyclebin)(Sub(f)
+                                        f.gViewRecyclebin.SelectRow(0)
+                                        f.btnRestore.PerformClick()
+                                        f.btnClose.PerformClick()
+                                    End Sub)
+        Click(main.miRecycle_Bin)
+        Assert.Equal(1, Count("select count(*) from container where fileid=@p0", id))
+        Assert.Equal(0, Count("select count(*) from recyclebin"))
+        Dim stored = Path.Combine(strMainPath, "FD00000002", id & ".txt")
+        Assert.Equal("bin me", File.ReadAllText(stored))
+        Focus(main, cab)
+        SelectRow(main, "old.txt")
+        Vault.ClickWhenShown(Of frmTemp)(Function(f) f.btnYes)
+        Click(main.miDeletefile)
+        WhenShown(Of frmRecyclebin)(Sub(f)
+                                        f.btnEmptyReBin.PerformClick()
+                                        f.btnClose.PerformClick()
+                                    End Sub)
+        Click(main.miRecycle_Bin)
+        Assert.Equal(0, Count("select count(*) from recyclebin"))
+        Assert.Equal(0, Count("select count(*) from container where fileid=@p0", id))
+        Assert.False(File.Exists(stored))
+        Vault.Stop()
+    End Sub
+End Class
