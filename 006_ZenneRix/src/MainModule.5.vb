@@ -355,11 +355,11 @@ Partial Module MainModule
                     strPdfFilepath = cdi.GetDocumentTitle(JobID)
                 End If
                 ' The target is the temp folder plus the typed name, with ".pdf" added unless it
-                ' was typed, e.g. "Invoice" becomes "<temp>Invoice.pdf".
+                ' was typed, e.g. "Invoice" becomes "<temp>\Invoice.pdf".
                 If objOpen.txtpath1.Text.Trim().EndsWith(".pdf") Then
-                    strPdfFilepath = System.IO.Path.GetTempPath() & objOpen.txtpath1.Text.Trim()
+                    strPdfFilepath = System.IO.Path.GetTempPath() & "\" & objOpen.txtpath1.Text.Trim()
                 Else
-                    strPdfFilepath = System.IO.Path.GetTempPath() & objOpen.txtpath1.Text.Trim() & ".pdf"
+                    strPdfFilepath = System.IO.Path.GetTempPath() & "\" & objOpen.txtpath1.Text.Trim() & ".pdf"
                 End If
                 strPdfFolderpath = objOpen.strfolid
             Else

@@ -45,8 +45,7 @@ Partial Public Class clsExplorer
                 Select Case focNode.RootNode.Tag.ToString
                     Case "LC"
                         ' Column 6 holds the path. val is later cut to its last segment, so
-                        ' "C:\A\B" becomes "B". With no backslash, LastIndexOf gives -1 and the
-                        ' whole string is kept.
+                        ' "C:\A\B" becomes "B".
                         Dim val As String = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns(6)).ToString
                         ' After a file opens here, execution still continues into the folder
                         ' handling below.
@@ -85,7 +84,7 @@ Partial Public Class clsExplorer
                                         focNode = Me.trvExplorer.FocusedNode
                                         objFillExplorer.treeClickEvent()
                                     Else
-                                        val = val.Substring(val.LastIndexOf("\") + 1)
+                                        val = Path.GetFileName(val)
                                         FolderGV(focNode, val)
                                         setObject()
                                         objFillExplorer.treeClickEvent()
@@ -104,7 +103,7 @@ Partial Public Class clsExplorer
                                         focNode = Me.trvExplorer.FocusedNode
                                         objFillExplorer.treeClickEvent()
                                     Else
-                                        val = val.Substring(val.LastIndexOf("\") + 1)
+                                        val = Path.GetFileName(val)
                                         FolderGV(focNode, val)
                                         setObject()
                                         objFillExplorer.treeClickEvent()
@@ -135,7 +134,7 @@ Partial Public Class clsExplorer
                                             focNode = Me.trvExplorer.FocusedNode
                                             objFillExplorer.treeClickEvent()
                                         Else
-                                            val = val.Substring(val.LastIndexOf("\") + 1)
+                                            val = Path.GetFileName(val)
                                             FolderGV(focNode, val)
                                             setObject()
                                             objFillExplorer.treeClickEvent()
@@ -156,7 +155,7 @@ Partial Public Class clsExplorer
                                         myWaitCursor = Cursor.Current
                                         Cursor.Current = Cursors.WaitCursor
 
-                                        val = val.Substring(val.LastIndexOf("\") + 1)
+                                        val = Path.GetFileName(val)
                                         FolderGV(focNode, val)
                                         setObject()
                                         objFillExplorer.treeClickEvent()
@@ -173,7 +172,7 @@ Partial Public Class clsExplorer
                                         myWaitCursor = Cursor.Current
                                         Cursor.Current = Cursors.WaitCursor
 
-                                        val = val.Substring(val.LastIndexOf("\") + 1)
+                                        val = Path.GetFileName(val)
                                         FolderGV(focNode, val)
                                         setObject()
                                         objFillExplorer.treeClickEvent()

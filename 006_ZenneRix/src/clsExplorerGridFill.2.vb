@@ -320,7 +320,7 @@ Partial Public Class clsExplorerGridFill
 
                 ' "C:\" becomes "C:", the form DeviceID holds. If Get fails for one drive, the
                 ' Catch ends the whole list.
-                objdrives = New ManagementObject("win32_logicaldisk.deviceid='" & (strDrives(i).Substring(0, 2)) & "'")
+                objdrives = New ManagementObject("win32_logicaldisk.deviceid='" & Left(strDrives(i), 2) & "'")
                 objdrives.Get()
 
                 strDrivesType = objdrives("DriveType").ToString

@@ -293,14 +293,14 @@ Public Class clsTreeviewMain
                             ' This system folder is skipped by name, case-insensitively, in both
                             ' branches.
                             If StrComp(Path.GetFileName(eachdir), "System Volume Information", CompareMethod.Text) <> 0 Then
-                                chknode = trvexplorer.AppendNode(New Object() {eachdir.Substring(eachdir.LastIndexOf("\") + 1)}, mcfnode.Id, 0, -1, 0)
+                                chknode = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, mcfnode.Id, 0, -1, 0)
                                 chknode.HasChildren = HasFolder(eachdir)
                                 chknode.Tag = "MC"
                                 chknode.Item(1) = eachdir
                             End If
                         End If
                     ElseIf StrComp(Path.GetFileName(eachdir), "System Volume Information", CompareMethod.Text) <> 0 Then
-                        chknode = trvexplorer.AppendNode(New Object() {eachdir.Substring(eachdir.LastIndexOf("\") + 1)}, mcfnode.Id, 0, -1, 0)
+                        chknode = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, mcfnode.Id, 0, -1, 0)
                         chknode.HasChildren = HasFolder(eachdir)
                         chknode.Tag = "MC"
                         chknode.Item(1) = eachdir
@@ -387,14 +387,14 @@ Public Class clsTreeviewMain
                 dinf = New DirectoryInfo(eachdir)
                 If ShowHiddenFolder = 2 Then
                     If (dinf.Attributes <> FileAttributes.Hidden + FileAttributes.Directory) And (dinf.Attributes <> FileAttributes.ReadOnly + FileAttributes.Hidden + FileAttributes.Directory) Then
-                        strd = trvexplorer.AppendNode(New Object() {eachdir.Substring(eachdir.LastIndexOf("\") + 1)}, dtfnode.Id, -1, 0, 0)
+                        strd = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, dtfnode.Id, -1, 0, 0)
                         strd.Tag = "DT"
                         strd.HasChildren = HasFolder(eachdir)
                         strd.Item(1) = eachdir
                     End If
 
                 Else
-                    strd = trvexplorer.AppendNode(New Object() {eachdir.Substring(eachdir.LastIndexOf("\") + 1)}, dtfnode.Id, -1, 0, 0)
+                    strd = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, dtfnode.Id, -1, 0, 0)
                     strd.Tag = "DT"
                     strd.HasChildren = HasFolder(eachdir)
                     strd.Item(1) = eachdir
@@ -441,14 +441,14 @@ Public Class clsTreeviewMain
                     ' Folders whose attributes equal &H2416 exactly are skipped in both branches,
                     ' whatever ShowHiddenFolder is.
                     If (dinf.Attributes <> &H2416) And (dinf.Attributes <> FileAttributes.Hidden + FileAttributes.Directory) And (dinf.Attributes <> FileAttributes.ReadOnly + FileAttributes.Hidden + FileAttributes.Directory) Then
-                        strd = trvexplorer.AppendNode(New Object() {eachdir.Substring(eachdir.LastIndexOf("\") + 1)}, mdfnode.Id, 0, -1, 0)
+                        strd = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, mdfnode.Id, 0, -1, 0)
                         strd.Tag = "MD"
                         strd.HasChildren = HasFolder(eachdir)
                         strd.Item(1) = eachdir
                     End If
                 Else
                     If dinf.Attributes <> &H2416 Then
-                        strd = trvexplorer.AppendNode(New Object() {eachdir.Substring(eachdir.LastIndexOf("\") + 1)}, mdfnode.Id, 0, -1, 0)
+                        strd = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, mdfnode.Id, 0, -1, 0)
                         strd.Tag = "MD"
                         strd.HasChildren = HasFolder(eachdir)
                         strd.Item(1) = eachdir

@@ -530,8 +530,8 @@ Public Class frmAddFileFolder
 
             For i = 0 To lbxFile.Items.Count - 1 Step 1
                 strFileName = lbxFile.Items.Item(i).Text
-                strPath = strFileName.Substring(0, strFileName.LastIndexOf("\"))
-                strFileName = strFileName.Substring(strFileName.LastIndexOf("\") + 1)
+                strPath = IO.Path.GetDirectoryName(strFileName)
+                strFileName = IO.Path.GetFileName(strFileName)
 
                 If IO.File.Exists(lbxFile.Items.Item(i).Text) Then
                     lngLength = FileLen(lbxFile.Items.Item(i).Text)

@@ -115,6 +115,7 @@ Partial Public Class frmBackupRestore
                         ' existing yet, is ignored so the backup still starts.
                         Dim wrtIndexWriter As New IndexWriter(strIdxPath, New StandardAnalyzer, False)
                         wrtIndexWriter.Optimize()
+                        wrtIndexWriter.Close()
                     Catch ex As Exception
                     End Try
 

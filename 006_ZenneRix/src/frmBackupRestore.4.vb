@@ -331,8 +331,8 @@ Partial Public Class frmBackupRestore
 
     Private Sub RestoreIndex()
         Try
-            Dim dirI As New IO.DirectoryInfo(strRestoreSubDirectory & "\Idx Data")
-            IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(strMainPath) & "\Idx Data")
+            Dim dirI As New IO.DirectoryInfo(strRestoreSubDirectory & "\Idx data")
+            IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(strMainPath) & "\Idx data")
             Dim aryFI As System.IO.FileInfo() = dirI.GetFiles()
 
             Dim iC As Short
@@ -342,7 +342,7 @@ Partial Public Class frmBackupRestore
             For iC = 0 To aryFI.Length - 1
                 Try
                     Dim myZip As New ZipArchive(aryFI(iC).FullName, IO.FileMode.Open, IO.FileAccess.Read)
-                    myZip.ExtractTo(System.IO.Path.GetDirectoryName(strMainPath) & "\Idx Data")
+                    myZip.ExtractTo(System.IO.Path.GetDirectoryName(strMainPath) & "\Idx data")
                     myZip.Close()
 
                 Catch ex As Exception
@@ -379,7 +379,7 @@ Partial Public Class frmBackupRestore
                 Else
                     ' Space for a split is the free blocks times 2048 bytes, less 5 MB. Example:
                     ' 100,000 free blocks give 204,800,000 - 5,242,880 = 199,557,120 bytes.
-                    splitSize = (MCDBurner.FreeBlocksOnDisc * 2048) - (5 * 1024 * 1024)
+                    splitSize = (MCDBurner.FreeBlocksOnDisc * 2048L) - (5 * 1024 * 1024)
                 End If
             End If
             ' This call does the work only once, so re-entering BurnMedia after a disc swap does
@@ -409,7 +409,7 @@ Partial Public Class frmBackupRestore
 
             MCDBurner.BurnProof = True
 
-            lngFreeSpace = MCDBurner.FreeBlocksOnDisc * 2048
+            lngFreeSpace = MCDBurner.FreeBlocksOnDisc * 2048L
 
             strLabelMessage = "Adding files to compilation..."
             Me.Invoke(wl)

@@ -333,21 +333,21 @@ Public Class frmExportToCD
             End If
             ' Usable space is the free blocks times 2048 bytes, less a 5 MiB margin. For example,
             ' 359,847 free blocks give 736,966,656 bytes, less 5,242,880, which is 731,723,776.
-            If GetFolderSize(DocFolderPath) > ((MCDBurner.FreeBlocksOnDisc * 2048) - (5 * 1024 * 1024)) Then
+            If GetFolderSize(DocFolderPath) > ((MCDBurner.FreeBlocksOnDisc * 2048L) - (5 * 1024 * 1024)) Then
                 ' Splitting across discs is offered only for a disc without earlier sessions. A
                 ' disc that already holds data and is too small stops here with A220.
                 If MCDBurner.TotalBlocksOnDisc <> MCDBurner.FreeBlocksOnDisc And MCDBurner.SessionsOnDisc <> 0 Then
                     DevExpress.XtraEditors.XtraMessageBox.Show(Message("A220"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 Else
-                    splitSize = (MCDBurner.FreeBlocksOnDisc * 2048) - (5 * 1024 * 1024)
+                    splitSize = (MCDBurner.FreeBlocksOnDisc * 2048L) - (5 * 1024 * 1024)
                     blnSplit = True
                 End If
             End If
             MCDBurner.SetDeviceSpeed(Val(cmbSpeed.Text), Val(cmbSpeed.Text))
             MCDBurner.FinalizeDisc = cbxVerifyDisk.Checked
             ' ExportDocs starts a new DiskN folder as soon as its running total passes this value.
-            splitSize = MCDBurner.FreeBlocksOnDisc * 2048
+            splitSize = MCDBurner.FreeBlocksOnDisc * 2048L
             ' Polling stops before the burn, because MediaCheck talks to the same control and
             ' would re-enable cmdBurn.
             tmrMediaCheck.Stop()
@@ -473,7 +473,7 @@ Public Class frmExportToCD
 
             MCDBurner.BurnProof = True
 
-            Dim freesize As Long = MCDBurner.FreeBlocksOnDisc * 2048
+            Dim freesize As Long = MCDBurner.FreeBlocksOnDisc * 2048L
             ' The disc being burned is the next unburned folder. After one disc,
             ' splitsBurnedOnDisk is 1 and Disk2 is measured.
             Dim foldersize As Long = GetFolderSize(TmpDir & "\Melranex\Archive\Disk" & splitsBurnedOnDisk + 1)
@@ -642,7 +642,7 @@ Public Class frmExportToCD
             ' Subfolder names are folder ids, mapped to display names through dtFolder. An id that
             ' is not in the table skips the whole subtree.
             If dirName <> DocFolderPath Then
-                dr = dtFolder.Rows.Find(dirName.Substring(dirName.LastIndexOf("\") + 1))
+                dr = dtFolder.Rows.Find(Path.GetFileName(dirName))
                 If dr IsNot Nothing Then
                     DocsToExport = DocsToExport & "\" & dr.Item("foldername")
                 Else

@@ -141,9 +141,8 @@ Partial Public Class frmMain
                 fbcomand = New FbCommand
                 fbcomand.Connection = fbcon
                 Dim SSno As Short
-                ' Each failed insert is swallowed and retried with a freshly computed number.
-                ' If another save took the same SSNO, the next pass gets max+1 again. The loop
-                ' ends only after an insert succeeds.
+                ' A failed insert is retried with a freshly computed number when another save
+                ' took the same SSNO; any other failure ends the save.
                 While True
                     SSno = autogenerates()
                     With fbcomand
@@ -172,6 +171,7 @@ Partial Public Class frmMain
                             .ExecuteNonQuery()
                             Exit While
                         Catch ex As Exception
+                            If autogenerates() = SSno Then Throw
                         End Try
                     End With
                 End While

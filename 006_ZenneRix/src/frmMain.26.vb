@@ -65,9 +65,7 @@ Partial Public Class frmMain
 
                 For z = 0 To intRowIndex.Length - 1
                     xSession = New clsCheckinCheckout
-                    ' Row handle 0 is skipped here and in the attachment loop, so both loops act
-                    ' on the same rows.
-                    If intRowIndex(z) <> 0 Then
+                    If intRowIndex(z) >= 0 Then
                         If blnChrLimit Then Exit For
                         ' Items under an LC root are copied with the extra True argument.
                         If trvExplorer.FocusedNode.RootNode.Tag <> "LC" Then
@@ -83,10 +81,8 @@ Partial Public Class frmMain
 
                 For i = 0 To intRowIndex.Length - 1
 
-                    If intRowIndex(i) <> 0 Then
+                    If intRowIndex(i) >= 0 Then
                         AxMAPIMessages1.AttachmentType = 0
-                        ' The index follows the position in the selection. Selected handles 0, 4
-                        ' and 7 attach at indexes 1 and 2.
                         AxMAPIMessages1.AttachmentIndex = i
                         ' This path exists only if the copied file carries the row's Name value.
                         AxMAPIMessages1.AttachmentPathName = strCopiedFile & "\" & gvActiveView.GetRowCellValue(intRowIndex(i), "Name")

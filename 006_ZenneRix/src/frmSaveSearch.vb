@@ -21,6 +21,8 @@ Public Class frmSaveSearch
         lblMesg.SetBounds(10, 10, 310, 18)
         lblMesg.Text = "Save this search as:"
         tbxSavesearch.SetBounds(10, 32, 310, 20)
+        ' SAVESEARCH.SSNAME holds 100: a longer name would fail ADDSAVESEARCH on every retry of SaveSearch.
+        tbxSavesearch.Properties.MaxLength = 100
         btnOK.SetBounds(164, 66, 75, 23)
         btnOK.Text = "&OK"
         SimpleButton2.SetBounds(245, 66, 75, 23)

@@ -126,6 +126,7 @@ namespace MCDBXLib
       private long bytesDone;
       private int writeSpeed = (int)(SpeedStep * 16);
       private string error = "";
+      private readonly SynchronizationContext owner = SynchronizationContext.Current;
 
       public string AuthorizationName { get; set; }
       public string AuthorizationKey { get; set; }
@@ -377,8 +378,16 @@ namespace MCDBXLib
             if (abort)
                error = "Aborted by user";
             state = 0;
-            foreach (_IMCDBControlEvents sink in sinks.Values.ToList())
-               done(sink, !ok);
+            // Like a COM control's events, they reach the sinks on the thread that made the control.
+            SendOrPostCallback raise = _ =>
+            {
+               foreach (_IMCDBControlEvents sink in sinks.Values.ToList())
+                  done(sink, !ok);
+            };
+            if (owner != null)
+               owner.Post(raise, null);
+            else
+               raise(null);
          }) { IsBackground = true }.Start();
          return true;
       }

@@ -30,6 +30,15 @@ public class BurnTests : IDisposable
         Assert.True(burner.SelectDevice(0));
     }
 
+    /// <summary>Like a COM control's, the events come through the form's message loop.</summary>
+    private bool WaitForWrite()
+    {
+        var until = DateTime.Now.AddSeconds(10);
+        while (!written.WaitOne(10) && DateTime.Now < until)
+            Application.DoEvents();
+        return written.WaitOne(0);
+    }
+
     private string Stage(string name, params int[] sizes)
     {
         string folder = Path.Combine(work, name);
@@ -48,7 +57,7 @@ public class BurnTests : IDisposable
     {
         Stage("Docs", 1000, 5000);
         Assert.True(burner.Burn());
-        Assert.True(written.WaitOne(10000));
+        Assert.True(WaitForWrite());
         Assert.False(writeFailed);
         Assert.Equal(0, burner.State());
         Assert.Equal(1000, new FileInfo(Path.Combine(work, "disc", "Docs", "file0.bin")).Length);
@@ -68,7 +77,7 @@ public class BurnTests : IDisposable
             Thread.Sleep(10);
         Assert.Equal(0, burner.State());
         Assert.Equal("Aborted by user", burner.ErrorString());
-        Assert.True(written.WaitOne(10000));
+        Assert.True(WaitForWrite());
         Assert.True(writeFailed);
     }
 

@@ -134,7 +134,7 @@ Public Class OrganiseJobsTests
     <Fact>
     Public Sub SafevaultPasswordLoginSecuredFileAndSafeInfoExport()
         Dim main = Vault.Start()
-        Dim boxes = AnswerBoxes("OK")
+        Dim boxes = AnswerBoxes("No") ' no recovery disk: the user confirms unticking it with No
         WhenShown(Of frmPassword)(Sub(f)
                                       f.txtNPassword.Text = "secret1"
                                       f.txtCPassword.Text = "secret1"

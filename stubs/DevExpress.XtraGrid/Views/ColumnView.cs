@@ -127,7 +127,7 @@ namespace DevExpress.XtraGrid.Views.Base {
         }
 
         object RowKey(int handle) {
-            if (handle < 0 || handle >= order.Count) return null;
+            if (handle < 0 || handle >= order.Count || order[handle] >= list.Count) return null;
             object item = list[order[handle]];
             return item is DataRowView drv ? drv.Row : item;
         }

@@ -1,0 +1,235 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports ZenneRix
+Imports ZenneRix.MainModule
+Imports DevExpress.XtraTreeList.Nodes
+Imports DevExpress.XtraGrid
+Imports FirebirdSql.Data.Firebird
+
+''' <summary>
+''' Browsing the local computer and importing from it, opening items, the profile/thumbnail
+''' panel, permanent deletes of cabinets and folders, and the master-password recovery disk,
+''' each driven as the user does it from the started program.
+''' </summary>
+Public Class BrowseJobsTests
+    Implements IDisposable
+    Private ReadOnly boxes As New List(Of String)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Vault.Stop()
+    End Sub
+
+    ''' <summary>Runs act on the first visible form of type T once it shows (from a modal loop too).</summary>
+    Private Shared Sub WhenShown(Of T As Form)(act As Action(Of T))
+        Dim wait As New Timer With {.Interval = 100}
+        AddHandler wait.Tick, Sub()
+                                  Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                  If f IsNot Nothing Then wait.Stop() : act(f)
+                              End Sub
+        wait.Start()
+    End Sub
+
+    ''' <summary>Starts the program; every message box is answered Yes (or OK) and its text kept.</summary>
+    Private Function Start() As frmMain
+        Show_Error = True
+        Dim wait As New Timer With {.Interval = 100}
+        AddHandler wait.Tick, Sub()
+                                  For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+                                      Dim field = Function(n As String) f.GetType().GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                                      boxes.Add(CStr(field("msgbox_text")))
+                                      Console.WriteLine("MSG: " & boxes.Last())
+                                      Dim buttons = DirectCast(field("buttons"), Button()).Where(Function(b) b IsNot Nothing)
+                                      buttons.OrderBy(Function(b) If(b.DialogResult = DialogResult.Yes, 0, 1)).First().PerformClick()
+                                  Next
+                              End Sub
+        wait.Start()
+        Return Vault.Start()
+    End Function
+
+    Private Shared Function Scalar(sql As String, ParamArray values() As Object) As Object
+        Dim cmd As New FbCommand(sql, fbcon)
+        For i = 0 To values.Length - 1
+            cmd.Parameters.Add("@p" & i, values(i))
+        Next
+        Return cmd.ExecuteScalar()
+    End Function
+
+    Private Shared Function AllNodes(nodes As TreeListNodes) As IEnumerable(Of TreeListNode)
+        Return nodes.Cast(Of TreeListNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
+    End Function
+
+    ''' <summary>The tree node shown as name under the root tagged root, the nodes on the way expanded.</summary>
+    Private Shared Function Node(main As frmMain, root As String, ParamArray names() As String) As TreeListNode
+        Dim n = main.trvExplorer.Nodes.Cast(Of TreeListNode)().First(Function(x) CStr(x.Tag) = root)
+        For Each name In names
+            n.Expanded = True
+            n = AllNodes(n.Nodes).First(Function(x) CStr(x.GetValue(0)) = name)
+        Next
+        Return n
+    End Function
+
+    ''' <summary>Clicks the node in the tree (focus moves there even when it was on it already).</summary>
+    Private Shared Sub Focus(main As frmMain, n As TreeListNode)
+        main.trvExplorer.FocusedNode = If(n.ParentNode, n.PrevNode)
+        main.trvExplorer.FocusedNode = n
+        main.FillTabPage()
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Sub Click(item As DevExpress.XtraBars.BarItem)
+        item.PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function Names(main As frmMain) As String()
+        Dim v = main.gvActiveView
+        Return Enumerable.Range(0, v.RowCount).Select(Function(h) CStr(v.GetRowCellValue(h, "Name"))).ToArray()
+    End Function
+
+    ''' <summary>Focuses and selects the grid row named name in the active tab, as a click on it does.</summary>
+    Private Shared Sub SelectRow(main As frmMain, name As String)
+        Dim v = main.gvActiveView
+        Dim h = Array.IndexOf(Names(main), name)
+        v.ClearSelection()
+        v.FocusedRowHandle = h
+        v.SelectRow(h)
+        blnClickOnGrid = True
+    End Sub
+
+    ''' <summary>Double-clicks the grid row named name in the active tab: press and release over it, twice.</summary>
+    Private Shared Sub DoubleClickRow(main As frmMain, name As String)
+        Dim grid = main.tabcMain.SelectedTabPage.Controls.OfType(Of GridControl)().Single()
+        Dim cells = grid.Controls.OfType(Of DataGridView)().Single()
+        Dim r = cells.GetRowDisplayRectangle(Array.IndexOf(Names(main), name), False)
+        Dim args = Function(clicks As Integer) New Object() {New MouseEventArgs(MouseButtons.Left, clicks, r.Left + 30, r.Top + r.Height \ 2, 0)}
+        For Each h In {"OnMouseDown", "OnMouseUp", "OnMouseDown", "OnMouseDoubleClick", "OnMouseUp"}
+            cells.GetType().GetMethod(h, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cells, args(If(h = "OnMouseUp" OrElse h = "OnMouseDown", 1, 2)))
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>A fresh folder on the Desktop holding a.txt and an empty folder sub; deleted by the caller.</summary>
+    Private Shared Function DesktopFolder() As String
+        Dim dir = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "vault-" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(Path.Combine(dir, "sub"))
+        File.WriteAllText(Path.Combine(dir, "a.txt"), "from the desktop")
+        Return dir
+    End Function
+
+#Region "Local computer"
+    <Fact>
+    Public Sub LocalComputerListsDrivesAndOpensADesktopFolder()
+        Dim main = Start()
+        Dim dir = DesktopFolder()
+        Try
+            Focus(main, Node(main, "LC", "My Computer"))
+            Dim v = main.gvActiveView
+            Dim root = Array.IndexOf(Names(main), "/")
+            Assert.True(root >= 0, String.Join(",", Names(main)))
+            Assert.EndsWith("GB", CStr(v.GetRowCellValue(root, "Size1")))
+            Focus(main, Node(main, "LC", "Desktop"))
+            DoubleClickRow(main, Path.GetFileName(dir))
+            Assert.Equal(Path.GetFileName(dir), CStr(main.trvExplorer.FocusedNode.GetValue(0)))
+            Assert.Equal({"..", "sub", "a.txt"}, Names(main))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+        Assert.Empty(boxes)
+    End Sub
+
+    <Fact>
+    Public Sub ALocalFileCopiedIsPastedIntoTheVault()
+        Dim main = Start()
+        Dim dir = DesktopFolder()
+        Try
+            Focus(main, Node(main, "LC", "Desktop", Path.GetFileName(dir)))
+            SelectRow(main, "a.txt")
+            Click(main.miCopy)
+            Focus(main, Node(main, "DV", "My Cabinet"))
+            blnClickOnGrid = False
+            WhenShown(Of frmAddFileFolder)(Sub(f) f.btnOk.PerformClick())
+            Click(main.miPaste)
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+        Dim id = CStr(Scalar("select fileid from container where filename='a.txt' and folderid='FD00000002'"))
+        Assert.Equal("from the desktop", File.ReadAllText(Path.Combine(strMainPath, "FD00000002", id & ".txt")))
+    End Sub
+#End Region
+
+#Region "Vault items"
+    ''' <summary>Imports the local file into My Cabinet through File > Import Docs (frmOpenDesk, then frmAddFileFolder); returns its file id.</summary>
+    Private Shared Function Import(main As frmMain, file As String) As String
+        Focus(main, Node(main, "DV", "My Cabinet"))
+        WhenShown(Of frmOpenDesk)(Sub(d)
+                                      d.strPath = {file}
+                                      d.Close()
+                                      WhenShown(Of frmAddFileFolder)(Sub(f) f.btnOk.PerformClick())
+                                  End Sub)
+        Click(main.miImportDoc)
+        Return CStr(Scalar("select fileid from container where filename=@p0", Path.GetFileName(file)))
+    End Function
+
+    Private Shared Function LocalFile(name As String, write As Action(Of String)) As String
+        Dim f = Path.Combine(Vault.DataFolder & "-in", name)
+        Directory.CreateDirectory(Path.GetDirectoryName(f))
+        write(f)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub DoubleClickOpensAVaultFileReadOnlyAndRecordsTheAccess()
+        Dim main = Start()
+        Dim id = Import(main, LocalFile("letter.txt", Sub(f) File.WriteAllText(f, "dear")))
+        Focus(main, Node(main, "DV", "My Cabinet"))
+        DoubleClickRow(main, "letter.txt")
+        Dim stored = Path.Combine(strMainPath, "FD00000002", id & ".txt")
+        Assert.True(File.GetAttributes(stored).HasFlag(FileAttributes.ReadOnly))
+        Assert.NotNull(Scalar("select fileaccesseddate from container where fileid=@p0", id))
+        Assert.Empty(boxes)
+    End Sub
+
+    <Fact>
+    Public Sub FocusedFileShowsItsProfileAndThumbnail()
+        Dim main = Start()
+        Dim id = Import(main, LocalFile("scan.txt", Sub(f) File.WriteAllText(f, "page")))
+        ' A profile value and a stored thumbnail, as a profiled scan leaves them.
+        Scalar("insert into profile (profileid, profilename) values (900, 'Invoices')")
+        Scalar("insert into properties (propertyid, propertyname, datatype) values (900, 'Client', 'Text')")
+        Scalar("insert into fileprofile (fileid, profileid, propertyid, propertyvalue) values (@p0, 900, 900, 'ACME')", id)
+        Using b As New Drawing.Bitmap(40, 30), m As New MemoryStream()
+            b.Save(m, Drawing.Imaging.ImageFormat.Png)
+            Scalar("update container set thumbnail=@p0 where fileid=@p1", m.ToArray(), id)
+        End Using
+        Focus(main, Node(main, "DV", "My Cabinet"))
+        SelectRow(main, "scan.txt")
+        Assert.Equal("Profile: Invoices", main.GrpProfile.Text)
+        Assert.Equal({"Client", "ACME"}, CType(main.gdProf.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+        Assert.Equal(New Drawing.Size(40, 30), main.picPrev.Image.Size)
+        Assert.Empty(boxes)
+    End Sub
+#End Region
+
+#Region "Permanent delete"
+    <Fact>
+    Public Sub AnEmptyCabinetIsDeletedPermanently()
+        Dim main = Start()
+        Focus(main, main.trvExplorer.Nodes.Cast(Of TreeListNode)().First(Function(x) CStr(x.Tag) = "DV"))
+        WhenShown(Of frmCanbinet_Folder)(Sub(f)
+                                             f.txtName.Text = "Old"
+                                             f.btnSave.PerformClick()
+                                         End Sub)
+        Click(main.btnNew)
+        Dim dr = CStr(Scalar("select drawerid from drawer where drawername='Old'"))
+        Focus(main, Node(main, "DV", "Old"))
+        blnClickOnGrid = False
+        Vault.ClickWhenShown(Of frmTemp)(Function(f) f.btnYes)
+        Click(main.miDeletefile)
+        Assert.Equal(0, CInt(Scalar("select count(*) from drawer where drawerid=@p0", dr)))
+        Assert.Equal(0, CInt(Scalar("select count(*) from folderstructure where folderheader=@p0", dr)))
+        Assert.DoesNotContain("Old", AllNodes(main.trvExplorer.Nodes).Select(Function(n) CStr(n.GetValue(0))))
+        Assert.Empty(boxes)
+    End Sub
+#End Region
+
+End Class

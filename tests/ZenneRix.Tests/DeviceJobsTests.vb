@@ -1,0 +1,152 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports ZenneRix
+Imports ZenneRix.MainModule
+Imports DevExpress.XtraTreeList.Nodes
+
+''' <summary>The jobs that go through a device or host stand-in: print to vault, burn to disc, backup and restore.</summary>
+Public Class DeviceJobsTests
+    ''' <summary>Message boxes seen while a job runs; each is answered Answer if it offers it, else its first button.</summary>
+    Private ReadOnly Boxes As New List(Of String)
+    Private Answer As String = "Yes"
+
+    Private Sub AnswerBoxes()
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+                                   Dim field = Function(n As String) f.GetType().GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                                   Boxes.Add(CStr(field("msgbox_text")))
+                                   Console.WriteLine("BOX " & Boxes.Last())
+                                   Dim buttons = DirectCast(field("buttons"), Button()).Where(Function(b) b IsNot Nothing)
+                                   buttons.OrderBy(Function(b) If(b.Text.Replace("&", "") = Answer OrElse b.Text.Replace("&", "") = "OK", 0, 1)).First().PerformClick()
+                               Next
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>Runs act on the first open form of type T once it shows (from a modal loop too).</summary>
+    Private Shared Sub WhenShown(Of T As Form)(act As Action(Of T))
+        Dim wait As New Timer With {.Interval = 100}
+        AddHandler wait.Tick, Sub()
+                                  Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                  If f Is Nothing OrElse Not f.Visible Then Return
+                                  wait.Stop()
+                                  act(f)
+                              End Sub
+        wait.Start()
+    End Sub
+
+    Private Shared Function WaitFor(cond As Func(Of Boolean), Optional seconds As Integer = 60) As Boolean
+        Dim until = Now.AddSeconds(seconds)
+        Do Until cond() OrElse Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return cond()
+    End Function
+
+    Private Shared Function Scalar(sql As String) As Object
+        Using cmd As New FirebirdSql.Data.Firebird.FbCommand(sql, fbcon)
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    Private Shared Function AllNodes(nodes As TreeListNodes) As IEnumerable(Of TreeListNode)
+        Return nodes.Cast(Of TreeListNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
+    End Function
+
+    Private Shared Sub FocusCabinet(main As frmMain)
+        main.trvExplorer.FocusedNode = AllNodes(main.trvExplorer.Nodes).First(Function(n) CStr(n.GetValue(0)) = "My Cabinet")
+        Application.DoEvents()
+    End Sub
+
+    Private Function Start() As frmMain
+        Dim main = Vault.Start()
+        Show_Error = True
+        AnswerBoxes()
+        Return main
+    End Function
+
+    ''' <summary>Double-clicks the named item of a list.</summary>
+    Private Shared Sub Open(list As ListView, name As String)
+        list.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = name).Selected = True
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Prints a document to the vault's PDF printer and files it as name.pdf in My Cabinet.</summary>
+    Private Shared Sub PrintToVault(name As String)
+        Dim pdf = Path.Combine(Vault.DataFolder, "printed.pdf")
+        File.WriteAllText(pdf, "%PDF-1.4" & vbLf & "%%EOF" & vbLf)
+        InitializePrinter()
+        WhenShown(Of frmOpenVault)(Sub(f)
+                                       Open(f.lvdrfl, "Melranex")
+                                       Open(f.lvdrfl, "My Cabinet")
+                                       f.txtpath1.Text = name
+                                       f.btnOk.PerformClick()
+                                   End Sub)
+        WhenShown(Of frmAddFileFolder)(Sub(f) f.btnOk.PerformClick())
+        cdi.PrintDocument(pdf, name & ".docx")
+    End Sub
+
+    <Fact>
+    Public Sub PrintedDocumentLandsInTheVault()
+        Dim main = Start()
+        PrintToVault("Invoice")
+        Assert.Equal("FD00000002", CStr(Scalar("select folderid from container where filename='Invoice.pdf'")))
+        Assert.Empty(Boxes)
+        Vault.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub BurnToCDPutsTheCabinetOnTheDisc()
+        Dim main = Start()
+        Dim disc = Vault.DataFolder & "-disc"
+        Environment.SetEnvironmentVariable("BURNER_DISC_FOLDER", disc)
+        PrintToVault("Invoice")
+        FocusCabinet(main)
+        Dim message = ""
+        WhenShown(Of frmBurnToCD)(Sub(f)
+                                      WaitFor(Function() f.cmdBurn.Enabled, 20)
+                                      f.cmdBurn.PerformClick()
+                                      WaitFor(Function() f.cmdCancel.Text = "Close", 60)
+                                      message = f.lblMessage.Text
+                                      f.cmdCancel.PerformClick()
+                                  End Sub)
+        main.miBurnCDDVD.PerformClick()
+        Assert.Equal("Burning completed successfully.", message)
+        Assert.True(File.Exists(Path.Combine(disc, "My Cabinet", "Invoice.pdf")))
+        Assert.Empty(Boxes)
+        Vault.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub BackupToAFileAndRestoreBringsTheDataBack()
+        Dim main = Start()
+        Dim target = Path.Combine(Vault.DataFolder, "backups")
+        Directory.CreateDirectory(target)
+        WhenShown(Of frmBackupRestore)(Sub(f)
+                                           f.rbtnBackupRestore.SelectedIndex = 0
+                                           f.cmdNext.PerformClick()
+                                           f.txtBackupLocation.Text = target
+                                           f.txtFileName.Text = "bk"
+                                           f.cmdNext.PerformClick()
+                                           WaitFor(Function() f.cmdCancel.Text = "&Close", 120)
+                                           f.cmdCancel.PerformClick()
+                                       End Sub)
+        main.miBakupRestore.PerformClick()
+        Assert.True(File.Exists(Path.Combine(target, "bk", "DVPSDB.gbk")))
+        Scalar("update drawer set drawername='Renamed' where drawerid='DR00000002'")
+        WhenShown(Of frmBackupRestore)(Sub(f)
+                                           f.rbtnBackupRestore.SelectedIndex = 1
+                                           f.cmdNext.PerformClick()
+                                           f.cmdNext.PerformClick()
+                                           WaitFor(Function() f.cmdCancel.Text = "&Restart" OrElse f.lblmessage.Text.Contains("fail"), 120)
+                                           WaitFor(Function() False, 1)
+                                           f.Close()
+                                       End Sub)
+        main.miBakupRestore.PerformClick()
+        OpenConnection()
+        Assert.Equal("My Cabinet", CStr(Scalar("select drawername from drawer where drawerid='DR00000002'")))
+        Vault.Stop()
+    End Sub
+End Class

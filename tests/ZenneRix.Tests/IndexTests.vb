@@ -1,0 +1,86 @@
+Imports System.Windows.Forms
+Imports ZenneRix
+Imports ZenneRix.MainModule
+Imports DevExpress.XtraTreeList.Nodes
+
+''' <summary>
+''' The full-text index: a document added to the vault is indexed by clsFileServer.CreateIndexing,
+''' found by the search dialog on a word of its text, and taken out of the index when it goes to the
+''' recycle bin.
+''' </summary>
+Public Class IndexTests
+    ''' <summary>Runs act on the first shown form of type T once it shows (from a modal loop too).</summary>
+    Private Shared Sub WhenShown(Of T As Form)(act As Action(Of T))
+        Dim wait As New Timer With {.Interval = 100}
+        AddHandler wait.Tick, Sub()
+                                  Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                  If f IsNot Nothing Then wait.Stop() : act(f)
+                              End Sub
+        wait.Start()
+    End Sub
+
+    Private Shared Function Cabinet(main As frmMain) As TreeListNode
+        Return main.trvExplorer.Nodes.Cast(Of TreeListNode)().Single(Function(n) CStr(n.Tag) = "DV").Nodes(0)
+    End Function
+
+    ''' <summary>Drops a new text file on My Cabinet and saves it with the import dialog's OK, as the explorer's drop does.</summary>
+    Private Shared Sub AddFile(main As frmMain, name As String, text As String)
+        Dim src = Path.Combine(Vault.DataFolder & "-in", name)
+        Directory.CreateDirectory(Path.GetDirectoryName(src))
+        File.WriteAllText(src, text)
+        Dim cab = Cabinet(main)
+        main.trvExplorer.FocusedNode = cab
+        fobjFile = New frmAddFileFolder(CStr(cab.GetValue(1)), True)
+        fobjFile.fillList({src.Replace("/", "\")}) ' the program takes Windows paths
+        Vault.ClickWhenShown(Of frmAddFileFolder)(Function(f) f.btnOk)
+        fobjFile.ShowDialog()
+        main.RefreshTree(cab)
+        main.FillTabPage()
+    End Sub
+
+    ''' <summary>The names the search dialog lists for a word searched in the documents' text.</summary>
+    Private Shared Function Search(main As frmMain, word As String) As String()
+        Dim form As frmSearch = Nothing
+        WhenShown(Of frmSearch)(Sub(f)
+                                    form = f
+                                    f.tbxSearchText.Text = word
+                                    f.cbkContent.Checked = True
+                                    f.btnResult.PerformClick()
+                                End Sub)
+        main.btnSearch.PerformClick()
+        While form.thrResult.IsAlive
+            Application.DoEvents()
+        End While
+        Return main.dtSearch.Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub AddedDocumentsAreFoundByTheirText()
+        Dim main = Vault.Start()
+        AddFile(main, "alpha.txt", "The quokka report")
+        Assert.Equal({"alpha.txt"}, Search(main, "quokka"))
+        AddFile(main, "beta.txt", "The wombat memo")
+        Assert.Equal({"alpha.txt"}, Search(main, "quokka"))
+        Assert.Equal({"beta.txt"}, Search(main, "wombat"))
+        Vault.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub DocumentDeletedToTheRecycleBinIsNoLongerFound()
+        Dim main = Vault.Start()
+        AddFile(main, "alpha.txt", "The quokka report")
+        AddFile(main, "beta.txt", "The quokka memo")
+        main.trvExplorer.FocusedNode = Cabinet(main)
+        Application.DoEvents()
+        Dim v = main.gvActiveView
+        Dim row = Enumerable.Range(0, v.RowCount).First(Function(i) CStr(v.GetRowCellValue(i, "Name")) = "alpha.txt")
+        v.ClearSelection()
+        v.FocusedRowHandle = row
+        v.SelectRow(row)
+        blnClickOnGrid = True
+        Vault.ClickWhenShown(Of frmTemp)(Function(f) f.btnYes)
+        main.miDeletefile.PerformClick()
+        Assert.Equal({"beta.txt"}, Search(main, "quokka"))
+        Vault.Stop()
+    End Sub
+End Class
