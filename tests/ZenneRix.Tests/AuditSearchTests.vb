@@ -10,15 +10,7 @@ Imports DevExpress.XtraTreeList.Nodes
 ''' one (name, date, profile), the search-result tab and saved searches, each driven as the user does.
 ''' </summary>
 Public Class AuditSearchTests
-    Private Shared Sub WhenShown(Of T As Form)(act As Action(Of T))
-        Dim wait As New Timer With {.Interval = 100}
-        AddHandler wait.Tick, Sub()
-                                  Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
-                                  If f IsNot Nothing Then wait.Stop() : act(f)
-                              End Sub
-        wait.Start()
-    End Sub
-
+    Inherits VaultTest
     ''' <summary>Answers every message box Yes (or OK) and writes its text to the test output.</summary>
     Private Shared Function AnswerMessageBoxes() As Timer
         Dim wait As New Timer With {.Interval = 100}
@@ -32,14 +24,6 @@ Public Class AuditSearchTests
                               End Sub
         wait.Start()
         Return wait
-    End Function
-
-    Private Shared Function Scalar(sql As String, ParamArray values() As Object) As Object
-        Dim cmd As New FbCommand(sql, fbcon)
-        For i = 0 To values.Length - 1
-            cmd.Parameters.Add("@p" & i, values(i))
-        Next
-        Return cmd.ExecuteScalar()
     End Function
 
     Private Shared Function Cabinet(main As frmMain) As TreeListNode

@@ -12,21 +12,12 @@ Imports FirebirdSql.Data.Firebird
 ''' each driven as the user does it from the started program.
 ''' </summary>
 Public Class BrowseJobsTests
+    Inherits VaultTest
     Implements IDisposable
     Private ReadOnly boxes As New List(Of String)
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Vault.Stop()
-    End Sub
-
-    ''' <summary>Runs act on the first visible form of type T once it shows (from a modal loop too).</summary>
-    Private Shared Sub WhenShown(Of T As Form)(act As Action(Of T))
-        Dim wait As New Timer With {.Interval = 100}
-        AddHandler wait.Tick, Sub()
-                                  Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
-                                  If f IsNot Nothing Then wait.Stop() : act(f)
-                              End Sub
-        wait.Start()
     End Sub
 
     ''' <summary>Starts the program; every message box is answered Yes (or OK) and its text kept.</summary>
@@ -44,18 +35,6 @@ Public Class BrowseJobsTests
                               End Sub
         wait.Start()
         Return Vault.Start()
-    End Function
-
-    Private Shared Function Scalar(sql As String, ParamArray values() As Object) As Object
-        Dim cmd As New FbCommand(sql, fbcon)
-        For i = 0 To values.Length - 1
-            cmd.Parameters.Add("@p" & i, values(i))
-        Next
-        Return cmd.ExecuteScalar()
-    End Function
-
-    Private Shared Function AllNodes(nodes As TreeListNodes) As IEnumerable(Of TreeListNode)
-        Return nodes.Cast(Of TreeListNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
     End Function
 
     ''' <summary>The tree node shown as name under the root tagged root, the nodes on the way expanded.</summary>

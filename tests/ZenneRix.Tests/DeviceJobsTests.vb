@@ -6,6 +6,7 @@ Imports DevExpress.XtraTreeList.Nodes
 
 ''' <summary>The jobs that go through a device or host stand-in: print to vault, burn to disc, backup and restore.</summary>
 Public Class DeviceJobsTests
+    Inherits VaultTest
     ''' <summary>Message boxes seen while a job runs; each is answered Answer if it offers it, else its first button.</summary>
     Private ReadOnly Boxes As New List(Of String)
     Private Answer As String = "Yes"
@@ -24,18 +25,6 @@ Public Class DeviceJobsTests
         t.Start()
     End Sub
 
-    ''' <summary>Runs act on the first open form of type T once it shows (from a modal loop too).</summary>
-    Private Shared Sub WhenShown(Of T As Form)(act As Action(Of T))
-        Dim wait As New Timer With {.Interval = 100}
-        AddHandler wait.Tick, Sub()
-                                  Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                                  If f Is Nothing OrElse Not f.Visible Then Return
-                                  wait.Stop()
-                                  act(f)
-                              End Sub
-        wait.Start()
-    End Sub
-
     Private Shared Function WaitFor(cond As Func(Of Boolean), Optional seconds As Integer = 60) As Boolean
         Dim until = Now.AddSeconds(seconds)
         Do Until cond() OrElse Now > until
@@ -43,16 +32,6 @@ Public Class DeviceJobsTests
             Threading.Thread.Sleep(20)
         Loop
         Return cond()
-    End Function
-
-    Private Shared Function Scalar(sql As String) As Object
-        Using cmd As New FirebirdSql.Data.Firebird.FbCommand(sql, fbcon)
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
-
-    Private Shared Function AllNodes(nodes As TreeListNodes) As IEnumerable(Of TreeListNode)
-        Return nodes.Cast(Of TreeListNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
     End Function
 
     Private Shared Sub FocusCabinet(main As frmMain)

@@ -7,10 +7,7 @@ Imports ZenneRix
 Imports ZenneRix.MainModule
 
 Public Class FormsTests
-    Private Shared Function AllNodes(nodes As TreeListNodes) As IEnumerable(Of TreeListNode)
-        Return nodes.Cast(Of TreeListNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
-    End Function
-
+    Inherits VaultTest
     ''' <summary>
     ''' Opens every form of the program over the started main window, made as the program makes it
     ''' (New() unless listed). Show_Error is set so that an exception a form catches reaches a

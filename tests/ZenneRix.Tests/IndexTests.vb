@@ -9,16 +9,7 @@ Imports DevExpress.XtraTreeList.Nodes
 ''' recycle bin.
 ''' </summary>
 Public Class IndexTests
-    ''' <summary>Runs act on the first shown form of type T once it shows (from a modal loop too).</summary>
-    Private Shared Sub WhenShown(Of T As Form)(act As Action(Of T))
-        Dim wait As New Timer With {.Interval = 100}
-        AddHandler wait.Tick, Sub()
-                                  Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
-                                  If f IsNot Nothing Then wait.Stop() : act(f)
-                              End Sub
-        wait.Start()
-    End Sub
-
+    Inherits VaultTest
     Private Shared Function Cabinet(main As frmMain) As TreeListNode
         Return main.trvExplorer.Nodes.Cast(Of TreeListNode)().Single(Function(n) CStr(n.Tag) = "DV").Nodes(0)
     End Function

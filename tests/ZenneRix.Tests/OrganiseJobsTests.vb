@@ -10,22 +10,7 @@ Imports DevExpress.XtraTreeList.Nodes
 ''' column chooser, Optimize and the Repository Manager, each driven as the user drives it.
 ''' </summary>
 Public Class OrganiseJobsTests
-    Private Shared Function Scalar(sql As String) As Object
-        Return New FbCommand(sql, fbcon).ExecuteScalar()
-    End Function
-
-    ''' <summary>Runs act on the first form of type T once it shows (a modal one too).</summary>
-    Private Shared Sub WhenShown(Of T As Form)(act As Action(Of T))
-        Dim wait As New Timer With {.Interval = 100}
-        AddHandler wait.Tick, Sub()
-                                  Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                                  If f Is Nothing OrElse Not f.Visible Then Return
-                                  wait.Stop()
-                                  act(f)
-                              End Sub
-        wait.Start()
-    End Sub
-
+    Inherits VaultTest
     ''' <summary>Answers every message box with the button named answer (else OK) and keeps its text.</summary>
     Private Shared Function AnswerBoxes(answer As String, Optional texts As List(Of String) = Nothing) As Timer
         Dim watch As New Timer With {.Interval = 150}
@@ -56,10 +41,6 @@ Public Class OrganiseJobsTests
         f.trvOption.FocusedNode = AllNodes(f.trvOption.Nodes).First(Function(n) n.GetDisplayText(0) = caption)
         UserClick(f.trvOption)
     End Sub
-
-    Private Shared Function AllNodes(nodes As TreeListNodes) As IEnumerable(Of TreeListNode)
-        Return nodes.Cast(Of TreeListNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
-    End Function
 
 #Region "Profiles and properties"
     <Fact>

@@ -65,11 +65,34 @@ Public NotInheritable Class Vault
     End Sub
 End Class
 
-Public Class StartTests
-    Private Shared Function AllNodes(nodes As TreeListNodes) As IEnumerable(Of TreeListNode)
-        Return nodes.Cast(Of TreeListNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
+''' <summary>What the job tests share: a dialog answered once it shows, reads of the vault's database, the tree's nodes.</summary>
+Public MustInherit Class VaultTest
+    ''' <summary>Runs act on the first visible open form of type T once it shows (from a modal loop too).</summary>
+    Protected Shared Sub WhenShown(Of T As Form)(act As Action(Of T))
+        Dim wait As New Timer With {.Interval = 100}
+        AddHandler wait.Tick, Sub()
+                                  Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                  If f IsNot Nothing Then wait.Stop() : act(f)
+                              End Sub
+        wait.Start()
+    End Sub
+
+    Protected Shared Function Scalar(sql As String, ParamArray values() As Object) As Object
+        Using cmd As New FirebirdSql.Data.Firebird.FbCommand(sql, fbcon)
+            For i = 0 To values.Length - 1
+                cmd.Parameters.Add("@p" & i, values(i))
+            Next
+            Return cmd.ExecuteScalar()
+        End Using
     End Function
 
+    Protected Shared Function AllNodes(nodes As TreeListNodes) As IEnumerable(Of TreeListNode)
+        Return nodes.Cast(Of TreeListNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
+    End Function
+End Class
+
+Public Class StartTests
+    Inherits VaultTest
     <Fact>
     Public Sub FirstStartOpensTheMainWindowWithTheDefaultCabinet()
         Dim main = Vault.Start()

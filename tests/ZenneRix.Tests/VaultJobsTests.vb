@@ -11,16 +11,7 @@ Imports FirebirdSql.Data.Firebird
 ''' and the audit trail. Outcomes are read back from the database and the data folder.
 ''' </summary>
 Public Class VaultJobsTests
-    ''' <summary>Runs act on the first open form of type T once it shows (from a modal loop too).</summary>
-    Private Shared Sub WhenShown(Of T As Form)(act As Action(Of T))
-        Dim wait As New Timer With {.Interval = 100}
-        AddHandler wait.Tick, Sub()
-                                  Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
-                                  If f IsNot Nothing Then wait.Stop() : act(f)
-                              End Sub
-        wait.Start()
-    End Sub
-
+    Inherits VaultTest
     ''' <summary>Answers every message box Yes (or OK) and writes its text to the test output.</summary>
     Private Shared Sub AnswerMessageBoxes()
         Dim wait As New Timer With {.Interval = 100}
@@ -34,18 +25,6 @@ Public Class VaultJobsTests
                               End Sub
         wait.Start()
     End Sub
-
-    Private Shared Function Scalar(sql As String, ParamArray values() As Object) As Object
-        Dim cmd As New FbCommand(sql, fbcon)
-        For i = 0 To values.Length - 1
-            cmd.Parameters.Add("@p" & i, values(i))
-        Next
-        Return cmd.ExecuteScalar()
-    End Function
-
-    Private Shared Function AllNodes(nodes As TreeListNodes) As IEnumerable(Of TreeListNode)
-        Return nodes.Cast(Of TreeListNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
-    End Function
 
     ''' <summary>The vault tree node shown as name, its cabinets and folders expanded as the user does to find it.</summary>
     Private Shared Function Node(main As frmMain, name As String) As TreeListNode
