@@ -14,6 +14,7 @@ Public Class AuditSearchTests
     ''' <summary>Answers every message box Yes (or OK) and writes its text to the test output.</summary>
     Private Shared Function AnswerMessageBoxes() As Timer
         Dim wait As New Timer With {.Interval = 100}
+        Vault.Watchers.Add(wait)
         AddHandler wait.Tick, Sub()
                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
                                       Dim field = Function(n As String) f.GetType().GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)

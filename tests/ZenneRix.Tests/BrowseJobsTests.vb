@@ -24,6 +24,7 @@ Public Class BrowseJobsTests
     Private Function Start() As frmMain
         Show_Error = True
         Dim wait As New Timer With {.Interval = 100}
+        Vault.Watchers.Add(wait)
         AddHandler wait.Tick, Sub()
                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
                                       Dim field = Function(n As String) f.GetType().GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)

@@ -13,6 +13,7 @@ Public Class DeviceJobsTests
 
     Private Sub AnswerBoxes()
         Dim t As New Timer With {.Interval = 100}
+        Vault.Watchers.Add(t)
         AddHandler t.Tick, Sub()
                                For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
                                    Dim field = Function(n As String) f.GetType().GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)

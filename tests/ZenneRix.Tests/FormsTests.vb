@@ -49,6 +49,7 @@ Public Class FormsTests
         AddHandler Application.ThreadException, onError
         ' Closes the modal boxes and forms a form shows from its Load; a message box is a failure.
         Dim watch As New Timer With {.Interval = 200}
+        Vault.Watchers.Add(watch)
         AddHandler watch.Tick, Sub()
                                    For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
                                        Dim text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)

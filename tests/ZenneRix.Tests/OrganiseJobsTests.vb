@@ -14,6 +14,7 @@ Public Class OrganiseJobsTests
     ''' <summary>Answers every message box with the button named answer (else OK) and keeps its text.</summary>
     Private Shared Function AnswerBoxes(answer As String, Optional texts As List(Of String) = Nothing) As Timer
         Dim watch As New Timer With {.Interval = 150}
+        Vault.Watchers.Add(watch)
         AddHandler watch.Tick, Sub()
                                    For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
                                        texts?.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))

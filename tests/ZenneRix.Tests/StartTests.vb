@@ -13,6 +13,9 @@ Imports DevExpress.XtraTreeList.Nodes
 Public NotInheritable Class Vault
     Public Shared Property DataFolder As String
 
+    ''' <summary>The tests' message-box answerers: stopped with the program.</summary>
+    Public Shared ReadOnly Watchers As New List(Of Timer)
+
     Private Shared Sub RunPrivate(name As String)
         GetType(MainModule).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
     End Sub
@@ -31,6 +34,7 @@ Public NotInheritable Class Vault
 
     ''' <summary>Installs into a fresh data folder and starts the program behind the registration check.</summary>
     Public Shared Function Start() As frmMain
+        Show_Error = False
         DataFolder = Path.Combine(Path.GetTempPath(), "vault-" & Guid.NewGuid().ToString("N"))
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", DataFolder & "-config")
         Assert.Equal(0, Installer.Install(Application.StartupPath, DataFolder))
@@ -60,6 +64,8 @@ Public NotInheritable Class Vault
     End Function
 
     Public Shared Sub [Stop]()
+        Watchers.ForEach(Sub(w) w.Dispose())
+        Watchers.Clear()
         objMain.Dispose()
         fbcon.Close()
     End Sub
