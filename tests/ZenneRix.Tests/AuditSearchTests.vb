@@ -11,22 +11,6 @@ Imports DevExpress.XtraTreeList.Nodes
 ''' </summary>
 Public Class AuditSearchTests
     Inherits VaultTest
-    ''' <summary>Answers every message box Yes (or OK) and writes its text to the test output.</summary>
-    Private Shared Function AnswerMessageBoxes() As Timer
-        Dim wait As New Timer With {.Interval = 100}
-        Vault.Watchers.Add(wait)
-        AddHandler wait.Tick, Sub()
-                                  For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
-                                      Dim field = Function(n As String) f.GetType().GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-                                      Console.WriteLine("MSG: " & CStr(field("msgbox_text")))
-                                      Dim buttons = DirectCast(field("buttons"), Button()).Where(Function(b) b IsNot Nothing)
-                                      buttons.OrderBy(Function(b) If(b.DialogResult = DialogResult.Yes, 0, 1)).First().PerformClick()
-                                  Next
-                              End Sub
-        wait.Start()
-        Return wait
-    End Function
-
     Private Shared Function Cabinet(main As frmMain) As TreeListNode
         Return main.trvExplorer.Nodes.Cast(Of TreeListNode)().Single(Function(n) CStr(n.Tag) = "DV").Nodes(0)
     End Function

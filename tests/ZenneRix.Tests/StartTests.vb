@@ -83,6 +83,21 @@ Public MustInherit Class VaultTest
         wait.Start()
     End Sub
 
+    ''' <summary>Answers every message box Yes (or OK) and writes its text to the test output.</summary>
+    Protected Shared Sub AnswerMessageBoxes()
+        Dim wait As New Timer With {.Interval = 100}
+        Vault.Watchers.Add(wait)
+        AddHandler wait.Tick, Sub()
+                                  For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+                                      Dim field = Function(n As String) f.GetType().GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                                      Console.WriteLine("MSG: " & CStr(field("msgbox_text")))
+                                      Dim buttons = DirectCast(field("buttons"), Button()).Where(Function(b) b IsNot Nothing)
+                                      buttons.OrderBy(Function(b) If(b.DialogResult = DialogResult.Yes, 0, 1)).First().PerformClick()
+                                  Next
+                              End Sub
+        wait.Start()
+    End Sub
+
     Protected Shared Function Scalar(sql As String, ParamArray values() As Object) As Object
         Using cmd As New FirebirdSql.Data.Firebird.FbCommand(sql, fbcon)
             For i = 0 To values.Length - 1

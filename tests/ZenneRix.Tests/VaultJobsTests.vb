@@ -12,21 +12,6 @@ Imports FirebirdSql.Data.Firebird
 ''' </summary>
 Public Class VaultJobsTests
     Inherits VaultTest
-    ''' <summary>Answers every message box Yes (or OK) and writes its text to the test output.</summary>
-    Private Shared Sub AnswerMessageBoxes()
-        Dim wait As New Timer With {.Interval = 100}
-        Vault.Watchers.Add(wait)
-        AddHandler wait.Tick, Sub()
-                                  For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
-                                      Dim field = Function(n As String) f.GetType().GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-                                      Console.WriteLine("MSG: " & CStr(field("msgbox_text")))
-                                      Dim buttons = DirectCast(field("buttons"), Button()).Where(Function(b) b IsNot Nothing)
-                                      buttons.OrderBy(Function(b) If(b.DialogResult = DialogResult.Yes, 0, 1)).First().PerformClick()
-                                  Next
-                              End Sub
-        wait.Start()
-    End Sub
-
     ''' <summary>The vault tree node shown as name, its cabinets and folders expanded as the user does to find it.</summary>
     Private Shared Function Node(main As frmMain, name As String) As TreeListNode
         For Each n In AllNodes(main.trvExplorer.Nodes).Where(Function(x) CStr(x.RootNode.Tag) = "DV").ToList()
