@@ -247,7 +247,7 @@ Public Class clsOptimize
                 FileInfo = New FileInfo(strFile)
                 ' The ID is the file name without its last extension, e.g. "AB12345678.pdf" gives
                 ' "AB12345678", which has length 10.
-                StrFileID = strFile.Substring(strFile.LastIndexOf("\") + 1)
+                StrFileID = FileInfo.Name
                 If InStr(StrFileID, ".", CompareMethod.Text) > 0 Then
                     StrFileID = StrFileID.Substring(0, StrFileID.LastIndexOf("."))
                 End If

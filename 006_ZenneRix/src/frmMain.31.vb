@@ -209,7 +209,7 @@ Partial Public Class frmMain
             If (dirName <> (DocFolderPath)) Then
                 ' Folders on disk are named by folder id. The last path segment is looked up in
                 ' folderstructure to get the display name used in the archive.
-                drDoc = dtFolder.Rows.Find(dirName.Substring(dirName.LastIndexOf("\") + 1))
+                drDoc = dtFolder.Rows.Find(Path.GetFileName(dirName))
                 If Not drDoc Is Nothing Then
                     strDocPath = strDocPath & "\" & drDoc("foldername")
                 Else

@@ -15,14 +15,6 @@ Public Class AuditSearchTests
         Return main.trvExplorer.Nodes.Cast(Of TreeListNode)().Single(Function(n) CStr(n.Tag) = "DV").Nodes(0)
     End Function
 
-    ''' <summary>Clicks the node in the tree (focus moves there even when it was on it already).</summary>
-    Private Shared Sub Focus(main As frmMain, n As TreeListNode)
-        main.trvExplorer.FocusedNode = If(n.ParentNode, n.PrevNode)
-        main.trvExplorer.FocusedNode = n
-        main.FillTabPage()
-        Application.DoEvents()
-    End Sub
-
     ''' <summary>Imports a new text file into My Cabinet through File > Import Docs; returns its id.</summary>
     Private Shared Function AddFile(main As frmMain, name As String, text As String, Optional fill As Action(Of frmAddFileFolder) = Nothing) As String
         Dim src = Path.Combine(Vault.DataFolder & "-in", name)
@@ -40,17 +32,6 @@ Public Class AuditSearchTests
         main.miImportDoc.PerformClick()
         Application.DoEvents()
         Return CStr(Scalar("select fileid from container where filename=@p0", name))
-    End Function
-
-    ''' <summary>Focuses and selects the grid row named name in the active tab, as a click on it does.</summary>
-    Private Shared Function SelectRow(main As frmMain, name As String) As Integer
-        Dim v = main.gvActiveView
-        Dim h = Enumerable.Range(0, v.RowCount).First(Function(i) CStr(v.GetRowCellValue(i, "Name")) = name)
-        v.ClearSelection()
-        v.FocusedRowHandle = h
-        v.SelectRow(h)
-        blnClickOnGrid = True
-        Return h
     End Function
 
     ''' <summary>A left-button double click on the row's first visible cell of the active grid.</summary>

@@ -48,33 +48,10 @@ Public Class BrowseJobsTests
         Return n
     End Function
 
-    ''' <summary>Clicks the node in the tree (focus moves there even when it was on it already).</summary>
-    Private Shared Sub Focus(main As frmMain, n As TreeListNode)
-        main.trvExplorer.FocusedNode = If(n.ParentNode, n.PrevNode)
-        main.trvExplorer.FocusedNode = n
-        main.FillTabPage()
-        Application.DoEvents()
-    End Sub
-
-    Private Shared Sub Click(item As DevExpress.XtraBars.BarItem)
-        item.PerformClick()
-        Application.DoEvents()
-    End Sub
-
     Private Shared Function Names(main As frmMain) As String()
         Dim v = main.gvActiveView
         Return Enumerable.Range(0, v.RowCount).Select(Function(h) CStr(v.GetRowCellValue(h, "Name"))).ToArray()
     End Function
-
-    ''' <summary>Focuses and selects the grid row named name in the active tab, as a click on it does.</summary>
-    Private Shared Sub SelectRow(main As frmMain, name As String)
-        Dim v = main.gvActiveView
-        Dim h = Array.IndexOf(Names(main), name)
-        v.ClearSelection()
-        v.FocusedRowHandle = h
-        v.SelectRow(h)
-        blnClickOnGrid = True
-    End Sub
 
     ''' <summary>Double-clicks the grid row named name in the active tab: press and release over it, twice.</summary>
     Private Shared Sub DoubleClickRow(main As frmMain, name As String)
@@ -114,6 +91,15 @@ Public Class BrowseJobsTests
         Finally
             Directory.Delete(dir, True)
         End Try
+        Assert.Empty(boxes)
+    End Sub
+
+    <Fact>
+    Public Sub NetworkPlacesOpenWithoutError()
+        Dim main = Start()
+        Dim places = Node(main, "LC", "My Network Places")
+        places.Expanded = True
+        Focus(main, places)
         Assert.Empty(boxes)
     End Sub
 
@@ -166,6 +152,37 @@ Public Class BrowseJobsTests
         Dim stored = Path.Combine(strMainPath, "FD00000002", id & ".txt")
         Assert.True(File.GetAttributes(stored).HasFlag(FileAttributes.ReadOnly))
         Assert.NotNull(Scalar("select fileaccesseddate from container where fileid=@p0", id))
+        Assert.Empty(boxes)
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickPreviewsEachPageOfATwoPagePdf()
+        Dim main = Start()
+        Import(main, LocalFile("pages.pdf", Sub(f)
+                                                Dim objects = {"<</Type/Catalog/Pages 2 0 R>>", "<</Type/Pages/Kids[3 0 R 4 0 R]/Count 2>>",
+                                                               "<</Type/Page/Parent 2 0 R/MediaBox[0 0 300 400]>>", "<</Type/Page/Parent 2 0 R/MediaBox[0 0 300 400]>>"}
+                                                Dim pdf As New Text.StringBuilder("%PDF-1.4" & vbLf)
+                                                Dim offsets As New List(Of Integer)
+                                                For n = 1 To objects.Length
+                                                    offsets.Add(pdf.Length)
+                                                    pdf.Append(n & " 0 obj" & vbLf & objects(n - 1) & vbLf & "endobj" & vbLf)
+                                                Next
+                                                Dim xref = pdf.Length
+                                                pdf.Append("xref" & vbLf & "0 5" & vbLf & "0000000000 65535 f " & vbLf)
+                                                offsets.ForEach(Sub(o) pdf.Append(o.ToString("D10") & " 00000 n " & vbLf))
+                                                pdf.Append("trailer" & vbLf & "<</Size 5/Root 1 0 R>>" & vbLf & "startxref" & vbLf & xref & vbLf & "%%EOF" & vbLf)
+                                                File.WriteAllText(f, pdf.ToString())
+                                            End Sub))
+        Focus(main, Node(main, "DV", "My Cabinet"))
+        Dim pages As New List(Of String)
+        WhenShown(Of frmPreviewPdf)(Sub(f)
+                                        pages.Add(f.bstNoofPage.Caption)
+                                        f.btnNextPg.PerformClick()
+                                        pages.Add(f.bstNoofPage.Caption)
+                                        f.Close()
+                                    End Sub)
+        DoubleClickRow(main, "pages.pdf")
+        Assert.Equal({"Page: 1 of 2", "Page: 2 of 2"}, pages)
         Assert.Empty(boxes)
     End Sub
 

@@ -4,7 +4,7 @@ Imports ZenneRix
 Imports ZenneRix.MainModule
 Imports DevExpress.XtraTreeList.Nodes
 
-''' <summary>The jobs that go through a device or host stand-in: print to vault, burn to disc, backup and restore.</summary>
+''' <summary>The jobs that go through a device or host stand-in: print to vault, burn to disc, email, archive to disc or folder, backup and restore.</summary>
 Public Class DeviceJobsTests
     Inherits VaultTest
     ''' <summary>Message boxes seen while a job runs; each is answered Answer if it offers it, else its first button.</summary>
@@ -36,8 +36,7 @@ Public Class DeviceJobsTests
     End Function
 
     Private Shared Sub FocusCabinet(main As frmMain)
-        main.trvExplorer.FocusedNode = AllNodes(main.trvExplorer.Nodes).First(Function(n) CStr(n.GetValue(0)) = "My Cabinet")
-        Application.DoEvents()
+        Focus(main, AllNodes(main.trvExplorer.Nodes).First(Function(n) CStr(n.GetValue(0)) = "My Cabinet"))
     End Sub
 
     Private Function Start() As frmMain
@@ -127,6 +126,80 @@ Public Class DeviceJobsTests
         main.miBakupRestore.PerformClick()
         OpenConnection()
         Assert.Equal("My Cabinet", CStr(Scalar("select drawername from drawer where drawerid='DR00000002'")))
+        Vault.Stop()
+    End Sub
+    <Fact>
+    Public Sub EmailAttachesTheSelectedFile()
+        Dim main = Start()
+        Dim outbox = Vault.DataFolder & "-outbox"
+        Environment.SetEnvironmentVariable("MAIL_OUTBOX_FOLDER", outbox)
+        PrintToVault("Invoice")
+        FocusCabinet(main)
+        SelectRow(main, "Invoice.pdf")
+        Click(main.mi_popEmailDlg)
+        Assert.True(File.Exists(Path.Combine(Directory.GetDirectories(outbox).Single(), "Invoice.pdf")))
+        Assert.Empty(Boxes)
+        Vault.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub ExportToCDPutsTheVaultOnTheDisc()
+        Dim main = Start()
+        Dim disc = Vault.DataFolder & "-disc"
+        Environment.SetEnvironmentVariable("BURNER_DISC_FOLDER", disc)
+        PrintToVault("Invoice")
+        Answer = "No"
+        Dim message = ""
+        WhenShown(Of frmExportToCD)(Sub(f)
+                                        f.rbtnArchiveType.SelectedIndex = 1
+                                        WaitFor(Function() f.cmdBurn.Enabled, 20)
+                                        f.cmdBurn.PerformClick()
+                                        WaitFor(Function() f.cmdCancel.Text = "&Close", 60)
+                                        message = f.lblMessage.Text
+                                        f.cmdCancel.PerformClick()
+                                    End Sub)
+        Click(main.miArchiveCDDVD)
+        Assert.Equal("Burning completed successfully.", message)
+        Assert.True(File.Exists(Path.Combine(disc, "My Cabinet", "Invoice.pdf")))
+        Vault.Stop()
+    End Sub
+    <Fact>
+    Public Sub ArchiveToAFolderPickedInTheShellsDialog()
+        Dim main = Start()
+        Dim target = Vault.DataFolder & "-archive"
+        Directory.CreateDirectory(target)
+        Environment.SetEnvironmentVariable("SHELL_BROWSE_FOLDER", target)
+        PrintToVault("Invoice")
+        Answer = "No"
+        Click(main.miArciveHarddrive)
+        Assert.True(File.Exists(Path.Combine(target, "Melranex", "My Cabinet", "Invoice.pdf")))
+        Assert.Equal(Message("A225"), Boxes.Last())
+        Vault.Stop()
+    End Sub
+    <Fact>
+    Public Sub ScannedPageIsFiledInTheFocusedCabinet()
+        Dim main = Start()
+        Dim pages = Vault.DataFolder & "-scanner"
+        Directory.CreateDirectory(pages)
+        Using page As New Drawing.Bitmap(850, 1100)
+            Using g = Drawing.Graphics.FromImage(page)
+                g.Clear(Drawing.Color.White)
+                g.DrawString("Invoice 42", New Drawing.Font(Drawing.FontFamily.GenericSansSerif, 40), Drawing.Brushes.Black, 50, 50)
+            End Using
+            page.Save(Path.Combine(pages, "page1.png"))
+        End Using
+        Environment.SetEnvironmentVariable("EZTWAIN_SCAN_FOLDER", pages)
+        FocusCabinet(main)
+        Answer = "No"
+        WhenShown(Of frmScanner)(Sub(f)
+                                     f.cmdScan.PerformClick()
+                                     f.txtFlname.Text = "Scan1"
+                                     f.cmdSave.PerformClick()
+                                     f.cmdClose.PerformClick()
+                                 End Sub, Function(f) f.chkNewFile.Checked)
+        Click(main.miScanDocs)
+        Assert.Equal("FD00000002", CStr(Scalar("select folderid from container where filename like 'Scan1.%'")))
+        Assert.Equal({Message("A50")}, Boxes)
         Vault.Stop()
     End Sub
 End Class

@@ -73,11 +73,12 @@ End Class
 
 ''' <summary>What the job tests share: a dialog answered once it shows, reads of the vault's database, the tree's nodes.</summary>
 Public MustInherit Class VaultTest
-    ''' <summary>Runs act on the first visible open form of type T once it shows (from a modal loop too).</summary>
-    Protected Shared Sub WhenShown(Of T As Form)(act As Action(Of T))
+    ''' <summary>Runs act on the first visible open form of type T once it shows (from a modal loop too)
+    ''' and, for a form that pumps events while it loads, once ready says its Load has run.</summary>
+    Protected Shared Sub WhenShown(Of T As Form)(act As Action(Of T), Optional ready As Func(Of T, Boolean) = Nothing)
         Dim wait As New Timer With {.Interval = 100}
         AddHandler wait.Tick, Sub()
-                                  Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                  Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso (ready Is Nothing OrElse ready(x)))
                                   If f IsNot Nothing Then wait.Stop() : act(f)
                               End Sub
         wait.Start()
@@ -109,6 +110,30 @@ Public MustInherit Class VaultTest
 
     Protected Shared Function AllNodes(nodes As TreeListNodes) As IEnumerable(Of TreeListNode)
         Return nodes.Cast(Of TreeListNode)().SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
+    End Function
+
+    ''' <summary>Clicks the node in the tree (focus moves there even when it was on it already).</summary>
+    Protected Shared Sub Focus(main As frmMain, n As TreeListNode)
+        main.trvExplorer.FocusedNode = If(n.ParentNode, n.PrevNode)
+        main.trvExplorer.FocusedNode = n
+        main.FillTabPage()
+        Application.DoEvents()
+    End Sub
+
+    Protected Shared Sub Click(item As DevExpress.XtraBars.BarItem)
+        item.PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Focuses and selects the grid row named name in the active tab, as a click on it does.</summary>
+    Protected Shared Function SelectRow(main As frmMain, name As String) As Integer
+        Dim v = main.gvActiveView
+        Dim h = Enumerable.Range(0, v.RowCount).First(Function(i) CStr(v.GetRowCellValue(i, "Name")) = name)
+        v.ClearSelection()
+        v.FocusedRowHandle = h
+        v.SelectRow(h)
+        blnClickOnGrid = True
+        Return h
     End Function
 End Class
 

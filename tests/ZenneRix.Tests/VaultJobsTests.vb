@@ -20,19 +20,6 @@ Public Class VaultJobsTests
         Return AllNodes(main.trvExplorer.Nodes).First(Function(n) CStr(n.GetValue(0)) = name)
     End Function
 
-    Private Shared Sub Click(item As DevExpress.XtraBars.BarItem)
-        item.PerformClick()
-        Application.DoEvents()
-    End Sub
-
-    ''' <summary>Clicks the node in the tree (focus moves there even when it was on it already).</summary>
-    Private Shared Sub Focus(main As frmMain, n As TreeListNode)
-        main.trvExplorer.FocusedNode = If(n.ParentNode, n.PrevNode)
-        main.trvExplorer.FocusedNode = n
-        main.FillTabPage()
-        Application.DoEvents()
-    End Sub
-
     Private Shared Function NewCabinetOrFolder(main As frmMain, parent As TreeListNode, name As String) As String
         Focus(main, parent)
         WhenShown(Of frmCanbinet_Folder)(Sub(f)
@@ -63,16 +50,6 @@ Public Class VaultJobsTests
         File.WriteAllText(f, text)
         Return f.Replace("/", "\")
     End Function
-
-    ''' <summary>Focuses and selects the grid row named name in the active tab, as a click on it does.</summary>
-    Private Shared Sub SelectRow(main As frmMain, name As String)
-        Dim v = main.gvActiveView
-        Dim h = Enumerable.Range(0, v.RowCount).First(Function(i) CStr(v.GetRowCellValue(i, "Name")) = name)
-        v.ClearSelection()
-        v.FocusedRowHandle = h
-        v.SelectRow(h)
-        blnClickOnGrid = True
-    End Sub
 
     Private Shared Function Count(sql As String, ParamArray values() As Object) As Integer
         Return CInt(Scalar(sql, values))
