@@ -195,7 +195,8 @@ namespace MCDBXLib
       public int MaxWriteSpeed() { return (int)(SpeedStep * 16); }
       public int DeviceMaxWriteSpeed() { return MaxWriteSpeed(); }
       public int DeviceMaxReadSpeed() { return MaxWriteSpeed(); }
-      public void SetDeviceSpeed(int readSpeed, int writeSpeed) { this.writeSpeed = Math.Max(1, Math.Min(writeSpeed, MaxWriteSpeed())); }
+      // A drive writes no slower than 1x (SpeedStep KB/s): slower requests get that.
+      public void SetDeviceSpeed(int readSpeed, int writeSpeed) { this.writeSpeed = Math.Max((int)SpeedStep, Math.Min(writeSpeed, MaxWriteSpeed())); }
       public int WriteSpeed() { return writeSpeed; }
       public int ReadSpeed() { return MaxWriteSpeed(); }
       public int DeviceOperationSpeed() { return writeSpeed; }

@@ -104,6 +104,14 @@ Public Class BrowseJobsTests
     End Sub
 
     <Fact>
+    Public Sub RightClickOnALocalFolderOpensTheShellMenu()
+        Dim main = Start()
+        Focus(main, Node(main, "LC", "Desktop"))
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main.trvExplorer, {New MouseEventArgs(MouseButtons.Right, 1, -1, -1, 0)})
+        Assert.Empty(boxes)
+    End Sub
+
+    <Fact>
     Public Sub ALocalFileCopiedIsPastedIntoTheVault()
         Dim main = Start()
         Dim dir = DesktopFolder()

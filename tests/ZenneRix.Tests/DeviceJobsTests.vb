@@ -99,6 +99,31 @@ Public Class DeviceJobsTests
     End Sub
 
     <Fact>
+    Public Sub BackupToADvdBurnsTheBackup()
+        Dim main = Start()
+        Dim disc = Vault.DataFolder & "-disc"
+        Environment.SetEnvironmentVariable("BURNER_DISC_FOLDER", disc)
+        Dim message = ""
+        WhenShown(Of frmBackupRestore)(Sub(f)
+                                           f.rbtnBackupRestore.SelectedIndex = 0
+                                           f.rbtnBackupType.SelectedIndex = 1
+                                           f.cmdNext.PerformClick()
+                                           f.rbtnDiskType.SelectedIndex = 1
+                                           f.txtFileName.Text = "bk"
+                                           WaitFor(Function() f.cmdNext.Enabled, 20)
+                                           f.cmdNext.PerformClick()
+                                           WaitFor(Function() f.cmdCancel.Text = "&Close", 120)
+                                           message = f.lblmessage.Text
+                                           f.cmdCancel.PerformClick()
+                                       End Sub)
+        main.miBakupRestore.PerformClick()
+        Assert.Equal("Burning completed successfully.", message)
+        Assert.True(File.Exists(Path.Combine(disc, "bk", "DVPSDB.gbk")))
+        Assert.Empty(Boxes)
+        Vault.Stop()
+    End Sub
+
+    <Fact>
     Public Sub BackupToAFileAndRestoreBringsTheDataBack()
         Dim main = Start()
         Dim target = Path.Combine(Vault.DataFolder, "backups")
