@@ -110,7 +110,7 @@ Partial Public Class frmMain
                 End If
             End Try
             Dim odata As New DataObject()
-            odata = Clipboard.GetDataObject()
+            odata = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
             odata.SetData("")
         Catch Ex As Exception
             If Show_Error = True Then

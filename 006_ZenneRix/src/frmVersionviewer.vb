@@ -929,7 +929,7 @@ Public Class frmVersionviewer
         Try
 
             selRowHand = gvVersion.GetSelectedRows()
-            x = Clipboard.GetDataObject
+            x = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
 
 
             x.SetData("")

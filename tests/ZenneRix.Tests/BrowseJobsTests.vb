@@ -152,6 +152,25 @@ Public Class BrowseJobsTests
     End Function
 
     <Fact>
+    Public Sub AVaultFileCopiedIsPastedIntoALocalFolder()
+        Dim main = Start()
+        Import(main, LocalFile("memo.txt", Sub(f) File.WriteAllText(f, "to the desktop")))
+        Dim dir = DesktopFolder()
+        Try
+            Focus(main, Node(main, "DV", "My Cabinet"))
+            SelectRow(main, "memo.txt")
+            Click(main.miCopy)
+            Focus(main, Node(main, "LC", "Desktop", Path.GetFileName(dir)))
+            blnClickOnGrid = False
+            Click(main.miPaste)
+            Assert.Equal("to the desktop", File.ReadAllText(Path.Combine(dir, "memo.txt")))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+        Assert.Empty(boxes)
+    End Sub
+
+    <Fact>
     Public Sub DoubleClickOpensAVaultFileReadOnlyAndRecordsTheAccess()
         Dim main = Start()
         Dim id = Import(main, LocalFile("letter.txt", Sub(f) File.WriteAllText(f, "dear")))
