@@ -190,6 +190,7 @@ Public Class frmAddFileFolder
                 fbd.Dispose()
                 strArr = fbd.strPath
                 If strArr Is Nothing Then Exit Function
+                strArr = Array.ConvertAll(strArr, Function(p) p.Replace("/", "\")) ' Mono's paths use "/"; names are split at "\" below
                 intPPathLen = strArr(0).LastIndexOf("\")
                 If strArr.Length > 0 Then
 
@@ -348,9 +349,10 @@ Public Class frmAddFileFolder
         Dim files As String(), dir As String()
         Try
 
-            files = System.IO.Directory.GetFiles(strFolderPath)
+            ' Mono lists with "/"; the names are split at "\" below.
+            files = Array.ConvertAll(System.IO.Directory.GetFiles(strFolderPath), Function(p) p.Replace("/", "\"))
 
-            dir = System.IO.Directory.GetDirectories(strFolderPath)
+            dir = Array.ConvertAll(System.IO.Directory.GetDirectories(strFolderPath), Function(p) p.Replace("/", "\"))
 
             If files.Length = 0 And dir.Length = 0 Then
                 ReDim Preserve strEmpFld(i)
@@ -996,7 +998,7 @@ Public Class frmAddFileFolder
             lbxFile.Items.Clear()
             clsIcon = New clsGetIcon()
             fso = New Scripting.FileSystemObjectClass
-            files = CType(myCLipboard.GetData(DataFormats.FileDrop), String())
+            files = Array.ConvertAll(CType(myCLipboard.GetData(DataFormats.FileDrop), String()), Function(p) p.Replace("/", "\")) ' Mono's paths use "/"
             intPPathLen = CStr(files(0)).LastIndexOf("\")
             firstFileCount = 0
             intFldCount = 0
@@ -1079,6 +1081,7 @@ Public Class frmAddFileFolder
             lbxFile.Items.Clear()
             clsIcon = New clsGetIcon()
             fso = New Scripting.FileSystemObjectClass
+            files = Array.ConvertAll(files, Function(p) p.Replace("/", "\")) ' Mono's paths use "/"
             intPPathLen = CStr(files(0)).LastIndexOf("\")
             firstFileCount = 0
             intFldCount = 0

@@ -48,9 +48,9 @@ Public Class AuditSearchTests
 #Region "Audit trail"
     <Fact>
     Public Sub AuditedFileEventsAreRecordedAndListedInTheEventViewer()
-        Show_Error = True
         AnswerMessageBoxes()
         Dim main = Vault.Start()
+        Show_Error = True
         Dim id = AddFile(main, "note.txt", "audit me")
         ' My Cabinet audits its files: the new file takes the folder's settings.
         Assert.Equal("1", CStr(Scalar("select aadd from audittrail where fileid=@p0", id)))
@@ -108,9 +108,9 @@ Public Class AuditSearchTests
 
     <Fact>
     Public Sub NameSearchListsMatchingFilesInTheResultTab()
-        Show_Error = True
         AnswerMessageBoxes()
         Dim main = Vault.Start()
+        Show_Error = True
         AddFile(main, "invoice-march.txt", "a")
         AddFile(main, "letter.txt", "b")
         Dim found = Search(main, Sub(f)
@@ -127,9 +127,9 @@ Public Class AuditSearchTests
 
     <Fact>
     Public Sub DateSearchListsFilesCreatedToday()
-        Show_Error = True
         AnswerMessageBoxes()
         Dim main = Vault.Start()
+        Show_Error = True
         AddFile(main, "today.txt", "a")
         Dim found = Search(main, Sub(f)
                                      f.cbkFileName.Checked = False
@@ -149,9 +149,9 @@ Public Class AuditSearchTests
 
     <Fact>
     Public Sub ProfileSearchFindsFilesByAPropertyValue()
-        Show_Error = True
         AnswerMessageBoxes()
         Dim main = Vault.Start()
+        Show_Error = True
         ' A Text property "Client" in a profile "Invoices" given to My Cabinet (as OrganiseJobsTests makes them).
         Dim prop As New frmAddProperties
         prop.Show()
@@ -192,9 +192,9 @@ Public Class AuditSearchTests
 
     <Fact>
     Public Sub SavedSearchIsListedAndRunsAgainFromTheTree()
-        Show_Error = True
         AnswerMessageBoxes()
         Dim main = Vault.Start()
+        Show_Error = True
         AddFile(main, "invoice-march.txt", "a")
         Search(main, Sub(f)
                          f.tbxSearchText.Text = "invoice"
@@ -224,9 +224,9 @@ Public Class AuditSearchTests
 
     <Fact>
     Public Sub SaveSearchThatCannotBeStoredEndsInsteadOfRetryingForEver()
-        Show_Error = True
         AnswerMessageBoxes()
         Dim main = Vault.Start()
+        Show_Error = True
         Search(main, Sub(f) f.cbkDate.Checked = True)
         WhenShown(Of frmSaveSearch)(Sub(f)
                                         f.tbxSavesearch.SelectedText = New String("s"c, 120) ' pasted: longer than SSNAME holds

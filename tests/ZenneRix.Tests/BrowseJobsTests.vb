@@ -22,7 +22,6 @@ Public Class BrowseJobsTests
 
     ''' <summary>Starts the program; every message box is answered Yes (or OK) and its text kept.</summary>
     Private Function Start() As frmMain
-        Show_Error = True
         Dim wait As New Timer With {.Interval = 100}
         Vault.Watchers.Add(wait)
         AddHandler wait.Tick, Sub()
@@ -35,7 +34,9 @@ Public Class BrowseJobsTests
                                   Next
                               End Sub
         wait.Start()
-        Return Vault.Start()
+        Dim main = Vault.Start()
+        Show_Error = True
+        Return main
     End Function
 
     ''' <summary>The tree node shown as name under the root tagged root, the nodes on the way expanded.</summary>

@@ -56,9 +56,9 @@ Public Class VaultJobsTests
     End Function
 
     Private Shared Function Start() As frmMain
-        Show_Error = True
         AnswerMessageBoxes()
         Dim main = Vault.Start()
+        Show_Error = True
         Return main
     End Function
 
@@ -82,6 +82,28 @@ Public Class VaultJobsTests
         Dim id = AddFile(main, Node(main, "My Cabinet"), TextFile("note.txt", "hello vault"))
         Assert.Equal("FD00000002", CStr(Scalar("select folderid from container where fileid=@p0", id)))
         Assert.Equal("hello vault", File.ReadAllText(Path.Combine(strMainPath, "FD00000002", id & ".txt")))
+        Vault.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub ImportAFolderKeepsItsSubfolders()
+        Dim main = Start()
+        TextFile("Letters/2024/a.txt", "first")
+        TextFile("Letters/b.txt", "second")
+        Focus(main, Node(main, "My Cabinet"))
+        WhenShown(Of frmOpenDesk)(Sub(d)
+                                      d.strPath = {Path.Combine(Vault.DataFolder & "-in", "Letters")}
+                                      d.Close()
+                                      WhenShown(Of frmAddFileFolder)(Sub(f)
+                                                                         f.btnOk.PerformClick()
+                                                                         If f.Visible Then f.Close() ' nothing listed to import
+                                                                     End Sub)
+                                  End Sub)
+        Click(main.miImportDoc)
+        Dim letters = CStr(Scalar("select folderid from folderstructure where foldername='Letters'"))
+        Dim year = CStr(Scalar("select folderid from folderstructure where foldername='2024' and folderheader=@p0", letters))
+        Assert.Equal(letters, CStr(Scalar("select folderid from container where filename='b.txt'")))
+        Assert.Equal(year, CStr(Scalar("select folderid from container where filename='a.txt'")))
         Vault.Stop()
     End Sub
 
