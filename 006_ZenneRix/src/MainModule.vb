@@ -265,7 +265,7 @@ Partial Module MainModule
             ' backslash: "D:\Data\" gives "D:\Data\Docs". Path.GetDirectoryName then yields
             ' "D:\Data" for the sibling folders below.
             strMainPath = getXml("docslocation") & "Docs"
-            strIdxPath = getXml("docslocation") & "Idx data"
+            strIdxPath = getXml("docslocation") & "Idx Data"
             PreviewSize = getXml("previewsize")
             ' And evaluates all three checks. The safe point is restored only when Docs1, Idx
             ' Data1 and Tab1 all exist; otherwise any partial safe point is deleted.

@@ -310,7 +310,7 @@ Public Class frmAdd_EditRepository
                 End If
                 ' A move or copy needs the source to hold the database, Docs and Idx data.
                 ' Otherwise it stops with A250 or A251.
-                If File.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Tab\DVPSDB.FDB") AndAlso Directory.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Docs") AndAlso Directory.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Idx data") Then
+                If File.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Tab\DVPSDB.FDB") AndAlso Directory.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Docs") AndAlso Directory.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Idx Data") Then
 
                     Dim i As Short
                     For i = 0 To dsRep.Tables("tbRep").Rows.Count - 1
@@ -400,7 +400,7 @@ Public Class frmAdd_EditRepository
                 Else
                     strLoc = strLoc & "\Melranex Data\"
                 End If
-                If File.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Tab\DVPSDB.FDB") AndAlso Directory.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Docs") AndAlso Directory.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Idx data") Then
+                If File.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Tab\DVPSDB.FDB") AndAlso Directory.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Docs") AndAlso Directory.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Idx Data") Then
 
                     Dim i As Short
                     For i = 0 To dsRep.Tables("tbRep").Rows.Count - 1

@@ -306,7 +306,7 @@ Partial Public Class frmBackupRestore
     End Sub
     Private Sub BackUpIndex()
         Try
-            Dim di As New IO.DirectoryInfo(Path.GetDirectoryName(strMainPath) + "\Idx data")
+            Dim di As New IO.DirectoryInfo(Path.GetDirectoryName(strMainPath) + "\Idx Data")
             Dim aryFi() As IO.FileInfo
             Dim zip As ZipArchive
 
@@ -333,7 +333,7 @@ Partial Public Class frmBackupRestore
             If Directory.Exists(strMainPath) Then
                 BackUpDocs(strMainPath)
             End If
-            If Directory.Exists(Path.GetDirectoryName(strMainPath) + "\Idx data") Then
+            If Directory.Exists(Path.GetDirectoryName(strMainPath) + "\Idx Data") Then
                 BackUpIndex()
             End If
             If Directory.Exists(Path.GetDirectoryName(strMainPath) & "\Tab") Then

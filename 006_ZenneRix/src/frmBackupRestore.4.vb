@@ -320,7 +320,7 @@ Partial Public Class frmBackupRestore
     Private Function backupsize() As Long
         Try
             Dim lngSize As Long = GetFolderSize(strMainPath)
-            lngSize += GetFolderSize(System.IO.Path.GetDirectoryName(strMainPath) & "\Idx data")
+            lngSize += GetFolderSize(System.IO.Path.GetDirectoryName(strMainPath) & "\Idx Data")
             lngSize += GetFolderSize(System.IO.Path.GetDirectoryName(strMainPath) & "\Tab")
             backupsize = lngSize
 
@@ -332,7 +332,7 @@ Partial Public Class frmBackupRestore
     Private Sub RestoreIndex()
         Try
             Dim dirI As New IO.DirectoryInfo(strRestoreSubDirectory & "\Idx data")
-            IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(strMainPath) & "\Idx data")
+            IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(strMainPath) & "\Idx Data")
             Dim aryFI As System.IO.FileInfo() = dirI.GetFiles()
 
             Dim iC As Short
@@ -342,7 +342,7 @@ Partial Public Class frmBackupRestore
             For iC = 0 To aryFI.Length - 1
                 Try
                     Dim myZip As New ZipArchive(aryFI(iC).FullName, IO.FileMode.Open, IO.FileAccess.Read)
-                    myZip.ExtractTo(System.IO.Path.GetDirectoryName(strMainPath) & "\Idx data")
+                    myZip.ExtractTo(System.IO.Path.GetDirectoryName(strMainPath) & "\Idx Data")
                     myZip.Close()
 
                 Catch ex As Exception

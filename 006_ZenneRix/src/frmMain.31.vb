@@ -306,7 +306,7 @@ NextLoop:
             If XtraMessageBox.Show(Message("A244"), strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                 ' A location counts as a repository only if the database file, Docs and Idx data
                 ' all exist.
-                If System.IO.File.Exists(strInstalledPath & "Melranex Data\Tab\DVPSDB.FDB") AndAlso System.IO.Directory.Exists(strInstalledPath & "Melranex Data\Docs") AndAlso System.IO.Directory.Exists(strInstalledPath & "Melranex Data\Idx data") Then
+                If System.IO.File.Exists(strInstalledPath & "Melranex Data\Tab\DVPSDB.FDB") AndAlso System.IO.Directory.Exists(strInstalledPath & "Melranex Data\Docs") AndAlso System.IO.Directory.Exists(strInstalledPath & "Melranex Data\Idx Data") Then
                     For i As Short = 0 To dsRep.Tables("tbRep").Rows.Count - 1
                         dsRep.Tables("tbRep").Rows(i).Item("CURR") = 0
                     Next

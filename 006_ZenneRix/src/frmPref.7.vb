@@ -346,7 +346,7 @@ Partial Public Class frmPref
             OpenDB()
             ' docslocation must end with a path separator because the folder names are appended
             ' directly.
-            strIdxPath = getxml("docslocation") & "Idx data"
+            strIdxPath = getxml("docslocation") & "Idx Data"
             strMainPath = getxml("docslocation") & "Docs"
 
             If Directory.Exists(strIdxPath) = True Then

@@ -49,7 +49,7 @@ Public NotInheritable Class Vault
         PromptForDataFolder()
 
         strMainPath = getXml("docslocation") & "Docs"
-        strIdxPath = getXml("docslocation") & "Idx data"
+        strIdxPath = getXml("docslocation") & "Idx Data"
         PreviewSize = getXml("previewsize")
         OpenDB()
         RunPrivate("CheckLatestVersion")
