@@ -216,6 +216,14 @@ Partial Module MainModule
         Return duplicate
     End Function
 
+    ''' <summary>
+    ''' The clipboard's data. Mono gives Nothing for an empty clipboard where Windows gives an empty
+    ''' DataObject, so an empty one stands in for it.
+    ''' </summary>
+    Public Function ClipboardData() As DataObject
+        Return If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject())
+    End Function
+
     Public Function Max_ID(ByVal fieldname As String, ByVal tabname As String, Optional ByVal myTran As FbTransaction = Nothing) As Long
         Dim mycm As FbCommand
         Dim irec As Long

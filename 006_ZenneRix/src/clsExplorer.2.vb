@@ -111,7 +111,7 @@ Partial Public Class clsExplorer
                         objMain.imPopupGVB_Paste.Enabled = True
                     Else
                         iData = New DataObject()
-                        iData = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                        iData = ClipboardData()
                         'Add FileDrop
                         If iData.GetDataPresent(DataFormats.FileDrop) Then
                             objMain.imPopupGVB_Paste.Enabled = True

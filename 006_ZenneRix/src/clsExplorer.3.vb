@@ -228,7 +228,7 @@ Partial Public Class clsExplorer
                             ' Clipboard access needs an STA thread, so this method must run on the
                             ' UI thread.
                             Dim objFileDropData As New DataObject
-                            objFileDropData = If(DirectCast(System.Windows.Forms.Clipboard.GetDataObject(), System.Windows.Forms.DataObject), New System.Windows.Forms.DataObject()) ' Nothing on Mono when empty
+                            objFileDropData = ClipboardData()
                             If objFileDropData.GetDataPresent(FileDrop) Then
                                 objmain.mi_btnPaste.Enabled = True
                             Else
@@ -280,7 +280,7 @@ Partial Public Class clsExplorer
                         objmain.mi_btnPaste.Enabled = True
                     Else
                         Dim objFileDropData As New DataObject
-                        objFileDropData = If(DirectCast(System.Windows.Forms.Clipboard.GetDataObject(), System.Windows.Forms.DataObject), New System.Windows.Forms.DataObject()) ' Nothing on Mono when empty
+                        objFileDropData = ClipboardData()
                         If objFileDropData.GetDataPresent(FileDrop) Then
                             objmain.mi_btnPaste.Enabled = True
                         Else
@@ -332,7 +332,7 @@ Partial Public Class clsExplorer
                         objmain.mi_btnPaste.Enabled = True
                     Else
                         Dim objFileDropData As New DataObject
-                        objFileDropData = If(DirectCast(System.Windows.Forms.Clipboard.GetDataObject(), System.Windows.Forms.DataObject), New System.Windows.Forms.DataObject()) ' Nothing on Mono when empty
+                        objFileDropData = ClipboardData()
                         If objFileDropData.GetDataPresent(FileDrop) Then
                             objmain.mi_btnPaste.Enabled = True
                         Else

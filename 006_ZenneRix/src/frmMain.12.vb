@@ -449,7 +449,7 @@ Partial Public Class frmMain
             FillTabPage()
 
             Dim dataObj As New DataObject
-            dataObj = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+            dataObj = ClipboardData()
             ' A cut of local files deletes the originals only after Paste4all reports success
             ' through blnPastDone. Clearing the flag stops a later paste from deleting them again.
             If dataObj.GetDataPresent(DataFormats.FileDrop) Then

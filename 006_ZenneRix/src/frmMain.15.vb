@@ -267,8 +267,7 @@ Partial Public Class frmMain
         Dim strPCFileTag As String
         Try
 
-            ' Mono gives Nothing for an empty clipboard where Windows gives an empty DataObject.
-            anyDataPresent = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject())
+            anyDataPresent = ClipboardData()
             ' Files put on the clipboard outside the vault (FileDrop format) go through
             ' frmAddFileFolder. Items cut, copied or dragged inside the vault go through dsCutCopy
             ' or dsDragDrop instead.

@@ -110,7 +110,7 @@ Partial Public Class frmMain
                 End If
             End Try
             Dim odata As New DataObject()
-            odata = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+            odata = ClipboardData()
             odata.SetData("")
         Catch Ex As Exception
             If Show_Error = True Then

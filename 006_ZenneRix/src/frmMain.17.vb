@@ -56,7 +56,7 @@ Partial Public Class frmMain
             FillTabPage()
             Dim data As New System.Windows.Forms.DataObject
            
-            data = If(DirectCast(System.Windows.Forms.Clipboard.GetDataObject(), System.Windows.Forms.DataObject), New System.Windows.Forms.DataObject()) ' Nothing on Mono when empty
+            data = ClipboardData()
             If data.GetDataPresent(System.Windows.Forms.DataFormats.FileDrop) Then
                 If cutCopyFlag = "Cut" Then
                     ' The local source is deleted only after Paste4all has set blnPastDone. The
@@ -102,7 +102,7 @@ Partial Public Class frmMain
             FillTabPage()
             Dim data As New System.Windows.Forms.DataObject
 
-            data = If(DirectCast(System.Windows.Forms.Clipboard.GetDataObject(), System.Windows.Forms.DataObject), New System.Windows.Forms.DataObject()) ' Nothing on Mono when empty
+            data = ClipboardData()
             If data.GetDataPresent(System.Windows.Forms.DataFormats.FileDrop) Then
                 If cutCopyFlag = "Cut" Then
                     If blnPastDone = True Then

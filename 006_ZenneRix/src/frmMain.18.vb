@@ -119,7 +119,7 @@ Partial Public Class frmMain
                 miPaste.Enabled = True
             Else
                 Dim objDataObject As DataObject = New DataObject
-                objDataObject = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                objDataObject = ClipboardData()
                 If objDataObject.GetDataPresent(DataFormats.FileDrop) Then
                     miPaste.Enabled = True
                 Else

@@ -412,7 +412,7 @@ Partial Public Class frmMain
             Select Case Mid(trvExplorer.FocusedNode.RootNode.Tag, 1, 2)
                 Case "LC"
                     Dim copyObject As New DataObject
-                    copyObject = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                    copyObject = ClipboardData()
                     Me.Cursor = Cursors.WaitCursor
                     ' File-drop data means a local-to-local paste. Otherwise the items come from
                     ' the vault through copyTable.

@@ -228,7 +228,7 @@ Partial Public Class frmMain
                                 imPopup_Paste.Enabled = True
                             Else
                                 Dim clip As DataObject = New DataObject
-                                clip = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                                clip = ClipboardData()
                                 If clip.GetDataPresent(DataFormats.FileDrop) Then
                                     imPopup_Paste.Enabled = True
                                 Else : imPopup_Paste.Enabled = False
@@ -261,7 +261,7 @@ Partial Public Class frmMain
                                 imPopup_Paste.Enabled = True
                             Else
                                 Dim clip As DataObject = New DataObject
-                                clip = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                                clip = ClipboardData()
                                 If clip.GetDataPresent(DataFormats.FileDrop) Then
                                     imPopup_Paste.Enabled = True
                                 Else : imPopup_Paste.Enabled = False
@@ -287,7 +287,7 @@ Partial Public Class frmMain
                                 imPopup_Paste.Enabled = True
                             Else
                                 Dim clip As DataObject = New DataObject
-                                clip = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                                clip = ClipboardData()
                                 If clip.GetDataPresent(DataFormats.FileDrop) Then
                                     imPopup_Paste.Enabled = True
                                 Else : imPopup_Paste.Enabled = False

@@ -58,7 +58,7 @@ Partial Public Class frmMain
                         miPaste.Enabled = True
                     Else
                         Dim iData As New DataObject
-                        iData = If(DirectCast(System.Windows.Forms.Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                        iData = ClipboardData()
                         ' Files copied outside the program, such as from Windows Explorer, arrive
                         ' as a FileDrop and also allow a paste.
                         If iData.GetDataPresent(DataFormats.FileDrop) Then
@@ -82,7 +82,7 @@ Partial Public Class frmMain
                         miPaste.Enabled = True
                     Else
                         Dim iData As New DataObject
-                        iData = If(DirectCast(System.Windows.Forms.Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                        iData = ClipboardData()
                         If iData.GetDataPresent(DataFormats.FileDrop) Then
                             btnPaste.Enabled = True
                             miPaste.Enabled = True

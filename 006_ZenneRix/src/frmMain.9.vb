@@ -99,7 +99,7 @@ Inherits DevExpress.XtraEditors.XtraForm
 
                             ' Reading the clipboard needs an STA thread and can fail while another
                             ' process holds it. Either failure lands in the handler below.
-                            ActiveDoc1 = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                            ActiveDoc1 = ClipboardData()
                             ' Only file-drop data, such as files copied in Explorer, enables
                             ' paste. Text or image clipboard content leaves it disabled.
                             If ActiveDoc1.GetDataPresent(DataFormats.FileDrop) = True Then
@@ -251,7 +251,7 @@ Inherits DevExpress.XtraEditors.XtraForm
                         Else
                             Dim ActiveDoc1 As New System.Windows.Forms.DataObject()
 
-                            ActiveDoc1 = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                            ActiveDoc1 = ClipboardData()
                             If ActiveDoc1.GetDataPresent(DataFormats.FileDrop) = True Then
                                 btnPaste.Enabled = True
                                 miPaste.Enabled = True
@@ -301,7 +301,7 @@ Inherits DevExpress.XtraEditors.XtraForm
                     Else
                         Dim ActiveDoc1 As New System.Windows.Forms.DataObject()
 
-                        ActiveDoc1 = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                        ActiveDoc1 = ClipboardData()
                         If ActiveDoc1.GetDataPresent(DataFormats.FileDrop) = True Then
                             btnPaste.Enabled = True
                             miPaste.Enabled = True
@@ -375,7 +375,7 @@ Inherits DevExpress.XtraEditors.XtraForm
                     Else
                         Dim ActiveDoc1 As New System.Windows.Forms.DataObject()
 
-                        ActiveDoc1 = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                        ActiveDoc1 = ClipboardData()
                         If ActiveDoc1.GetDataPresent(DataFormats.FileDrop) = True Then
                             btnPaste.Enabled = True
                             miPaste.Enabled = True
@@ -423,7 +423,7 @@ Inherits DevExpress.XtraEditors.XtraForm
                     Else
                         Dim ActiveDoc1 As New System.Windows.Forms.DataObject()
 
-                        ActiveDoc1 = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                        ActiveDoc1 = ClipboardData()
                         If ActiveDoc1.GetDataPresent(DataFormats.FileDrop) = True Then
                             btnPaste.Enabled = True
                             miPaste.Enabled = True
@@ -482,7 +482,7 @@ Inherits DevExpress.XtraEditors.XtraForm
 
                         Dim ActiveDoc1 As New System.Windows.Forms.DataObject()
 
-                        ActiveDoc1 = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                        ActiveDoc1 = ClipboardData()
                         If ActiveDoc1.GetDataPresent(DataFormats.FileDrop) = True Then
                             btnPaste.Enabled = True
                             miPaste.Enabled = True
@@ -546,7 +546,7 @@ Inherits DevExpress.XtraEditors.XtraForm
                     Else
                         Dim ActiveDoc1 As New System.Windows.Forms.DataObject()
 
-                        ActiveDoc1 = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+                        ActiveDoc1 = ClipboardData()
                         If ActiveDoc1.GetDataPresent(DataFormats.FileDrop) = True Then
                             btnPaste.Enabled = True
                             miPaste.Enabled = True

@@ -929,7 +929,7 @@ Public Class frmVersionviewer
         Try
 
             selRowHand = gvVersion.GetSelectedRows()
-            x = If(DirectCast(Clipboard.GetDataObject(), DataObject), New DataObject()) ' Nothing on Mono when empty
+            x = ClipboardData()
 
 
             x.SetData("")
