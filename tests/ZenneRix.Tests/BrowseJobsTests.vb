@@ -14,7 +14,6 @@ Imports FirebirdSql.Data.Firebird
 Public Class BrowseJobsTests
     Inherits VaultTest
     Implements IDisposable
-    Private ReadOnly boxes As New List(Of String)
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Vault.Stop()
@@ -22,18 +21,7 @@ Public Class BrowseJobsTests
 
     ''' <summary>Starts the program; every message box is answered Yes (or OK) and its text kept.</summary>
     Private Function Start() As frmMain
-        Dim wait As New Timer With {.Interval = 100}
-        Vault.Watchers.Add(wait)
-        AddHandler wait.Tick, Sub()
-                                  For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
-                                      Dim field = Function(n As String) f.GetType().GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-                                      boxes.Add(CStr(field("msgbox_text")))
-                                      Console.WriteLine("MSG: " & boxes.Last())
-                                      Dim buttons = DirectCast(field("buttons"), Button()).Where(Function(b) b IsNot Nothing)
-                                      buttons.OrderBy(Function(b) If(b.DialogResult = DialogResult.Yes, 0, 1)).First().PerformClick()
-                                  Next
-                              End Sub
-        wait.Start()
+        AnswerMessageBoxes()
         Dim main = Vault.Start()
         Show_Error = True
         Return main

@@ -7,25 +7,6 @@ Imports DevExpress.XtraTreeList.Nodes
 ''' <summary>The jobs that go through a device or host stand-in: print to vault, burn to disc, email, archive to disc or folder, backup and restore.</summary>
 Public Class DeviceJobsTests
     Inherits VaultTest
-    ''' <summary>Message boxes seen while a job runs; each is answered Answer if it offers it, else its first button.</summary>
-    Private ReadOnly Boxes As New List(Of String)
-    Private Answer As String = "Yes"
-
-    Private Sub AnswerBoxes()
-        Dim t As New Timer With {.Interval = 100}
-        Vault.Watchers.Add(t)
-        AddHandler t.Tick, Sub()
-                               For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
-                                   Dim field = Function(n As String) f.GetType().GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-                                   Boxes.Add(CStr(field("msgbox_text")))
-                                   Console.WriteLine("BOX " & Boxes.Last())
-                                   Dim buttons = DirectCast(field("buttons"), Button()).Where(Function(b) b IsNot Nothing)
-                                   buttons.OrderBy(Function(b) If(b.Text.Replace("&", "") = Answer OrElse b.Text.Replace("&", "") = "OK", 0, 1)).First().PerformClick()
-                               Next
-                           End Sub
-        t.Start()
-    End Sub
-
     Private Shared Function WaitFor(cond As Func(Of Boolean), Optional seconds As Integer = 60) As Boolean
         Dim until = Now.AddSeconds(seconds)
         Do Until cond() OrElse Now > until
@@ -42,7 +23,7 @@ Public Class DeviceJobsTests
     Private Function Start() As frmMain
         Dim main = Vault.Start()
         Show_Error = True
-        AnswerBoxes()
+        AnswerMessageBoxes()
         Return main
     End Function
 

@@ -84,16 +84,22 @@ Public MustInherit Class VaultTest
         wait.Start()
     End Sub
 
-    ''' <summary>Answers every message box Yes (or OK) and writes its text to the test output.</summary>
-    Protected Shared Sub AnswerMessageBoxes()
+    ''' <summary>The texts of the message boxes seen since AnswerMessageBoxes, in order.</summary>
+    Protected ReadOnly Boxes As New List(Of String)
+    ''' <summary>The button each message box is answered with where it offers it; else OK, else its first button.</summary>
+    Protected Answer As String = "Yes"
+
+    ''' <summary>Answers every message box as Answer says, keeps its text in Boxes and writes it to the test output.</summary>
+    Protected Sub AnswerMessageBoxes()
         Dim wait As New Timer With {.Interval = 100}
         Vault.Watchers.Add(wait)
         AddHandler wait.Tick, Sub()
                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
                                       Dim field = Function(n As String) f.GetType().GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-                                      Console.WriteLine("MSG: " & CStr(field("msgbox_text")))
+                                      Boxes.Add(CStr(field("msgbox_text")))
+                                      Console.WriteLine("MSG: " & Boxes.Last())
                                       Dim buttons = DirectCast(field("buttons"), Button()).Where(Function(b) b IsNot Nothing)
-                                      buttons.OrderBy(Function(b) If(b.DialogResult = DialogResult.Yes, 0, 1)).First().PerformClick()
+                                      buttons.OrderBy(Function(b) If(b.Text.Replace("&", "") = Answer, 0, If(b.Text.Replace("&", "") = "OK", 1, 2))).First().PerformClick()
                                   Next
                               End Sub
         wait.Start()

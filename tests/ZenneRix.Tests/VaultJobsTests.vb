@@ -55,7 +55,7 @@ Public Class VaultJobsTests
         Return CInt(Scalar(sql, values))
     End Function
 
-    Private Shared Function Start() As frmMain
+    Private Function Start() As frmMain
         AnswerMessageBoxes()
         Dim main = Vault.Start()
         Show_Error = True
