@@ -1,14 +1,19 @@
 // Stand-in for COM/ActiveX hosting (System.Windows.Forms.AxHost), which Mono does not implement.
-// It is compiled into each wrapper's own namespace, so the wrapper binds it before the WinForms
-// one. The "ActiveX control" is the class of a loaded assembly whose Guid is the wrapper's CLSID;
-// events reach the wrapper's sink through that object's IConnectionPointContainer.
+// It is compiled into each wrapper's own namespace (AxMCDBXLib, or AxMCDBURNERCONLib where the
+// project defines AXMCDBURNERCONLIB), so the wrapper binds it before the WinForms one. The
+// "ActiveX control" is the class of a referenced assembly whose Guid is the wrapper's CLSID (not a
+// [ComImport] class); events reach the wrapper's sink through that object's IConnectionPointContainer.
 using System;
 using System.ComponentModel;
 using System.Reflection;
 using System.Runtime.InteropServices.ComTypes;
 using System.Windows.Forms;
 
+#if AXMCDBURNERCONLIB
+namespace AxMCDBURNERCONLib
+#else
 namespace AxMCDBXLib
+#endif
 {
    public abstract class AxHost : Control, ISupportInitialize
    {
@@ -45,13 +50,20 @@ namespace AxMCDBXLib
             if (assembly.GlobalAssemblyCache)
                continue;
             foreach (Type type in assembly.GetTypes())
-               if (type.IsClass && !type.IsAbstract && type.GUID == clsid)
+               if (type.IsClass && !type.IsAbstract && !type.IsImport && type.GUID == clsid)
                   instance = Activator.CreateInstance(type);
          }
          if (instance == null)
             throw new InvalidActiveXStateException(clsid.ToString(), ActiveXInvokeKind.MethodInvoke);
          AttachInterfaces();
          CreateSink();
+      }
+
+      protected delegate void AboutBoxDelegate();
+
+      /// <summary>Registers the About verb's handler; the stand-in hosts no verbs, so it is dropped.</summary>
+      protected void SetAboutBoxDelegate(AboutBoxDelegate d)
+      {
       }
 
       protected object GetOcx()

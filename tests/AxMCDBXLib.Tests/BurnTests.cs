@@ -31,12 +31,12 @@ public class BurnTests : IDisposable
     }
 
     /// <summary>Like a COM control's, the events come through the form's message loop.</summary>
-    private bool WaitForWrite()
+    internal static bool WaitFor(WaitHandle done)
     {
         var until = DateTime.Now.AddSeconds(10);
-        while (!written.WaitOne(10) && DateTime.Now < until)
+        while (!done.WaitOne(10) && DateTime.Now < until)
             Application.DoEvents();
-        return written.WaitOne(0);
+        return done.WaitOne(0);
     }
 
     private string Stage(string name, params int[] sizes)
@@ -57,7 +57,7 @@ public class BurnTests : IDisposable
     {
         Stage("Docs", 1000, 5000);
         Assert.True(burner.Burn());
-        Assert.True(WaitForWrite());
+        Assert.True(WaitFor(written));
         Assert.False(writeFailed);
         Assert.Equal(0, burner.State());
         Assert.Equal(1000, new FileInfo(Path.Combine(work, "disc", "Docs", "file0.bin")).Length);
@@ -77,7 +77,7 @@ public class BurnTests : IDisposable
             Thread.Sleep(10);
         Assert.Equal(0, burner.State());
         Assert.Equal("Aborted by user", burner.ErrorString());
-        Assert.True(WaitForWrite());
+        Assert.True(WaitFor(written));
         Assert.True(writeFailed);
     }
 
