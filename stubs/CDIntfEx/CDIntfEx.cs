@@ -1,12 +1,16 @@
 // Stand-in for the virtual PDF printer driver's COM library (CDIntfEx): a device. No printer is
-// installed here; a document is "printed" to the driver by calling PrintDocument(pdfFile, title)
-// (from the program's own path or a test). Like the driver, it then raises EnabledPre and
-// StartDocPost, writes the PDF to DefaultFileName (the output file the handlers look for) and
-// raises EndDocPost. Events are raised only after CaptureEvents(1) and while the driver is up
-// (DriverInit .. DriverEnd).
+// installed here; a document is "printed" to the driver by calling PrintDocument(pdfFile, title).
+// Like the driver, it then raises EnabledPre and StartDocPost, writes the PDF to DefaultFileName
+// (the output file the handlers look for) and raises EndDocPost. Events are raised only after
+// CaptureEvents(1) and while the driver is up (DriverInit .. DriverEnd).
+// Print jobs from other programs come through the spool: a file put into the folder that the
+// environment variable PDF_PRINTER_SPOOL_FOLDER names (default <temp>/PrintSpool, made when events
+// are captured) is printed with its file name as the job's title, one job at a time, on the thread
+// that called CaptureEvents(1) (the program's UI thread), and removed from the spool.
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
 
 namespace CDIntfEx
 {
@@ -21,8 +25,9 @@ namespace CDIntfEx
         public event EndDocPostEventHandler EndDocPost;
 
         private readonly Dictionary<int, string> titles = new Dictionary<int, string>();
-        private bool driverUp, capture;
+        private bool driverUp, capture, printing;
         private int lastJob;
+        private System.Windows.Forms.Timer spool;
 
         public string DefaultFileName { get; set; } = "";
         public int FileNameOptionsEx { get; set; }
@@ -35,7 +40,34 @@ namespace CDIntfEx
         public void SetPrinterParamStr(string name, string value) { }
         public void SetDefaultConfig() { }
         public void RestoreDefaultPrinter() { }
-        public void CaptureEvents(int enable) { capture = enable != 0; }
+        public void CaptureEvents(int enable)
+        {
+            capture = enable != 0;
+            if (!capture || printing) return;
+            spool?.Dispose();
+            Directory.CreateDirectory(SpoolFolder());
+            spool = new System.Windows.Forms.Timer { Interval = 500 };
+            spool.Tick += (s, e) => PrintSpooled();
+            spool.Start();
+        }
+
+        static string SpoolFolder()
+        {
+            string dir = Environment.GetEnvironmentVariable("PDF_PRINTER_SPOOL_FOLDER");
+            return string.IsNullOrEmpty(dir) ? Path.Combine(Path.GetTempPath(), "PrintSpool") : dir;
+        }
+
+        /// <summary>Prints the first job in the spool that has not been written to for a second.</summary>
+        void PrintSpooled()
+        {
+            if (printing || !driverUp || !capture || !Directory.Exists(SpoolFolder())) return;
+            string job = Directory.GetFiles(SpoolFolder()).OrderBy(f => f)
+                .FirstOrDefault(f => File.GetLastWriteTimeUtc(f) < DateTime.UtcNow.AddSeconds(-1));
+            if (job == null) return;
+            printing = true;
+            try { PrintDocument(job, Path.GetFileName(job)); }
+            finally { printing = false; File.Delete(job); }
+        }
 
         public string GetDocumentTitle(int JobID) =>
             titles.TryGetValue(JobID, out var t) ? t : "";

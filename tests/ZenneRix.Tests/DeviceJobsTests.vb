@@ -33,10 +33,11 @@ Public Class DeviceJobsTests
         GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Prints a document to the vault's PDF printer and files it as name.pdf in My Cabinet.</summary>
+    ''' <summary>Prints a document to the vault's PDF printer, as another program does through the printer's spool
+    ''' folder, and files it as name.pdf in My Cabinet.</summary>
     Private Shared Sub PrintToVault(name As String)
-        Dim pdf = Path.Combine(Vault.DataFolder, "printed.pdf")
-        File.WriteAllText(pdf, "%PDF-1.4" & vbLf & "%%EOF" & vbLf)
+        Dim spool = Vault.DataFolder & "-spool"
+        Environment.SetEnvironmentVariable("PDF_PRINTER_SPOOL_FOLDER", spool)
         InitializePrinter()
         WhenShown(Of frmOpenVault)(Sub(f)
                                        Open(f.lvdrfl, "Melranex")
@@ -45,7 +46,9 @@ Public Class DeviceJobsTests
                                        f.btnOk.PerformClick()
                                    End Sub)
         WhenShown(Of frmAddFileFolder)(Sub(f) f.btnOk.PerformClick())
-        cdi.PrintDocument(pdf, name & ".docx")
+        Dim job = Path.Combine(spool, name & ".pdf")
+        File.WriteAllText(job, "%PDF-1.4" & vbLf & "%%EOF" & vbLf)
+        Assert.True(WaitFor(Function() Not File.Exists(job), 30))
     End Sub
 
     <Fact>
