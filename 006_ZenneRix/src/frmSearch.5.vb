@@ -412,7 +412,9 @@ Partial Public Class frmSearch
             Cursor = Cursors.Default
             objMain.Activate()
             ' The form is hidden rather than closed because the thread runs this form's
-            ' SearchResult_SU and reads its fields.
+            ' SearchResult_SU and reads its fields. The dialog result ends ShowDialog as the hiding
+            ' does; Mono enables the windows ShowDialog disabled only when a dialog result is set.
+            Me.DialogResult = DialogResult.Cancel
             Me.Visible = False
         Catch ex As Exception
             ' blnSearchCont is cleared so a failed start is not treated as a running search.

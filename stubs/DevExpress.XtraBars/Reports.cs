@@ -256,7 +256,16 @@ namespace DevExpress.XtraReports.UI
                 Margins = report.Margins;
                 Use(report.PrintingSystem);
             }
-            protected override void Render(BrickGraphics g) => report.Render(g);
+            /// <summary>The report lays its bands out in hundredths of an inch; the pages are drawn at 96 dpi.</summary>
+            protected override void Render(BrickGraphics g)
+            {
+                report.Render(g);
+                for (int i = 0; i < g.bricks.Count; i++)
+                {
+                    var r = g.bricks[i].Item2;
+                    g.bricks[i] = Tuple.Create(g.bricks[i].Item1, new RectangleF(r.X * .96f, r.Y * .96f, r.Width * .96f, r.Height * .96f));
+                }
+            }
         }
     }
 }

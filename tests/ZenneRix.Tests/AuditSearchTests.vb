@@ -200,6 +200,7 @@ Public Class AuditSearchTests
                          f.tbxSearchText.Text = "invoice"
                          f.cbkFileName.Checked = True
                      End Sub)
+        Assert.True(main.Enabled) ' the dialog hid itself: the main window takes input again
         WhenShown(Of frmSaveSearch)(Sub(f)
                                         f.tbxSavesearch.Text = "Invoices"
                                         f.btnOK.PerformClick()
@@ -219,6 +220,7 @@ Public Class AuditSearchTests
         End While
         Application.DoEvents()
         Assert.Equal({"invoice-april.txt", "invoice-march.txt"}, ResultNames(main))
+        Assert.True(main.Enabled)
         Vault.Stop()
     End Sub
 

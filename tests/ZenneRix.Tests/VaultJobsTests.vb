@@ -7,8 +7,8 @@ Imports FirebirdSql.Data.Firebird
 
 ''' <summary>
 ''' The core vault jobs, each driven as the user does it from the started program: cabinets and
-''' folders, rename, copy/cut/paste, import, check-out/check-in with versions, the recycle bin
-''' and the audit trail. Outcomes are read back from the database and the data folder.
+''' folders, rename, copy/cut/paste, import, printing a cabinet's list, check-out/check-in with
+''' versions, the recycle bin and the audit trail. Outcomes are read back from the database and the data folder.
 ''' </summary>
 Public Class VaultJobsTests
     Inherits VaultTest
@@ -104,6 +104,24 @@ Public Class VaultJobsTests
         Dim year = CStr(Scalar("select folderid from folderstructure where foldername='2024' and folderheader=@p0", letters))
         Assert.Equal(letters, CStr(Scalar("select folderid from container where filename='b.txt'")))
         Assert.Equal(year, CStr(Scalar("select folderid from container where filename='a.txt'")))
+        Vault.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub PrintACabinetListShowsItsFilesInThePreview()
+        Dim main = Start()
+        For Each name In {"a.txt", "b.txt", "c.txt"}
+            AddFile(main, Node(main, "My Cabinet"), TextFile(name, name))
+        Next
+        Focus(main, Node(main, "My Cabinet"))
+        Click(main.btnReports)
+        Dim preview = Application.OpenForms.OfType(Of DevExpress.XtraPrinting.PrintPreviewFormEx)().Single()
+        Dim lines = preview.PrintControl.Controls(0).Text.Split(ChrW(10)).Select(Function(l) l.Split(ChrW(9))).ToArray()
+        preview.Close()
+        ' The icon column's caption is empty; the parent folder's row ".." comes first, as the grid shows it.
+        Assert.Equal({"", "Name", "Description", "Ver", "Size", "Created", "Modified", "Accessed"}, lines(0))
+        Assert.Equal({"..", "a.txt", "b.txt", "c.txt"}, lines.Skip(1).Select(Function(l) l(1)))
+        Assert.All(lines, Sub(l) Assert.Equal(lines(0).Length, l.Length))
         Vault.Stop()
     End Sub
 
