@@ -8,7 +8,8 @@ Imports FirebirdSql.Data.Firebird
 ''' <summary>
 ''' The core vault jobs, each driven as the user does it from the started program: cabinets and
 ''' folders, rename, copy/cut/paste, import, printing a cabinet's list, check-out/check-in with
-''' versions, the recycle bin and the audit trail. Outcomes are read back from the database and the data folder.
+''' versions, the recycle bin and the audit trail. Outcomes are read back from the database and
+''' the data folder.
 ''' </summary>
 Public Class VaultJobsTests
     Inherits VaultTest
