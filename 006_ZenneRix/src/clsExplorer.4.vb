@@ -54,8 +54,9 @@ Partial Public Class clsExplorer
                                 System.Diagnostics.Process.Start(val)
                             Catch exc As Exception
                                 ' The Open With fallback runs only when the message text matches
-                                ' exactly. Any other failure is swallowed silently.
-                                If exc.Message = "No application is associated with the specified file for this operation" Then
+                                ' exactly (Windows' no association, or Mono's refusal of a file it
+                                ' cannot run). Any other failure is swallowed silently.
+                                If exc.Message = "No application is associated with the specified file for this operation" OrElse exc.Message = "Access denied" Then
                                     Dim strvar As String
                                     ' OpenAs_RunDLL shows the Windows Open With dialog. Shell with
                                     ' Wait set to True blocks the UI thread until rundll32 exits.
@@ -278,7 +279,7 @@ Partial Public Class clsExplorer
                                                         Try
                                                             System.Diagnostics.Process.Start(strMainPath & "\" & strvar(0) & strFileType)
                                                         Catch exc As Exception
-                                                            If exc.Message = "No application is associated with the specified file for this operation" Then
+                                                            If exc.Message = "No application is associated with the specified file for this operation" OrElse exc.Message = "Access denied" Then
                                                                 Dim strvar1 As String
                                                                 strvar1 = "rundll32.exe shell32.dll,OpenAs_RunDLL " & strMainPath & "\" & strvar(0) & strFileType
                                                                 Shell(strvar1, AppWinStyle.NormalFocus, True)
@@ -387,7 +388,7 @@ Partial Public Class clsExplorer
                                                     Try
                                                         Process.Start(strCheckOutPath & "\" & strvar(1))
                                                     Catch exc As Exception
-                                                        If exc.Message = "No application is associated with the specified file for this operation" Then
+                                                        If exc.Message = "No application is associated with the specified file for this operation" OrElse exc.Message = "Access denied" Then
                                                             Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strCheckOutPath & "\" & strvar(1), AppWinStyle.NormalFocus, True)
                                                         End If
                                                     End Try

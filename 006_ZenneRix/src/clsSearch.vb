@@ -338,10 +338,10 @@ Public Class clsSearch
                                             Process.Start(strMainPath & "\" & gvSearch.GetDataRow(gvSearch.FocusedRowHandle)("Path").ToString & (filename.Substring(filename.LastIndexOf("."))))
                                         End If
                                     Catch ex As Exception
-                                        ' The match is on the exact English message text. Any
-                                        ' other exception, or this one worded differently, is
-                                        ' dropped without a message.
-                                        If ex.Message = "No application is associated with the specified file for this operation" Then
+                                        ' The match is on the exact English message text (or Mono's
+                                        ' refusal of a file it cannot run). Any other exception, or
+                                        ' this one worded differently, is dropped without a message.
+                                        If ex.Message = "No application is associated with the specified file for this operation" OrElse ex.Message = "Access denied" Then
                                             File.SetAttributes(strMainPath & "\" & gvSearch.GetDataRow(gvSearch.FocusedRowHandle)("Path").ToString & (filename.Substring(filename.LastIndexOf("."))), FileAttributes.ReadOnly)
                                             ' Shell with Wait set to True blocks this handler
                                             ' until rundll32 exits, that is, until the Open With
@@ -371,7 +371,7 @@ Public Class clsSearch
                                         Try
                                             System.Diagnostics.Process.Start(strcheckoutPath & "\" & vals(1))
                                         Catch ex As Exception
-                                            If ex.Message = "No application is associated with the specified file for this operation" Then
+                                            If ex.Message = "No application is associated with the specified file for this operation" OrElse ex.Message = "Access denied" Then
                                                 Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strcheckoutPath & "\" & vals(1), AppWinStyle.NormalFocus, True)
                                             End If
                                         End Try
@@ -697,7 +697,7 @@ Public Class clsSearch
                                         Process.Start(strMainPath & "\" & gvSearch.GetDataRow(gvSearch.FocusedRowHandle)("Path").ToString & (filename.Substring(filename.LastIndexOf("."))))
                                     End If
                                 Catch ex As Exception
-                                    If ex.Message = "No application is associated with the specified file for this operation" Then
+                                    If ex.Message = "No application is associated with the specified file for this operation" OrElse ex.Message = "Access denied" Then
                                         File.SetAttributes(strMainPath & "\" & gvSearch.GetDataRow(gvSearch.FocusedRowHandle)("Path").ToString & (filename.Substring(filename.LastIndexOf("."))), FileAttributes.ReadOnly)
                                         Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strMainPath & "\" & gvSearch.GetDataRow(gvSearch.FocusedRowHandle)("Path").ToString & (filename.Substring(filename.LastIndexOf("."))), AppWinStyle.NormalFocus, True)
                                     End If

@@ -690,10 +690,10 @@ Public Class clsTask
                         Try
                             System.Diagnostics.Process.Start(strMainPath & "\" & Me.documents(Me.lbDocuments.SelectedIndex) & ext)
                         Catch exp As Exception
-                            ' Only the no-association failure falls back to the Windows Open With
-                            ' dialog, recognised by its exact message text. Any other start
-                            ' failure is dropped without a message.
-                            If exp.Message = "No application is associated with the specified file for this operation" Then
+                            ' Only the no-association failure (Mono: "Access denied") falls back to
+                            ' the Windows Open With dialog, recognised by its exact message text. Any
+                            ' other start failure is dropped without a message.
+                            If exp.Message = "No application is associated with the specified file for this operation" OrElse exp.Message = "Access denied" Then
                                 ' With Wait set to True, Shell blocks until the Open With dialog
                                 ' closes.
                                 Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " + strMainPath & "\" & Me.documents(Me.lbDocuments.SelectedIndex) & ext, AppWinStyle.NormalFocus, True)

@@ -379,7 +379,7 @@ Public Class frmAdd_EditRepository
 
                             XtraMessageBox.Show(Message("A245"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
-                            Process.Start("""" & Application.StartupPath & "\DVProf.exe""", "D")
+                            Process.Start(IO.Path.Combine(Application.StartupPath, "DVProf.exe"), "D")
                             Application.Exit()
                         Else
                             XtraMessageBox.Show(Message("A239"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)

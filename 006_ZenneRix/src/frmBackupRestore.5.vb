@@ -162,7 +162,7 @@ Partial Public Class frmBackupRestore
             ' caption to "&Restart". The program is relaunched with argument "D" and the current
             ' instance exits.
             If cmdCancel.Text = "&Restart" And rbtnBackupRestore.SelectedIndex = 1 Then
-                Process.Start("""" + Application.StartupPath + "\DVProf.exe""", "D")
+                Process.Start(IO.Path.Combine(Application.StartupPath, "DVProf.exe"), "D")
                 Application.Exit()
             End If
 

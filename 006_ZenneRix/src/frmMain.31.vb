@@ -320,7 +320,7 @@ NextLoop:
                     ' The XML and registry are written before DVProf.exe is started with "D" and
                     ' this instance exits.
                     dsRep.WriteXml(xmlDocsRepo)
-                    System.Diagnostics.Process.Start(Chr(34) & System.Windows.Forms.Application.StartupPath & "\DVProf.exe" & Chr(34), "D")
+                    System.Diagnostics.Process.Start(IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "DVProf.exe"), "D")
                     Application.Exit()
                 Else
                     XtraMessageBox.Show(Message("A238"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -478,7 +478,7 @@ Public Class frmTask
                         Process.Start(strMainPath & "\" & documents(lbDocuments.SelectedIndex) & ext)
 
                     Catch excep As Exception
-                        If excep.Message = "No application is associated with the specified file for this operation" Then
+                        If excep.Message = "No application is associated with the specified file for this operation" OrElse excep.Message = "Access denied" Then
                             Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strMainPath & "\" & documents(lbDocuments.SelectedIndex) & ext, AppWinStyle.NormalFocus, True)
                         End If
                     End Try

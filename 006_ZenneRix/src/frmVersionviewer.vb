@@ -406,9 +406,9 @@ Public Class frmVersionviewer
                                     End If
 
                                 Catch ex As Exception
-                                    ' Only this exact message text leads to the Open With dialog;
-                                    ' other exceptions are dropped.
-                                    If ex.Message = "No application is associated with the specified file for this operation" Then
+                                    ' Only this exact message text (Mono's: "Access denied") leads to
+                                    ' the Open With dialog; other exceptions are dropped.
+                                    If ex.Message = "No application is associated with the specified file for this operation" OrElse ex.Message = "Access denied" Then
                                         Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strMainPath + "\" + strPath + VerFileid + ext, AppWinStyle.NormalFocus, True)
                                     End If
                                 Finally
@@ -1207,7 +1207,7 @@ Public Class frmVersionviewer
                                         System.Diagnostics.Process.Start(strMainPath + "\" + strPath + VerFileid + ext)
 
                                     Catch ex As Exception
-                                        If ex.Message = "No application is associated with the specified file for this operation" Then
+                                        If ex.Message = "No application is associated with the specified file for this operation" OrElse ex.Message = "Access denied" Then
                                             Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strMainPath + "\" + strPath + VerFileid + ext, AppWinStyle.NormalFocus, True)
                                         End If
 

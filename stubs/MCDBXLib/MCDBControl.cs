@@ -111,6 +111,9 @@ namespace MCDBXLib
       private const int BlockSize = 2048;
       private const int DvdBlocks = 2295104;
       private const double SpeedStep = 176.46;
+      // A drive spins up and writes its lead-in first: no operation ends sooner than this (the
+      // program sets its "Burning..." status after Burn returns).
+      private const int LeadInMilliseconds = 1500;
 
       private class Entry
       {
@@ -369,6 +372,7 @@ namespace MCDBXLib
             bool ok;
             try
             {
+               Thread.Sleep(LeadInMilliseconds);
                ok = work();
             }
             catch (Exception ex)

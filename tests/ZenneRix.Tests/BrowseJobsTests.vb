@@ -163,9 +163,28 @@ Public Class BrowseJobsTests
     Public Sub DoubleClickOpensAVaultFileReadOnlyAndRecordsTheAccess()
         Dim main = Start()
         Dim id = Import(main, LocalFile("letter.txt", Sub(f) File.WriteAllText(f, "dear")))
-        Focus(main, Node(main, "DV", "My Cabinet"))
-        DoubleClickRow(main, "letter.txt")
+        ' The desktop's xdg-open, first on PATH, records the file it is handed.
+        Dim desktop = Vault.DataFolder & "-bin", opened = Path.Combine(Vault.DataFolder, "opened"), path0 = Environment.GetEnvironmentVariable("PATH")
+        Directory.CreateDirectory(desktop)
+        File.WriteAllText(Path.Combine(desktop, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & opened & """" & vbLf)
+        Diagnostics.Process.Start("chmod", "+x """ & Path.Combine(desktop, "xdg-open") & """").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", desktop & ":" & path0)
+        ' The program finds the rundll32.exe stand-in beside it, in the folder it is started from.
+        Dim folder0 = Environment.CurrentDirectory
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Try
+            Focus(main, Node(main, "DV", "My Cabinet"))
+            DoubleClickRow(main, "letter.txt")
+            Dim until = Now.AddSeconds(10)
+            Do Until File.Exists(opened) OrElse Now > until
+                Threading.Thread.Sleep(50)
+            Loop
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path0)
+            Environment.CurrentDirectory = folder0
+        End Try
         Dim stored = Path.Combine(strMainPath, "FD00000002", id & ".txt")
+        Assert.Equal({stored}, File.ReadAllLines(opened))
         Assert.True(File.GetAttributes(stored).HasFlag(FileAttributes.ReadOnly))
         Assert.NotNull(Scalar("select fileaccesseddate from container where fileid=@p0", id))
         Assert.Empty(boxes)

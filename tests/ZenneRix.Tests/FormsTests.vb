@@ -16,8 +16,6 @@ Public Class FormsTests
     <Fact>
     Public Sub EveryFormOpens()
         Dim main = Vault.Start()
-        ' As main sets them after the part of the start that Vault.Start() takes.
-        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop)) ' Windows always has one
         Dim cab = AllNodes(main.trvExplorer.Nodes).First(Function(n) CStr(n.GetValue(0)) = "My Cabinet")
         Dim path = CStr(cab.GetValue(1))
         Dim burn As New DataTable

@@ -158,7 +158,9 @@ Public Class OrganiseJobsTests
     <Fact>
     Public Sub PreferencesAreWrittenToDvpXml()
         Dim main = Vault.Start()
-        Dim boxes = AnswerBoxes("OK")
+        Show_Error = True
+        Dim texts As New List(Of String)
+        Dim boxes = AnswerBoxes("OK", texts)
         Dim before = getXml("ShowProfile")
         WhenShown(Of frmPref)(Sub(f)
                                   OpenPage(f, "General")
@@ -168,6 +170,7 @@ Public Class OrganiseJobsTests
         main.miPreferences.PerformClick()
         boxes.Stop()
         Assert.Equal(If(before.ToLower = "false", "True", "False"), getXml("ShowProfile"))
+        Assert.Empty(texts) ' OK sets the Office add-in's LoadBehavior under the keys the installer made
         Vault.Stop()
     End Sub
 

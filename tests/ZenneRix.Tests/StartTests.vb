@@ -34,6 +34,7 @@ Public NotInheritable Class Vault
 
     ''' <summary>Installs into a fresh data folder and starts the program behind the registration check.</summary>
     Public Shared Function Start() As frmMain
+        Hung = Nothing
         Show_Error = False
         DataFolder = Path.Combine(Path.GetTempPath(), "vault-" & Guid.NewGuid().ToString("N"))
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", DataFolder & "-config")
@@ -60,19 +61,44 @@ Public NotInheritable Class Vault
         LoadImages(objMain)
         objMain.Show()
         Application.DoEvents()
+        ' No test takes this long: a dialog that nothing answers is closed for good, so the run goes on.
+        Dim deadline = Now.AddSeconds(180), watchdog As New Timer With {.Interval = 1000}
+        Watchers.Add(watchdog)
+        AddHandler watchdog.Tick, Sub()
+                                      If Now < deadline Then Return
+                                      For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                                          Hung &= f.GetType().Name & " "
+                                          f.Dispose()
+                                      Next
+                                  End Sub
+        watchdog.Start()
         Return objMain
     End Function
+
+    ''' <summary>What the watchdog closed; the test fails when it stops.</summary>
+    Private Shared Hung As String
 
     Public Shared Sub [Stop]()
         Watchers.ForEach(Sub(w) w.Dispose())
         Watchers.Clear()
+        For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Dispose()
+        Next
         objMain.Dispose()
         fbcon.Close()
+        Assert.True(Hung Is Nothing, "Left open until the watchdog closed it: " & Hung)
     End Sub
 End Class
 
 ''' <summary>What the job tests share: a dialog answered once it shows, reads of the vault's database, the tree's nodes.</summary>
 Public MustInherit Class VaultTest
+    Implements IDisposable
+
+    ''' <summary>A test that failed before Vault.Stop leaves its windows, answerers and connection: they go, so the next one starts clean.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If objMain IsNot Nothing AndAlso Not objMain.IsDisposed Then Vault.Stop()
+    End Sub
+
     ''' <summary>Runs act on the first visible open form of type T once it shows (from a modal loop too)
     ''' and, for a form that pumps events while it loads, once ready says its Load has run.</summary>
     Protected Shared Sub WhenShown(Of T As Form)(act As Action(Of T), Optional ready As Func(Of T, Boolean) = Nothing)
