@@ -206,28 +206,28 @@ Partial Public Class frmBackupRestore
             Dim aryFi() As IO.FileInfo
             Dim fic As Short
 
-            ' The relative part keeps everything after the last backslash of strMainPath, e.g.
+            ' The relative part keeps everything after the folder that holds strMainPath, e.g.
             ' strMainPath "C:\Data\Docs" and dirName "C:\Data\Docs\A" give "Docs\A".
-            Directory.CreateDirectory(strBackupSubDirectory & "\" & strFileName & "\" & dirName.Remove(0, strMainPath.LastIndexOf("\") + 1))
+            Directory.CreateDirectory(strBackupSubDirectory & "\" & strFileName & "\" & dirName.Remove(0, Path.GetDirectoryName(strMainPath).Length + 1))
             aryDi = di.GetDirectories
             aryFi = di.GetFiles
             For fic = 0 To aryFi.Length - 1
                 ' Each file gets its own zip, and CreateNew throws if that zip is already there.
-                zip = New ZipArchive(strBackupSubDirectory & "\" & strFileName & "\" & dirName.Remove(0, strMainPath.LastIndexOf("\") + 1) & "\" & aryFi(fic).Name & ".zip", FileMode.CreateNew)
+                zip = New ZipArchive(strBackupSubDirectory & "\" & strFileName & "\" & dirName.Remove(0, Path.GetDirectoryName(strMainPath).Length + 1) & "\" & aryFi(fic).Name & ".zip", FileMode.CreateNew)
                 zip.Add(aryFi(fic).FullName, False)
                 zip.Close()
                 If rbtnBackupType.SelectedIndex = 1 Then
                     ' In CD/DVD mode the size is read from TmpDir\Melranex\Temp, so
                     ' strBackupSubDirectory must point there for this path to match the zip just
                     ' written.
-                    filesize += FileLen(TmpDir & "\Melranex\Temp\" & strFileName & "\" & dirName.Remove(0, strMainPath.LastIndexOf("\") + 1) & "\" & aryFi(fic).Name & ".zip") 'Add the totalsize to filesize variable
+                    filesize += FileLen(TmpDir & "\Melranex\Temp\" & strFileName & "\" & dirName.Remove(0, Path.GetDirectoryName(strMainPath).Length + 1) & "\" & aryFi(fic).Name & ".zip") 'Add the totalsize to filesize variable
                     ' Once the running total passes splitSize, the file that pushed it over is
                     ' moved into the next split: its zip is deleted, the folder name changes and
                     ' fic is stepped back so the same file is zipped again.
                     If filesize > splitSize Then
                         ' A single zip larger than splitSize can never fit on one disc, so the
                         ' whole backup stops with a message instead of splitting.
-                        If FileLen(TmpDir & "\Melranex\Temp\" & strFileName & "\" & dirName.Remove(0, strMainPath.LastIndexOf("\") + 1) & "\" & aryFi(fic).Name & ".zip") > splitSize Then
+                        If FileLen(TmpDir & "\Melranex\Temp\" & strFileName & "\" & dirName.Remove(0, Path.GetDirectoryName(strMainPath).Length + 1) & "\" & aryFi(fic).Name & ".zip") > splitSize Then
                             If rbtnDiskType.SelectedIndex = 0 Then
                                 XtraMessageBox.Show(Message("A229"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 Throw New Exception("File Size Exception")
@@ -236,7 +236,7 @@ Partial Public Class frmBackupRestore
                                 Throw New Exception("File Size Exception")
                             End If
                         End If
-                        File.Delete(TmpDir & "\Melranex\Temp\" & strFileName & "\" & dirName.Remove(0, strMainPath.LastIndexOf("\") + 1) & "\" & aryFi(fic).Name & ".zip")
+                        File.Delete(TmpDir & "\Melranex\Temp\" & strFileName & "\" & dirName.Remove(0, Path.GetDirectoryName(strMainPath).Length + 1) & "\" & aryFi(fic).Name & ".zip")
                         splits += 1
                         ' While splits is 2 or less a digit is appended; after that the last
                         ' character is replaced by splits - 1, so only a one-digit suffix is kept
@@ -246,7 +246,7 @@ Partial Public Class frmBackupRestore
                         Else
                             strFileName = strFileName & CStr((splits - 1))
                         End If
-                        Directory.CreateDirectory(TmpDir & "\Melranex\Temp\" & strFileName & "\" & dirName.Remove(0, strMainPath.LastIndexOf("\") + 1))
+                        Directory.CreateDirectory(TmpDir & "\Melranex\Temp\" & strFileName & "\" & dirName.Remove(0, Path.GetDirectoryName(strMainPath).Length + 1))
                         filesize = 0
                         ' The Next adds 1 again, so the same file is retried, and filesize starts
                         ' at 0 for the new split.

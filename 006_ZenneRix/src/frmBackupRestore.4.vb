@@ -101,9 +101,9 @@ Partial Public Class frmBackupRestore
 
             ' Documents and index are restored only if the backup holds them. The database is
             ' always restored, and last.
-            If Directory.Exists(strRestoreSubDirectory & "\docs") = True Then
+            If Directory.Exists(strRestoreSubDirectory & "\Docs") = True Then
 
-                RestoreDocs(strRestoreSubDirectory & "\docs")
+                RestoreDocs(strRestoreSubDirectory & "\Docs")
 
             End If
 

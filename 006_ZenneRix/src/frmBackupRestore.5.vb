@@ -75,8 +75,8 @@ Partial Public Class frmBackupRestore
                 End If
 
                 If (Directory.Exists(strRestoreSubDirectory)) Then
-                    If (Directory.Exists(strRestoreSubDirectory + "\docs")) Then
-                        RestoreDocs(strRestoreSubDirectory + "\docs")
+                    If (Directory.Exists(strRestoreSubDirectory + "\Docs")) Then
+                        RestoreDocs(strRestoreSubDirectory + "\Docs")
                     End If
 
                     If ij > 0 Then

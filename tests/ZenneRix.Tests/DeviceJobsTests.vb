@@ -112,6 +112,8 @@ Public Class DeviceJobsTests
         Dim main = Start()
         Dim target = Path.Combine(Vault.DataFolder, "backups")
         Directory.CreateDirectory(target)
+        PrintToVault("Invoice")
+        Dim doc = Directory.GetFiles(strMainPath, "FL*", SearchOption.AllDirectories).Single()
         WhenShown(Of frmBackupRestore)(Sub(f)
                                            f.rbtnBackupRestore.SelectedIndex = 0
                                            f.cmdNext.PerformClick()
@@ -124,6 +126,7 @@ Public Class DeviceJobsTests
         main.miBakupRestore.PerformClick()
         Assert.True(File.Exists(Path.Combine(target, "bk", "DVPSDB.gbk")))
         Scalar("update drawer set drawername='Renamed' where drawerid='DR00000002'")
+        File.Delete(doc)
         WhenShown(Of frmBackupRestore)(Sub(f)
                                            f.rbtnBackupRestore.SelectedIndex = 1
                                            f.cmdNext.PerformClick()
@@ -135,6 +138,8 @@ Public Class DeviceJobsTests
         main.miBakupRestore.PerformClick()
         OpenConnection()
         Assert.Equal("My Cabinet", CStr(Scalar("select drawername from drawer where drawerid='DR00000002'")))
+        Assert.True(File.Exists(doc))
+        Assert.Empty({"Docs1", "Tab1", "Idx Data1"}.Where(Function(d) Directory.Exists(Path.Combine(Vault.DataFolder, d))))
         Vault.Stop()
     End Sub
     <Fact>
