@@ -352,11 +352,11 @@ Partial Public Class frmPref
             If Directory.Exists(strIdxPath) = True Then
                 ' If a backup is already there, it is kept as the copy to restore, and the current
                 ' index is emptied instead of being moved over it.
-                If Directory.Exists(strIdxPath.Substring(0, strIdxPath.LastIndexOf("\")) & "\Idx Data_Backup") Then
-                    DeleteFolder(strIdxPath.Substring(0, strIdxPath.LastIndexOf("\")) & "\Idx Data")
-                    Directory.CreateDirectory(strIdxPath.Substring(0, strIdxPath.LastIndexOf("\")) & "\Idx Data")
+                If Directory.Exists(Path.GetDirectoryName(strIdxPath) & "\Idx Data_Backup") Then
+                    DeleteFolder(Path.GetDirectoryName(strIdxPath) & "\Idx Data")
+                    Directory.CreateDirectory(Path.GetDirectoryName(strIdxPath) & "\Idx Data")
                 Else
-                    Directory.Move(strIdxPath, strIdxPath.Substring(0, strIdxPath.LastIndexOf("\")) & "\Idx Data_Backup")
+                    Directory.Move(strIdxPath, Path.GetDirectoryName(strIdxPath) & "\Idx Data_Backup")
                 End If
             End If
             fbAdapt = New FbDataAdapter("Select * from container", fbcon)
@@ -408,7 +408,7 @@ Partial Public Class frmPref
                 writer.Optimize()
             Catch : End Try
 
-            Directory.Delete(strIdxPath.Substring(0, strIdxPath.LastIndexOf("\")) & "\Idx Data_Backup", True)
+            Directory.Delete(Path.GetDirectoryName(strIdxPath) & "\Idx Data_Backup", True)
             Microsoft.Win32.Registry.LocalMachine.OpenSubKey("software\Melranex\DVSingleUser", True).SetValue("Reindexing", "True")
             Return True
         Catch ex As Exception

@@ -74,4 +74,23 @@ Public Class IndexTests
         Assert.Equal({"beta.txt"}, Search(main, "quokka"))
         Vault.Stop()
     End Sub
+
+    <Fact>
+    Public Sub ReIndexFromOptionsRebuildsAnEmptiedIndex()
+        Dim main = Vault.Start()
+        AddFile(main, "alpha.txt", "The quokka report")
+        Array.ForEach(Directory.GetFiles(strIdxPath), AddressOf File.Delete)
+        Show_Error = True
+        Answer = "OK"
+        AnswerMessageBoxes()
+        WhenShown(Of frmPref)(Sub(f)
+                                  OrganiseJobsTests.OpenPage(f, "Others")
+                                  f.btnReindex.PerformClick()
+                                  f.Close()
+                              End Sub)
+        main.miPreferences.PerformClick()
+        Assert.Equal({Message("A235"), Message("A236"), Message("A237")}, Boxes)
+        Assert.Equal({"alpha.txt"}, Search(main, "quokka"))
+        Vault.Stop()
+    End Sub
 End Class

@@ -38,7 +38,7 @@ Public Class OrganiseJobsTests
     End Sub
 
     ''' <summary>Opens a page of the Options dialog by clicking its node.</summary>
-    Private Shared Sub OpenPage(f As frmPref, caption As String)
+    Friend Shared Sub OpenPage(f As frmPref, caption As String)
         f.trvOption.FocusedNode = AllNodes(f.trvOption.Nodes).First(Function(n) n.GetDisplayText(0) = caption)
         UserClick(f.trvOption)
     End Sub
