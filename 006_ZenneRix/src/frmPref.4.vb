@@ -348,7 +348,7 @@ Partial Public Class frmPref
             ' a folder id looked up in dtFolder, so stExport gains one display-name segment per
             ' level of recursion.
             If dirName <> DocFolderPath Then
-                foldRow = dtFolder.Rows.Find(dirName.Substring(dirName.LastIndexOf("\") + 1))
+                foldRow = dtFolder.Rows.Find(Path.GetFileName(dirName))
                 If Not foldRow Is Nothing Then
                     stExport = stExport & "\" & foldRow("foldername")
                 Else

@@ -177,15 +177,26 @@ Public Class DeviceJobsTests
         Assert.True(File.Exists(Path.Combine(disc, "My Cabinet", "Invoice.pdf")))
         Vault.Stop()
     End Sub
-    <Fact>
-    Public Sub ArchiveToAFolderPickedInTheShellsDialog()
+    ''' <summary>From the File menu, or from Options (Repository, Archive to other locations).</summary>
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub ArchiveToAFolderPickedInTheShellsDialog(fromOptions As Boolean)
         Dim main = Start()
         Dim target = Vault.DataFolder & "-archive"
         Directory.CreateDirectory(target)
         Environment.SetEnvironmentVariable("SHELL_BROWSE_FOLDER", target)
         PrintToVault("Invoice")
         Answer = "No"
-        Click(main.miArciveHarddrive)
+        If fromOptions Then
+            WhenShown(Of frmPref)(Sub(f)
+                                      OrganiseJobsTests.OpenPage(f, "Repository")
+                                      f.rdCdDvd.SelectedIndex = 1
+                                      f.btnExportEntireRepository.PerformClick()
+                                      f.Close()
+                                  End Sub)
+            main.miPreferences.PerformClick()
+        Else
+            Click(main.miArciveHarddrive)
+        End If
         Assert.True(File.Exists(Path.Combine(target, "Melranex", "My Cabinet", "Invoice.pdf")))
         Assert.Equal(Message("A225"), Boxes.Last())
         Vault.Stop()
