@@ -87,7 +87,7 @@ Partial Module MainModule
                     ic = New System.Drawing.Icon(fpath)
                     img = ic.ToBitmap
                 Else
-                    img = Image.FromFile(fpath)
+                    img = Image.FromFile(IO.Path.GetFullPath(fpath))
                 End If
 
                 Dim iw As Double

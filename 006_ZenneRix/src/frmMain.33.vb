@@ -117,7 +117,7 @@ Partial Public Class frmMain
                     ' time, formatted as MM/dd/yyyy H:mm:ss.
                     If Not ((trvExplorer.FocusedNode.RootNode.Tag = "LC")) Then
                         ovr = New FbCommand("Update container set FILEACCESSEDDATE ='" & Format(GetServerDateTime(Nothing), "MM/dd/yyyy H:mm:ss") & "' where FILEID = @FILEID", fbcon)
-                        ovr.Parameters.Add("@FILEID", FileID)
+                        ovr.Parameters.Add("@FILEID", FileID.Substring(FileID.LastIndexOf("\") + 1))
                         ovr.ExecuteNonQuery()
                         ovr.Dispose()
                     End If
@@ -281,7 +281,7 @@ Partial Public Class frmMain
                     ' Stamps the server-time access date for non-"LC" documents on each step.
                     If Not ((trvExplorer.FocusedNode.RootNode.Tag = "LC")) Then
                         ovr = New FbCommand("Update container set FILEACCESSEDDATE ='" & Format(GetServerDateTime(Nothing), "MM/dd/yyyy H:mm:ss") & "' where FILEID = @FILEID", fbcon)
-                        ovr.Parameters.Add("@FILEID", FileID)
+                        ovr.Parameters.Add("@FILEID", FileID.Substring(FileID.LastIndexOf("\") + 1))
                         ovr.ExecuteNonQuery()
                         ovr.Dispose()
                     End If

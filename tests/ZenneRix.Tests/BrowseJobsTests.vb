@@ -240,6 +240,37 @@ Public Class BrowseJobsTests
         Assert.Equal(New Drawing.Size(40, 30), main.picPrev.Image.Size)
         Assert.Empty(boxes)
     End Sub
+
+    <Fact>
+    Public Sub ImportedImagesGetThumbnailsAndATiffPreviewsEachPage()
+        Dim main = Start()
+        Dim image = Function(c As Drawing.Color) LocalFile(c.Name & ".png", Sub(f)
+                                                                               Using b As New Drawing.Bitmap(40, 30), g = Drawing.Graphics.FromImage(b)
+                                                                                   g.Clear(c)
+                                                                                   b.Save(f, Drawing.Imaging.ImageFormat.Png)
+                                                                               End Using
+                                                                           End Sub)
+        Dim pages = {image(Drawing.Color.Red), image(Drawing.Color.Blue)}
+        Dim tif = LocalFile("pages.tif", Sub(f)
+                                             EZTwain.BeginMultipageFile(f)
+                                             For Each p In pages
+                                                 EZTwain.DIB_SelectPageToLoad(0)
+                                                 EZTwain.DibWritePage(EZTwain.DIB_LoadFromFilename(p))
+                                             Next
+                                             EZTwain.EndMultipageFile()
+                                         End Sub)
+        Import(main, pages(0))
+        Import(main, tif)
+        Assert.Equal(2, CInt(Scalar("select count(*) from container where thumbnail is not null")))
+        Focus(main, Node(main, "DV", "My Cabinet"))
+        SelectRow(main, "pages.tif")
+        Dim shown = Function() DirectCast(main.picPrev.Image, Drawing.Bitmap).GetPixel(main.picPrev.Image.Width \ 2, main.picPrev.Image.Height \ 2).ToArgb()
+        main.cmdNextPg.PerformClick()
+        Assert.Equal(Drawing.Color.Blue.ToArgb(), shown())
+        main.cmdPrevPg.PerformClick()
+        Assert.Equal(Drawing.Color.Red.ToArgb(), shown())
+        Assert.Empty(boxes)
+    End Sub
 #End Region
 
 #Region "Permanent delete"
