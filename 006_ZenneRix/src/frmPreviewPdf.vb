@@ -337,7 +337,7 @@ Public Class frmPreviewPdf
                         Dim objIcon As New Icon(strfladrs)
                         img = objIcon.ToBitmap
                     Else
-                        img = Image.FromFile(strfladrs)
+                        img = Image.FromFile(Path.GetFullPath(strfladrs))
                     End If
                 End If
 
@@ -535,7 +535,7 @@ Public Class frmPreviewPdf
                     Dim objIcon As New Icon(strfladrs)
                     objimage = objIcon.ToBitmap
                 End If
-                objimage = Image.FromFile(strfladrs)
+                objimage = Image.FromFile(Path.GetFullPath(strfladrs))
 
                 ' introtate counts clockwise quarter turns: 1 maps to 90°, 2 to 180° and 3 to
                 ' 270°. At 0 only the thumbnail round trip is applied.
@@ -650,7 +650,7 @@ Public Class frmPreviewPdf
                     Dim objIcon As New Icon(strfladrs)
                     objimage = objIcon.ToBitmap
                 End If
-                objimage = Image.FromFile(strfladrs)
+                objimage = Image.FromFile(Path.GetFullPath(strfladrs))
 
                 If introtate = 0 Then
                     objimage.RotateFlip(RotateFlipType.Rotate180FlipNone)
@@ -796,7 +796,7 @@ Public Class frmPreviewPdf
                     Dim objIcon As New Icon(strfladrs)
                     objimage = objIcon.ToBitmap
                 End If
-                objimage = Image.FromFile(strfladrs)
+                objimage = Image.FromFile(Path.GetFullPath(strfladrs))
 
                 If introtate = 0 Then
 
@@ -959,7 +959,7 @@ Public Class frmPreviewPdf
                     Dim objIcon As New Icon(strfladrs)
                     objimage = objIcon.ToBitmap
                 End If
-                objimage = Image.FromFile(strfladrs)
+                objimage = Image.FromFile(Path.GetFullPath(strfladrs))
 
                 If introtate = 0 Then
                     objimage.RotateFlip(RotateFlipType.Rotate180FlipNone)
@@ -1213,7 +1213,7 @@ Public Class frmPreviewPdf
                         Dim objIcon As New Icon(strfladrs)
                         img = objIcon.ToBitmap
                     End If
-                    img = Image.FromFile(strfladrs)
+                    img = Image.FromFile(Path.GetFullPath(strfladrs))
                 End If
 
                 If (introtate = 0) Then
@@ -1289,7 +1289,7 @@ Public Class frmPreviewPdf
                     Dim objIcon As New Icon(strfladrs)
                     objimage = objIcon.ToBitmap
                 End If
-                objimage = Image.FromFile(strfladrs)
+                objimage = Image.FromFile(Path.GetFullPath(strfladrs))
                 If introtate = 0 Then
                     objimage.RotateFlip(RotateFlipType.Rotate180FlipNone)
                     objimage.RotateFlip(RotateFlipType.Rotate180FlipNone)
@@ -1401,7 +1401,7 @@ Public Class frmPreviewPdf
                         Dim objIcon As New Icon(strfladrs)
                         objimage = objIcon.ToBitmap
                     End If
-                    objimage = Image.FromFile(strfladrs)
+                    objimage = Image.FromFile(Path.GetFullPath(strfladrs))
                     If introtate = 0 Then
                         objimage.RotateFlip(RotateFlipType.Rotate180FlipNone)
                         objimage.RotateFlip(RotateFlipType.Rotate180FlipNone)
@@ -1743,7 +1743,7 @@ Public Class frmPreviewPdf
                     Dim objIcon As New Icon(strfladrs)
                     objimage = objIcon.ToBitmap
                 End If
-                objimage = Image.FromFile(strfladrs)
+                objimage = Image.FromFile(Path.GetFullPath(strfladrs))
                 If introtate = 0 Then
                     objimage.RotateFlip(RotateFlipType.Rotate180FlipNone)
                     objimage.RotateFlip(RotateFlipType.Rotate180FlipNone)

@@ -173,7 +173,7 @@ public class EZTwain
     private static Bitmap To32(Image src)
     {
         var c = new Bitmap(src.Width, src.Height, PixelFormat.Format32bppArgb);
-        c.SetResolution(src.HorizontalResolution, src.VerticalResolution);
+        if (src.HorizontalResolution > 0 && src.VerticalResolution > 0) c.SetResolution(src.HorizontalResolution, src.VerticalResolution);
         using (var g = Graphics.FromImage(c)) { g.Clear(Color.White); g.DrawImage(src, 0, 0, src.Width, src.Height); }
         return c;
     }
