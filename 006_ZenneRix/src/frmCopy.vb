@@ -89,7 +89,7 @@ Public Class frmCopy
         flgFileFolder = aflgFileFolder
         flgProcess = aflgProcess
         dblFileSize = dblFsize
-        ModifyDate = modifydate
+        Me.ModifyDate = modifydate
         If MyTrans Is Nothing Then
             Me.MyTrans = Nothing
         Else
@@ -207,8 +207,8 @@ Public Class frmCopy
                         Else
                             lblDet3.Text = CInt(dblFileSize) & " Bytes"
                         End If
-                        ' ModifyDate is parsed with the current culture. The empty default cannot
-                        ' be converted, so that case lands in the Catch below.
+                        ' ModifyDate is parsed with the current culture, the one the caller's
+                        ' Date.ToString wrote it in.
                         lblDet4.Text = "modified: " & Format(CDate(ModifyDate), "dddd, MMMM dd, yyyy, hh:mm tt")
                     Loop
                     myread.Close()

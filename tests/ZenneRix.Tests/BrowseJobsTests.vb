@@ -160,6 +160,23 @@ Public Class BrowseJobsTests
     End Sub
 
     <Fact>
+    Public Sub ImportingAFileOfTheSameNameOffersToReplaceIt()
+        Dim main = Start()
+        Dim memo = LocalFile("memo.txt", Sub(f) File.WriteAllText(f, "first"))
+        Import(main, memo)
+        File.WriteAllText(memo, "the second, longer memo")
+        Dim details As String() = Nothing
+        WhenShown(Of frmCopy)(Sub(f)
+                                  details = {f.lblDet3.Text, f.lblDet4.Text}
+                                  f.btnYes.PerformClick()
+                              End Sub)
+        Import(main, memo)
+        Assert.Equal("23 Bytes", details(0))
+        Assert.StartsWith("modified: " & Format(Today, "dddd, MMMM dd, yyyy, "), details(1))
+        Assert.Empty(boxes)
+    End Sub
+
+    <Fact>
     Public Sub DoubleClickOpensAVaultFileReadOnlyAndRecordsTheAccess()
         Dim main = Start()
         Dim id = Import(main, LocalFile("letter.txt", Sub(f) File.WriteAllText(f, "dear")))
