@@ -110,6 +110,31 @@ Public Class OrganiseJobsTests
         Assert.Equal(0, CInt(Scalar("select count(*) from tasks where taskid = '" & id & "'")))
         Vault.Stop()
     End Sub
+
+    <Fact>
+    Public Sub TaskWithAReminderForNowPopsItsReminder()
+        Dim main = Vault.Start()
+        main.strModule = "Task"
+        main.FillTabPage()
+        Do While Now.Second > 50 ' the reminder is for this minute, and the timer matches the minute
+            Threading.Thread.Sleep(500)
+        Loop
+        WhenShown(Of frmTask)(Sub(f)
+                                  f.txtTaskTitle.Text = "Call the bank"
+                                  f.cbxReminder.Checked = True
+                                  f.cmdSave.PerformClick()
+                              End Sub)
+        main.btnNewTask.PerformClick()
+        main.tmrReminder.Interval = 1000 ' its interval is a minute; the tick is the program's
+        Dim until = Now.AddSeconds(5)
+        Do Until Application.OpenForms.OfType(Of frmReminder)().Any() OrElse Now > until
+            Application.DoEvents()
+        Loop
+        Dim shown = Application.OpenForms.OfType(Of frmReminder)().ToList()
+        shown.ForEach(Sub(r) r.Dispose())
+        Assert.Equal("Call the bank", shown.First().txtTask.Text)
+        Vault.Stop()
+    End Sub
 #End Region
 
 #Region "Safevault and Safe Info"
