@@ -238,21 +238,40 @@ namespace DevExpress.XtraEditors
     public class DateEdit : BaseEdit
     {
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemDateEdit();
-        protected virtual DateTimePickerFormat PickerFormat => DateTimePickerFormat.Short;
+        protected virtual string PickerPattern => System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern;
         protected override Control CreateInner()
         {
-            var d = new DateTimePicker { Format = DateTimePickerFormat.Custom, CustomFormat = " " };
-            d.ValueChanged += (s, e) => { if (updating == 0) { ShowFormat(true); SetEditValue(d.Value, false); } };
+            var d = new TypingPicker { Format = DateTimePickerFormat.Custom, CustomFormat = " " };
+            d.ValueChanged += (s, e) => { if (updating == 0) { d.Typed = ""; ShowFormat(true); SetEditValue(d.Value, false); } };
+            d.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) TakeTyped(); };
+            d.Leave += (s, e) => TakeTyped();
             return d;
+        }
+        /// <summary>Mono's picker takes a typed digit into one part of the date only: here what is typed
+        /// is kept and shown, and taken as the value on Enter or when the focus leaves.</summary>
+        class TypingPicker : DateTimePicker
+        {
+            internal string Typed = "";
+            protected override void OnKeyPress(KeyPressEventArgs e)
+            {
+                if (char.IsControl(e.KeyChar) && e.KeyChar != '\b') { base.OnKeyPress(e); return; }
+                Typed = e.KeyChar == '\b' ? Typed.Substring(0, Math.Max(0, Typed.Length - 1)) : Typed + e.KeyChar;
+                CustomFormat = "'" + Typed + "' "; Invalidate();
+            }
+        }
+        void TakeTyped()
+        {
+            string t = ((TypingPicker)inner).Typed; ((TypingPicker)inner).Typed = "";
+            if (t == "") return;
+            if (DateTime.TryParse(t, out var v)) { SetEditValue(v, false); ShowEditValue(); } else ShowFormat(base.EditValue is DateTime);
         }
         public new RepositoryItemDateEdit Properties => (RepositoryItemDateEdit)base.Properties;
         DateTimePicker Picker => (DateTimePicker)inner;
         void ShowFormat(bool hasValue)
         {
-            if (!hasValue) { Picker.Format = DateTimePickerFormat.Custom; Picker.CustomFormat = " "; return; }
+            // Always a custom format: Mono makes the picker anew, and it loses the focus, when its Format changes.
             string f = Properties.DisplayFormat.FormatString;
-            if (!string.IsNullOrEmpty(f) && Properties.DisplayFormat.FormatType == FormatType.DateTime && !f.Contains("{")) { Picker.Format = DateTimePickerFormat.Custom; Picker.CustomFormat = f.Length == 1 ? null : f; if (f.Length == 1) Picker.Format = PickerFormat; }
-            else Picker.Format = PickerFormat;
+            Picker.CustomFormat = !hasValue ? " " : !string.IsNullOrEmpty(f) && f.Length > 1 && Properties.DisplayFormat.FormatType == FormatType.DateTime && !f.Contains("{") ? f : PickerPattern;
         }
         protected override void ApplyProperties()
         {
@@ -265,7 +284,7 @@ namespace DevExpress.XtraEditors
         {
             if (value is DateTime d || (value is string s && DateTime.TryParse(s, out d)))
             {
-                if (d < Picker.MinDate) d = Picker.MinDate;
+                if (d < Picker.MinDate) d = Picker.MinDate.Date + d.TimeOfDay; // a time alone (year 1) keeps its time
                 if (d > Picker.MaxDate) d = Picker.MaxDate;
                 Picker.Value = d;
                 ShowFormat(true);
@@ -294,7 +313,7 @@ namespace DevExpress.XtraEditors
     public class TimeEdit : DateEdit
     {
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTimeEdit();
-        protected override DateTimePickerFormat PickerFormat => DateTimePickerFormat.Time;
+        protected override string PickerPattern => System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.LongTimePattern;
         protected override Control CreateInner() { var d = (DateTimePicker)base.CreateInner(); d.ShowUpDown = true; return d; }
         public new RepositoryItemTimeEdit Properties => (RepositoryItemTimeEdit)base.Properties;
         public DateTime Time { get => DateTime; set => EditValue = value; }
