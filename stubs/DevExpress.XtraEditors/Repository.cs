@@ -11,6 +11,9 @@ using DevExpress.LookAndFeel;
 using DevExpress.XtraEditors.Controls;
 using DevExpress.XtraEditors.Mask;
 
+// the grid raises a check column's editor events for the clicks it takes on the editor's behalf
+[assembly: System.Runtime.CompilerServices.InternalsVisibleTo("DevExpress.XtraGrid")]
+
 namespace DevExpress.XtraEditors.Repository
 {
     public class RepositoryItem : Component, ISupportInitialize

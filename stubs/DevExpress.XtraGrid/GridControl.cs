@@ -178,7 +178,8 @@ namespace DevExpress.XtraGrid {
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); mainView?.SyncNow(); }
     }
 
-    /// <summary>The DataGridView the main view draws on: Enter goes to the view's KeyDown instead of moving the current cell.</summary>
+    /// <summary>The DataGridView the main view draws on: Enter goes to the view's KeyDown instead of moving the current cell,
+    /// then (unhandled) opens the focused cell's editor; in an editor it closes it on the same row.</summary>
     internal class GridDataView : DataGridView {
         public GridDataView() {
             AllowUserToAddRows = false;
@@ -205,12 +206,18 @@ namespace DevExpress.XtraGrid {
             Busy = true; try { base.OnBindingContextChanged(e); } finally { Busy = false; }
             Rebound?.Invoke(this, e);
         }
+        internal event KeyEventHandler EnterKey;
         protected override bool ProcessDialogKey(Keys keyData) {
-            if (!IsCurrentCellInEditMode && (keyData & Keys.KeyCode) == Keys.Enter) {
-                OnKeyDown(new KeyEventArgs(keyData));
-                return true;
-            }
-            return base.ProcessDialogKey(keyData);
+            if ((keyData & Keys.KeyCode) != Keys.Enter) return base.ProcessDialogKey(keyData);
+            if (IsCurrentCellInEditMode) EndEdit();
+            else if (Focused) OnKeyDown(new KeyEventArgs(keyData));
+            else return false;   // an editor over a cell takes Enter as its own key
+            return true;
+        }
+        protected override bool ProcessDataGridViewKey(KeyEventArgs e) {
+            if (e.KeyCode != Keys.Enter || IsCurrentCellInEditMode) return base.ProcessDataGridViewKey(e);
+            if (!e.Handled) EnterKey?.Invoke(this, e);
+            return true;
         }
     }
 }

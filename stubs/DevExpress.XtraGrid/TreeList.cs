@@ -296,7 +296,7 @@ namespace DevExpress.XtraTreeList {
                 e.Cancel = !a.CanCollapse;
             };
             View.AfterCollapse += (s, e) => { if (e.Node.Tag is TreeListNode n) AfterCollapse?.Invoke(this, new NodeEventArgs(n)); };
-            View.BeforeLabelEdit += (s, e) => { if (!CanEditFocused) e.CancelEdit = true; };
+            View.BeforeLabelEdit += (s, e) => { if (!showing && !CanEditFocused) e.CancelEdit = true; };
             View.AfterLabelEdit += (s, e) => {
                 if (e.Label == null || !(e.Node.Tag is TreeListNode n)) return;
                 var col = ShownColumn;
@@ -305,15 +305,14 @@ namespace DevExpress.XtraTreeList {
                 n.SetValue(ci, e.Label);
                 CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(n, col, e.Label));
             };
-            View.KeyDown += (s, e) => {
-                OnKeyDown(e);
-                if (!e.Handled && e.KeyCode == Keys.Enter && CanEditFocused) { View.LabelEdit = true; View.SelectedNode?.BeginEdit(); e.Handled = true; }
-            };
+            View.KeyDown += (s, e) => KeyDownOnView(e);
             View.KeyUp += (s, e) => OnKeyUp(e);
             View.KeyPress += (s, e) => OnKeyPress(e);
             View.MouseDown += (s, e) => {
+                // the node under the mouse takes the focus as the button goes down (Mono's tree moves it
+                // after Click), except under the left button on its expand button
                 var t = View.GetNodeAt(e.Location);
-                if (t != null && e.Button == MouseButtons.Right) View.SelectedNode = t;
+                if (t != null && (e.Button == MouseButtons.Right || View.HitTest(e.Location).Location != TreeViewHitTestLocations.PlusMinus)) View.SelectedNode = t;
                 OnMouseDown(e);
             };
             View.MouseUp += (s, e) => OnMouseUp(e);
@@ -327,6 +326,18 @@ namespace DevExpress.XtraTreeList {
             View.DragDrop += (s, e) => OnDragDrop(e);
             View.DragLeave += (s, e) => OnDragLeave(e);
             View.ItemDrag += (s, e) => { if (e.Item is TreeNode t) View.SelectedNode = t; };
+        }
+
+        void KeyDownOnView(KeyEventArgs e) {
+            OnKeyDown(e);
+            if (!e.Handled && e.KeyCode == Keys.Enter && CanEditFocused) { ShowEditor(); e.Handled = true; }
+        }
+        /// <summary>Enter on the tree (not an input key of Mono's TreeView) reaches KeyDown, as the tree's other keys do.</summary>
+        protected override bool ProcessDialogKey(Keys keyData) {
+            if (keyData != Keys.Enter || !View.Focused) return base.ProcessDialogKey(keyData);
+            var e = new KeyEventArgs(keyData);
+            KeyDownOnView(e);
+            return e.Handled || base.ProcessDialogKey(keyData);
         }
 
         public TreeListColumnCollection Columns { get; }
@@ -462,7 +473,13 @@ namespace DevExpress.XtraTreeList {
         public void MoveNext() { var t = View.SelectedNode?.NextVisibleNode; if (t != null) FocusedNode = t.Tag as TreeListNode; }
         public void MovePrev() { var t = View.SelectedNode?.PrevVisibleNode; if (t != null) FocusedNode = t.Tag as TreeListNode; }
         public void MakeNodeVisible(TreeListNode node) { node?.Shown.EnsureVisible(); }
-        public void ShowEditor() { if (CanEditFocused) { View.LabelEdit = true; View.SelectedNode?.BeginEdit(); } }
+        // Mono focuses its edit box (the tree's LostFocus handlers run) before it asks BeforeLabelEdit
+        bool showing;
+        public void ShowEditor() {
+            if (!CanEditFocused) return;
+            View.LabelEdit = showing = true;
+            try { View.SelectedNode?.BeginEdit(); } finally { showing = false; }
+        }
         public void CloseEditor() { View.SelectedNode?.EndEdit(false); }
         public void HideEditor() { View.SelectedNode?.EndEdit(true); }
         public void PostEditor() { CloseEditor(); }

@@ -12,20 +12,7 @@ Imports FirebirdSql.Data.Firebird
 ''' each driven as the user does it from the started program.
 ''' </summary>
 Public Class BrowseJobsTests
-    Inherits VaultTest
-    Implements IDisposable
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Vault.Stop()
-    End Sub
-
-    ''' <summary>Starts the program; every message box is answered Yes (or OK) and its text kept.</summary>
-    Private Function Start() As frmMain
-        AnswerMessageBoxes()
-        Dim main = Vault.Start()
-        Show_Error = True
-        Return main
-    End Function
+    Inherits AnsweredJobsTest
 
     ''' <summary>The tree node shown as name under the root tagged root, the nodes on the way expanded.</summary>
     Private Shared Function Node(main As frmMain, root As String, ParamArray names() As String) As TreeListNode

@@ -169,6 +169,24 @@ Public MustInherit Class VaultTest
     End Function
 End Class
 
+''' <summary>A job test class whose tests start the program with every message box answered and the
+''' program's errors shown, and stop it after each test.</summary>
+Public MustInherit Class AnsweredJobsTest
+    Inherits VaultTest
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Vault.Stop()
+    End Sub
+
+    Protected Function Start() As frmMain
+        AnswerMessageBoxes()
+        Dim main = Vault.Start()
+        Show_Error = True
+        Return main
+    End Function
+End Class
+
 Public Class StartTests
     Inherits VaultTest
     <Fact>

@@ -12,7 +12,7 @@ Imports FirebirdSql.Data.Firebird
 ''' the data folder.
 ''' </summary>
 Public Class VaultJobsTests
-    Inherits VaultTest
+    Inherits AnsweredJobsTest
     ''' <summary>The vault tree node shown as name, its cabinets and folders expanded as the user does to find it.</summary>
     Private Shared Function Node(main As frmMain, name As String) As TreeListNode
         For Each n In AllNodes(main.trvExplorer.Nodes).Where(Function(x) CStr(x.RootNode.Tag) = "DV").ToList()
@@ -54,13 +54,6 @@ Public Class VaultJobsTests
 
     Private Shared Function Count(sql As String, ParamArray values() As Object) As Integer
         Return CInt(Scalar(sql, values))
-    End Function
-
-    Private Function Start() As frmMain
-        AnswerMessageBoxes()
-        Dim main = Vault.Start()
-        Show_Error = True
-        Return main
     End Function
 
     <Fact>

@@ -244,6 +244,7 @@ namespace DevExpress.XtraGrid.Views.Base {
             if (column == null || !IsValidRowHandle(rowHandle)) return;
             object item = list[order[rowHandle]];
             if (value == null) value = DBNull.Value;
+            if (rowHandle == checkRow && column == checkColumn) checkSet = true;
             if (item is DataRowView drv && drv.Row.Table.Columns.Contains(column.FieldName)) {
                 var dc = drv.Row.Table.Columns[column.FieldName];
                 if (value is string s && dc.DataType != typeof(string)) value = s.Length == 0 ? (object)DBNull.Value : Convert.ChangeType(s, dc.DataType);
@@ -491,6 +492,9 @@ namespace DevExpress.XtraGrid.Views.Base {
             g.DataError += (s, e) => { e.ThrowException = false; };
             g.VisibleChanged += (s, e) => { if (dirty) SyncNow(); };
             g.Rebound += (s, e) => { if (Grid == g) ShowFocusAndSelection(); };
+            g.EnterKey += (s, e) => { if (Grid == g && CanEdit(focused, FocusedColumn)) ShowEditor(); };
+            g.CellMouseClick += (s, e) => { if (Grid == g && e.Button == MouseButtons.Left) PressCheck(e.RowIndex, e.ColumnIndex, null); };
+            g.KeyUp += (s, e) => { if (Grid == g && e.KeyCode == Keys.Space && g.CurrentCell != null) PressCheck(g.CurrentCell.RowIndex, g.CurrentCell.ColumnIndex, e); };
         }
 
         public override void LayoutChanged() {
@@ -541,7 +545,7 @@ namespace DevExpress.XtraGrid.Views.Base {
             col.Tag = c;
             col.MinimumWidth = 2;
             col.Width = Math.Max(c.Width, 2);
-            col.ReadOnly = !c.OptionsColumn.AllowEdit || c.OptionsColumn.ReadOnly;
+            col.ReadOnly = !c.OptionsColumn.AllowEdit || c.OptionsColumn.ReadOnly || c.ColumnEdit is RepositoryItemCheckEdit; // PressCheck toggles
             col.Resizable = c.OptionsColumn.AllowSize && !c.OptionsColumn.FixedWidth ? DataGridViewTriState.True : DataGridViewTriState.False;
             col.SortMode = DataGridViewColumnSortMode.Programmatic;
             col.HeaderCell.SortGlyphDirection = c.SortOrder == ColumnSortOrder.Ascending ? SortOrder.Ascending
@@ -662,6 +666,21 @@ namespace DevExpress.XtraGrid.Views.Base {
             if (Convert.ToString(v) != Convert.ToString(old is DBNull ? null : old)) SetRowCellValue(row, c, v);
             OnEditorHidden();
         }
+
+        /// <summary>A click or Space on a check column with a check editor: the editor's Click (or KeyUp) handlers
+        /// run on the row's old values, then the value toggles unless they set the cell themselves.</summary>
+        void PressCheck(int row, int ci, KeyEventArgs key) {
+            var c = GetVisibleColumn(ci);
+            if (!(GetRowCellRepositoryItem(row, c) is RepositoryItemCheckEdit item) || !CanEdit(row, c) || !RaiseShowingEditor()) return;
+            object old = GetRowCellValue(row, c);
+            checkRow = row; checkColumn = c; checkSet = false;
+            try { if (key == null) item.RaiseClick(GridControl); else item.RaiseKeyUp(GridControl, key); }
+            finally { checkRow = InvalidRowHandle; checkColumn = null; }
+            if (!checkSet) SetRowCellValue(row, c, item.GetValueByState(item.GetStateByValue(old, item) == CheckState.Checked ? CheckState.Unchecked : CheckState.Checked));
+        }
+        int checkRow = InvalidRowHandle;
+        GridColumn checkColumn;
+        bool checkSet;
 
         protected virtual void OnCellPainting(DataGridViewCellPaintingEventArgs e) { }
         internal virtual void OnGridScroll(ScrollEventArgs e) { }

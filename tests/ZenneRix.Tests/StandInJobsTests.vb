@@ -1,0 +1,121 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports DevExpress.XtraGrid
+Imports ZenneRix
+Imports ZenneRix.MainModule
+Imports DevExpress.XtraTreeList.Nodes
+
+''' <summary>
+''' Jobs that hang on what the grid, tree and editor controls do for a click or a key (in-place
+''' rename, check cells, check lists, focus and selection), each driven by the user's keys and
+''' clicks on the controls.
+''' </summary>
+Public Class StandInJobsTests
+    Inherits AnsweredJobsTest
+
+    ''' <summary>A key pressed on the focused control c, handed on as the message loop does: its
+    ''' command and dialog-key processing first, else the control's own key handling.</summary>
+    Private Shared Sub Press(c As Control, key As Keys)
+        Dim m = System.Windows.Forms.Message.Create(c.Handle, &H100, New IntPtr(key), IntPtr.Zero)
+        If Not c.PreProcessMessage(m) Then GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {m})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>A left click (or right click) at (x, y) on c: the button's down and up messages, handed to the
+    ''' control as the message loop does.</summary>
+    Private Shared Sub ClickAt(c As Control, x As Integer, y As Integer, Optional right As Boolean = False)
+        For Each msg In If(right, {&H204, &H205}, {&H201, &H202})
+            Dim m = System.Windows.Forms.Message.Create(c.Handle, msg, New IntPtr(If(msg Mod 3 = 1, If(right, 2, 1), 0)), New IntPtr(y << 16 Or x))
+            GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {m})
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>A left click in the middle of the grid cell of the row handle under the column captioned caption.</summary>
+    Private Shared Sub ClickCell(cells As DataGridView, row As Integer, caption As String)
+        Dim r = cells.GetCellDisplayRectangle(cells.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.HeaderText = caption).Index, row, False)
+        ClickAt(cells, r.X + r.Width \ 2, r.Y + r.Height \ 2)
+    End Sub
+
+    Private Shared Function Cells(main As frmMain) As DataGridView
+        Return main.tabcMain.SelectedTabPage.Controls.OfType(Of GridControl)().Single().Controls.OfType(Of DataGridView)().Single()
+    End Function
+
+#Region "Rename"
+    ''' <summary>Edit > Rename (F2) on a grid row: the Enter it sends opens the Name cell's editor; the
+    ''' new name typed and Enter renames the cabinet.</summary>
+    <Fact>
+    Public Sub RenameInTheGridOpensTheEditorAndRenamesTheCabinet()
+        Dim main = Start()
+        SelectRow(main, "My Cabinet")
+        Dim grid = Cells(main)
+        grid.Focus()
+        Click(main.miRename)
+        If Not grid.IsCurrentCellInEditMode Then Press(grid, Keys.Enter) ' the Enter it sends (SendKeys reaches no window without a window manager)
+        Assert.True(grid.IsCurrentCellInEditMode)
+        grid.EditingControl.Text = "Letters"
+        Press(grid.EditingControl, Keys.Enter)
+        Assert.Equal("Letters", CStr(Scalar("select drawername from drawer where drawerid = 'DR00000002'")))
+        Assert.Empty(Boxes)
+    End Sub
+
+    ''' <summary>Edit > Rename on a tree node: the Enter it sends opens the node's label editor; the
+    ''' new name typed and Enter renames the cabinet.</summary>
+    <Fact>
+    Public Sub RenameInTheTreeOpensTheEditorAndRenamesTheCabinet()
+        Dim main = Start()
+        Focus(main, AllNodes(main.trvExplorer.Nodes).First(Function(n) CStr(n.GetValue(0)) = "My Cabinet"))
+        blnClickOnGrid = False
+        Dim tree = main.trvExplorer.Controls.OfType(Of TreeView)().Single()
+        Dim editor = Function() tree.Controls.OfType(Of TextBox)().FirstOrDefault(Function(t) t.Visible)
+        Click(main.miRename)
+        If editor() Is Nothing Then Press(tree, Keys.Enter)
+        Assert.NotNull(editor())
+        editor().Text = "Bills"
+        Press(editor(), Keys.Enter)
+        Assert.Equal("Bills", CStr(Scalar("select drawername from drawer where drawerid = 'DR00000002'")))
+        Assert.Empty(Boxes)
+    End Sub
+#End Region
+
+#Region "Check cells and pages"
+    ''' <summary>Properties of My Cabinet, Profile tab: a click on the Default box of a second profile runs
+    ''' the form's handler (Apply comes on, the old default goes off) and OK saves it as the default.</summary>
+    <Fact>
+    Public Sub TickingADefaultProfileOfACabinetSavesIt()
+        Dim main = Start()
+        Scalar("insert into profile (profileid, profilename) values (900, 'Invoices')")
+        Focus(main, AllNodes(main.trvExplorer.Nodes).First(Function(n) CStr(n.GetValue(0)) = "My Cabinet"))
+        blnClickOnGrid = False
+        Click(main.btnProfile)
+        Dim f = Application.OpenForms.OfType(Of frmFolProfile)().Single()
+        f.tabctrlPref.SelectedTabPage = f.tabpageProfile
+        Application.DoEvents()
+        Dim view = f.dgridviewprof
+        ClickCell(f.dgridProfile.Controls.OfType(Of DataGridView)().Single(), Enumerable.Range(0, view.RowCount).First(Function(h) CInt(view.GetRowCellValue(h, "ProfileID")) = 900), "Default")
+        Assert.True(f.btnApply.Enabled)
+        f.btnOk.PerformClick()
+        Application.DoEvents()
+        Assert.Equal("1", CStr(Scalar("select defaultprofile from folderprofile where folderid = 'FD00000002' and profileid = 900")))
+        Assert.Equal("0", CStr(Scalar("select defaultprofile from folderprofile where folderid = 'FD00000002' and profileid = 1")))
+        Assert.Empty(Boxes)
+    End Sub
+
+    ''' <summary>Tools > Options: one click on a page's node in the tree shows that page.</summary>
+    <Fact>
+    Public Sub OneClickOnAnOptionsPageShowsIt()
+        Dim main = Start()
+        Dim title As String = Nothing
+        WhenShown(Of frmPref)(Sub(f)
+                                  Dim tree = f.trvOption.Controls.OfType(Of TreeView)().Single()
+                                  Dim r = tree.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Profiles").Bounds
+                                  ClickAt(tree, r.X + r.Width \ 2, r.Y + r.Height \ 2)
+                                  title = f.lbltitle.Text
+                                  f.Close()
+                              End Sub)
+        Click(main.miPreferences)
+        Assert.Equal("Profiles", title)
+        Assert.Empty(Boxes)
+    End Sub
+#End Region
+End Class
