@@ -148,7 +148,13 @@ namespace DevExpress.XtraEditors.Controls
         public CheckedListBoxItem(object value, string description) : this(value) { Description = description; }
         public object Value { get; set; }
         public string Description { get; set; }
-        public CheckState CheckState { get; set; }
+        internal CheckState state;
+        internal CheckedListBox Box;   // the list that shows the item: a state set on the item shows there
+        public CheckState CheckState
+        {
+            get => state;
+            set { state = value; int i = Box?.Items.IndexOf(this) ?? -1; if (i >= 0 && Box.GetItemCheckState(i) != value) Box.SetItemCheckState(i, value); }
+        }
         public bool Enabled { get; set; } = true;
         public override string ToString() => Description ?? Value?.ToString() ?? "";
     }

@@ -352,7 +352,7 @@ namespace DevExpress.XtraEditors
             Items = new CheckedListBoxItemCollection(l);
             l.ItemCheck += (s, e) =>
             {
-                if (e.Index >= 0 && l.Items[e.Index] is CheckedListBoxItem it) it.CheckState = e.NewValue;
+                if (e.Index >= 0 && l.Items[e.Index] is CheckedListBoxItem it) it.state = e.NewValue;
                 ItemCheck?.Invoke(this, new DevExpress.XtraEditors.Controls.ItemCheckEventArgs(e.Index, e.NewValue));
             };
             return l;
@@ -376,7 +376,7 @@ namespace DevExpress.XtraEditors
         public int Count => box.Items.Count;
         public CheckedListBoxItem this[int index] { get => box.Items[index] as CheckedListBoxItem ?? new CheckedListBoxItem(box.Items[index]); set => box.Items[index] = value; }
         public CheckedListBoxItem this[object value] { get { foreach (var o in box.Items) if (o is CheckedListBoxItem c && Equals(c.Value, value)) return c; return null; } }
-        public int Add(CheckedListBoxItem item) { int i = box.Items.Add(item); box.SetItemCheckState(i, item.CheckState); return i; }
+        public int Add(CheckedListBoxItem item) { int i = box.Items.Add(item); item.Box = box; box.SetItemCheckState(i, item.CheckState); return i; }
         public int Add(object value) => Add(value as CheckedListBoxItem ?? new CheckedListBoxItem(value));
         public int Add(object value, bool isChecked) => Add(new CheckedListBoxItem(value, isChecked));
         public int Add(object value, CheckState state) => Add(new CheckedListBoxItem(value, state));

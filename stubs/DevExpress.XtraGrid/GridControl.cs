@@ -176,6 +176,10 @@ namespace DevExpress.XtraGrid {
         public void EndInit() { mainView?.SyncNow(); }
 
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); mainView?.SyncNow(); }
+        protected override void Dispose(bool disposing) {
+            if (disposing) foreach (var v in ViewCollection.ToArray()) v.Dispose();   // they stop following the data source
+            base.Dispose(disposing);
+        }
     }
 
     /// <summary>The DataGridView the main view draws on: Enter goes to the view's KeyDown instead of moving the current cell,

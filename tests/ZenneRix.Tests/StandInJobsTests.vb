@@ -24,8 +24,9 @@ Public Class StandInJobsTests
     ''' <summary>A left click (or right click) at (x, y) on c: the button's down and up messages, handed to the
     ''' control as the message loop does.</summary>
     Private Shared Sub ClickAt(c As Control, x As Integer, y As Integer, Optional right As Boolean = False)
-        For Each msg In If(right, {&H204, &H205}, {&H201, &H202})
-            Dim m = System.Windows.Forms.Message.Create(c.Handle, msg, New IntPtr(If(msg Mod 3 = 1, If(right, 2, 1), 0)), New IntPtr(y << 16 Or x))
+        Dim down = If(right, &H204, &H201)
+        For Each msg In {down, down + 1}
+            Dim m = System.Windows.Forms.Message.Create(c.Handle, msg, New IntPtr(If(msg = down, If(right, 2, 1), 0)), New IntPtr(y << 16 Or x))
             GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {m})
         Next
         Application.DoEvents()
@@ -78,6 +79,40 @@ Public Class StandInJobsTests
     End Sub
 #End Region
 
+#Region "Focus and selection"
+    ''' <summary>Tasks: two new tasks refill the list; a click on the second row focuses and highlights it
+    ''' (no error from the list's Click handler), and Done marks that task done.</summary>
+    <Fact>
+    Public Sub AClickedTaskIsFocusedHighlightedAndMarkedDone()
+        Dim main = Start()
+        main.strModule = "Task"
+        main.FillTabPage()
+        For Each task In {"Pay the rent", "Call the bank"}
+            WhenShown(Of frmTask)(Sub(f)
+                                      f.txtTaskTitle.Text = task
+                                      f.cmdSave.PerformClick()
+                                  End Sub)
+            Click(main.btnNewTask)
+        Next
+        Dim view = main.gvActiveView
+        Dim row = Enumerable.Range(0, view.RowCount).First(Function(h) h <> view.FocusedRowHandle)
+        Dim title = CStr(view.GetRowCellValue(row, "TASKTITLE"))
+        Dim grid = Cells(main)
+        Dim r = grid.GetCellDisplayRectangle(0, row, False)
+        ClickAt(grid, r.X + 40, r.Y + r.Height \ 2)
+        Assert.Equal(row, view.FocusedRowHandle)
+        Assert.True(grid.Rows(row).Selected AndAlso grid.CurrentCell.RowIndex = row)
+        Using shot As New Drawing.Bitmap(grid.Width, grid.Height) ' the focused row is highlighted behind its white title
+            grid.DrawToBitmap(shot, New Drawing.Rectangle(0, 0, grid.Width, grid.Height))
+            Assert.Equal(Drawing.SystemColors.Highlight.ToArgb(), shot.GetPixel(r.Right - 3, r.Y + r.Height \ 2).ToArgb())
+        End Using
+        Click(main.btnMarkDone)
+        Assert.Equal("D", CStr(Scalar("select status from tasks where tasktitle = @p0", title)))
+        Assert.Equal(1, CInt(Scalar("select count(*) from tasks where status = 'C'")))
+        Assert.Empty(Boxes)
+    End Sub
+#End Region
+
 #Region "Check cells and pages"
     ''' <summary>Properties of My Cabinet, Profile tab: a click on the Default box of a second profile runs
     ''' the form's handler (Apply comes on, the old default goes off) and OK saves it as the default.</summary>
@@ -98,6 +133,27 @@ Public Class StandInJobsTests
         Application.DoEvents()
         Assert.Equal("1", CStr(Scalar("select defaultprofile from folderprofile where folderid = 'FD00000002' and profileid = 900")))
         Assert.Equal("0", CStr(Scalar("select defaultprofile from folderprofile where folderid = 'FD00000002' and profileid = 1")))
+        Assert.Empty(Boxes)
+    End Sub
+
+    ''' <summary>View > Customize Fields shows the saved choice (all six columns ticked); a click unticks
+    ''' Description and OK hides its column and saves the choice.</summary>
+    <Fact>
+    Public Sub CustomizeFieldsShowsTheColumnsAndAClickHidesOne()
+        Dim main = Start()
+        Dim shown As Boolean() = Nothing
+        WhenShown(Of frmColumnChooser)(Sub(f)
+                                           Dim list = f.ClboxColumn.Controls.OfType(Of CheckedListBox)().Single()
+                                           shown = Enumerable.Range(0, list.Items.Count).Select(Function(i) list.GetItemChecked(i)).ToArray()
+                                           Dim r = list.GetItemRectangle(0)
+                                           ClickAt(list, r.X + 30, r.Y + r.Height \ 2)
+                                           f.btnOk.PerformClick()
+                                       End Sub)
+        Click(main.miCustomField)
+        Assert.Equal(Enumerable.Repeat(True, 6), shown)
+        Assert.Equal(-1, main.gvActiveView.Columns("Description").VisibleIndex)
+        Assert.Equal("0", CStr(Scalar("select description from selcolumn")))
+        Assert.Equal("1", CStr(Scalar("select size1 from selcolumn")))
         Assert.Empty(Boxes)
     End Sub
 

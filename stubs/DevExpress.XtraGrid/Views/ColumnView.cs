@@ -97,6 +97,11 @@ namespace DevExpress.XtraGrid.Views.Base {
             FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs(prev, focused));
         }
 
+        protected override void Dispose(bool disposing) {
+            if (disposing && watched != null) { watched.ListChanged -= OnListChanged; watched = null; }
+            base.Dispose(disposing);
+        }
+
         void OnListChanged(object sender, ListChangedEventArgs e) {
             if (e.ListChangedType == ListChangedType.ItemChanged && e.NewIndex >= 0) {
                 int h = order.IndexOf(e.NewIndex);
@@ -615,9 +620,10 @@ namespace DevExpress.XtraGrid.Views.Base {
             var g = Grid;
             var cell = g.CurrentCell;
             if (cell == null) return;
+            // the row first: a new focused column puts the DataGridView's current cell on the focused row
+            if (cell.RowIndex != focused) SetFocused(cell.RowIndex, false);
             if (cell.ColumnIndex >= 0 && cell.ColumnIndex < VisibleColumnList.Count && FocusedColumn != VisibleColumnList[cell.ColumnIndex])
                 FocusedColumn = VisibleColumnList[cell.ColumnIndex];
-            if (cell.RowIndex != focused) SetFocused(cell.RowIndex, false);
         }
         void FromGridSelection() {
             var g = Grid;

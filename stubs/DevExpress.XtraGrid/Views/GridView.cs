@@ -304,6 +304,7 @@ namespace DevExpress.XtraGrid.Views.Grid {
             g.RowsDefaultCellStyle.BackColor = OptionsView.EnableAppearanceEvenRow && !Appearance.EvenRow.BackColor.IsEmpty ? Appearance.EvenRow.BackColor : back;
         }
         internal override void AfterSync(DataGridView g) {
+            if (fFocusedColumn == null && VisibleColumnList.Count > 0) fFocusedColumn = VisibleColumnList[0]; // a shown grid always has one
             if (OptionsView.ColumnAutoWidth)
                 foreach (DataGridViewColumn c in g.Columns) if (c.Tag is GridColumn gc) c.FillWeight = Math.Max(1, gc.Width);
             if (leftCoord > 0) try { g.HorizontalScrollingOffset = leftCoord; } catch (Exception) { }
@@ -327,7 +328,8 @@ namespace DevExpress.XtraGrid.Views.Grid {
             try {
                 var args = new RowCellCustomDrawEventArgs(grid.Cache, e.CellBounds, app, e.RowIndex, column,
                     GetRowCellValue(e.RowIndex, column), e.FormattedValue as string ?? Convert.ToString(e.FormattedValue));
-                e.PaintBackground(e.ClipBounds, sel);
+                // Mono's PaintBackground leaves the selection colour out
+                e.Paint(e.ClipBounds, DataGridViewPaintParts.Background | DataGridViewPaintParts.Border | (sel ? DataGridViewPaintParts.SelectionBackground : DataGridViewPaintParts.None));
                 CustomDrawCell?.Invoke(this, args);
                 if (!args.Handled) {
                     if (app.BackColor != back0) using (var b = new SolidBrush(app.BackColor)) e.Graphics.FillRectangle(b, e.CellBounds);
