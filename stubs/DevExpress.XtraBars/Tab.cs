@@ -147,6 +147,8 @@ namespace DevExpress.XtraTab
                     if (at >= 0) base.TabPages.Remove(want[i]);
                     base.TabPages.Insert(i, want[i]);
                 }
+                // Mono leaves hidden the page that takes the place of a removed selected page
+                if (SelectedTab != null && !SelectedTab.Visible) SelectedTab.Show();
             }
             finally { syncing = false; }
             RaiseIfChanged();

@@ -37,7 +37,7 @@ namespace DevExpress.XtraEditors
         protected override bool ShowButtons => false;
         protected override Control CreateInner()
         {
-            var c = new ComboBox { DropDownStyle = ComboBoxStyle.DropDown, IntegralHeight = false };
+            var c = new ListCombo { DropDownStyle = ComboBoxStyle.DropDown, IntegralHeight = false };
             c.SelectedIndexChanged += (s, e) => OnComboIndexChanged();
             c.TextChanged += (s, e) =>
             {
@@ -56,6 +56,16 @@ namespace DevExpress.XtraEditors
             };
             c.MouseDown += (s, e) => { if (TextLocked && !Properties.ReadOnly && e.Button == MouseButtons.Left && c.DropDownStyle == ComboBoxStyle.DropDown && !c.DroppedDown) c.DroppedDown = true; };
             return c;
+        }
+        /// <summary>Escape with the list open closes the list (the editor's popup), not the form.</summary>
+        sealed class ListCombo : ComboBox
+        {
+            protected override bool ProcessDialogKey(Keys keyData)
+            {
+                if (keyData != Keys.Escape || !DroppedDown) return base.ProcessDialogKey(keyData);
+                DroppedDown = false;
+                return true;
+            }
         }
         public new RepositoryItemComboBox Properties => (RepositoryItemComboBox)base.Properties;
         protected ComboBox Combo => inner as ComboBox;

@@ -78,7 +78,7 @@ namespace DevExpress.XtraGrid {
             RepositoryItems = new GridRepositoryItemCollection();
             Grid = new GridDataView { Dock = DockStyle.Fill };
             Controls.Add(Grid);
-            Grid.MouseDown += (s, e) => { OnMouseDown(e); mainView?.RaiseMouse("down", DX(e)); };
+            Grid.MouseDownDone += (s, e) => { OnMouseDown(e); mainView?.RaiseMouse("down", DX(e)); };
             Grid.MouseUp += (s, e) => { OnMouseUp(e); mainView?.RaiseMouse("up", DX(e)); };
             Grid.MouseMove += (s, e) => { OnMouseMove(e); mainView?.RaiseMouse("move", DX(e)); };
             Grid.MouseWheel += (s, e) => { OnMouseWheel(e); mainView?.RaiseMouse("wheel", DX(e)); };
@@ -210,6 +210,10 @@ namespace DevExpress.XtraGrid {
             Busy = true; try { base.OnBindingContextChanged(e); } finally { Busy = false; }
             Rebound?.Invoke(this, e);
         }
+        // the grid's MouseDown comes once the press has moved the focus and the selection (Ctrl+click
+        // handlers add the focused row to what the grid selected)
+        internal event MouseEventHandler MouseDownDone;
+        protected override void OnMouseDown(MouseEventArgs e) { base.OnMouseDown(e); MouseDownDone?.Invoke(this, e); }
         internal event KeyEventHandler EnterKey;
         protected override bool ProcessDialogKey(Keys keyData) {
             if ((keyData & Keys.KeyCode) != Keys.Enter) return base.ProcessDialogKey(keyData);

@@ -136,8 +136,10 @@ Public Class BrowseJobsTests
             Focus(main, Node(main, "DV", "My Cabinet"))
             SelectRow(main, "memo.txt")
             Click(main.miCopy)
-            Focus(main, Node(main, "LC", "Desktop", Path.GetFileName(dir)))
-            blnClickOnGrid = False
+            Dim folder = Node(main, "LC", "Desktop", Path.GetFileName(dir))
+            folder.ParentNode.Expanded = True
+            ClickNode(main.trvExplorer, folder)
+            Assert.True(main.miPaste.Enabled AndAlso main.btnPaste.Enabled)
             Click(main.miPaste)
             Assert.Equal("to the desktop", File.ReadAllText(Path.Combine(dir, "memo.txt")))
         Finally

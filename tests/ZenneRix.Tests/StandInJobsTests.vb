@@ -13,25 +13,6 @@ Imports DevExpress.XtraTreeList.Nodes
 Public Class StandInJobsTests
     Inherits AnsweredJobsTest
 
-    ''' <summary>A key pressed on the focused control c, handed on as the message loop does: its
-    ''' command and dialog-key processing first, else the control's own key handling.</summary>
-    Private Shared Sub Press(c As Control, key As Keys)
-        Dim m = System.Windows.Forms.Message.Create(c.Handle, &H100, New IntPtr(key), IntPtr.Zero)
-        If Not c.PreProcessMessage(m) Then GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {m})
-        Application.DoEvents()
-    End Sub
-
-    ''' <summary>A left click (or right click) at (x, y) on c: the button's down and up messages, handed to the
-    ''' control as the message loop does.</summary>
-    Private Shared Sub ClickAt(c As Control, x As Integer, y As Integer, Optional right As Boolean = False)
-        Dim down = If(right, &H204, &H201)
-        For Each msg In {down, down + 1}
-            Dim m = System.Windows.Forms.Message.Create(c.Handle, msg, New IntPtr(If(msg = down, If(right, 2, 1), 0)), New IntPtr(y << 16 Or x))
-            GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {m})
-        Next
-        Application.DoEvents()
-    End Sub
-
     ''' <summary>A left click in the middle of the grid cell of the row handle under the column captioned caption.</summary>
     Private Shared Sub ClickCell(cells As DataGridView, row As Integer, caption As String)
         Dim r = cells.GetCellDisplayRectangle(cells.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.HeaderText = caption).Index, row, False)
@@ -109,6 +90,50 @@ Public Class StandInJobsTests
         Click(main.btnMarkDone)
         Assert.Equal("D", CStr(Scalar("select status from tasks where tasktitle = @p0", title)))
         Assert.Equal(1, CInt(Scalar("select count(*) from tasks where status = 'C'")))
+        Assert.Empty(Boxes)
+    End Sub
+#End Region
+
+#Region "Tabs and drop-downs"
+    ''' <summary>My Cabinet opened in a second tab; File > Close Tab on the first tab shows the list of the
+    ''' tab that takes its place.</summary>
+    <Fact>
+    Public Sub AfterCloseTabTheRemainingTabShowsItsList()
+        Dim main = Start()
+        main.tabcMain.SelectedTabPage = main.tabcMain.TabPages(main.tabcMain.TabPages.Count - 1) ' the New Tab header
+        Focus(main, AllNodes(main.trvExplorer.Nodes).First(Function(n) CStr(n.GetValue(0)) = "My Cabinet"))
+        main.tabcMain.SelectedTabPage = main.tabcMain.TabPages(0)
+        Click(main.miCloseTab)
+        Assert.Equal("My Cabinet", main.tabcMain.SelectedTabPage.Text.Trim())
+        Assert.True(main.tabcMain.SelectedTabPage.Visible)
+        Assert.Empty(Boxes)
+    End Sub
+
+    ''' <summary>Paste of a local file into My Cabinet opens the Import form; Escape in its open profile list
+    ''' closes the list, not the form.</summary>
+    <Fact>
+    Public Sub EscapeInAnOpenListKeepsTheImportForm()
+        Dim main = Start()
+        Dim file = Path.Combine(Vault.DataFolder & "-in", "memo.txt")
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        IO.File.WriteAllText(file, "memo")
+        Dim stillOpen As Boolean
+        WhenShown(Of frmOpenDesk)(Sub(d)
+                                      d.strPath = {file}
+                                      d.Close()
+                                      WhenShown(Of frmAddFileFolder)(Sub(f)
+                                                                         Dim list = f.cmbProfile.Controls.OfType(Of ComboBox)().Single()
+                                                                         list.Focus()
+                                                                         list.DroppedDown = True
+                                                                         Press(list, Keys.Escape)
+                                                                         stillOpen = f.Visible
+                                                                         f.btnOk.PerformClick()
+                                                                     End Sub)
+                                  End Sub)
+        Focus(main, AllNodes(main.trvExplorer.Nodes).First(Function(n) CStr(n.GetValue(0)) = "My Cabinet"))
+        Click(main.miImportDoc)
+        Assert.True(stillOpen)
+        Assert.Equal(1, CInt(Scalar("select count(*) from container where filename = 'memo.txt'")))
         Assert.Empty(Boxes)
     End Sub
 #End Region

@@ -152,6 +152,34 @@ Public MustInherit Class VaultTest
         Application.DoEvents()
     End Sub
 
+    ''' <summary>A key pressed on the focused control c, handed on as the message loop does: its
+    ''' command and dialog-key processing first, else the control's own key handling.</summary>
+    Protected Shared Sub Press(c As Control, key As Keys)
+        Dim m = System.Windows.Forms.Message.Create(c.Handle, &H100, New IntPtr(key), IntPtr.Zero)
+        If Not c.PreProcessMessage(m) Then GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {m})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>A left click (or right click) at (x, y) on c: the button's down and up messages, handed to the
+    ''' control as the message loop does.</summary>
+    Protected Shared Sub ClickAt(c As Control, x As Integer, y As Integer, Optional right As Boolean = False)
+        Dim down = If(right, &H204, &H201)
+        For Each msg In {down, down + 1}
+            Dim m = System.Windows.Forms.Message.Create(c.Handle, msg, New IntPtr(If(msg = down, If(right, 2, 1), 0)), New IntPtr(y << 16 Or x))
+            GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {m})
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>A left click on the node's text in the tree, as the mouse makes it.</summary>
+    Protected Shared Sub ClickNode(tree As DevExpress.XtraTreeList.TreeList, n As TreeListNode)
+        Dim view = tree.Controls.OfType(Of TreeView)().Single()
+        Dim shown As Func(Of TreeNodeCollection, IEnumerable(Of TreeNode)) = Nothing
+        shown = Function(nodes) nodes.Cast(Of TreeNode)().SelectMany(Function(t) {t}.Concat(shown(t.Nodes)))
+        Dim r = shown(view.Nodes).First(Function(t) t.Tag Is n).Bounds
+        ClickAt(view, r.X + r.Width \ 2, r.Y + r.Height \ 2)
+    End Sub
+
     Protected Shared Sub Click(item As DevExpress.XtraBars.BarItem)
         item.PerformClick()
         Application.DoEvents()
