@@ -423,6 +423,8 @@ Partial Public Class frmScanner
         Dim fbcmd As FirebirdSql.Data.Firebird.FbCommand
         Dim strProfID As String
         Try
+            ' Append to File clears the value (EditValue ""), which leaves no profile to fill.
+            If cmbProfile.SelectedIndex < 0 Then Exit Sub
 
             ' Single quotes are doubled for the SQL literal, so a name a'b is sent as 'a''b'. If
             ' no profile has the name, ExecuteScalar returns Nothing and ToString throws into the

@@ -71,7 +71,8 @@ Partial Public Class frmScanner
                         If strFullParentIDPath.Substring(1).StartsWith("FD00000001") Then
                             strfladrs = strfladrs & "\" & strFlNamePath
                         Else
-                            strfladrs = strfladrs & "\" & strFlNamePath.Substring(10)
+                            ' The repository's root name (up to the first backslash) is not part of the checked-out path.
+                            strfladrs = strfladrs & "\" & strFlNamePath.Substring(strFlNamePath.IndexOf("\") + 1)
                         End If
 
                     End If

@@ -127,7 +127,7 @@ namespace DevExpress.XtraEditors
                 var eb = b;
                 var btn = new Button
                 {
-                    Text = eb.Face(), Image = eb.Image, Enabled = eb.Enabled && !Properties.ReadOnly, Margin = Padding.Empty,
+                    Text = eb.Face(), Image = eb.Image, Enabled = eb.Enabled, Margin = Padding.Empty, // a read-only editor keeps its buttons
                     Width = eb.Width > 0 ? eb.Width : (string.IsNullOrEmpty(eb.Caption) ? 20 : TextRenderer.MeasureText(eb.Caption, Font).Width + 10),
                     Height = 20, TabStop = false, FlatStyle = FlatStyle.System
                 };

@@ -234,7 +234,7 @@ Public Class BrowseJobsTests
         ' A profile value and a stored thumbnail, as a profiled scan leaves them.
         Scalar("insert into profile (profileid, profilename) values (900, 'Invoices')")
         Scalar("insert into properties (propertyid, propertyname, datatype) values (900, 'Client', 'Text')")
-        Scalar("insert into fileprofile (fileid, profileid, propertyid, propertyvalue) values (@p0, 900, 900, 'ACME')", id)
+        Scalar("update fileprofile set profileid = 900, propertyid = 900, propertyvalue = 'ACME' where fileid = @p0", id)
         Using b As New Drawing.Bitmap(40, 30), m As New MemoryStream()
             b.Save(m, Drawing.Imaging.ImageFormat.Png)
             Scalar("update container set thumbnail=@p0 where fileid=@p1", m.ToArray(), id)

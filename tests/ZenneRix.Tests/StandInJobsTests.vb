@@ -94,6 +94,51 @@ Public Class StandInJobsTests
     End Sub
 #End Region
 
+#Region "Scanning"
+    ''' <summary>A scanned page is filed as Scan1 in My Cabinet; then, in the same Scan dialog, ticking Append
+    ''' (no error), the File Name "..." button, Scan1 picked in the vault and Scan and Save add the
+    ''' new page to Scan1 under its profile.</summary>
+    <Fact>
+    Public Sub PagesAreAppendedToAScannedFile()
+        Dim main = Start()
+        Dim pages = Vault.DataFolder & "-scanner"
+        Directory.CreateDirectory(pages)
+        Using page As New Drawing.Bitmap(200, 300)
+            page.Save(Path.Combine(pages, "page1.png"))
+        End Using
+        Environment.SetEnvironmentVariable("EZTWAIN_SCAN_FOLDER", pages)
+        Focus(main, AllNodes(main.trvExplorer.Nodes).First(Function(n) CStr(n.GetValue(0)) = "My Cabinet"))
+        Answer = "No"
+        WhenShown(Of frmScanner)(Sub(f)
+                                     f.cmdScan.PerformClick()
+                                     f.txtFlname.Text = "Scan1"
+                                     f.cmdSave.PerformClick()
+                                     Dim tick = f.chkApndToFile.Controls.OfType(Of CheckBox)().Single()
+                                     ClickAt(tick, 5, tick.Height \ 2)
+                                     WhenShown(Of frmOpenVault)(Sub(v)
+                                                                    For Each name In {"Melranex", "My Cabinet", "Scan1"}
+                                                                        v.lvdrfl.Items.Cast(Of ListViewItem)().First(Function(i) i.Text.StartsWith(name)).Selected = True
+                                                                        If name <> "Scan1" Then GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(v.lvdrfl, {EventArgs.Empty})
+                                                                    Next
+                                                                    v.btnOk.PerformClick()
+                                                                End Sub)
+                                     Dim dots = f.cmdFlName.Controls.OfType(Of FlowLayoutPanel)().Single().Controls.OfType(Of Button)().First()
+                                     ClickAt(dots, 5, 5)
+                                     WhenShown(Of frmCheckin)(Sub(c)
+                                                                  c.chkNewVersion.Checked = True
+                                                                  c.btnOk.PerformClick()
+                                                              End Sub)
+                                     f.cmdScan.PerformClick()
+                                     f.cmdSave.PerformClick()
+                                     f.cmdClose.PerformClick()
+                                 End Sub, Function(f) f.chkNewFile.Checked)
+        Click(main.miScanDocs)
+        Assert.DoesNotContain(Boxes, Function(b) b.Contains("Exception") OrElse b = Message("A270") OrElse b = Message("A261"))
+        Dim id = CStr(Scalar("select fileid from container where filename like 'Scan1.%'"))
+        Assert.Equal(1, CInt(Scalar("select count(*) from fileversion where fileid starting with @p0", id)))
+    End Sub
+#End Region
+
 #Region "Tabs and drop-downs"
     ''' <summary>My Cabinet opened in a second tab; File > Close Tab on the first tab shows the list of the
     ''' tab that takes its place.</summary>

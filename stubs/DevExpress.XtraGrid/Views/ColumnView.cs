@@ -314,8 +314,9 @@ namespace DevExpress.XtraGrid.Views.Base {
         public bool IsFirstRow { get { return focused == 0; } }
         public bool IsLastRow { get { return focused == RowCount - 1; } }
 
+        bool fromGrid;
         protected internal void DoFocusedColumnChanged(GridColumn prev, GridColumn current) {
-            ShowFocusAndSelection();
+            if (!fromGrid) ShowFocusAndSelection();
             FocusedColumnChanged?.Invoke(this, new FocusedColumnChangedEventArgs(prev, current));
         }
 
@@ -620,10 +621,11 @@ namespace DevExpress.XtraGrid.Views.Base {
             var g = Grid;
             var cell = g.CurrentCell;
             if (cell == null) return;
-            // the row first: a new focused column puts the DataGridView's current cell on the focused row
+            if (cell.ColumnIndex >= 0 && cell.ColumnIndex < VisibleColumnList.Count && FocusedColumn != VisibleColumnList[cell.ColumnIndex]) {
+                fromGrid = true;   // the DataGridView shows the new cell already
+                try { FocusedColumn = VisibleColumnList[cell.ColumnIndex]; } finally { fromGrid = false; }
+            }
             if (cell.RowIndex != focused) SetFocused(cell.RowIndex, false);
-            if (cell.ColumnIndex >= 0 && cell.ColumnIndex < VisibleColumnList.Count && FocusedColumn != VisibleColumnList[cell.ColumnIndex])
-                FocusedColumn = VisibleColumnList[cell.ColumnIndex];
         }
         void FromGridSelection() {
             var g = Grid;
