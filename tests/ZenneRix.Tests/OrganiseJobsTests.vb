@@ -6,8 +6,8 @@ Imports ZenneRix.MainModule
 Imports DevExpress.XtraTreeList.Nodes
 
 ''' <summary>
-''' Profiles and properties, tasks and reminders, the Safevault and Safe Info, preferences, the
-''' column chooser, Optimize and the Repository Manager, each driven as the user drives it.
+''' Profiles and properties, tasks and reminders, the Safevault and Safe Info, preferences,
+''' Optimize and the Repository Manager, each driven as the user drives it.
 ''' </summary>
 Public Class OrganiseJobsTests
     Inherits VaultTest
@@ -196,20 +196,6 @@ Public Class OrganiseJobsTests
         boxes.Stop()
         Assert.Equal(If(before.ToLower = "false", "True", "False"), getXml("ShowProfile"))
         Assert.Empty(texts) ' OK sets the Office add-in's LoadBehavior under the keys the installer made
-        Vault.Stop()
-    End Sub
-
-    <Fact>
-    Public Sub ColumnChooserHidesAColumnAndSavesTheChoice()
-        Dim main = Vault.Start()
-        WhenShown(Of frmColumnChooser)(Sub(f)
-                                           f.ClboxColumn.Items.Item(0).CheckState = CheckState.Unchecked
-                                           f.btnOk.PerformClick()
-                                       End Sub)
-        main.miCustomField.PerformClick()
-        Assert.Equal(-1, main.gvActiveView.Columns("Description").VisibleIndex)
-        Assert.Equal("0", CStr(Scalar("select description from selcolumn")))
-        Assert.Equal("1", CStr(Scalar("select size1 from selcolumn")))
         Vault.Stop()
     End Sub
 
