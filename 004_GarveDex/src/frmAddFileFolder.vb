@@ -570,9 +570,10 @@ Public Class frmAddFileFolder
             row = dsproperty.Tables(0).NewRow()
             Dim intCount As Integer
             ' The new PID is the last row's PID + 1, so a last PID of 57 gives 58. This assumes
-            ' the last row holds the largest PID. With an empty table, Rows(-1) throws and nothing
-            ' is added. The database row gets its own PID from Max_ID when OK is pressed.
-            intCount = dsproperty.Tables(0).Rows(dsproperty.Tables(0).Rows.Count - 1)(0) + 1
+            ' the last row holds the largest PID. An empty table starts at 1. The database row gets
+            ' its own PID from Max_ID when OK is pressed.
+            intCount = 1
+            If dsproperty.Tables(0).Rows.Count > 0 Then intCount = dsproperty.Tables(0).Rows(dsproperty.Tables(0).Rows.Count - 1)(0) + 1
             row("PID") = intCount
             row("PROPERTYVALUE") = e.DisplayValue
             row("PROPERTYID") = GridViewProp.GetRowCellValue(GridViewProp.FocusedRowHandle, GridViewProp.Columns(0))

@@ -77,11 +77,14 @@ namespace DevExpress.XtraEditors.Repository
             return t;
         }
 
-        /// <summary>Makes a new editor that uses a copy of these settings (in-place editing).</summary>
+        /// <summary>Makes a new editor that uses a copy of these settings and handlers (in-place editing): what is
+        /// set on the editor's Properties stays with that editor.</summary>
         public virtual BaseEdit CreateEditor()
         {
             var e = CreateEditorCore();
-            e.AttachProperties(this);
+            var copy = (RepositoryItem)MemberwiseClone();
+            copy.PropertiesChanged = null;
+            e.AttachProperties(copy);
             return e;
         }
         protected virtual BaseEdit CreateEditorCore() => new TextEdit();

@@ -5,6 +5,7 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
 using DevExpress.Utils;
 using DevExpress.Utils.Drawing;
@@ -214,6 +215,13 @@ namespace DevExpress.XtraGrid {
         // handlers add the focused row to what the grid selected)
         internal event MouseEventHandler MouseDownDone;
         protected override void OnMouseDown(MouseEventArgs e) { base.OnMouseDown(e); MouseDownDone?.Invoke(this, e); }
+        // the character of a key that opened an editor over a cell comes here: the editor types it
+        protected override void WndProc(ref Message m) {
+            Control c = this;
+            if (m.Msg == 0x102 && EditingControl == null)
+                for (Control next; (next = c.Controls.Cast<Control>().FirstOrDefault(x => x.ContainsFocus)) != null; ) c = next;
+            if (c == this || !ReflectMessage(c.Handle, ref m)) base.WndProc(ref m);
+        }
         internal event KeyEventHandler EnterKey;
         protected override bool ProcessDialogKey(Keys keyData) {
             if ((keyData & Keys.KeyCode) != Keys.Enter) return base.ProcessDialogKey(keyData);

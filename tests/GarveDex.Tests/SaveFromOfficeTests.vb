@@ -142,17 +142,22 @@ Public Class SaveFromOfficeTests
         Find(Of Button)(f, "btnOk").PerformClick()
     End Sub
 
-    <Fact>
-    Public Sub NewDocumentIsSavedIntoTheVaultAndSavedAgainAsVersion()
-        Dim document = vault.Folder & "Report.doc"
-        File.WriteAllText(document, "Quarterly figures for the northern region")
-        Dim word As New OfficeHost.WordApplication()
-        word.OpenFile(document)
-        Dim connect As New GarveDex.Connect()
-        Dim custom As Array = New Object() {}
+    ''' <summary>Word opens a document (name, text) of the vault's folder and loads the add-in: its "Save to
+    ''' Melranex" button.</summary>
+    Private Function SaveInWord(word As OfficeHost.WordApplication, name As String, text As String, connect As GarveDex.Connect, ByRef custom As Array) As CommandBarButton
+        File.WriteAllText(vault.Folder & name, text)
+        word.OpenFile(vault.Folder & name)
         connect.OnConnection(word, ext_ConnectMode.ext_cm_Startup, New AddIn(), custom)
         connect.OnStartupComplete(custom)
-        Dim save = word.CommandBars("File").Controls.OfType(Of CommandBarButton)().Single(Function(b) b.Caption = "Save to Melranex")
+        Return word.CommandBars("File").Controls.OfType(Of CommandBarButton)().Single(Function(b) b.Caption = "Save to Melranex")
+    End Function
+
+    <Fact>
+    Public Sub NewDocumentIsSavedIntoTheVaultAndSavedAgainAsVersion()
+        Dim word As New OfficeHost.WordApplication()
+        Dim connect As New GarveDex.Connect()
+        Dim custom As Array = New Object() {}
+        Dim save = SaveInWord(word, "Report.doc", "Quarterly figures for the northern region", connect, custom)
 
         ' Save: My Cabinet, the proposed name, a description.
         ClickAndAnswer(save,
@@ -191,6 +196,56 @@ Public Class SaveFromOfficeTests
         Assert.Equal("first draft", CStr(vault.Scalar("select versionnote from container where fileid = @p0", fileId)))
         Assert.True(File.Exists(vault.Folder & "Docs/FD00000002/" & versionId & ".doc"), "the old copy")
         Assert.True(File.Exists(stored))
+        connect.OnBeginShutdown(custom)
+    End Sub
+
+    ''' <summary>A window message handed to c as the message loop hands it (a key first to the dialog keys).</summary>
+    Private Shared Sub Send(c As Control, msg As Integer, wParam As Integer, Optional x As Integer = 0, Optional y As Integer = 0)
+        Dim m = Message.Create(c.Handle, msg, New IntPtr(wParam), New IntPtr(y << 16 Or x))
+        If msg <> &H100 OrElse Not c.PreProcessMessage(m) Then GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {m})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>A left click at the middle of r on c.</summary>
+    Private Shared Sub ClickAt(c As Control, r As System.Drawing.Rectangle)
+        Send(c, &H201, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2)
+        Send(c, &H202, 0, r.X + r.Width \ 2, r.Y + r.Height \ 2)
+    End Sub
+
+    ''' <summary>Types text as the keyboard does: each key goes down on the focused control, then its character
+    ''' goes to that same control.</summary>
+    Private Shared Sub Type(f As Form, text As String)
+        For Each ch In text
+            Dim c As Control = f
+            While c.Controls.Cast(Of Control)().Any(Function(x) x.ContainsFocus)
+                c = c.Controls.Cast(Of Control)().First(Function(x) x.ContainsFocus)
+            End While
+            Send(c, &H100, AscW(Char.ToUpperInvariant(ch)))
+            Send(c, &H102, AscW(ch))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ProfileValueTypedIntoTheGridIsSaved()
+        Dim connect As New GarveDex.Connect()
+        Dim custom As Array = New Object() {}
+        Dim save = SaveInWord(New OfficeHost.WordApplication(), "Minutes.doc", "Minutes of the board", connect, custom)
+
+        ' Save: My Cabinet; the user clicks the value of the General profile's Keywords, types one
+        ' (the vault has no value yet to pick) and clicks OK.
+        ClickAndAnswer(save,
+            Sub(f) PickCabinet(f, "My Cabinet"),
+            Sub(f)
+                Dim grid = Find(Of DevExpress.XtraGrid.GridControl)(f, "gdProfile").Controls.OfType(Of DataGridView)().Single()
+                ClickAt(grid, grid.GetCellDisplayRectangle(1, 0, False))
+                Type(f, "board")
+                Dim ok = Find(Of Button)(f, "btnOk")
+                ClickAt(ok, ok.ClientRectangle)
+            End Sub)
+
+        Dim fileId = CStr(vault.Scalar("select fileid from container where filename = @p0", "Minutes.doc"))
+        Assert.Equal("board", CStr(vault.Scalar("select propertyvalue from fileprofile where fileid = @p0 and propertyid = 1", fileId)))
+        Assert.Equal("board", CStr(vault.Scalar("select propertyvalue from propertyvalue where propertyid = 1")))
         connect.OnBeginShutdown(custom)
     End Sub
 

@@ -444,7 +444,7 @@ namespace DevExpress.XtraGrid.Views.Base {
                 if (e.KeyCode == Keys.Enter) { CloseEditor(); Grid.Focus(); e.Handled = true; }
                 else if (e.KeyCode == Keys.Escape) { HideEditor(); Grid.Focus(); e.Handled = true; }
             };
-            editor.Leave += (s, e) => CloseEditor();
+            editor.Leave += (s, e) => { if (activeEditor == editor) CloseEditorCore(true, true); };
             editor.EditValueChanged += (s, e) => { if (activeEditor == editor) CellValueChanging?.Invoke(this, new CellValueChangedEventArgs(editRow, editColumn, editor.EditValue)); };
             OnEditorStateChanged(true);
             editor.Focus();
@@ -452,15 +452,17 @@ namespace DevExpress.XtraGrid.Views.Base {
             return true;
         }
         internal virtual void OnEditorStateChanged(bool editing) { }
-        void CloseEditorCore(bool post) {
+        void CloseEditorCore(bool post, bool leaving = false) {
             var g = Grid;
             if (activeEditor != null) {
                 var editor = activeEditor; activeEditor = null;
                 int h = editRow; var c = editColumn;
                 editRow = InvalidRowHandle; editColumn = null;
-                if (post && !Equals(editor.EditValue, GetRowCellValue(h, c))) SetRowCellValue(h, c, editor.EditValue);
-                editor.Parent?.Controls.Remove(editor);
-                editor.Dispose();
+                // the editor takes what was typed (a lookup's new value) before its value goes to the cell
+                if (post && editor.DoValidate() && !Equals(editor.EditValue, GetRowCellValue(h, c))) SetRowCellValue(h, c, editor.EditValue);
+                // an editor the focus is leaving goes once the focus has moved (gone at once, it would take the focus to the grid)
+                Action drop = () => { editor.Parent?.Controls.Remove(editor); editor.Dispose(); };
+                if (leaving && g != null && g.IsHandleCreated) g.BeginInvoke(drop); else drop();
                 OnEditorStateChanged(false);
                 OnEditorHidden();
             }
