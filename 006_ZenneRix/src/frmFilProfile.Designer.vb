@@ -99,7 +99,7 @@ Partial Class frmFilProfile
         Me.lblLoc.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblLoc.Location = New System.Drawing.Point(72, 82)
         Me.lblLoc.Name = "lblLoc"
-        Me.lblLoc.Size = New System.Drawing.Size(259, 16)
+        Me.lblLoc.Size = New System.Drawing.Size(259, 17)
         Me.lblLoc.TabIndex = 118
         '
         'lblLocation
@@ -116,7 +116,7 @@ Partial Class frmFilProfile
         Me.lblbyte.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblbyte.Location = New System.Drawing.Point(72, 106)
         Me.lblbyte.Name = "lblbyte"
-        Me.lblbyte.Size = New System.Drawing.Size(259, 16)
+        Me.lblbyte.Size = New System.Drawing.Size(259, 17)
         Me.lblbyte.TabIndex = 113
         '
         'lblCrt
@@ -124,7 +124,7 @@ Partial Class frmFilProfile
         Me.lblCrt.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblCrt.Location = New System.Drawing.Point(72, 142)
         Me.lblCrt.Name = "lblCrt"
-        Me.lblCrt.Size = New System.Drawing.Size(259, 16)
+        Me.lblCrt.Size = New System.Drawing.Size(259, 17)
         Me.lblCrt.TabIndex = 112
         '
         'lblFile
@@ -132,7 +132,7 @@ Partial Class frmFilProfile
         Me.lblFile.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblFile.Location = New System.Drawing.Point(72, 58)
         Me.lblFile.Name = "lblFile"
-        Me.lblFile.Size = New System.Drawing.Size(259, 16)
+        Me.lblFile.Size = New System.Drawing.Size(259, 17)
         Me.lblFile.TabIndex = 111
         '
         'lblCreate
@@ -186,7 +186,7 @@ Partial Class frmFilProfile
         Me.lblName.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblName.Location = New System.Drawing.Point(72, 20)
         Me.lblName.Name = "lblName"
-        Me.lblName.Size = New System.Drawing.Size(258, 16)
+        Me.lblName.Size = New System.Drawing.Size(258, 17)
         Me.lblName.TabIndex = 105
         '
         'frmFilProfile

@@ -281,7 +281,7 @@ Partial Public Class frmFolProfile
         Me.lblFolProf.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblFolProf.Location = New System.Drawing.Point(16, 16)
         Me.lblFolProf.Name = "lblFolProf"
-        Me.lblFolProf.Size = New System.Drawing.Size(128, 16)
+        Me.lblFolProf.Size = New System.Drawing.Size(128, 17)
         Me.lblFolProf.TabIndex = 23
         Me.lblFolProf.Text = "Folder Profile"
         '
@@ -384,7 +384,7 @@ Partial Public Class frmFolProfile
         Me.lblName.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblName.Location = New System.Drawing.Point(51, 18)
         Me.lblName.Name = "lblName"
-        Me.lblName.Size = New System.Drawing.Size(45, 16)
+        Me.lblName.Size = New System.Drawing.Size(45, 17)
         Me.lblName.TabIndex = 70
         Me.lblName.Text = "Name:"
         '
@@ -393,7 +393,7 @@ Partial Public Class frmFolProfile
         Me.lblDescription.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblDescription.Location = New System.Drawing.Point(18, 47)
         Me.lblDescription.Name = "lblDescription"
-        Me.lblDescription.Size = New System.Drawing.Size(78, 16)
+        Me.lblDescription.Size = New System.Drawing.Size(78, 17)
         Me.lblDescription.TabIndex = 69
         Me.lblDescription.Text = "Description:"
         '
@@ -411,7 +411,7 @@ Partial Public Class frmFolProfile
         Me.lblIcon.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblIcon.Location = New System.Drawing.Point(17, 224)
         Me.lblIcon.Name = "lblIcon"
-        Me.lblIcon.Size = New System.Drawing.Size(86, 16)
+        Me.lblIcon.Size = New System.Drawing.Size(86, 17)
         Me.lblIcon.TabIndex = 66
         Me.lblIcon.Text = "Change Icon:"
         Me.lblIcon.Visible = False
@@ -449,7 +449,7 @@ Partial Public Class frmFolProfile
         Me.lblLoc.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblLoc.Location = New System.Drawing.Point(100, 105)
         Me.lblLoc.Name = "lblLoc"
-        Me.lblLoc.Size = New System.Drawing.Size(248, 16)
+        Me.lblLoc.Size = New System.Drawing.Size(248, 17)
         Me.lblLoc.TabIndex = 36
         '
         'lblLocation
@@ -457,7 +457,7 @@ Partial Public Class frmFolProfile
         Me.lblLocation.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblLocation.Location = New System.Drawing.Point(18, 105)
         Me.lblLocation.Name = "lblLocation"
-        Me.lblLocation.Size = New System.Drawing.Size(62, 16)
+        Me.lblLocation.Size = New System.Drawing.Size(62, 17)
         Me.lblLocation.TabIndex = 35
         Me.lblLocation.Text = "Location:"
         '
@@ -466,7 +466,7 @@ Partial Public Class frmFolProfile
         Me.lblFileFol.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblFileFol.Location = New System.Drawing.Point(100, 130)
         Me.lblFileFol.Name = "lblFileFol"
-        Me.lblFileFol.Size = New System.Drawing.Size(248, 16)
+        Me.lblFileFol.Size = New System.Drawing.Size(248, 17)
         Me.lblFileFol.TabIndex = 31
         '
         'lblbyte
@@ -474,7 +474,7 @@ Partial Public Class frmFolProfile
         Me.lblbyte.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblbyte.Location = New System.Drawing.Point(100, 160)
         Me.lblbyte.Name = "lblbyte"
-        Me.lblbyte.Size = New System.Drawing.Size(248, 16)
+        Me.lblbyte.Size = New System.Drawing.Size(248, 17)
         Me.lblbyte.TabIndex = 30
         '
         'lblCrt
@@ -482,7 +482,7 @@ Partial Public Class frmFolProfile
         Me.lblCrt.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblCrt.Location = New System.Drawing.Point(104, 189)
         Me.lblCrt.Name = "lblCrt"
-        Me.lblCrt.Size = New System.Drawing.Size(248, 16)
+        Me.lblCrt.Size = New System.Drawing.Size(248, 17)
         Me.lblCrt.TabIndex = 29
         '
         'lblFile
@@ -490,7 +490,7 @@ Partial Public Class frmFolProfile
         Me.lblFile.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblFile.Location = New System.Drawing.Point(100, 80)
         Me.lblFile.Name = "lblFile"
-        Me.lblFile.Size = New System.Drawing.Size(248, 16)
+        Me.lblFile.Size = New System.Drawing.Size(248, 17)
         Me.lblFile.TabIndex = 28
         Me.lblFile.Text = "File Folder "
         '
@@ -499,7 +499,7 @@ Partial Public Class frmFolProfile
         Me.lblContain.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblContain.Location = New System.Drawing.Point(18, 130)
         Me.lblContain.Name = "lblContain"
-        Me.lblContain.Size = New System.Drawing.Size(69, 16)
+        Me.lblContain.Size = New System.Drawing.Size(69, 17)
         Me.lblContain.TabIndex = 27
         Me.lblContain.Text = "Contains:"
         '
@@ -508,7 +508,7 @@ Partial Public Class frmFolProfile
         Me.lblCreate.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblCreate.Location = New System.Drawing.Point(18, 189)
         Me.lblCreate.Name = "lblCreate"
-        Me.lblCreate.Size = New System.Drawing.Size(70, 16)
+        Me.lblCreate.Size = New System.Drawing.Size(70, 17)
         Me.lblCreate.TabIndex = 26
         Me.lblCreate.Text = "Created:"
         '
@@ -517,7 +517,7 @@ Partial Public Class frmFolProfile
         Me.lblSize.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblSize.Location = New System.Drawing.Point(18, 155)
         Me.lblSize.Name = "lblSize"
-        Me.lblSize.Size = New System.Drawing.Size(53, 16)
+        Me.lblSize.Size = New System.Drawing.Size(53, 17)
         Me.lblSize.TabIndex = 25
         Me.lblSize.Text = "Size:"
         '
@@ -526,7 +526,7 @@ Partial Public Class frmFolProfile
         Me.lblType.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lblType.Location = New System.Drawing.Point(18, 80)
         Me.lblType.Name = "lblType"
-        Me.lblType.Size = New System.Drawing.Size(70, 16)
+        Me.lblType.Size = New System.Drawing.Size(70, 17)
         Me.lblType.TabIndex = 24
         Me.lblType.Text = "Type:"
         '
@@ -563,7 +563,7 @@ Partial Public Class frmFolProfile
         Me.lbl.Font = New System.Drawing.Font("Tahoma", 10.0!)
         Me.lbl.Location = New System.Drawing.Point(112, 16)
         Me.lbl.Name = "lbl"
-        Me.lbl.Size = New System.Drawing.Size(218, 16)
+        Me.lbl.Size = New System.Drawing.Size(218, 17)
         Me.lbl.TabIndex = 21
         Me.lbl.Text = "Folder"
         Me.lbl.Visible = False

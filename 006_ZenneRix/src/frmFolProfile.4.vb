@@ -188,12 +188,12 @@ Partial Public Class frmFolProfile
                 Dim lblcrMod As New Label
                 lblcrMod.Text = "Modified:"
                 lblcrMod.Font = New System.Drawing.Font("Tahoma", 10.0!)
-                lblcrMod.Size = New System.Drawing.Size(84, 16)
+                lblcrMod.Size = New System.Drawing.Size(84, 17)
 
                 lblcrMod.Location = New Point(18, lblCrt.Location.Y + 25)
                 tabpageGen.Controls.Add(lblcrMod)
                 lblmod.Font = New System.Drawing.Font("Tahoma", 10.0!)
-                lblmod.Size = New System.Drawing.Size(296, 16)
+                lblmod.Size = New System.Drawing.Size(296, 17)
                 lblmod.Location = New Point(lblLoc.Location.X, lblCrt.Location.Y + 25)
                 tabpageGen.Controls.Add(lblmod)
 
@@ -203,11 +203,11 @@ Partial Public Class frmFolProfile
                 Dim lblacdAcd As New Label
                 lblacdAcd.Text = "Accessed:"
                 lblacdAcd.Font = New System.Drawing.Font("Tahoma", 10.0!)
-                lblacdAcd.Size = New System.Drawing.Size(84, 16)
+                lblacdAcd.Size = New System.Drawing.Size(84, 17)
                 lblacdAcd.Location = New Point(18, lblmod.Location.Y + 25)
                 tabpageGen.Controls.Add(lblacdAcd)
                 lblacd.Font = New System.Drawing.Font("Tahoma", 10.0!)
-                lblacd.Size = New System.Drawing.Size(296, 16)
+                lblacd.Size = New System.Drawing.Size(296, 17)
                 lblacd.Location = New Point(lblLoc.Location.X, lblmod.Location.Y + 25)
 
 

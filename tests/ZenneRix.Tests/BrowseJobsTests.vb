@@ -227,6 +227,30 @@ Public Class BrowseJobsTests
         Assert.Empty(boxes)
     End Sub
 
+    ''' <summary>Edit > Properties on an imported file: the General page shows its name, location, size
+    ''' and dates, each label drawn where it stands.</summary>
+    <Fact>
+    Public Sub PropertiesShowTheFilesNameLocationAndSize()
+        Dim main = Start()
+        Import(main, LocalFile("memo.txt", Sub(f) File.WriteAllText(f, "twelve bytes")))
+        Focus(main, Node(main, "DV", "My Cabinet"))
+        SelectRow(main, "memo.txt")
+        Click(main.miProfile)
+        Dim form = Application.OpenForms.OfType(Of frmFolProfile)().Single()
+        Dim shown = form.tabpageGen.Controls.OfType(Of Label)().Where(Function(l) l.Visible AndAlso l.Text <> "").ToList()
+        Dim drawn = Function(l As Label)
+                        Using b As New Drawing.Bitmap(l.Width, l.Height)
+                            l.DrawToBitmap(b, New Drawing.Rectangle(Drawing.Point.Empty, l.Size))
+                            Return Enumerable.Range(0, b.Width * b.Height).Any(Function(i) b.GetPixel(i Mod b.Width, i \ b.Width).GetBrightness() < 0.4)
+                        End Using
+                    End Function
+        Assert.Equal("memo", form.txtName.Text)
+        Assert.Contains(shown, Function(l) l.Text = "Melranex\My Cabinet")
+        Assert.Contains(shown, Function(l) l.Text.EndsWith("(12  bytes)"))
+        Assert.All(shown, Sub(l) Assert.True(drawn(l), l.Text & " is not drawn"))
+        Assert.Empty(boxes)
+    End Sub
+
     <Fact>
     Public Sub FocusedFileShowsItsProfileAndThumbnail()
         Dim main = Start()
