@@ -135,11 +135,13 @@ namespace DevExpress.XtraBars
         {
             var link = t.Tag as BarItemLink;
             t.Text = link != null && link.UserCaption != null ? link.UserCaption : caption;
+            var img = CurrentImage;
+            // Missing art is a blank placeholder: the item shows its caption (else its hint) instead, so it can be seen.
+            if (img != null && (t.Text != "" || !string.IsNullOrEmpty(hint)) && DevExpress.XtraEditors.Placeholder.IsBlank(img)) { img = null; if (t.Text == "") t.Text = hint; }
             t.Enabled = enabled;
             t.Available = visibility != BarItemVisibility.Never && (link == null || link.Visible);
             t.ToolTipText = string.IsNullOrEmpty(hint) ? null : hint;
             if (useOwnFont && ownFont != null) t.Font = ownFont;
-            var img = CurrentImage;
             t.Image = img;
             bool inMenu = t is ToolStripMenuItem;
             if (!inMenu && !(t is ToolStripLabel))
@@ -593,6 +595,10 @@ namespace DevExpress.XtraBars
         {
             if (built || form == null) return;
             built = true;
+            // Dock controls the form leaves undocked take their sides from their order (the designer adds Top, Bottom, Left, Right).
+            var sides = new[] { DockStyle.Top, DockStyle.Bottom, DockStyle.Left, DockStyle.Right };
+            for (int i = 0; i < Math.Min(4, DockControls.Count); i++)
+                if (DockControls[i].Dock == DockStyle.None) { DockControls[i].Dock = sides[i]; DockControls[i].UpdateSize(); }
             foreach (var bar in Bars.OrderByDescending(b => b.DockRow).ThenByDescending(b => b.DockCol)) PlaceBar(bar);
         }
 

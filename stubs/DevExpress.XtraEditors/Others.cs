@@ -12,8 +12,23 @@ using DevExpress.LookAndFeel;
 using DevExpress.XtraEditors.Controls;
 using DevExpress.XtraEditors.Repository;
 
+[assembly: System.Runtime.CompilerServices.InternalsVisibleTo("DevExpress.XtraBars")]
+
 namespace DevExpress.XtraEditors
 {
+    /// <summary>Missing art: a blank placeholder image (every pixel fully transparent).</summary>
+    internal static class Placeholder
+    {
+        internal static bool IsBlank(Image img)
+        {
+            if (!(img is Bitmap b)) return false;
+            for (int x = 0; x < b.Width; x++)
+                for (int y = 0; y < b.Height; y++)
+                    if (b.GetPixel(x, y).A != 0) return false;
+            return true;
+        }
+    }
+
     public class CheckEdit : BaseEdit
     {
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemCheckEdit();
@@ -477,6 +492,8 @@ namespace DevExpress.XtraEditors
             base.OnCreateControl();
             Appearance.ApplyTo(this);
             if (Image != null && TextImageRelation == TextImageRelation.Overlay && !string.IsNullOrEmpty(Text)) TextImageRelation = TextImageRelation.ImageBeforeText;
+            // A button with no caption whose art is a blank placeholder shows its tooltip instead, so it can be told apart.
+            if (string.IsNullOrEmpty(Text) && Placeholder.IsBlank(Image)) Text = toolTip;
         }
     }
     public enum ImageLocation { Default, TopCenter, TopLeft, TopRight, MiddleCenter, MiddleLeft, MiddleRight, BottomCenter, BottomLeft, BottomRight }

@@ -196,24 +196,27 @@ Public Class BrowseJobsTests
         Assert.Empty(boxes)
     End Sub
 
+    ''' <summary>Writes a PDF of two blank 300 x 400 pages to f.</summary>
+    Private Shared Sub TwoPagePdf(f As String)
+        Dim objects = {"<</Type/Catalog/Pages 2 0 R>>", "<</Type/Pages/Kids[3 0 R 4 0 R]/Count 2>>",
+                       "<</Type/Page/Parent 2 0 R/MediaBox[0 0 300 400]>>", "<</Type/Page/Parent 2 0 R/MediaBox[0 0 300 400]>>"}
+        Dim pdf As New Text.StringBuilder("%PDF-1.4" & vbLf)
+        Dim offsets As New List(Of Integer)
+        For n = 1 To objects.Length
+            offsets.Add(pdf.Length)
+            pdf.Append(n & " 0 obj" & vbLf & objects(n - 1) & vbLf & "endobj" & vbLf)
+        Next
+        Dim xref = pdf.Length
+        pdf.Append("xref" & vbLf & "0 5" & vbLf & "0000000000 65535 f " & vbLf)
+        offsets.ForEach(Sub(o) pdf.Append(o.ToString("D10") & " 00000 n " & vbLf))
+        pdf.Append("trailer" & vbLf & "<</Size 5/Root 1 0 R>>" & vbLf & "startxref" & vbLf & xref & vbLf & "%%EOF" & vbLf)
+        File.WriteAllText(f, pdf.ToString())
+    End Sub
+
     <Fact>
     Public Sub DoubleClickPreviewsEachPageOfATwoPagePdf()
         Dim main = Start()
-        Import(main, LocalFile("pages.pdf", Sub(f)
-                                                Dim objects = {"<</Type/Catalog/Pages 2 0 R>>", "<</Type/Pages/Kids[3 0 R 4 0 R]/Count 2>>",
-                                                               "<</Type/Page/Parent 2 0 R/MediaBox[0 0 300 400]>>", "<</Type/Page/Parent 2 0 R/MediaBox[0 0 300 400]>>"}
-                                                Dim pdf As New Text.StringBuilder("%PDF-1.4" & vbLf)
-                                                Dim offsets As New List(Of Integer)
-                                                For n = 1 To objects.Length
-                                                    offsets.Add(pdf.Length)
-                                                    pdf.Append(n & " 0 obj" & vbLf & objects(n - 1) & vbLf & "endobj" & vbLf)
-                                                Next
-                                                Dim xref = pdf.Length
-                                                pdf.Append("xref" & vbLf & "0 5" & vbLf & "0000000000 65535 f " & vbLf)
-                                                offsets.ForEach(Sub(o) pdf.Append(o.ToString("D10") & " 00000 n " & vbLf))
-                                                pdf.Append("trailer" & vbLf & "<</Size 5/Root 1 0 R>>" & vbLf & "startxref" & vbLf & xref & vbLf & "%%EOF" & vbLf)
-                                                File.WriteAllText(f, pdf.ToString())
-                                            End Sub))
+        Import(main, LocalFile("pages.pdf", AddressOf TwoPagePdf))
         Focus(main, Node(main, "DV", "My Cabinet"))
         Dim pages As New List(Of String)
         WhenShown(Of frmPreviewPdf)(Sub(f)
@@ -224,6 +227,36 @@ Public Class BrowseJobsTests
                                     End Sub)
         DoubleClickRow(main, "pages.pdf")
         Assert.Equal({"Page: 1 of 2", "Page: 2 of 2"}, pages)
+        Assert.Empty(boxes)
+    End Sub
+
+    ''' <summary>The preview's bar shows zoom in by its caption in place of its missing art, where a click
+    ''' reaches it: the page grows by half.</summary>
+    <Fact>
+    Public Sub PreviewZoomInIsShownByItsCaptionAndAClickOnItZooms()
+        Dim main = Start()
+        Import(main, LocalFile("pages.pdf", AddressOf TwoPagePdf))
+        Focus(main, Node(main, "DV", "My Cabinet"))
+        Dim caption As String = Nothing, widths As New List(Of Integer)
+        WhenShown(Of frmPreviewPdf)(Sub(f)
+                                        Dim bar = f.MainMenuStrip
+                                        Dim item = bar.Items.Cast(Of ToolStripItem)().Single(Function(t) t.Name = "btnZoomIn")
+                                        caption = If(item.DisplayStyle = ToolStripItemDisplayStyle.Image, "", item.Text)
+                                        widths.Add(f.pbxPreview.Image.Width)
+                                        ' The control on top where the item shows takes the click.
+                                        Dim c As Control = f, p = f.PointToClient(bar.PointToScreen(New Drawing.Point(item.Bounds.X + item.Width \ 2, item.Bounds.Y + item.Height \ 2)))
+                                        Do While c.GetChildAtPoint(p, GetChildAtPointSkip.Invisible) IsNot Nothing
+                                            Dim child = c.GetChildAtPoint(p, GetChildAtPointSkip.Invisible)
+                                            p = child.PointToClient(c.PointToScreen(p))
+                                            c = child
+                                        Loop
+                                        ClickAt(c, p.X, p.Y)
+                                        widths.Add(f.pbxPreview.Image.Width)
+                                        f.Close()
+                                    End Sub)
+        DoubleClickRow(main, "pages.pdf")
+        Assert.Equal("ZI", caption)
+        Assert.Equal(widths(0) * 3 \ 2, widths(1))
         Assert.Empty(boxes)
     End Sub
 

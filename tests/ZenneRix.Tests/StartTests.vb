@@ -160,11 +160,11 @@ Public MustInherit Class VaultTest
         Application.DoEvents()
     End Sub
 
-    ''' <summary>A left click (or right click) at (x, y) on c: the button's down and up messages, handed to the
-    ''' control as the message loop does.</summary>
+    ''' <summary>A left click (or right click) at (x, y) on c: the pointer's move there, the button's down and up
+    ''' messages, handed to the control as the message loop does.</summary>
     Protected Shared Sub ClickAt(c As Control, x As Integer, y As Integer, Optional right As Boolean = False)
         Dim down = If(right, &H204, &H201)
-        For Each msg In {down, down + 1}
+        For Each msg In {&H200, down, down + 1}
             Dim m = System.Windows.Forms.Message.Create(c.Handle, msg, New IntPtr(If(msg = down, If(right, 2, 1), 0)), New IntPtr(y << 16 Or x))
             GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {m})
         Next
