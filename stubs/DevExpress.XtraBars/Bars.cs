@@ -136,8 +136,8 @@ namespace DevExpress.XtraBars
             var link = t.Tag as BarItemLink;
             t.Text = link != null && link.UserCaption != null ? link.UserCaption : caption;
             var img = CurrentImage;
-            // Missing art is a blank placeholder: the item shows its caption (else its hint) instead, so it can be seen.
-            if (img != null && (t.Text != "" || !string.IsNullOrEmpty(hint)) && DevExpress.XtraEditors.Placeholder.IsBlank(img)) { img = null; if (t.Text == "") t.Text = hint; }
+            // Missing art is a blank placeholder: the item shows its caption (else its hint, else its name) instead, so it can be seen.
+            if (img != null && DevExpress.XtraEditors.Placeholder.IsBlank(img)) { img = null; if (t.Text == "") t.Text = string.IsNullOrEmpty(hint) ? Name : hint; }
             t.Enabled = enabled;
             t.Available = visibility != BarItemVisibility.Never && (link == null || link.Visible);
             t.ToolTipText = string.IsNullOrEmpty(hint) ? null : hint;
