@@ -94,7 +94,7 @@ End Class
 Public MustInherit Class VaultTest
     Implements IDisposable
 
-    ''' <summary>A test that failed before Vault.Stop leaves its windows, answerers and connection: they go, so the next one starts clean.</summary>
+    ''' <summary>A test that ends (or fails) before Vault.Stop leaves its windows, answerers and connection: they go, so the next one starts clean.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         If objMain IsNot Nothing AndAlso Not objMain.IsDisposed Then Vault.Stop()
     End Sub
@@ -198,14 +198,9 @@ Public MustInherit Class VaultTest
 End Class
 
 ''' <summary>A job test class whose tests start the program with every message box answered and the
-''' program's errors shown, and stop it after each test.</summary>
+''' program's errors shown; VaultTest stops it after each test.</summary>
 Public MustInherit Class AnsweredJobsTest
     Inherits VaultTest
-    Implements IDisposable
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Vault.Stop()
-    End Sub
 
     Protected Function Start() As frmMain
         AnswerMessageBoxes()
