@@ -111,8 +111,8 @@ Partial Public Class frmPref
             ' When optimization is off, the interval combo is disabled so it cannot be changed
             ' without the check box.
             If getXml("Checkoptimize").ToLower = "true" Then
-                cmbOptInterval.Text = getXml("Optmonth")
                 ChkOpt.Checked = True
+                cmbOptInterval.Text = getXml("Optmonth")
             Else
                 cmbOptInterval.Enabled = False
                 ChkOpt.Checked = False

@@ -200,6 +200,30 @@ Public Class OrganiseJobsTests
     End Sub
 
     <Fact>
+    Public Sub ChosenOptimizeIntervalIsReadBackAndKept()
+        Dim main = Vault.Start()
+        Dim boxes = AnswerBoxes("OK")
+        Dim shown As String = Nothing
+        WhenShown(Of frmPref)(Sub(f)
+                                  OpenPage(f, "Repository")
+                                  f.ChkOpt.Checked = True
+                                  f.cmbOptInterval.SelectedIndex = 2
+                                  f.btnok.PerformClick()
+                              End Sub)
+        main.miPreferences.PerformClick()
+        WhenShown(Of frmPref)(Sub(f)
+                                  OpenPage(f, "Repository")
+                                  shown = f.cmbOptInterval.Text
+                                  f.btnok.PerformClick()
+                              End Sub)
+        main.miPreferences.PerformClick()
+        boxes.Stop()
+        Assert.Equal("4 months", shown)
+        Assert.Equal("4 months", getXml("Optmonth"))
+        Vault.Stop()
+    End Sub
+
+    <Fact>
     Public Sub OptimizeRemovesStrayFilesAndKeepsTheDatabase()
         Dim main = Vault.Start()
         Dim texts As New List(Of String)
