@@ -268,6 +268,20 @@ Public Class OrganiseJobsTests
         Dim reps As New DataSet
         reps.ReadXml(xmlDocsRepo)
         Assert.Contains(reps.Tables("tbRep").Rows.Cast(Of DataRow)(), Function(r) CStr(r("DESCRIPTION")) = "Second" AndAlso CStr(r("CURR")) = "0")
+        ' The start after Change Repository has written the new location into DVP.xml: the new
+        ' repository holds Safe Docs, and the cabinets made in it show with their folders and files.
+        main.Dispose()
+        fbcon.Close()
+        editXml("docslocation", place & "\Melranex Data\")
+        main = Vault.Open()
+        Dim root = AllNodes(main.trvExplorer.Nodes).First(Function(n) CStr(n.Tag) = "DV")
+        Assert.NotEqual("FD00000001", VaultJobsTests.NewCabinetOrFolder(main, root, "Letters"))
+        VaultJobsTests.NewCabinetOrFolder(main, root, "Bills")
+        VaultJobsTests.NewCabinetOrFolder(main, VaultJobsTests.Node(main, "Letters"), "2024")
+        Dim id = VaultJobsTests.AddFile(main, VaultJobsTests.Node(main, "Bills"), VaultJobsTests.TextFile("gas.txt", "gas bill"))
+        Assert.Contains("2024", VaultJobsTests.Node(main, "Letters").Nodes.Cast(Of TreeListNode).Select(Function(n) CStr(n.GetValue(0))))
+        Assert.Equal("gas bill", File.ReadAllText(Path.Combine(strMainPath, CStr(Scalar("select folderid from container where fileid=@p0", id)), id & ".txt")))
+        Assert.Equal("Safe Docs", CStr(Scalar("select drawername from drawer where drawerid = 'DR00000001'")))
         Vault.Stop()
     End Sub
 #End Region

@@ -48,7 +48,23 @@ Public NotInheritable Class Vault
         xmlDocsRepo = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\DVP.xml"
         ClickWhenShown(Of frmDocsLocation)(Function(f) f.btnNext)
         PromptForDataFolder()
+        Open()
+        ' No test takes this long: a dialog that nothing answers is closed for good, so the run goes on.
+        Dim deadline = Now.AddSeconds(180), watchdog As New Timer With {.Interval = 1000}
+        Watchers.Add(watchdog)
+        AddHandler watchdog.Tick, Sub()
+                                      If Now < deadline Then Return
+                                      For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                                          Hung &= f.GetType().Name & " "
+                                          f.Dispose()
+                                      Next
+                                  End Sub
+        watchdog.Start()
+        Return objMain
+    End Function
 
+    ''' <summary>What main does once the data folder is known: opens the repository DVP.xml names and shows the main window.</summary>
+    Public Shared Function Open() As frmMain
         strMainPath = getXml("docslocation") & "Docs"
         strIdxPath = getXml("docslocation") & "Idx Data"
         PreviewSize = getXml("previewsize")
@@ -61,17 +77,6 @@ Public NotInheritable Class Vault
         LoadImages(objMain)
         objMain.Show()
         Application.DoEvents()
-        ' No test takes this long: a dialog that nothing answers is closed for good, so the run goes on.
-        Dim deadline = Now.AddSeconds(180), watchdog As New Timer With {.Interval = 1000}
-        Watchers.Add(watchdog)
-        AddHandler watchdog.Tick, Sub()
-                                      If Now < deadline Then Return
-                                      For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
-                                          Hung &= f.GetType().Name & " "
-                                          f.Dispose()
-                                      Next
-                                  End Sub
-        watchdog.Start()
         Return objMain
     End Function
 

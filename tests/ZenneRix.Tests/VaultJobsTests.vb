@@ -14,14 +14,14 @@ Imports FirebirdSql.Data.Firebird
 Public Class VaultJobsTests
     Inherits AnsweredJobsTest
     ''' <summary>The vault tree node shown as name, its cabinets and folders expanded as the user does to find it.</summary>
-    Private Shared Function Node(main As frmMain, name As String) As TreeListNode
+    Friend Shared Function Node(main As frmMain, name As String) As TreeListNode
         For Each n In AllNodes(main.trvExplorer.Nodes).Where(Function(x) CStr(x.RootNode.Tag) = "DV").ToList()
             n.Expanded = True
         Next
         Return AllNodes(main.trvExplorer.Nodes).First(Function(n) CStr(n.GetValue(0)) = name)
     End Function
 
-    Private Shared Function NewCabinetOrFolder(main As frmMain, parent As TreeListNode, name As String) As String
+    Friend Shared Function NewCabinetOrFolder(main As frmMain, parent As TreeListNode, name As String) As String
         Focus(main, parent)
         WhenShown(Of frmCanbinet_Folder)(Sub(f)
                                              f.txtName.Text = name
@@ -34,7 +34,7 @@ Public Class VaultJobsTests
 
     ''' <summary>Imports the file into the folder node through File > Import Docs, the file picked in
     ''' frmOpenDesk (its result set, the dialog closed); returns the new container row's id.</summary>
-    Private Shared Function AddFile(main As frmMain, folder As TreeListNode, file As String) As String
+    Friend Shared Function AddFile(main As frmMain, folder As TreeListNode, file As String) As String
         Focus(main, folder)
         WhenShown(Of frmOpenDesk)(Sub(d)
                                       d.strPath = {file}
@@ -45,7 +45,7 @@ Public Class VaultJobsTests
         Return CStr(Scalar("select fileid from container where filename=@p0", file.Substring(file.LastIndexOf("\") + 1)))
     End Function
 
-    Private Shared Function TextFile(name As String, text As String) As String
+    Friend Shared Function TextFile(name As String, text As String) As String
         Dim f = Path.Combine(Vault.DataFolder & "-in", name)
         Directory.CreateDirectory(Path.GetDirectoryName(f))
         File.WriteAllText(f, text)
