@@ -392,9 +392,9 @@ Partial Public Class frmOpenDesk
                         trvFold.SetFocusedNode(ndTemp)
 
                         strtarget = trvFold.FocusedNode.Tag.ToString
-                        ' This keeps the text after the last "\". "C:\Docs" gives "Docs", while
+                        ' This keeps the last path segment. "C:\Docs" gives "Docs", while
                         ' "C:\" gives "", which falls back to the column 0 value.
-                        strtarget = strtarget.Substring(strtarget.LastIndexOf("\") + 1)
+                        strtarget = IO.Path.GetFileName(strtarget)
 
                         If strtarget = "" Then
                             setimage(trvFold.FocusedNode.GetValue(0), trvFold.FocusedNode.StateImageIndex) '' to set image in breadcrumb

@@ -15,9 +15,9 @@ Partial Public Class frmOpenDesk
             If lvdrfl.SelectedItems.Count > 0 Then
                 strdfid = lvdrfl.SelectedItems(0).Tag.ToString
                 ' Only the last path segment is kept. For example, "C:\Data\Reports" gives
-                ' "Reports", and a drive root such as "D:\" gives "". A tag with no backslash,
-                ' such as "DT", stays whole because LastIndexOf returns -1.
-                strdfid = strdfid.Substring(strdfid.LastIndexOf("\") + 1)
+                ' "Reports", and a drive root such as "D:\" gives "". A tag with no separator,
+                ' such as "DT", stays whole.
+                strdfid = Path.GetFileName(strdfid)
                 strnamepath = lvdrfl.SelectedItems(0).Tag
                 Dim imgid As Short = CShort(lvdrfl.SelectedItems(0).ImageIndex)
                 ' This restores the tree focus to node1 before the selected item is handled, when
@@ -404,7 +404,7 @@ Partial Public Class frmOpenDesk
             ' Folders are listed before files. Their Tag is the full path, so opening one reaches
             ' the path handling in setfolders.
             For Each subdir In dire
-                listitems = New ListViewItem(subdir.Substring(subdir.LastIndexOf("\") + 1))
+                listitems = New ListViewItem(Path.GetFileName(subdir))
                 listitems.Tag = subdir
                 listitems.SubItems.Add("")
                 listitems.SubItems.Add("File Folder")
@@ -414,7 +414,7 @@ Partial Public Class frmOpenDesk
             Next
             Dim strlen As Integer
             For Each files In Fil
-                Dim strfilname As String = files.Substring(files.LastIndexOf("\") + 1)
+                Dim strfilname As String = Path.GetFileName(files)
                 listitems = New ListViewItem(strfilname)
                 listitems.Tag = files
                 Dim fileInfo1 As New System.IO.FileInfo(files)

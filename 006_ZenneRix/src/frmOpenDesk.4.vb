@@ -248,7 +248,7 @@ Partial Public Class frmOpenDesk
             For Each st In drivearray
                 ' Column 0 shows only the last path segment; Tag and column 1 both keep the full
                 ' path that later expansion reads.
-                desktopnode = trvFold.AppendNode(New Object() {st.Substring(st.LastIndexOf("\") + 1)}, dtfnode.Id, -1, 0, 0)
+                desktopnode = trvFold.AppendNode(New Object() {IO.Path.GetFileName(st)}, dtfnode.Id, -1, 0, 0)
 
                 desktopnode.Tag = st
                 desktopnode(1) = st
@@ -396,7 +396,7 @@ Partial Public Class frmOpenDesk
                         ' This is the same exact-match rule as in tr, with one more raw attribute
                         ' value excluded.
                         If FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> &H2416 Then
-                            ilist = New ListViewItem(obSIn.Substring(obSIn.LastIndexOf("\") + 1))
+                            ilist = New ListViewItem(IO.Path.GetFileName(obSIn))
                             ilist.ImageIndex = 0
 
                             ilist.Tag = obSIn
@@ -409,7 +409,7 @@ Partial Public Class frmOpenDesk
 
                     For Each obSIn In arrayStringfile
                         If FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System Then
-                            files = obSIn.Substring(obSIn.LastIndexOf("\") + 1)
+                            files = IO.Path.GetFileName(obSIn)
                             ilist1 = New ListViewItem(files)
                             ilist1.Tag = obSIn
 

@@ -556,7 +556,7 @@ Partial Public Class frmOpenDesk
                         Next
                         strflname = trvFold.FocusedNode.Tag.ToString
                         ' Keeps the last path segment, so "C:\Data\Reports" shows as "Reports".
-                        strflname = (strflname.Substring((strflname.LastIndexOf("\")) + 1))
+                        strflname = Path.GetFileName(strflname)
                         setimage(strflname, CType(trvFold.FocusedNode.StateImageIndex, Int16))
                         Childfolder(trvFold.FocusedNode.Tag.ToString)
                         trvFold.DeleteNode(tempnode)

@@ -71,10 +71,6 @@ Public Class frmPreviewPdf
 
             strflname = strFIlePath
             icntr = intPages
-            ' PreviewSize holds "width,height", the same format written on closing. If the comma
-            ' is missing, the index throws and the assignments after it are skipped.
-            Me.Width = MainModule.PreviewSize.Split(",")(0)
-            Me.Height = MainModule.PreviewSize.Split(",")(1)
             blndisable = blnflg
             blnSafeVault = blnsafeV
             blnversion1 = blnversion
@@ -105,6 +101,11 @@ Public Class frmPreviewPdf
 
     Private Sub frmPreviewPdf_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
+            ' PreviewSize holds "width,height", the same format written on closing. It is set here,
+            ' after the form's AutoScaleBaseSize scaling, so the form opens at the size it closed at.
+            ' If the comma is missing, the index throws and the rest of Load is skipped.
+            Me.Width = MainModule.PreviewSize.Split(",")(0)
+            Me.Height = MainModule.PreviewSize.Split(",")(1)
             LoadApplicationIcon(Me)
             'check whether the call from lc
             If objMain.trvExplorer.FocusedNode.RootNode.Tag = "LC" Then

@@ -358,4 +358,56 @@ Public Class BrowseJobsTests
     End Sub
 #End Region
 
+#Region "Import and preview windows"
+    ''' <summary>File > Import Docs lists the Desktop's folders and files by name, in its list (a file with
+    ''' its size and date) and its folder tree; the file picked there is filed.</summary>
+    <Fact>
+    Public Sub ImportListsTheDesktopByNameAndFilesThePickedFile()
+        Dim main = Start()
+        Dim dir = DesktopFolder(), file = dir & ".txt"
+        IO.File.WriteAllText(file, "on the desktop")
+        Dim listed As String() = Nothing, tree As String() = Nothing, row As String() = Nothing
+        Try
+            Focus(main, Node(main, "DV", "My Cabinet"))
+            WhenShown(Of frmOpenDesk)(Sub(d)
+                                          Dim items = d.lvdrfl.Items.Cast(Of ListViewItem)()
+                                          listed = items.Select(Function(i) i.Text).ToArray()
+                                          tree = AllNodes(d.trvFold.Nodes).Select(Function(n) CStr(n.GetValue(0))).ToArray()
+                                          Dim item = items.Single(Function(i) CStr(i.Tag) = file)
+                                          row = item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(c) c.Text).ToArray()
+                                          item.Selected = True
+                                          d.btnOk.PerformClick()
+                                          WhenShown(Of frmAddFileFolder)(Sub(f) f.btnOk.PerformClick())
+                                      End Sub)
+            Click(main.miImportDoc)
+            Assert.Equal({Path.GetFileName(file), "1 KB"}, row.Take(2))
+            Assert.Equal(IO.File.GetCreationTime(file).ToString(), row(3))
+        Finally
+            Directory.Delete(dir, True)
+            IO.File.Delete(file)
+        End Try
+        Assert.Contains(Path.GetFileName(dir), listed)
+        Assert.Contains(Path.GetFileName(dir), tree)
+        Assert.Equal(1, CInt(Scalar("select count(*) from container where filename=@p0", Path.GetFileName(file))))
+        Assert.Empty(boxes)
+    End Sub
+
+    ''' <summary>The Document Preview opened several times in a row opens each time at the size it was closed at.</summary>
+    <Fact>
+    Public Sub PreviewOpensAtTheSizeItWasClosedAt()
+        Dim sizes As New List(Of String), main = Start()
+        Import(main, LocalFile("pages.pdf", AddressOf TwoPagePdf))
+        Focus(main, Node(main, "DV", "My Cabinet"))
+        For n = 1 To 3
+            WhenShown(Of frmPreviewPdf)(Sub(f)
+                                            sizes.Add(f.Width & "," & f.Height)
+                                            f.Close()
+                                        End Sub)
+            DoubleClickRow(main, "pages.pdf")
+        Next
+        Assert.Equal(Enumerable.Repeat(PreviewSize, 3), sizes)
+        Assert.Empty(boxes)
+    End Sub
+#End Region
+
 End Class
