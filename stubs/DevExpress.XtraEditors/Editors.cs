@@ -191,9 +191,15 @@ namespace DevExpress.XtraEditors
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemSpinEdit();
         protected override Control CreateInner()
         {
-            var n = new NumericUpDown { Minimum = decimal.MinValue, Maximum = decimal.MaxValue };
+            var n = new TypingSpin { Minimum = decimal.MinValue, Maximum = decimal.MaxValue };
             n.ValueChanged += (s, e) => { if (updating == 0) SetEditValue(n.Value, false); };
             return n;
+        }
+        /// <summary>Mono's spin box keeps its mark of setting its own text when the text it sets is unchanged,
+        /// and then takes the next text typed for its own, not the user's: the mark goes once the text is set.</summary>
+        class TypingSpin : NumericUpDown
+        {
+            protected override void UpdateEditText() { base.UpdateEditText(); ChangingText = false; }
         }
         public new RepositoryItemSpinEdit Properties => (RepositoryItemSpinEdit)base.Properties;
         NumericUpDown Spin => (NumericUpDown)inner;
@@ -224,7 +230,11 @@ namespace DevExpress.XtraEditors
         }
         public decimal Value
         {
-            get => EditValue == null || EditValue is DBNull ? 0m : Convert.ToDecimal(EditValue);
+            get
+            {
+                _ = Spin.Value; // text typed while the focus is still in the box becomes Mono's value when its Value is read
+                return EditValue == null || EditValue is DBNull ? 0m : Convert.ToDecimal(EditValue);
+            }
             set => EditValue = value;
         }
         public override object EditValue { get => base.EditValue ?? 0m; set => base.EditValue = value; }
@@ -241,17 +251,30 @@ namespace DevExpress.XtraEditors
         protected virtual string PickerPattern => System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern;
         protected override Control CreateInner()
         {
-            var d = new TypingPicker { Format = DateTimePickerFormat.Custom, CustomFormat = " " };
+            var d = new TypingPicker { Format = DateTimePickerFormat.Custom, CustomFormat = " ", CalendarFont = MonthFont };
             d.ValueChanged += (s, e) => { if (updating == 0) { d.Typed = ""; ShowFormat(true); SetEditValue(d.Value, false); } };
             d.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) TakeTyped(); };
             d.Leave += (s, e) => TakeTyped();
             return d;
         }
+        /// <summary>Mono's drop-down calendar leaves out each day whose line is taller than its font's Height
+        /// (its cells' height): it takes the largest size, up to the usual one, whose line fits.</summary>
+        static readonly Font MonthFont = FittingFont(Control.DefaultFont);
+        static Font FittingFont(Font f)
+        {
+            using (var b = new Bitmap(1, 1))
+            using (var g = Graphics.FromImage(b))
+                while (f.Size > 6 && g.MeasureString("Wed", f, int.MaxValue, StringFormat.GenericTypographic).Height > f.Height)
+                    f = new Font(f.FontFamily, f.Size - 0.25f, f.Style);
+            return f;
+        }
         /// <summary>Mono's picker takes a typed digit into one part of the date only: here what is typed
-        /// is kept and shown, and taken as the value on Enter or when the focus leaves.</summary>
+        /// is kept and shown, and taken as the value on Enter or when the focus leaves. A click focuses it,
+        /// which Mono's picker leaves undone while its form is not active (after a message box).</summary>
         class TypingPicker : DateTimePicker
         {
             internal string Typed = "";
+            protected override void OnMouseDown(MouseEventArgs e) { if (!Focused) Focus(); base.OnMouseDown(e); }
             protected override void OnKeyPress(KeyPressEventArgs e)
             {
                 if (char.IsControl(e.KeyChar) && e.KeyChar != '\b') { base.OnKeyPress(e); return; }

@@ -244,4 +244,66 @@ Public Class StandInJobsTests
         Assert.Empty(Boxes)
     End Sub
 #End Region
+
+#Region "Typed values"
+    ''' <summary>Characters typed, each handed as the message loop hands it on to the control in f that has
+    ''' the keyboard focus (none takes them when none has it).</summary>
+    Private Shared Sub TypeText(f As Form, text As String)
+        Dim all As Func(Of Control, IEnumerable(Of Control)) = Nothing
+        all = Function(c) c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(all(x)))
+        Dim target = all(f).LastOrDefault(Function(c) c.Focused)
+        For Each ch In If(target Is Nothing, "", text)
+            Dim m = System.Windows.Forms.Message.Create(target.Handle, &H102, New IntPtr(AscW(ch)), IntPtr.Zero)
+            GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {m})
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Tools > Options, Others: a click in the days box of filing done tasks, 5 typed and Enter (OK) save 5,
+    ''' and the page shows 5 when Options opens again.</summary>
+    <Fact>
+    Public Sub DaysTypedIntoTheSpinBoxAreSaved()
+        Dim main = Start()
+        Dim shown As String = Nothing
+        For Each time In {1, 2}
+            WhenShown(Of frmPref)(Sub(f)
+                                      Dim tree = f.trvOption.Controls.OfType(Of TreeView)().Single()
+                                      Dim r = tree.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Others").Bounds
+                                      ClickAt(tree, r.X + r.Width \ 2, r.Y + r.Height \ 2)
+                                      Dim box = f.spinMark.InnerControl.Controls.OfType(Of TextBox)().Single()
+                                      shown = box.Text
+                                      If time = 2 Then f.Close() : Return
+                                      ClickAt(box, box.Width - 5, 5)
+                                      TypeText(f, "5")
+                                      Press(box, Keys.Enter)
+                                  End Sub)
+            Click(main.miPreferences)
+        Next
+        Assert.Equal("5", getXml("filetaskduration"))
+        Assert.Equal("5", shown)
+        Assert.Empty(Boxes)
+    End Sub
+
+    ''' <summary>Tools > Query Audit Trail, Purge: a date typed in the empty purge date, Tab and Purge; then a
+    ''' click on that date, a later one typed, Tab and Purge purge the events older than the later date.</summary>
+    <Fact>
+    Public Sub ADateTypedAfterAPurgeIsTheNextPurgeDate()
+        Dim main = Start()
+        Scalar("insert into auditevent (fileid, eventtime, event) values ('FL00000009', '2020-06-01', 0)")
+        WhenShown(Of frmEventViewer)(Sub(f)
+                                         f.chkPurge.Checked = True
+                                         Dim picker = f.dtpPurgeDate.InnerControl
+                                         For Each day In {New Date(2020, 1, 1), New Date(2021, 1, 1)}
+                                             ClickAt(picker, 10, picker.Height \ 2)
+                                             TypeText(f, day.ToShortDateString())
+                                             Press(picker, Keys.Tab)
+                                             ClickAt(f.cmdPurge, 5, 5)
+                                         Next
+                                         f.Close()
+                                     End Sub)
+        Click(main.miAuditTrail)
+        Assert.Equal(0, CInt(Scalar("select count(*) from auditevent where fileid = 'FL00000009'")))
+        Assert.Equal(2, Boxes.Where(Function(b) b.StartsWith("Audit log events older than")).Count())
+    End Sub
+#End Region
 End Class
