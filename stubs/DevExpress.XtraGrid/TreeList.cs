@@ -309,11 +309,12 @@ namespace DevExpress.XtraTreeList {
             View.KeyUp += (s, e) => OnKeyUp(e);
             View.KeyPress += (s, e) => OnKeyPress(e);
             View.MouseDown += (s, e) => {
-                // the node under the mouse takes the focus as the button goes down (Mono's tree moves it
-                // after Click), except under the left button on its expand button
+                // MouseDown first (handlers read the click point before the focus moves); then the node under the
+                // mouse takes the focus as the button goes down (Mono's tree moves it after Click), except under
+                // the left button on its expand button
+                OnMouseDown(e);
                 var t = View.GetNodeAt(e.Location);
                 if (t != null && (e.Button == MouseButtons.Right || View.HitTest(e.Location).Location != TreeViewHitTestLocations.PlusMinus)) View.SelectedNode = t;
-                OnMouseDown(e);
             };
             View.MouseUp += (s, e) => OnMouseUp(e);
             View.MouseMove += (s, e) => OnMouseMove(e);

@@ -86,16 +86,7 @@ Public Class AuditSearchTests
 #Region "Searches"
     ''' <summary>Opens the search dialog, lets set fill it, presses Find and waits for the result tab.</summary>
     Private Shared Function Search(main As frmMain, [set] As Action(Of frmSearch)) As String()
-        Dim form As frmSearch = Nothing
-        WhenShown(Of frmSearch)(Sub(f)
-                                    form = f
-                                    [set](f)
-                                    f.btnResult.PerformClick()
-                                End Sub)
-        main.btnSearch.PerformClick()
-        While form.thrResult IsNot Nothing AndAlso form.thrResult.IsAlive
-            Application.DoEvents()
-        End While
+        RunSearch(main, [set])
         Application.DoEvents()
         Return ResultNames(main)
     End Function

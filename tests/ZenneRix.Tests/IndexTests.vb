@@ -31,17 +31,10 @@ Public Class IndexTests
 
     ''' <summary>The names the search dialog lists for a word searched in the documents' text.</summary>
     Private Shared Function Search(main As frmMain, word As String) As String()
-        Dim form As frmSearch = Nothing
-        WhenShown(Of frmSearch)(Sub(f)
-                                    form = f
-                                    f.tbxSearchText.Text = word
-                                    f.cbkContent.Checked = True
-                                    f.btnResult.PerformClick()
-                                End Sub)
-        main.btnSearch.PerformClick()
-        While form.thrResult.IsAlive
-            Application.DoEvents()
-        End While
+        RunSearch(main, Sub(f)
+                            f.tbxSearchText.Text = word
+                            f.cbkContent.Checked = True
+                        End Sub)
         Return main.dtSearch.Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))).ToArray()
     End Function
 

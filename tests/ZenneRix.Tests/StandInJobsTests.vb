@@ -244,4 +244,34 @@ Public Class StandInJobsTests
         Assert.Empty(Boxes)
     End Sub
 #End Region
+
+#Region "Tasks tree and search messages"
+    ''' <summary>Tasks: the first click on Filed Tasks in the tree lists the filed tasks.</summary>
+    <Fact>
+    Public Sub TheFirstClickOnFiledTasksListsThem()
+        Dim main = Start()
+        Click(main.btnTask)
+        ClickNode(main.trvTask, main.trvTask.Nodes(1))
+        Assert.Equal("Filed Tasks", main.gvActiveView.GroupPanelText)
+        Assert.Empty(Boxes)
+    End Sub
+
+    ''' <summary>Search for a name with brackets: the search's thread tells they can't be searched for, in a
+    ''' message on the main window's thread, answered there; the main window takes input again.</summary>
+    <Fact>
+    Public Sub ASearchThreadsMessageShowsOnTheMainWindowsThread()
+        Dim main = Vault.Start()
+        Dim onMainThread As Boolean?
+        WhenShown(Of Form)(Sub(box)
+                               onMainThread = Not box.InvokeRequired
+                               box.AcceptButton.PerformClick()
+                           End Sub, Function(x) x.GetType().Name = "MessageBoxForm")
+        RunSearch(main, Sub(f)
+                            f.tbxSearchText.Text = "(memo)"
+                            f.cbkFileName.Checked = True
+                        End Sub)
+        Assert.True(onMainThread)
+        Assert.True(main.Enabled)
+    End Sub
+#End Region
 End Class

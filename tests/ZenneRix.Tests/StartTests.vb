@@ -57,6 +57,7 @@ Public NotInheritable Class Vault
         GetServerPathLength()
         RunPrivate("AutoFileTasks")
         If copyTable.Columns.Count = 0 Then RunPrivate("ExportTable") ' main runs it once a process
+        dtPersonalTask = New DataTable ' a new process's: task grids an earlier start left (FillTabPage removes them undisposed) stop following it
         objMain = New frmMain
         LoadImages(objMain)
         objMain.Show()
@@ -178,6 +179,20 @@ Public MustInherit Class VaultTest
         shown = Function(nodes) nodes.Cast(Of TreeNode)().SelectMany(Function(t) {t}.Concat(shown(t.Nodes)))
         Dim r = shown(view.Nodes).First(Function(t) t.Tag Is n).Bounds
         ClickAt(view, r.X + r.Width \ 2, r.Y + r.Height \ 2)
+    End Sub
+
+    ''' <summary>Opens the search dialog, lets set fill it, presses Find and waits until the search's thread ends.</summary>
+    Protected Shared Sub RunSearch(main As frmMain, [set] As Action(Of frmSearch))
+        Dim form As frmSearch = Nothing
+        WhenShown(Of frmSearch)(Sub(f)
+                                    form = f
+                                    [set](f)
+                                    f.btnResult.PerformClick()
+                                End Sub)
+        main.btnSearch.PerformClick()
+        While form.thrResult IsNot Nothing AndAlso form.thrResult.IsAlive
+            Application.DoEvents()
+        End While
     End Sub
 
     Protected Shared Sub Click(item As DevExpress.XtraBars.BarItem)
