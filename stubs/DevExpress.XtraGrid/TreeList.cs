@@ -309,11 +309,12 @@ namespace DevExpress.XtraTreeList {
             View.KeyUp += (s, e) => OnKeyUp(e);
             View.KeyPress += (s, e) => OnKeyPress(e);
             View.MouseDown += (s, e) => {
-                // the node under the mouse takes the focus as the button goes down (Mono's tree moves it
-                // after Click), except under the left button on its expand button
-                var t = View.GetNodeAt(e.Location);
-                if (t != null && (e.Button == MouseButtons.Right || View.HitTest(e.Location).Location != TreeViewHitTestLocations.PlusMinus)) View.SelectedNode = t;
+                // MouseDown first (handlers read the click point before the focus moves); then the node under the
+                // mouse takes the focus as the left button goes down (Mono's tree moves it after Click), except on
+                // its expand button; the right button leaves the focus where it is (it opens the context menu)
                 OnMouseDown(e);
+                var t = View.GetNodeAt(e.Location);
+                if (t != null && e.Button == MouseButtons.Left && View.HitTest(e.Location).Location != TreeViewHitTestLocations.PlusMinus) View.SelectedNode = t;
             };
             View.MouseUp += (s, e) => OnMouseUp(e);
             View.MouseMove += (s, e) => OnMouseMove(e);
