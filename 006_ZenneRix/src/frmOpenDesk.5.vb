@@ -228,9 +228,9 @@ Partial Public Class frmOpenDesk
                                 Exit Sub
                             End If
                         Next
-                        ' Trims the sibling's full path to its parent with the trailing backslash:
+                        ' Trims the sibling's full path to its parent with the trailing separator:
                         ' "C:\Docs\Old" becomes "C:\Docs\".
-                        strdrname = strdrname.Substring(0, strdrname.LastIndexOf("\") + 1)
+                        strdrname = strdrname.Substring(0, strdrname.LastIndexOfAny("\/".ToCharArray()) + 1)
                         ' A Nothing label means the edit ended without new text, so the default
                         ' name in strnew is used.
                         If e.Label = Nothing Then
@@ -268,7 +268,7 @@ Partial Public Class frmOpenDesk
                                     Exit Sub
                                 End If
                             Next
-                            strdrname = strdrname.Substring(0, strdrname.LastIndexOf("\") + 1)
+                            strdrname = strdrname.Substring(0, strdrname.LastIndexOfAny("\/".ToCharArray()) + 1)
                             If e.Label = vbNullString Then
                                 System.IO.Directory.CreateDirectory(strdrname & strnew)
                                 lvdrfl.SelectedItems(0).Tag = strdrname & strnew
@@ -302,7 +302,7 @@ Partial Public Class frmOpenDesk
                                     Exit Sub
                                 End If
                             Next
-                            strdrname = strdrname.Substring(0, strdrname.LastIndexOf("\") + 1)
+                            strdrname = strdrname.Substring(0, strdrname.LastIndexOfAny("\/".ToCharArray()) + 1)
                             If e.Label = vbNullString Then
                                 IO.Directory.CreateDirectory(strdrname & strnew)
                                 lvdrfl.SelectedItems(0).Tag = strdrname & strnew
