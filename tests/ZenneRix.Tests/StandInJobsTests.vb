@@ -227,15 +227,20 @@ Public Class StandInJobsTests
         Assert.Empty(Boxes)
     End Sub
 
+    ''' <summary>A click on the middle of the Options tree's node of that page.</summary>
+    Private Shared Sub ClickPage(f As frmPref, caption As String)
+        Dim tree = f.trvOption.Controls.OfType(Of TreeView)().Single()
+        Dim r = tree.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = caption).Bounds
+        ClickAt(tree, r.X + r.Width \ 2, r.Y + r.Height \ 2)
+    End Sub
+
     ''' <summary>Tools > Options: one click on a page's node in the tree shows that page.</summary>
     <Fact>
     Public Sub OneClickOnAnOptionsPageShowsIt()
         Dim main = Start()
         Dim title As String = Nothing
         WhenShown(Of frmPref)(Sub(f)
-                                  Dim tree = f.trvOption.Controls.OfType(Of TreeView)().Single()
-                                  Dim r = tree.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Profiles").Bounds
-                                  ClickAt(tree, r.X + r.Width \ 2, r.Y + r.Height \ 2)
+                                  ClickPage(f, "Profiles")
                                   title = f.lbltitle.Text
                                   f.Close()
                               End Sub)
@@ -267,9 +272,7 @@ Public Class StandInJobsTests
         Dim shown As String = Nothing
         For Each time In {1, 2}
             WhenShown(Of frmPref)(Sub(f)
-                                      Dim tree = f.trvOption.Controls.OfType(Of TreeView)().Single()
-                                      Dim r = tree.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Others").Bounds
-                                      ClickAt(tree, r.X + r.Width \ 2, r.Y + r.Height \ 2)
+                                      ClickPage(f, "Others")
                                       Dim box = f.spinMark.InnerControl.Controls.OfType(Of TextBox)().Single()
                                       shown = box.Text
                                       If time = 2 Then f.Close() : Return
