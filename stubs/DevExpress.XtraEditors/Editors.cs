@@ -252,7 +252,7 @@ namespace DevExpress.XtraEditors
         protected override Control CreateInner()
         {
             var d = new TypingPicker { Format = DateTimePickerFormat.Custom, CustomFormat = " ", CalendarFont = MonthFont };
-            d.ValueChanged += (s, e) => { if (updating == 0) { d.Typed = ""; ShowFormat(true); SetEditValue(d.Value, false); } };
+            d.ValueChanged += (s, e) => { if (updating == 0) { d.Typed = null; ShowFormat(true); SetEditValue(d.Value, false); } };
             d.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) TakeTyped(); };
             d.Leave += (s, e) => TakeTyped();
             return d;
@@ -269,24 +269,28 @@ namespace DevExpress.XtraEditors
             return f;
         }
         /// <summary>Mono's picker takes a typed digit into one part of the date only: here what is typed
-        /// is kept and shown, and taken as the value on Enter or when the focus leaves. A click focuses it,
-        /// which Mono's picker leaves undone while its form is not active (after a message box).</summary>
+        /// is kept and shown, and taken as the value on Enter or when the focus leaves (an emptied text
+        /// empties the value). A click focuses it, which Mono's picker leaves undone while its form is not
+        /// active (after a message box). Typed letters are its input, as in the real editor's text box,
+        /// not the form's mnemonics.</summary>
         class TypingPicker : DateTimePicker
         {
-            internal string Typed = "";
+            internal string Typed;
             protected override void OnMouseDown(MouseEventArgs e) { if (!Focused) Focus(); base.OnMouseDown(e); }
+            protected override bool IsInputChar(char charCode) => true;
             protected override void OnKeyPress(KeyPressEventArgs e)
             {
                 if (char.IsControl(e.KeyChar) && e.KeyChar != '\b') { base.OnKeyPress(e); return; }
-                Typed = e.KeyChar == '\b' ? Typed.Substring(0, Math.Max(0, Typed.Length - 1)) : Typed + e.KeyChar;
+                Typed = e.KeyChar == '\b' ? (Typed ?? "").Substring(0, Math.Max(0, (Typed ?? "").Length - 1)) : Typed + e.KeyChar;
                 CustomFormat = "'" + Typed + "' "; Invalidate();
             }
         }
         void TakeTyped()
         {
-            string t = ((TypingPicker)inner).Typed; ((TypingPicker)inner).Typed = "";
-            if (t == "") return;
-            if (DateTime.TryParse(t, out var v)) { SetEditValue(v, false); ShowEditValue(); } else ShowFormat(base.EditValue is DateTime);
+            string t = ((TypingPicker)inner).Typed; ((TypingPicker)inner).Typed = null;
+            if (t == null) return;
+            if (t == "") { SetEditValue(null, false); ShowFormat(false); }
+            else if (DateTime.TryParse(t, out var v)) { SetEditValue(v, false); ShowEditValue(); } else ShowFormat(base.EditValue is DateTime);
         }
         public new RepositoryItemDateEdit Properties => (RepositoryItemDateEdit)base.Properties;
         DateTimePicker Picker => (DateTimePicker)inner;

@@ -438,11 +438,17 @@ namespace DevExpress.XtraTreeList {
             return n;
         }
 
+        // As in the real tree, removing the focused node (or its parent) moves the focus: here to the node
+        // shown before it, else to the one after it.
         public void DeleteNode(TreeListNode node) {
             if (node == null) return;
             foreach (var c in node.Nodes.Cast<TreeListNode>().ToList()) Forget(c);
             byId.Remove(node.Id);
+            TreeNode f = View.SelectedNode, to = null;
+            while (f != null && f != node.Shown) f = f.Parent;
+            if (f != null) to = node.Shown.PrevVisibleNode ?? node.Shown.NextNode;
             node.Shown.Remove();
+            if (to != null) View.SelectedNode = to;
             CheckFocusChanged();
         }
         void Forget(TreeListNode n) { byId.Remove(n.Id); foreach (var c in n.Nodes.Cast<TreeListNode>().ToList()) Forget(c); }

@@ -252,13 +252,15 @@ Public Class StandInJobsTests
 
 #Region "Typed values"
     ''' <summary>Characters typed, each handed as the message loop hands it on to the control in f that has
-    ''' the keyboard focus (none takes them when none has it).</summary>
+    ''' the keyboard focus (none takes them when none has it): to the form's mnemonics first, unless the
+    ''' control takes it as its input.</summary>
     Private Shared Sub TypeText(f As Form, text As String)
         Dim all As Func(Of Control, IEnumerable(Of Control)) = Nothing
         all = Function(c) c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(all(x)))
         Dim target = all(f).LastOrDefault(Function(c) c.Focused)
         For Each ch In If(target Is Nothing, "", text)
             Dim m = System.Windows.Forms.Message.Create(target.Handle, &H102, New IntPtr(AscW(ch)), IntPtr.Zero)
+            If target.PreProcessControlMessage(m) = PreProcessControlState.MessageProcessed Then Continue For
             GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {m})
         Next
         Application.DoEvents()
@@ -288,7 +290,8 @@ Public Class StandInJobsTests
     End Sub
 
     ''' <summary>Tools > Query Audit Trail, Purge: a date typed in the empty purge date, Tab and Purge; then a
-    ''' click on that date, a later one typed, Tab and Purge purge the events older than the later date.</summary>
+    ''' click on that date, a later one typed, Tab and Purge purge the events older than the later date; then
+    ''' the date emptied (a click, Backspace, Tab) and Purge ask for a date.</summary>
     <Fact>
     Public Sub ADateTypedAfterAPurgeIsTheNextPurgeDate()
         Dim main = Start()
@@ -296,9 +299,9 @@ Public Class StandInJobsTests
         WhenShown(Of frmEventViewer)(Sub(f)
                                          f.chkPurge.Checked = True
                                          Dim picker = f.dtpPurgeDate.InnerControl
-                                         For Each day In {New Date(2020, 1, 1), New Date(2021, 1, 1)}
+                                         For Each typed In {New Date(2020, 1, 1).ToShortDateString(), New Date(2021, 1, 1).ToShortDateString(), vbBack}
                                              ClickAt(picker, 10, picker.Height \ 2)
-                                             TypeText(f, day.ToShortDateString())
+                                             TypeText(f, typed)
                                              Press(picker, Keys.Tab)
                                              ClickAt(f.cmdPurge, 5, 5)
                                          Next
@@ -307,6 +310,27 @@ Public Class StandInJobsTests
         Click(main.miAuditTrail)
         Assert.Equal(0, CInt(Scalar("select count(*) from auditevent where fileid = 'FL00000009'")))
         Assert.Equal(2, Boxes.Where(Function(b) b.StartsWith("Audit log events older than")).Count())
+        Assert.Equal("Enter purge date to performe requested operation", Boxes.Last())
+    End Sub
+
+    ''' <summary>New task: "s" typed in the due-date box is the box's, not the Save button's mnemonic: the
+    ''' task is not saved.</summary>
+    <Fact>
+    Public Sub ALetterTypedInADateBoxPressesNoButton()
+        Dim main = Start()
+        main.strModule = "Task"
+        main.FillTabPage()
+        Dim open As Boolean
+        WhenShown(Of frmTask)(Sub(f)
+                                  f.txtTaskTitle.Text = "Water the plants"
+                                  ClickAt(f.dtpDueDate.InnerControl, 10, 5)
+                                  TypeText(f, "s")
+                                  open = Not f.IsDisposed AndAlso f.Visible
+                                  f.Close()
+                              End Sub)
+        main.btnNewTask.PerformClick()
+        Assert.True(open)
+        Assert.Empty(dtPersonalTask.Select("TASKTITLE = 'Water the plants'"))
     End Sub
 #End Region
 
@@ -318,6 +342,20 @@ Public Class StandInJobsTests
         Click(main.btnTask)
         ClickNode(main.trvTask, main.trvTask.Nodes(1))
         Assert.Equal("Filed Tasks", main.gvActiveView.GroupPanelText)
+        Assert.Empty(Boxes)
+    End Sub
+
+    ''' <summary>Search with a saved search focused, Explorer, then Search again: the Search tree lists the
+    ''' built-in searches and the saved one, with no error.</summary>
+    <Fact>
+    Public Sub TheSearchTreeIsListedAgainAfterASavedSearchWasFocused()
+        Dim main = Start()
+        Scalar("insert into savesearch (ssno, ssname) values (1, 'Invoices')")
+        main.setModuleContext("Search")
+        main.trvSearch.FocusedNode = main.trvSearch.Nodes(0).Nodes.Cast(Of TreeListNode)().Single(Function(n) CStr(n.GetValue(0)) = "Invoices")
+        main.setModuleContext("Explorer")
+        main.setModuleContext("Search")
+        Assert.Equal(7, main.trvSearch.Nodes(0).Nodes.Count)
         Assert.Empty(Boxes)
     End Sub
 
