@@ -281,7 +281,8 @@ namespace DevExpress.XtraEditors
             protected override void OnKeyPress(KeyPressEventArgs e)
             {
                 if (char.IsControl(e.KeyChar) && e.KeyChar != '\b') { base.OnKeyPress(e); return; }
-                Typed = e.KeyChar == '\b' ? (Typed ?? "").Substring(0, Math.Max(0, (Typed ?? "").Length - 1)) : Typed + e.KeyChar;
+                string t = Typed ?? "";
+                Typed = e.KeyChar == '\b' ? t.Substring(0, Math.Max(0, t.Length - 1)) : t + e.KeyChar;
                 CustomFormat = "'" + Typed + "' "; Invalidate();
             }
         }
