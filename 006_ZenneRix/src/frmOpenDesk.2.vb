@@ -73,15 +73,16 @@ Partial Public Class frmOpenDesk
                 Call trvFold_Click(sender, e)
             Else
                 'ALTER ALL OTHER LOCATIONS
-                strParts = DefaultLocation.Split("\"c)
+                strParts = DefaultLocation.Split("\/".ToCharArray())
                 Dim strLD As String()
                 Dim strRemLetter As String
                 strLD = System.IO.Directory.GetLogicalDrives
                 For Each strRemLetter In strLD
-                    ' This compares the first part plus "\" (for example "C:\") with each logical
-                    ' drive, ignoring case. If no drive matches, FocusedNode stays where
-                    ' initsystem left it and the parts are appended under that node.
-                    If strParts(0).ToUpper & "\" = strRemLetter.ToUpper Then
+                    ' This compares the first part plus the separator (for example "C:\", or "/"
+                    ' for the empty first part of "/home/...") with each logical drive, ignoring
+                    ' case. If no drive matches, FocusedNode stays where initsystem left it and
+                    ' the parts are appended under that node.
+                    If strParts(0).ToUpper & IO.Path.DirectorySeparatorChar = strRemLetter.ToUpper Then
                         trvFold.FocusedNode = ndMyComp
                         SetNode(trvFold.FocusedNode, strRemLetter)
                         Exit For
@@ -96,10 +97,10 @@ Partial Public Class frmOpenDesk
                     ' expand button.
                     ndNew.HasChildren = True
                     ' Tag and column 1 both hold the full path: Tag picks the Case in
-                    ' trvFold_Click, and column 1 is what Childfolder lists. Example: "C:\" & "\"
-                    ' & "Docs" gives "C:\\Docs", and the Replace turns it into "C:\Docs".
-                    ndNew.Tag = Replace(trvFold.FocusedNode(1) & "\" & strParts(lngcnt), "\\", "\")
-                    ndNew.Item(1) = Replace(trvFold.FocusedNode(1) & "\" & strParts(lngcnt), "\\", "\")
+                    ' trvFold_Click, and column 1 is what Childfolder lists. Example: "C:\" and
+                    ' "Docs" give "C:\Docs" ("/" and "home" give "/home").
+                    ndNew.Tag = IO.Path.Combine(trvFold.FocusedNode(1), strParts(lngcnt))
+                    ndNew.Item(1) = IO.Path.Combine(trvFold.FocusedNode(1), strParts(lngcnt))
                     ' prvnode ends up as the parent of the deepest appended node.
                     prvnode = trvFold.FocusedNode
                     trvFold.SetFocusedNode(ndNew)

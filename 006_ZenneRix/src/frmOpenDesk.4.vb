@@ -162,7 +162,7 @@ Partial Public Class frmOpenDesk
             For objss = 0 To logicaldrivecollection.Length - 1
                 ' Win32_LogicalDisk is keyed by DeviceID in the form "C:", so the trailing
                 ' backslash of "C:\" is cut off.
-                objdrives = New ManagementObject("win32_logicaldisk.deviceid=" & "'" + logicaldrivecollection(objss).Substring(0, 2) + "'")
+                objdrives = New ManagementObject("win32_logicaldisk.deviceid=" & "'" + Strings.Left(logicaldrivecollection(objss), 2) + "'")
                 objdrives.Get()
                 strdrType = objdrives("DriveType").ToString()
 

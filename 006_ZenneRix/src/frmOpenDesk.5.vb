@@ -234,7 +234,6 @@ Partial Public Class frmOpenDesk
                         ' A Nothing label means the edit ended without new text, so the default
                         ' name in strnew is used.
                         If e.Label = Nothing Then
-                            lvdrfl.Items(lvdrfl.Items.Count - 1).BeginEdit()
                             lvdrfl.Items(lvdrfl.Items.Count - 1).Text = strnew
                             lvdrfl.EndUpdate()
                             IO.Directory.CreateDirectory(strdrname & strnew)
@@ -243,7 +242,6 @@ Partial Public Class frmOpenDesk
                             ' The tree is rebuilt after a folder is created under "DT".
                             initsystem()
                         Else
-                            lvdrfl.Items(lvdrfl.Items.Count - 1).BeginEdit()
                             lvdrfl.Items(lvdrfl.Items.Count - 1).Text = e.Label
                             lvdrfl.EndUpdate()
                             IO.Directory.CreateDirectory(strdrname & e.Label)
@@ -609,6 +607,11 @@ Partial Public Class frmOpenDesk
                 lvdrfl.Items.Add(itmlistwiew1)
             End If
 
+            ' The new item alone is selected and focused, as Windows' label edit leaves it (Mono's
+            ' does not): AfterLabelEdit tags SelectedItems(0).
+            lvdrfl.SelectedItems.Clear()
+            lvdrfl.Items(lvdrfl.Items.Count - 1).Selected = True
+            lvdrfl.Items(lvdrfl.Items.Count - 1).Focused = True
             ' With other items present, the parent path is taken from the item just before the new
             ' one. AfterLabelEdit trims it to its folder.
             If lvdrfl.Items.Count > 1 Then

@@ -359,6 +359,37 @@ Public Class BrowseJobsTests
 #End Region
 
 #Region "Import and preview windows"
+    ''' <summary>File > Import Docs on My Cabinet: act works its dialog (frmOpenDesk) and ends it, with OK or
+    ''' Cancel; the Import form that follows files what was picked, or is cancelled when nothing was.</summary>
+    Private Shared Sub ImportDialog(main As frmMain, act As Action(Of frmOpenDesk))
+        Focus(main, Node(main, "DV", "My Cabinet"))
+        WhenShown(Of frmOpenDesk)(Sub(d)
+                                      act(d)
+                                      WhenShown(Of frmAddFileFolder)(Sub(f) Call If(f.btnOk.Enabled, f.btnOk, f.btnCancel).PerformClick())
+                                  End Sub)
+        Click(main.miImportDoc)
+    End Sub
+
+    ''' <summary>The area of the dialog's list that Mono's list view draws its items in and holds its label editor.</summary>
+    Private Shared Function ListArea(d As frmOpenDesk) As Control
+        Return DirectCast(GetType(ListView).GetField("item_control", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d.lvdrfl), Control)
+    End Function
+
+    ''' <summary>Double-clicks the dialog's list item named name (none: nothing): a click on it, then the second press
+    ''' and release, all taken by the control on top there (a label editor left open over the item takes them).</summary>
+    Private Shared Sub DoubleClickItem(d As frmOpenDesk, name As String)
+        Dim item = d.lvdrfl.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(i) i.Text = name)
+        If item Is Nothing Then Return
+        Dim c = ListArea(d), r = item.Bounds, p = New Drawing.Point(r.X + r.Width \ 2, r.Y + r.Height \ 2)
+        Dim top = c.GetChildAtPoint(p, GetChildAtPointSkip.Invisible)
+        If top IsNot Nothing Then p = top.PointToClient(c.PointToScreen(p)) : c = top
+        ClickAt(c, p.X, p.Y)
+        For Each msg In {&H203, &H202}
+            GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {System.Windows.Forms.Message.Create(c.Handle, msg, New IntPtr(If(msg = &H203, 1, 0)), New IntPtr(p.Y << 16 Or p.X))})
+        Next
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>File > Import Docs lists the Desktop's folders and files by name, in its list (a file with
     ''' its size and date) and its folder tree; the file picked there is filed.</summary>
     <Fact>
@@ -368,18 +399,15 @@ Public Class BrowseJobsTests
         IO.File.WriteAllText(file, "on the desktop")
         Dim listed As String() = Nothing, tree As String() = Nothing, row As String() = Nothing
         Try
-            Focus(main, Node(main, "DV", "My Cabinet"))
-            WhenShown(Of frmOpenDesk)(Sub(d)
-                                          Dim items = d.lvdrfl.Items.Cast(Of ListViewItem)()
-                                          listed = items.Select(Function(i) i.Text).ToArray()
-                                          tree = AllNodes(d.trvFold.Nodes).Select(Function(n) CStr(n.GetValue(0))).ToArray()
-                                          Dim item = items.Single(Function(i) CStr(i.Tag) = file)
-                                          row = item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(c) c.Text).ToArray()
-                                          item.Selected = True
-                                          d.btnOk.PerformClick()
-                                          WhenShown(Of frmAddFileFolder)(Sub(f) f.btnOk.PerformClick())
-                                      End Sub)
-            Click(main.miImportDoc)
+            ImportDialog(main, Sub(d)
+                                   Dim items = d.lvdrfl.Items.Cast(Of ListViewItem)()
+                                   listed = items.Select(Function(i) i.Text).ToArray()
+                                   tree = AllNodes(d.trvFold.Nodes).Select(Function(n) CStr(n.GetValue(0))).ToArray()
+                                   Dim item = items.Single(Function(i) CStr(i.Tag) = file)
+                                   row = item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(c) c.Text).ToArray()
+                                   item.Selected = True
+                                   d.btnOk.PerformClick()
+                               End Sub)
             Assert.Equal({Path.GetFileName(file), "1 KB"}, row.Take(2))
             Assert.Equal(IO.File.GetCreationTime(file).ToString(), row(3))
         Finally
@@ -389,6 +417,85 @@ Public Class BrowseJobsTests
         Assert.Contains(Path.GetFileName(dir), listed)
         Assert.Contains(Path.GetFileName(dir), tree)
         Assert.Equal(1, CInt(Scalar("select count(*) from container where filename=@p0", Path.GetFileName(file))))
+        Assert.Empty(boxes)
+    End Sub
+
+    ''' <summary>Import's My Computer lists the root drive with its type and sizes, and a double-click on it lists the root folder.</summary>
+    <Fact>
+    Public Sub ImportsMyComputerListsTheRootDriveAndOpensIt()
+        Dim main = Start()
+        Dim drive As String() = Nothing, root As String() = Nothing
+        ImportDialog(main, Sub(d)
+                               DoubleClickItem(d, "My Computer")
+                               drive = d.lvdrfl.Items.Cast(Of ListViewItem)().Where(Function(i) i.Text = "/").SelectMany(Function(i) i.SubItems.Cast(Of ListViewItem.ListViewSubItem)()).Select(Function(c) c.Text).ToArray()
+                               DoubleClickItem(d, "/")
+                               root = d.lvdrfl.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
+                               d.Close()
+                           End Sub)
+        Assert.Equal({"/", "Local Disk"}, drive.Take(2))
+        Assert.All(drive.Skip(2), Sub(size) Assert.EndsWith("GB", size))
+        Assert.Contains("tmp", root)
+        Assert.Contains("usr", root)
+        Assert.Empty(boxes)
+    End Sub
+
+    ''' <summary>Import's New makes a Desktop folder named as typed in its label (another item selected before):
+    ''' the list shows it by that name and a double-click opens it, and the folder tree holds it.</summary>
+    <Fact>
+    Public Sub ImportsNewFolderIsNamedListedInTheTreeAndOpens()
+        Dim main = Start()
+        Dim dir = DesktopFolder(), receipts = dir & "-Receipts"
+        Dim listed As String() = Nothing, tree As String() = Nothing, opened As String = Nothing
+        Try
+            ImportDialog(main, Sub(d)
+                                   d.lvdrfl.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = Path.GetFileName(dir)).Selected = True
+                                   d.btnNew.PerformClick()
+                                   Dim label = ListArea(d).Controls.OfType(Of TextBox)().Single(Function(t) t.Visible)
+                                   label.Text = Path.GetFileName(receipts)
+                                   Press(label, Keys.Return)
+                                   listed = d.lvdrfl.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text & "=" & CStr(i.Tag)).ToArray()
+                                   tree = AllNodes(d.trvFold.Nodes).Select(Function(n) CStr(n.GetValue(0))).ToArray()
+                                   DoubleClickItem(d, Path.GetFileName(receipts))
+                                   opened = CStr(d.trvFold.FocusedNode(1))
+                                   d.Close()
+                               End Sub)
+            Assert.True(Directory.Exists(receipts))
+        Finally
+            Directory.Delete(dir, True)
+            If Directory.Exists(receipts) Then Directory.Delete(receipts)
+        End Try
+        Assert.Contains(Path.GetFileName(dir) & "=" & dir, listed)
+        Assert.Contains(Path.GetFileName(receipts) & "=" & receipts, listed)
+        Assert.Contains(Path.GetFileName(receipts), tree)
+        Assert.Equal(receipts, opened)
+        Assert.Empty(boxes)
+    End Sub
+
+    ''' <summary>After a file is imported from a Desktop folder, the next Import opens at that folder, and a file picked there is filed.</summary>
+    <Fact>
+    Public Sub ImportReopensAtTheLastFolderAndFilesFromIt()
+        Dim main = Start()
+        Dim dir = DesktopFolder(), listed As String() = Nothing
+        Dim pick = Sub(d As frmOpenDesk, name As String)
+                       d.lvdrfl.Items.Cast(Of ListViewItem)().Where(Function(i) i.Text = name).ToList().ForEach(Sub(i) i.Selected = True)
+                       d.btnOk.PerformClick()
+                       d.Close() ' OK with nothing picked leaves the dialog open
+                   End Sub
+        Try
+            ImportDialog(main, Sub(d)
+                                   DoubleClickItem(d, Path.GetFileName(dir))
+                                   pick(d, "a.txt")
+                               End Sub)
+            File.WriteAllText(Path.Combine(dir, "b.txt"), "next")
+            ImportDialog(main, Sub(d)
+                                   listed = d.lvdrfl.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
+                                   pick(d, "b.txt")
+                               End Sub)
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+        Assert.Equal({"a.txt", "b.txt", "sub"}, listed.OrderBy(Function(n) n))
+        Assert.Equal(1, CInt(Scalar("select count(*) from container where filename='b.txt'")))
         Assert.Empty(boxes)
     End Sub
 
