@@ -212,9 +212,10 @@ namespace DevExpress.XtraGrid {
             Rebound?.Invoke(this, e);
         }
         // the grid's MouseDown comes once the press has moved the focus and the selection (Ctrl+click
-        // handlers add the focused row to what the grid selected)
+        // handlers add the focused row to what the grid selected); Mono focuses a clicked control only while
+        // its form holds the focus, which it no longer does once a dialog, an editor or a grid that had it is gone
         internal event MouseEventHandler MouseDownDone;
-        protected override void OnMouseDown(MouseEventArgs e) { base.OnMouseDown(e); MouseDownDone?.Invoke(this, e); }
+        protected override void OnMouseDown(MouseEventArgs e) { if (!Focused) Focus(); base.OnMouseDown(e); MouseDownDone?.Invoke(this, e); }
         // the character of a key that opened an editor over a cell comes here: the editor types it
         protected override void WndProc(ref Message m) {
             Control c = this;

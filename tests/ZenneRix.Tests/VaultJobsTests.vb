@@ -131,6 +131,22 @@ Public Class VaultJobsTests
         Vault.Stop()
     End Sub
 
+    ''' <summary>After an import, a click on a file's row gives the list the keys: Down moves to the next file.</summary>
+    <Fact>
+    Public Sub AfterAnImportAClickedRowTakesTheKeys()
+        Dim main = Start()
+        For Each name In {"a.txt", "b.txt"}
+            AddFile(main, Node(main, "My Cabinet"), TextFile(name, name))
+        Next
+        Dim v = main.gvActiveView, grid = v.GridControl.Controls.OfType(Of DataGridView)().Single()
+        Dim r = grid.GetCellDisplayRectangle(1, SelectRow(main, "a.txt"), False)
+        ClickAt(grid, r.X + r.Width \ 2, r.Y + r.Height \ 2)
+        Assert.True(grid.Focused, "the keys go nowhere")
+        Press(grid, Keys.Down)
+        Assert.Equal("b.txt", CStr(v.GetFocusedRowCellValue("Name")))
+        Vault.Stop()
+    End Sub
+
     <Fact>
     Public Sub CopyAndCutFilesIntoAnotherCabinet()
         Dim main = Start()
