@@ -385,7 +385,7 @@ Public Class BrowseJobsTests
         If top IsNot Nothing Then p = top.PointToClient(c.PointToScreen(p)) : c = top
         ClickAt(c, p.X, p.Y)
         For Each msg In {&H203, &H202}
-            GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {System.Windows.Forms.Message.Create(c.Handle, msg, New IntPtr(If(msg = &H203, 1, 0)), New IntPtr(p.Y << 16 Or p.X))})
+            Deliver(c, System.Windows.Forms.Message.Create(c.Handle, msg, New IntPtr(If(msg = &H203, 1, 0)), New IntPtr(p.Y << 16 Or p.X)))
         Next
         Application.DoEvents()
     End Sub

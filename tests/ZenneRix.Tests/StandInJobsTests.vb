@@ -261,7 +261,7 @@ Public Class StandInJobsTests
         For Each ch In If(target Is Nothing, "", text)
             Dim m = System.Windows.Forms.Message.Create(target.Handle, &H102, New IntPtr(AscW(ch)), IntPtr.Zero)
             If target.PreProcessControlMessage(m) = PreProcessControlState.MessageProcessed Then Continue For
-            GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {m})
+            Deliver(target, m)
         Next
         Application.DoEvents()
     End Sub

@@ -162,8 +162,13 @@ Public MustInherit Class VaultTest
     ''' command and dialog-key processing first, else the control's own key handling.</summary>
     Protected Shared Sub Press(c As Control, key As Keys)
         Dim m = System.Windows.Forms.Message.Create(c.Handle, &H100, New IntPtr(key), IntPtr.Zero)
-        If Not c.PreProcessMessage(m) Then GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {m})
+        If Not c.PreProcessMessage(m) Then Deliver(c, m)
         Application.DoEvents()
+    End Sub
+
+    ''' <summary>The message m handed to c's own handling (its WndProc), as the message loop dispatches it.</summary>
+    Protected Shared Sub Deliver(c As Control, m As System.Windows.Forms.Message)
+        GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {m})
     End Sub
 
     ''' <summary>A left click (or right click) at (x, y) on c: the pointer's move there, the button's down and up
@@ -172,7 +177,7 @@ Public MustInherit Class VaultTest
         Dim down = If(right, &H204, &H201)
         For Each msg In {&H200, down, down + 1}
             Dim m = System.Windows.Forms.Message.Create(c.Handle, msg, New IntPtr(If(msg = down, If(right, 2, 1), 0)), New IntPtr(y << 16 Or x))
-            GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {m})
+            Deliver(c, m)
         Next
         Application.DoEvents()
     End Sub
