@@ -290,7 +290,7 @@ namespace DevExpress.XtraEditors
         {
             string t = ((TypingPicker)inner).Typed; ((TypingPicker)inner).Typed = null;
             if (t == null) return;
-            if (t == "") { SetEditValue(null, false); ShowFormat(false); }
+            if (t == "") { SetEditValue(null, false); ShowEditValue(); }
             else if (DateTime.TryParse(t, out var v)) { SetEditValue(v, false); ShowEditValue(); } else ShowFormat(base.EditValue is DateTime);
         }
         public new RepositoryItemDateEdit Properties => (RepositoryItemDateEdit)base.Properties;
@@ -317,7 +317,7 @@ namespace DevExpress.XtraEditors
                 Picker.Value = d;
                 ShowFormat(true);
             }
-            else ShowFormat(false);
+            else { Picker.Value = DateTime.Today; ShowFormat(false); }   // with no value the calendar opens on today, a day picked there at 00:00
         }
         public override object EditValue
         {

@@ -257,6 +257,9 @@ namespace DevExpress.Utils
         public string Caption { get => label.Text; set { label.Text = value ?? ""; label.Refresh(); } }
         public void SetCaption(string caption) { Caption = caption; Application.DoEvents(); }
         public string GetCaption() => Caption;
+        // Mono's Form ignores a close while another form that is modal is active (under a window manager,
+        // the dialog that showed the wait); the wait closes whenever the program closes it.
+        protected override void WndProc(ref Message m) { if (m.Msg == 0x10) Dispose(); else base.WndProc(ref m); }
     }
 }
 

@@ -223,10 +223,24 @@ namespace DevExpress.XtraGrid {
                 for (Control next; (next = c.Controls.Cast<Control>().FirstOrDefault(x => x.ContainsFocus)) != null; ) c = next;
             if (c == this || !ReflectMessage(c.Handle, ref m)) base.WndProc(ref m);
         }
+        // Mono disposes a cell's editing control when its edit ends, and the focus it held goes to no control:
+        // the grid takes it back, as the real grid keeps the keys when its editor closes
+        protected override void OnEditingControlShowing(DataGridViewEditingControlShowingEventArgs e) {
+            base.OnEditingControlShowing(e);
+            e.Control.LostFocus += (s, a) => {
+                if (((Control)s).Disposing) BeginInvoke((Action)(() => { if (FindForm() != null && !Application.OpenForms.Cast<Form>().Any(f => f.ContainsFocus)) Focus(); }));
+            };
+        }
         internal event KeyEventHandler EnterKey;
         protected override bool ProcessDialogKey(Keys keyData) {
             if ((keyData & Keys.KeyCode) != Keys.Enter) return base.ProcessDialogKey(keyData);
-            if (IsCurrentCellInEditMode) EndEdit();
+            if (IsCurrentCellInEditMode) {
+                // Mono's EndEdit focuses the grid after the edit's handlers ran; when they rebuilt the list, this grid
+                // is off its form and the focus goes back to the form's active control (the program selected it)
+                var form = FindForm();
+                EndEdit();
+                if (FindForm() == null && Focused) form?.ActiveControl?.Focus();
+            }
             else if (Focused) OnKeyDown(new KeyEventArgs(keyData));
             else return false;   // an editor over a cell takes Enter as its own key
             return true;

@@ -366,7 +366,8 @@ namespace DevExpress.XtraTreeList {
         public override Font Font { get { return base.Font; } set { base.Font = value; View.Font = value; } }
         public new bool Focused { get { return View.Focused || base.Focused; } }
         public new bool Focus() { return View.Focus(); }
-        public new void Select() { View.Select(); }
+        // Mono's Select gives no focus while no control holds it (the focused grid or editor was removed): the tree takes it, as on Windows
+        public new void Select() { View.Select(); if (!View.Focused && !Application.OpenForms.Cast<Form>().Any(f => f.ContainsFocus)) View.Focus(); }
 
         /// <summary>Image list (ImageList, or an image collection with an Images list) for the node images.</summary>
         public object SelectImageList { get { return selectImageList; } set { selectImageList = value; ChooseImageList(); } }

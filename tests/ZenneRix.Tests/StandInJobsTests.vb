@@ -24,19 +24,23 @@ Public Class StandInJobsTests
     End Function
 
 #Region "Rename"
-    ''' <summary>Edit > Rename (F2) on a grid row: the Enter it sends opens the Name cell's editor; the
-    ''' new name typed and Enter renames the cabinet.</summary>
+    ''' <summary>Edit > Rename (F2) on a grid row: the Enter it sends opens the Name cell's editor; Escape closes
+    ''' it and the list keeps the keys; the new name typed and Enter renames the cabinet, and the keys go to the
+    ''' tree, which the program selects as it lists the cabinets again.</summary>
     <Fact>
     Public Sub RenameInTheGridOpensTheEditorAndRenamesTheCabinet()
         Dim main = Start()
         SelectRow(main, "My Cabinet")
         Dim grid = Cells(main)
         grid.Focus()
-        Click(main.miRename)
-        If Not grid.IsCurrentCellInEditMode Then Press(grid, Keys.Enter) ' the Enter it sends (SendKeys reaches no window without a window manager)
-        Assert.True(grid.IsCurrentCellInEditMode)
-        grid.EditingControl.Text = "Letters"
-        Press(grid.EditingControl, Keys.Enter)
+        For Each key In {Keys.Escape, Keys.Enter}
+            Click(main.miRename)
+            If Not grid.IsCurrentCellInEditMode Then Press(grid, Keys.Enter) ' the Enter it sends (SendKeys reaches no window without a window manager)
+            Assert.True(grid.IsCurrentCellInEditMode)
+            grid.EditingControl.Text = "Letters"
+            Press(grid.EditingControl, key)
+            Assert.True(If(key = Keys.Escape, grid.Focused, main.trvExplorer.Focused), "the keys go nowhere")
+        Next
         Assert.Equal("Letters", CStr(Scalar("select drawername from drawer where drawerid = 'DR00000002'")))
         Assert.Empty(Boxes)
     End Sub
@@ -331,6 +335,33 @@ Public Class StandInJobsTests
         main.btnNewTask.PerformClick()
         Assert.True(open)
         Assert.Empty(dtPersonalTask.Select("TASKTITLE = 'Water the plants'"))
+    End Sub
+
+    ''' <summary>A task saved with no due date, opened again: F4 drops its calendar down on the current month,
+    ''' and the 22nd picked there is saved as the due date at midnight.</summary>
+    <Fact>
+    Public Sub ADayPickedForATaskWithNoDueDateIsSavedAtMidnight()
+        Dim main = Start()
+        main.strModule = "Task"
+        main.FillTabPage()
+        WhenShown(Of frmTask)(Sub(f)
+                                  f.txtTaskTitle.Text = "Water the plants"
+                                  f.dtpDueDate.EditValue = Nothing
+                                  f.cmdSave.PerformClick()
+                              End Sub)
+        main.btnNewTask.PerformClick()
+        Dim shown As Date
+        WhenShown(Of frmTask)(Sub(f)
+                                  Dim picker = f.dtpDueDate.InnerControl
+                                  Press(picker, Keys.F4)
+                                  Dim calendar = CType(GetType(DateTimePicker).GetField("month_calendar", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(picker), MonthCalendar)
+                                  shown = calendar.SelectionStart
+                                  calendar.SetDate(New Date(Today.Year, Today.Month, 22))
+                                  f.cmdSave.PerformClick()
+                              End Sub)
+        Click(main.btnEditTask)
+        Assert.Equal(Today.ToString("yyyy-MM"), shown.ToString("yyyy-MM"))
+        Assert.Equal(New Date(Today.Year, Today.Month, 22), CDate(dtPersonalTask.Select("TASKTITLE = 'Water the plants'").Single()("DUEDATE")))
     End Sub
 #End Region
 

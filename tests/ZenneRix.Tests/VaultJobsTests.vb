@@ -131,13 +131,15 @@ Public Class VaultJobsTests
         Vault.Stop()
     End Sub
 
-    ''' <summary>After an import, a click on a file's row gives the list the keys: Down moves to the next file.</summary>
+    ''' <summary>After an import the keys go to the tree, which the program selects as it lists the cabinet again;
+    ''' a click on a file's row gives them to the list: Down moves to the next file.</summary>
     <Fact>
     Public Sub AfterAnImportAClickedRowTakesTheKeys()
         Dim main = Start()
         For Each name In {"a.txt", "b.txt"}
             AddFile(main, Node(main, "My Cabinet"), TextFile(name, name))
         Next
+        Assert.True(main.trvExplorer.Focused, "the keys go nowhere")
         Dim v = main.gvActiveView, grid = v.GridControl.Controls.OfType(Of DataGridView)().Single()
         Dim r = grid.GetCellDisplayRectangle(1, SelectRow(main, "a.txt"), False)
         ClickAt(grid, r.X + r.Width \ 2, r.Y + r.Height \ 2)
