@@ -1,6 +1,7 @@
 // Stand-in for the MAPI session and messages controls (AxMSMAPI) on the main form: the mail system
 // is a host, so a message sent through them is recorded, with copies of its attachments, in the
-// outbox folder (see Microsoft.Office.Interop.Outlook.Outbox).
+// outbox folder (see Microsoft.Office.Interop.Outlook.Outbox). Like the real controls, they are not
+// seen at run time.
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Windows.Forms;
@@ -11,6 +12,8 @@ namespace AxMSMAPI
    public class AxMAPISession : Control, ISupportInitialize
    {
       private static int lastSession;
+
+      public AxMAPISession() { Visible = false; }
 
       [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
       public AxHost.State OcxState { get; set; }
@@ -27,6 +30,8 @@ namespace AxMSMAPI
    public class AxMAPIMessages : Control, ISupportInitialize
    {
       private readonly List<string> attachments = new List<string>();
+
+      public AxMAPIMessages() { Visible = false; }
 
       [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
       public AxHost.State OcxState { get; set; }
