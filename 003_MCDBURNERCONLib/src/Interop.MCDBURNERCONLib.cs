@@ -98,6 +98,7 @@ namespace MCDBURNERCONLib
         {
             lock (this)
             {
+                if (null == m_aEventSinkHelpers) return;
                 int arrayLen = m_aEventSinkHelpers.Count;
                 for (int i = 0; i < arrayLen; i++)
                 {
@@ -139,6 +140,7 @@ namespace MCDBURNERCONLib
         {
             lock (this)
             {
+                if (null == m_aEventSinkHelpers) return;
                 int arrayLen = m_aEventSinkHelpers.Count;
                 for (int i = 0; i < arrayLen; i++)
                 {
