@@ -247,7 +247,6 @@ Partial Public Class frmMain
 #Region "Saved Search Code "
     Private Sub DisplaySearch()
 
-        'Saved search, issue no 401
 
         Try
             Dim fbcomand As FbCommand

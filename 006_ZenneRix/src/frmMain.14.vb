@@ -130,7 +130,7 @@ Partial Public Class frmMain
             fobjSearch.cmbSize.Text = ""
             fobjSearch.spnSize.Text = "1"
             fobjSearch.tbxSearchText.Text = ""
-            fobjSearch.rbtnVersion.SelectedIndex = CInt("0")
+            fobjSearch.rbtnVersion.SelectedIndex = 0
 
             fobjSearch.blnAdvSearch = False
 
@@ -214,8 +214,7 @@ Partial Public Class frmMain
                 End If
             End If
 
-            Dim windowIntPtr As IntPtr = Me.Handle
-            Dim windowId As Integer = windowIntPtr.ToInt32()
+            Dim windowId As Integer = Me.Handle.ToInt32()
             objSelectFolder = BrowseForFolder(windowId, strDPETitle, True, False)
             ' Nothing means the dialog was cancelled, so we leave before the cursor or progress
             ' form change.

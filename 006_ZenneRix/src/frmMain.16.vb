@@ -432,16 +432,13 @@ Partial Public Class frmMain
             FindNodeTreeview()  'Added to get Emp Field in the Group.
             tabcMain.SelectedTabPage = tabcMain.TabPages(tabcMain.TabPages.Count - 1)
             FillTabPage()
-            'modify 2096
             btnThumbnail.Enabled = True
-            'end modify 2096
         Catch ex As Exception
             ex.ToString()
         End Try
     End Sub
 #Region "FindNodetreeview"
     'used for FindNode tree view 
-    'mantis id 2141
     'date dec 2008
     'return type treelistnode
     Private Function FindNodeTreeview(Optional ByVal blnFlg As Boolean = False) As DevExpress.XtraTreeList.Nodes.TreeListNode

@@ -31,8 +31,7 @@ Partial Public Class frmMain
             OpenConnection()
             ' Any intStage other than 1 skips the query and counts as nothing checked out, so the
             ' temp folder is then deleted without asking the user.
-            Dim blnCheckout As Boolean = SafeVaultFilecheckout(intStage)
-            If blnCheckout = False Then
+            If SafeVaultFilecheckout(intStage) = False Then
                 ' If the user answers No, no Return runs and the function yields False, the same
                 ' as a failed delete. Any exception is swallowed and also yields False.
                 If XtraMessageBox.Show(Message("A166") & Message("A167"), strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = DialogResult.Yes Then
@@ -112,10 +111,9 @@ Partial Public Class frmMain
             miSelectAll.Enabled = True
             'Paste menu 
             miPaste.Enabled = True
-            Dim blnIsActive As Boolean = (dsCutCopy.Tables("Container").Rows.Count > 0)
             ' Paste stays enabled while the cut/copy table has rows or strEmpFld holds a first
             ' entry. Otherwise it depends on the system clipboard holding dropped files.
-            If blnIsActive Or (strEmpFld IsNot Nothing AndAlso strEmpFld(0) <> "") Then
+            If (dsCutCopy.Tables("Container").Rows.Count > 0) Or (strEmpFld IsNot Nothing AndAlso strEmpFld(0) <> "") Then
                 miPaste.Enabled = True
             Else
                 Dim objDataObject As DataObject = New DataObject
@@ -221,7 +219,7 @@ Partial Public Class frmMain
                     miNewCabFolder.Enabled = False
                     miImportDoc.Enabled = False
                     miScanDocs.Enabled = False
-                    Dim strNodeKey As String = CType(strPath.Substring(strPath.LastIndexOf("\") + 1), String)
+                    Dim strNodeKey As String = strPath.Substring(strPath.LastIndexOf("\") + 1)
                     'Selected file is checkout file or not
                     If IsCheckOut(strNodeKey, blnFlag) Then
                         miCheckOutFile.Visibility = BarItemVisibility.Never
@@ -242,7 +240,7 @@ Partial Public Class frmMain
                     miUndocheckOut.Enabled = False
                     miPrint.Enabled = False
                     miNewCabFolder.Caption = "New &Folder"
-                    Dim strNodeKey As String = CType(strPath.Substring(strPath.LastIndexOf("\") + 1), String)
+                    Dim strNodeKey As String = strPath.Substring(strPath.LastIndexOf("\") + 1)
                     'Selected file is checkout file or not
                     If IsCheckOut(strNodeKey, blnFlag) Then
                         miCheckOutFile.Visibility = BarItemVisibility.Never

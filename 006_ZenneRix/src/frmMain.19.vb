@@ -567,8 +567,7 @@ Partial Public Class frmMain
             Dim dr As DataRow = dt.NewRow
             dr("Path") = trvExplorer.FocusedNode(1)
             dr("Name") = trvExplorer.FocusedNode(0)
-            Dim hw As System.IntPtr = Me.Handle
-            Dim w As Int32 = hw.ToInt32
+            Dim w As Int32 = Me.Handle.ToInt32
             Dim path As String = BrowseForFolder(w, strDPETitle, True, False)
             ' A result of Nothing means no folder was chosen. Focus is restored and nothing is
             ' exported.

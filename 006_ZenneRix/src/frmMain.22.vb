@@ -200,9 +200,9 @@ Partial Public Class frmMain
                         strFULPath = objClsSearch.gvSearch.GetDataRow(objClsSearch.gvSearch.FocusedRowHandle)("Path")
                         strFULPathId = objClsSearch.gvSearch.GetDataRow(objClsSearch.gvSearch.FocusedRowHandle)("PathID")
                         strFULName = objClsSearch.gvSearch.GetDataRow(objClsSearch.gvSearch.FocusedRowHandle)("Name")
-                        Dim clsfolproperties_1 As New clsfolproperties(strFULPath, strFULPathId, strFULName, Nothing, Nothing)
-                        clsfolproperties_1.folderexists(3)
-                        clsfolproperties_1 = Nothing
+                        Dim objclProperty As New clsfolproperties(strFULPath, strFULPathId, strFULName, Nothing, Nothing)
+                        objclProperty.folderexists(3)
+                        objclProperty = Nothing
                     End If
                 End If
             Else

@@ -25,10 +25,8 @@ Partial Public Class frmMain
         trvExplorer.SetFocusedNode(preNode)
         Try
             Dim currentNode As TreeListNode
-            Dim hitInfo As TreeListHitInfo
             ' Retrieve the node under the mouse pointer.
-            hitInfo = trvExplorer.CalcHitInfo(trvExplorer.PointToClient(New Point(e.X, e.Y)))
-            currentNode = hitInfo.Node
+            currentNode = trvExplorer.CalcHitInfo(trvExplorer.PointToClient(New Point(e.X, e.Y))).Node
 
             ' GetData yields Nothing when the drag carries no TreeListNode, as with file drops.
             Dim transferedNode As TreeListNode = DirectCast(e.Data.GetData(GetType(TreeListNode)), TreeListNode)

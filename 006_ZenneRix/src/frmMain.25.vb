@@ -162,7 +162,7 @@ Partial Public Class frmMain
         Dim dsFile As DataTable = New DataTable()
         Dim drFile As DataRow
         Dim cll As clsCheckinCheckout
-        Dim dirCount As Integer
+        Dim selFileCount As Integer
         Dim ArSlctRows() As Integer
         Dim Pathname As String
         Dim fb As frmProgress
@@ -182,12 +182,12 @@ Partial Public Class frmMain
                 ' Rows with no Path are skipped entirely: not counted and not exported.
                 If gvActiveView.GetRowCellValue(ArSlctRows(i), "Path") IsNot DBNull.Value Then
                     Pathname = IO.Path.GetFileName(CStr(gvActiveView.GetRowCellValue(ArSlctRows(i), "Path")))
-                    ' An FD name is passed to GetFileCount, and each FL name adds one to dirCount;
+                    ' An FD name is passed to GetFileCount, and each FL name adds one to selFileCount;
                     ' other prefixes are exported but not counted.
                     If Pathname.StartsWith("FD") Then
                         GetFileCount(Pathname)
                     ElseIf Pathname.StartsWith("FL") Then
-                        dirCount += 1
+                        selFileCount += 1
                     End If
                     drFile = dsFile.NewRow()
 
@@ -203,7 +203,7 @@ Partial Public Class frmMain
             Next
             ' The bar's maximum is one step per FL item plus whatever GetFileCount accumulated in
             ' fileCount.
-            fb.pbcFile.Properties.Maximum = dirCount + fileCount
+            fb.pbcFile.Properties.Maximum = selFileCount + fileCount
             fb.lblMsg.Text = "Exporting..."
             fb.Show()
 

@@ -15,7 +15,7 @@ Partial Public Class frmMain
         Dim strCopiedFile As String = Nothing
         Dim frm As frmProgress = Nothing
         Try
-            Dim xSession As clsCheckinCheckout
+            Dim objCheckinCheckout As clsCheckinCheckout
             Dim intRowIndex() As Integer
             Dim files As System.IO.FileInfo()
             Dim i As Integer
@@ -64,14 +64,14 @@ Partial Public Class frmMain
                 blnChrLimit = False
 
                 For z = 0 To intRowIndex.Length - 1
-                    xSession = New clsCheckinCheckout
+                    objCheckinCheckout = New clsCheckinCheckout
                     If intRowIndex(z) >= 0 Then
                         If blnChrLimit Then Exit For
                         ' Items under an LC root are copied with the extra True argument.
                         If trvExplorer.FocusedNode.RootNode.Tag <> "LC" Then
-                            Call xSession.PasteFolderFile(gvActiveView.GetDataRow(intRowIndex(z)), strCopiedFile)
+                            Call objCheckinCheckout.PasteFolderFile(gvActiveView.GetDataRow(intRowIndex(z)), strCopiedFile)
                         Else
-                            Call xSession.PasteFolderFile(gvActiveView.GetDataRow(intRowIndex(z)), strCopiedFile, , , True)
+                            Call objCheckinCheckout.PasteFolderFile(gvActiveView.GetDataRow(intRowIndex(z)), strCopiedFile, , , True)
                         End If
                         frm.pbcFile.Increment(1)
                         Call frm.pbcFile.Update()
@@ -144,7 +144,7 @@ Partial Public Class frmMain
             Dim nodFolder As DevExpress.XtraTreeList.Nodes.TreeListNode
             Dim strParentTag As String
             Dim ht As DevExpress.XtraTab.ViewInfo.XtraTabHitInfo
-            Dim foundFolder As TreeListNode
+            Dim draggedNode As TreeListNode
             Dim dragRootFolder As TreeListNode
 
             ' e.X and e.Y are screen coordinates and must be made client-relative before the hit
@@ -161,25 +161,25 @@ Partial Public Class frmMain
                 ' There are three drag sources: a tree node, files from the shell, or else the
                 ' grid rows of the focused folder.
                 If e.Data.GetDataPresent(GetType(DevExpress.XtraTreeList.Nodes.TreeListNode)) Then
-                    foundFolder = CType(e.Data.GetData(GetType(DevExpress.XtraTreeList.Nodes.TreeListNode)), DevExpress.XtraTreeList.Nodes.TreeListNode)
+                    draggedNode = CType(e.Data.GetData(GetType(DevExpress.XtraTreeList.Nodes.TreeListNode)), DevExpress.XtraTreeList.Nodes.TreeListNode)
                     ' A folder cannot be dropped on its own tab, and MI and SV targets never
                     ' accept a folder.
-                    If foundFolder.Id = nodFolder.Id Or nodFolder.Tag = "MI" Or nodFolder.Tag = "SV" Then
+                    If draggedNode.Id = nodFolder.Id Or nodFolder.Tag = "MI" Or nodFolder.Tag = "SV" Then
                         e.Effect = DragDropEffects.None
                     Else
                         ' Only the first two characters of the source tag pick the rule.
-                        Select Case UCase(Mid(foundFolder.Tag, 1, 2))
+                        Select Case UCase(Mid(draggedNode.Tag, 1, 2))
                             Case "DV", "LC", "DR", "MWN", "MN", "SV", "MI"
                                 e.Effect = DragDropEffects.None
                             Case "MC", "DT", "MD"
                                 ' MC, DT and MD nodes at level 1 cannot be dragged. For MC, level
                                 ' 2 is refused as well.
-                                If foundFolder.Level = 1 Then
+                                If draggedNode.Level = 1 Then
                                     e.Effect = DragDropEffects.None
                                     Exit Sub
                                 End If
-                                If (foundFolder.Tag).ToString.Substring(0, 2) = "MC" Then
-                                    If foundFolder.Level = 2 Then
+                                If (draggedNode.Tag).ToString.Substring(0, 2) = "MC" Then
+                                    If draggedNode.Level = 2 Then
                                         e.Effect = DragDropEffects.None
                                         Exit Sub
                                     End If
@@ -200,7 +200,7 @@ Partial Public Class frmMain
                                                     ' 1 values share their first two characters. For
                                                     ' example, "XY1" onto "XY2" moves, but "XY1" onto
                                                     ' "XZ2" copies.
-                                                    If Not foundFolder(1).ToString.StartsWith(Mid(nodFolder(1).ToString, 1, 2)) Then
+                                                    If Not draggedNode(1).ToString.StartsWith(Mid(nodFolder(1).ToString, 1, 2)) Then
                                                         e.Effect = DragDropEffects.Copy
                                                     Else
                                                         e.Effect = DragDropEffects.Move
@@ -234,10 +234,10 @@ Partial Public Class frmMain
                                                     ' For non-MC sources, leaving a DV or SV tree
                                                     ' copies. Leaving LC applies the same column 1
                                                     ' prefix test as above.
-                                                    If foundFolder.RootNode.Tag = "DV" OrElse foundFolder.RootNode.Tag = "SV" Then
+                                                    If draggedNode.RootNode.Tag = "DV" OrElse draggedNode.RootNode.Tag = "SV" Then
                                                         e.Effect = DragDropEffects.Copy
-                                                    ElseIf foundFolder.RootNode.Tag = "LC" Then
-                                                        If Not foundFolder(1).ToString.StartsWith(Mid(nodFolder(1).ToString, 1, 2)) Then
+                                                    ElseIf draggedNode.RootNode.Tag = "LC" Then
+                                                        If Not draggedNode(1).ToString.StartsWith(Mid(nodFolder(1).ToString, 1, 2)) Then
                                                             e.Effect = DragDropEffects.Copy
                                                         Else
                                                             e.Effect = DragDropEffects.Move
@@ -253,13 +253,13 @@ Partial Public Class frmMain
                                             Else
                                                 ' Crossing between an SV/DV tree and an LC tree
                                                 ' copies. Any other pairing moves.
-                                                If foundFolder.RootNode.Tag = "SV" OrElse foundFolder.RootNode.Tag = "DV" Then
+                                                If draggedNode.RootNode.Tag = "SV" OrElse draggedNode.RootNode.Tag = "DV" Then
                                                     If nodFolder.RootNode.Tag = "LC" Then
                                                         e.Effect = DragDropEffects.Copy
                                                     Else
                                                         e.Effect = DragDropEffects.Move
                                                     End If
-                                                ElseIf foundFolder.RootNode.Tag = "LC" Then
+                                                ElseIf draggedNode.RootNode.Tag = "LC" Then
                                                     If nodFolder.RootNode.Tag = "SV" OrElse nodFolder.RootNode.Tag = "DV" Then
                                                         e.Effect = DragDropEffects.Copy
                                                     Else
@@ -284,7 +284,7 @@ Partial Public Class frmMain
                                             If e.KeyState = 9 Then
                                                 e.Effect = DragDropEffects.Copy
                                             Else
-                                                If foundFolder.RootNode.Tag = "SV" OrElse foundFolder.RootNode.Tag = "DV" Then
+                                                If draggedNode.RootNode.Tag = "SV" OrElse draggedNode.RootNode.Tag = "DV" Then
                                                     e.Effect = DragDropEffects.Copy
                                                 Else
                                                     e.Effect = DragDropEffects.Move
@@ -295,13 +295,13 @@ Partial Public Class frmMain
                                         If e.KeyState = 9 Then
                                             e.Effect = DragDropEffects.Copy
                                         Else
-                                            If foundFolder.RootNode.Tag = "SV" OrElse foundFolder.RootNode.Tag = "DV" Then
+                                            If draggedNode.RootNode.Tag = "SV" OrElse draggedNode.RootNode.Tag = "DV" Then
                                                 If nodFolder.RootNode.Tag = "LC" Then
                                                     e.Effect = DragDropEffects.Copy
                                                 Else
                                                     e.Effect = DragDropEffects.Move
                                                 End If
-                                            ElseIf foundFolder.RootNode.Tag = "LC" Then
+                                            ElseIf draggedNode.RootNode.Tag = "LC" Then
                                                 If nodFolder.RootNode.Tag = "SV" OrElse nodFolder.RootNode.Tag = "DV" Then
                                                     e.Effect = DragDropEffects.Copy
                                                 Else
@@ -358,7 +358,7 @@ Partial Public Class frmMain
                             ElseIf nodFolder IsNot Nothing Then
                                 ' A single selected row with a DBNull Path cell cannot be dropped.
                                 ' Any other selection goes on to the target rules.
-                                If Not CBool(gvActiveView.SelectedRowsCount = 1 And gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Path")) Is System.DBNull.Value) Then
+                                If Not (gvActiveView.SelectedRowsCount = 1 And gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Path")) Is System.DBNull.Value) Then
                                     strParentTag = UCase(Mid(nodFolder.Tag, 1, 2))
                                     Select Case strParentTag
                                         Case "DV", "MN", "MWN", "LC", "MI", "SV"

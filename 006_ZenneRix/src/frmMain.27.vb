@@ -176,13 +176,13 @@ Partial Public Class frmMain
                         blnFlagGridDrag = False
                         Exit Sub
                     End If
-                    Dim SvLc As DevExpress.XtraTreeList.Nodes.TreeListNode
+                    Dim nodeToDelete As DevExpress.XtraTreeList.Nodes.TreeListNode
                     Select Case UCase(Mid(CType(nodechild.RootNode.Tag, String), 1, 2))
                         Case "LC"
                             ' The old parent is kept so it can be refreshed after a move has
                             ' removed the node from it.
                             parentNode = nodechild.ParentNode
-                            SvLc = nodechild
+                            nodeToDelete = nodechild
                             Select Case UCase(Mid(CType(nodeget.RootNode.Tag, String), 1, 2))
                                 Case "DV", "SV"
                                     If UCase(Mid(CType(nodeget.RootNode.Tag, String), 1, 2)) = "SV" Then
@@ -222,7 +222,7 @@ Partial Public Class frmMain
                                     trvExplorer.FocusedNode = nodeget
 
                                     'Checking Move or Copy on same drive
-                                    If trvExplorer.FocusedNode(1).ToString.StartsWith(SvLc(1).ToString.Substring(0, 2)) Then
+                                    If trvExplorer.FocusedNode(1).ToString.StartsWith(nodeToDelete(1).ToString.Substring(0, 2)) Then
                                         ' A move is done only when the target path starts with the
                                         ' same two characters as the source path, which is the
                                         ' drive letter and colon (e.g. "C:"). Across drives the
@@ -231,8 +231,8 @@ Partial Public Class frmMain
                                             ' The source is deleted only after copyDirectory has
                                             ' returned. If the copy throws, control jumps to the
                                             ' outer Catch and the source folder survives.
-                                            Directory.Delete(CType(SvLc(1), String), True)
-                                            trvExplorer.DeleteNode(SvLc)
+                                            Directory.Delete(CType(nodeToDelete(1), String), True)
+                                            trvExplorer.DeleteNode(nodeToDelete)
                                             RefreshLocalComputer(parentNode)
                                         End If
                                     End If
@@ -292,11 +292,11 @@ Partial Public Class frmMain
                                         drow = dtab.NewRow()
                                         drow("Path") = nodechild(1)
                                         drow("Name") = nodechild(0)
-                                        Dim fdrccid As New clsCheckinCheckout
+                                        Dim objCheckinCheckout As New clsCheckinCheckout
 
                                         blnChrLimit = False
-                                        fdrccid.PasteFolderFile(drow, CType(nodeget(1), String), False, fdrcopy, False, False)
-                                        fdrccid = Nothing
+                                        objCheckinCheckout.PasteFolderFile(drow, CType(nodeget(1), String), False, fdrcopy, False, False)
+                                        objCheckinCheckout = Nothing
 
                                         fdrcopy.Dispose()
 

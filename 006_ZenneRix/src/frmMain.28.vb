@@ -243,11 +243,9 @@ Partial Public Class frmMain
 
     Private Function Haschild(ByVal id As Int16) As Boolean
         Try
-            Dim strQuery As String
             Dim fbcom As FbCommand
             Dim intCount As Int16
-            strQuery = "select count(*) from categoryitemvalue where catid=@catid"
-            fbcom = New FbCommand(strQuery, fbcon)
+            fbcom = New FbCommand("select count(*) from categoryitemvalue where catid=@catid", fbcon)
             fbcom.Parameters.Add("@catid", id)
             ' CShort throws once the count passes 32767; the function then returns False.
             intCount = CShort(fbcom.ExecuteScalar)
@@ -352,14 +350,12 @@ Partial Public Class frmMain
         Try
 
             Dim strVar As String
-            Dim sqlQuery As String
             Dim Scmd As FbCommand
             Dim sReader As FbDataReader
 
             ' Only the value is bound as a parameter; colName and tbname are pasted into the SQL
             ' text, so callers must pass fixed table and column names from code.
-            sqlQuery = "select " & colName & " from " & tbname & " where " & colName & " =@val"
-            Scmd = New FbCommand(sqlQuery, fbcon)
+            Scmd = New FbCommand("select " & colName & " from " & tbname & " where " & colName & " =@val", fbcon)
             Scmd.Parameters.Add("@val", strVal)
             sReader = Scmd.ExecuteReader
             If sReader.Read Then

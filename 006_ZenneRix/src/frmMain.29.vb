@@ -104,14 +104,14 @@ Partial Public Class frmMain
                     objform.ShowDialog()
                     objMain.RefreshSafevault(trvExplorer.FocusedNode)
                 Case 2
-                    Dim rows As String = CStr(gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Name")))
-                    Dim strstringid = CStr(gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Description")))
+                    Dim strItemId As String = CStr(gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Name")))
+                    Dim strItemTitle = CStr(gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Description")))
                     ' Opens the item in the current tab, then switches the form to edit mode. The
                     ' Edit button becomes Update, the lock flag is cleared, and the fields are
                     ' unlocked.
                     Dim objClsmyinfoEdit As New clsMyInfo(tabcMain.SelectedTabPage, trvExplorer, 1, objMain.svPopupGrid, objMain.popupPrint)
-                    objClsmyinfoEdit.FillMyInformationDetails(rows, strstringid)
-                    tabcMain.SelectedTabPage.Text = strstringid
+                    objClsmyinfoEdit.FillMyInformationDetails(strItemId, strItemTitle)
+                    tabcMain.SelectedTabPage.Text = strItemTitle
                     SetTabPageHeaderWidth()
                     tabcMain.Text = trvExplorer.FocusedNode.GetDisplayText(0)
                     objClsmyinfoEdit.btnEdit.ToolTip = "Update"
@@ -346,9 +346,7 @@ Partial Public Class frmMain
             If blnRegistration Then
                 If Not frmReg Is Nothing Then
                     frmReg.Visible = False
-                    Dim adminkey As Microsoft.Win32.RegistryKey
-                    adminkey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True)
-                    adminkey.SetValue("RegHandle", "Nothing")
+                    Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True).SetValue("RegHandle", "Nothing")
                     frmReg.Dispose()
                 End If
                 ProductRegistration()
@@ -422,7 +420,6 @@ Partial Public Class frmMain
     Public Sub SetRecyclebinIcon(Optional ByVal myTran As FbTransaction = Nothing)
         Try
             Dim Appname As String = System.Reflection.Assembly.GetExecutingAssembly.GetName.Name.ToString
-            Dim BtnImage As Image
             Dim strImage As IO.Stream
             Dim ObjCmd As FbCommand
             If Not myTran Is Nothing Then
@@ -441,8 +438,7 @@ Partial Public Class frmMain
             Else
                 strImage = System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(Me.GetType, "EmptyRecyclebin.png")
             End If
-            BtnImage = System.Drawing.Image.FromStream(strImage)
-            btnRecyclebin.Glyph = BtnImage
+            btnRecyclebin.Glyph = System.Drawing.Image.FromStream(strImage)
             ' Refreshing the icon also resets the preview picture.
             objMain.picPrev.Image = SetNoPreviewImage()
             optimizeMemory()

@@ -44,7 +44,7 @@ Partial Public Class frmMain
                                     ' The stored file is named by the first ">"-separated part of
                                     ' GetPath plus the display name's extension, under strMainPath
                                     ' for DV or the temp folder for SV.
-                                    s = GetPath(CStr(strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1)), CStr(gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle)("Name")), 0, Nothing).Split(">"c)
+                                    s = GetPath(strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1), CStr(gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle)("Name")), 0, Nothing).Split(">"c)
                                     i = CStr(gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle)("Name"))
                                     Dim j As String = ""
                                     ' The extension comes from the display name after the last

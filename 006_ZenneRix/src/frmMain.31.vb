@@ -55,16 +55,12 @@ Partial Public Class frmMain
                 End If
             End If
             If Not frmReg Is Nothing Then
-                Dim objsetregkey As RegistryKey
-                objsetregkey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True)
                 ' RegHandle holds the registration form's window handle, or the text "Nothing"
                 ' when no form was created.
-                objsetregkey.SetValue("RegHandle", frmReg.Handle)
+                Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True).SetValue("RegHandle", frmReg.Handle)
                 blnRegistration = True
             Else
-                Dim objsetregkey As RegistryKey
-                objsetregkey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True)
-                objsetregkey.SetValue("RegHandle", "Nothing")
+                Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True).SetValue("RegHandle", "Nothing")
             End If
         Catch ex As Exception
             If Show_Error Then MessageBox.Show(ex.ToString)
@@ -314,9 +310,7 @@ NextLoop:
                     ' flagged as current.
                     dsRep.Tables("tbRep").Rows(CInt(e.Item.Name)).Item("CURR") = 1
                     dsRep.Tables("DVP").Rows(0).Item("docslocation") = strInstalledPath & "Melranex Data\"
-                    Dim objsetregkey As RegistryKey
-                    objsetregkey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True)
-                    objsetregkey.SetValue("DocsLocation", strInstalledPath & "Melranex Data\")
+                    Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True).SetValue("DocsLocation", strInstalledPath & "Melranex Data\")
                     ' The XML and registry are written before DVProf.exe is started with "D" and
                     ' this instance exits.
                     dsRep.WriteXml(xmlDocsRepo)

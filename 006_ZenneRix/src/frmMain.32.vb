@@ -258,8 +258,7 @@ Partial Public Class frmMain
                 Else
                     type1 = ""
                 End If
-                Dim ctp As String = strContainer.Substring(0, 2)
-                If ctp = "FL" Then
+                If strContainer.Substring(0, 2) = "FL" Then
                     Dim strDVTitle As String
                     strDVTitle = GetPath(strContainer, ActualFileName, 0, Nothing)
                     If strDVTitle.Split(">") Is "False" Then

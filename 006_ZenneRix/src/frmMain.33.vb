@@ -33,7 +33,6 @@ Partial Public Class frmMain
             Dim hBitmap As IntPtr
             Dim hDIB As IntPtr
             Dim hDibGray As IntPtr
-            Dim Temp As String
             Dim noofpages As Integer
             Dim ovr As FbCommand
 
@@ -54,8 +53,7 @@ Partial Public Class frmMain
                 Else
                     FileID = CStr(gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, "Path"))
 
-                    Temp = CStr(gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, "Name"))
-                    extension = System.IO.Path.GetExtension(Temp)
+                    extension = System.IO.Path.GetExtension(CStr(gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, "Name")))
 
                     If trvExplorer.FocusedNode.RootNode.Tag = "SV" Then
                         If System.IO.Directory.Exists(System.IO.Path.GetTempPath & "Melranex\") = False Then
@@ -204,7 +202,6 @@ Partial Public Class frmMain
             Dim hBitmap As IntPtr
             Dim hDIB As IntPtr
             Dim hDibGray As IntPtr
-            Dim Temp As String
             Dim noofpages As Integer
             Dim ovr As FbCommand
 
@@ -222,8 +219,7 @@ Partial Public Class frmMain
                 Else
                     FileID = CStr(gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, "Path"))
 
-                    Temp = CStr(gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, "Name"))
-                    extension = System.IO.Path.GetExtension(Temp)
+                    extension = System.IO.Path.GetExtension(CStr(gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, "Name")))
 
                     If trvExplorer.FocusedNode.RootNode.Tag = "SV" Then
                         If System.IO.Directory.Exists(System.IO.Path.GetTempPath & "Melranex\") = False Then

@@ -93,7 +93,7 @@ Partial Public Class frmMain
         Try
             ' Only WM_CLOSE (&H10) with an lParam of 5 sets blnExit. Other close messages leave it
             ' unchanged.
-            If m.Msg = &H10 And m.LParam.ToInt32 = 5 Then
+            If m.Msg = WM_CLOSE And m.LParam.ToInt32 = 5 Then
                 'WM_CLOSE; Can add WM_QUERYENDSESSION if you want to 
                 'catch LogOff messages.
                 blnExit = True
@@ -286,9 +286,7 @@ Partial Public Class frmMain
                             ' login again.
                             If Not blnSVFlag Then
                                 blnSVFlag = True
-                                Dim SvLogin As Boolean
-                                SvLogin = SafeLogin()
-                                If SvLogin Then
+                                If SafeLogin() Then
                                     Dim n As Cursor = Cursor.Current
                                     Cursor.Current = Cursors.WaitCursor
                                     ''Case of Myinfo seleted

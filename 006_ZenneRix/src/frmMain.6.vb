@@ -52,17 +52,17 @@ Partial Public Class frmMain
     End Sub
 
     Sub AddTabPage()
-        Dim lblNotPrinted As New Label
+        Dim lblNewTabHint As New Label
         Try
             Dim tPgA As New DevExpress.XtraTab.XtraTabPage
             tPgA.Text = "New Tab"
             tPgA.Tag = "<New Tab>"
-            lblNotPrinted.TextAlign = ContentAlignment.MiddleCenter
-            lblNotPrinted.Font = New Font(Font.ToString(), 10, FontStyle.Regular, GraphicsUnit.Point)
-            lblNotPrinted.Dock = DockStyle.Fill
-            lblNotPrinted.Text = "Select a cabinet/folder in the folder-tree list on the left to view its contents in this tab. " & _
+            lblNewTabHint.TextAlign = ContentAlignment.MiddleCenter
+            lblNewTabHint.Font = New Font(Font.ToString(), 10, FontStyle.Regular, GraphicsUnit.Point)
+            lblNewTabHint.Dock = DockStyle.Fill
+            lblNewTabHint.Text = "Select a cabinet/folder in the folder-tree list on the left to view its contents in this tab. " & _
                                 "You can also start a new search or view tasks by clicking on the appropriate icons above"
-            tPgA.Controls.Add(lblNotPrinted)
+            tPgA.Controls.Add(lblNewTabHint)
             tabcMain.Controls.Add(tPgA)
             tabcMain.TabPages.AddRange(New DevExpress.XtraTab.XtraTabPage() {tPgA})
             '--- Enable close button on the tab page if more than 1 tab
@@ -100,17 +100,12 @@ Partial Public Class frmMain
                     XtraMessageBox.Show(Message("A22"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Exit Sub
                 Else
-                    Dim DRSlt As DialogResult
-                    '----Issue: 448. ---
-                    DRSlt = XtraMessageBox.Show(Message("A12") & trvExplorer.FocusedNode(0).ToString & "?", strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                    If DRSlt = Windows.Forms.DialogResult.Yes Then
+                    If XtraMessageBox.Show(Message("A12") & trvExplorer.FocusedNode(0).ToString & "?", strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                         Exit Sub
                     End If
                 End If
             Else
-                Dim DRSlt As DialogResult
-                DRSlt = XtraMessageBox.Show(Message("A12") & "'" & trvExplorer.FocusedNode(0).ToString & "'?", strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                If DRSlt = Windows.Forms.DialogResult.Yes Then
+                If XtraMessageBox.Show(Message("A12") & "'" & trvExplorer.FocusedNode(0).ToString & "'?", strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                     Dim clsDFF As New clsDeleteFileFolders(trvExplorer.FocusedNode(1).ToString)
                     ' The second column must have a backslash at index 10 or later, or Substring
                     ' throws and the error is handled below. For "abcdefghij\klmnopqrst\doc" this

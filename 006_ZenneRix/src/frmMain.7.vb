@@ -16,9 +16,8 @@ Partial Public Class frmMain
 
     Private Sub trvExplorer_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles trvExplorer.MouseUp
         Dim hitInfo As TreeListHitInfo
-        Dim point As System.Drawing.Point = New System.Drawing.Point(e.X, e.Y)
 
-        hitInfo = Me.trvExplorer.CalcHitInfo(point)
+        hitInfo = Me.trvExplorer.CalcHitInfo(New System.Drawing.Point(e.X, e.Y))
         Try
             ' Get the selected node from cursor point when user right click on it
             If hitInfo.HitInfoType.ToString() = "Cell" Or hitInfo.HitInfoType.ToString() = "StateImage" Then
