@@ -225,12 +225,12 @@ Partial Public Class frmFolProfile
                     strext = strflname.Substring(strflname.LastIndexOf("."))
                     txtName.Text = strflname.Substring(0, strflname.LastIndexOf("."))
                     lblFile.Text = GetExtensionInfo(strflname.Substring(strflname.LastIndexOf(".")))
-                    Dim icn As System.Drawing.Icon = objDolphinIcon.GetDefaultIcon(strflname.Substring(strflname.LastIndexOf(".")), 0, False)
+                    Dim icn As System.Drawing.Icon = objDolphinIcon.GetDefaultIcon(strflname.Substring(strflname.LastIndexOf(".")), IconType.select_file, False)
                     pictFolfil.Image = icn.ToBitmap()
                 Else
                     txtName.Text = strflname
                     lblFile.Text = "File"
-                    Dim icn As System.Drawing.Icon = objDolphinIcon.GetDefaultIcon("Dirgh", 0, False)
+                    Dim icn As System.Drawing.Icon = objDolphinIcon.GetDefaultIcon("Dirgh", IconType.select_file, False)
                     pictFolfil.Image = icn.ToBitmap()
                 End If
                 Me.Text = " Properties"
@@ -462,7 +462,7 @@ Partial Public Class frmFolProfile
             End If
         End Try
     End Sub
-    Private Function validselected() As Boolean
+    Private Function NoDefaultChosen() As Boolean
         Try
             Dim selected As Short
             Dim i, defCount As Short

@@ -94,7 +94,7 @@ Partial Public Class frmFolProfile
                         cm.Parameters.Add("@desc", txtDescr.Text.Trim)
                         cm.Parameters.Add("@folderid", strTag.Trim)
                         cm.ExecuteNonQuery()
-                        AddEvent(fileFolderid, 10, myTrans, False)
+                        AddEvent(fileFolderid, AuditEvent.Renamed, myTrans, False)
                     Else
                         XtraMessageBox.Show(Me, (Message("A8")) & Message("A9"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Cursor = Cursors.Default
@@ -138,7 +138,7 @@ Partial Public Class frmFolProfile
                         cm.Parameters.Add("@desc", txtDescr.Text.Trim)
                         cm.Parameters.Add("@folderid", strTag.Trim)
                         cm.ExecuteNonQuery()
-                        AddEvent(fileFolderid, 10, myTrans, False)
+                        AddEvent(fileFolderid, AuditEvent.Renamed, myTrans, False)
                     Else
                         XtraMessageBox.Show(Me, Message("A10") & Message("A9"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Cursor = Cursors.Default
@@ -171,7 +171,7 @@ Partial Public Class frmFolProfile
                         cm.Parameters.Add("@note", txtVer.Text.Trim)
                         cm.Parameters.Add("@fileid", strTag.Trim)
                         cm.ExecuteNonQuery()
-                        AddEvent(fileFolderid, 10, myTrans, False)
+                        AddEvent(fileFolderid, AuditEvent.Renamed, myTrans, False)
                         Dim odt As DataSet = myDataset()
                         myDataRow = odt.Tables("Container").NewRow()
                         myDataRow(odt.Tables("Container").Columns("fileid")) = strpath.Substring(strpath.LastIndexOf("\") + 1, 10)
@@ -222,7 +222,7 @@ Partial Public Class frmFolProfile
 
                     If Not strTag.StartsWith("FD") Then
                         If StrComp(strOrgProfile.ToString.Trim, cmbProfile.Text.Trim, CompareMethod.Text) <> 0 Then
-                            AddEvent(fileFolderid, 9, myTrans, False)
+                            AddEvent(fileFolderid, AuditEvent.ProfileChanged, myTrans, False)
                         End If
                     End If
                 Else
@@ -242,7 +242,7 @@ Partial Public Class frmFolProfile
 
                 SaveAuditTrail(1, fileFolderid, myTrans)
 
-                AddEvent(fileFolderid, 16, myTrans, False)
+                AddEvent(fileFolderid, AuditEvent.AuditTrail, myTrans, False)
             End If
 
 

@@ -194,9 +194,9 @@ Partial Public Class frmFolProfile
             ' A tag starting with "FD" takes the folder path and saves default profiles. Any other
             ' tag is handled as a file and saves its property values.
             If strTag.StartsWith("FD") Then
-                ' When validselected is True the save is refused and the user is sent back to the
+                ' When NoDefaultChosen is True the save is refused and the user is sent back to the
                 ' grid.
-                If validselected() Then
+                If NoDefaultChosen() Then
                     XtraMessageBox.Show(Message("A21"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     dgridProfile.Focus()
                     Return False

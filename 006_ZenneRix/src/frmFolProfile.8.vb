@@ -21,10 +21,10 @@ Partial Public Class frmFolProfile
         Try
             Dim thdFolSize As FbCommand
             Dim drFolSize As FbDataReader
-            Dim good As Integer
-            Dim string1 As String
+            Dim intFileCount As Integer
+            Dim strFolderId As String
             Dim fileSize As Double
-            Dim fo As Integer, fi As Integer
+            Dim intFileSize As Integer, intFolderCount As Integer
             Dim i As Integer
             Dim selrow() As Integer
 
@@ -46,9 +46,9 @@ Partial Public Class frmFolProfile
                         If str.StartsWith("FL") Then
                             thdFolSize = New FbCommand("Select FILESIZE FROM CONTAINER WHERE FILEID = @FILEID", fbcon)
                             thdFolSize.Parameters.Add("@FILEID", str.Trim)
-                            fo = thdFolSize.ExecuteScalar
-                            fileSize = fileSize + fo
-                            good += 1
+                            intFileSize = thdFolSize.ExecuteScalar
+                            fileSize = fileSize + intFileSize
+                            intFileCount += 1
                             thdFolSize.Dispose()
                         Else
                             thdFolSize = New FbCommand("FOLDERSIZE", fbcon)
@@ -69,8 +69,8 @@ Partial Public Class frmFolProfile
                                 ' minus 1 to the files and column 1 minus 1 to the folders. For
                                 ' example, a row (5000, 3, 4) adds 5000 bytes, 2 files and 3
                                 ' folders. The offsets apply once per returned row.
-                                good = good + drFolSize(2) - 1
-                                fi = fi + drFolSize(1) - 2 + 1
+                                intFileCount = intFileCount + drFolSize(2) - 1
+                                intFolderCount = intFolderCount + drFolSize(1) - 2 + 1
                             End While
                             drFolSize.Close()
                             thdFolSize.Dispose()
@@ -78,23 +78,23 @@ Partial Public Class frmFolProfile
                     ElseIf (str.StartsWith("FL")) Then
                         thdFolSize = New FbCommand("Select FILESIZE FROM CONTAINER WHERE FILEID = @FILEID", fbcon)
                         thdFolSize.Parameters.Add("@FILEID", str.Trim)
-                        fo = thdFolSize.ExecuteScalar
-                        fileSize = fileSize + fo
-                        good += 1
+                        intFileSize = thdFolSize.ExecuteScalar
+                        fileSize = fileSize + intFileSize
+                        intFileCount += 1
                         thdFolSize.Dispose()
                     ElseIf (str.StartsWith("DR")) Then
                         Dim thdDR As FbCommand
                         thdDR = New FbCommand("Select FOLDERID from Drawer where DRAWERID = @DRAWERID", fbcon)
                         ' The drawer id is sent untrimmed, unlike the other ids. If no Drawer row
-                        ' matches, string1 is Nothing and Trim throws, which ends the tally.
+                        ' matches, strFolderId is Nothing and Trim throws, which ends the tally.
                         thdDR.Parameters.Add("@DRAWERID", str)
-                        string1 = thdDR.ExecuteScalar
+                        strFolderId = thdDR.ExecuteScalar
 
                         thdFolSize = New FbCommand("FOLDERSIZE", fbcon)
                         thdFolSize.CommandType = CommandType.StoredProcedure
                         With thdFolSize
                             .Parameters.Clear()
-                            .Parameters.Add("@FLID", string1.Trim)
+                            .Parameters.Add("@FLID", strFolderId.Trim)
                             .Parameters.Add("@SIZE4", 0.0)
                             .Parameters.Add("@FDNT", 1)
                             .Parameters.Add("@FLNT", 1)
@@ -102,8 +102,8 @@ Partial Public Class frmFolProfile
                         drFolSize = thdFolSize.ExecuteReader
                         While drFolSize.Read
                             fileSize = fileSize + drFolSize(0)
-                            good = good + drFolSize(2) - 1
-                            fi = fi + drFolSize(1) - 2 + 1
+                            intFileCount = intFileCount + drFolSize(2) - 1
+                            intFolderCount = intFolderCount + drFolSize(1) - 2 + 1
                         End While
                         drFolSize.Close()
                         thdFolSize.Dispose()
@@ -121,8 +121,8 @@ Partial Public Class frmFolProfile
                         drFolSize = thdFolSize.ExecuteReader
                         While drFolSize.Read
                             fileSize = fileSize + drFolSize(0)
-                            good = good + drFolSize(2) - 1
-                            fi = fi + drFolSize(1) - 2 + 1
+                            intFileCount = intFileCount + drFolSize(2) - 1
+                            intFolderCount = intFolderCount + drFolSize(1) - 2 + 1
                         End While
                         drFolSize.Close()
                         thdFolSize.Dispose()
@@ -134,7 +134,7 @@ Partial Public Class frmFolProfile
             ' CLng rounds the Double total for ConvertSize, while the raw byte count is shown
             ' beside it.
             lblbyte.Text = ConvertSize(CLng(fileSize)).ToString & "  (" & fileSize.ToString & "  bytes)"
-            lblFileFol.Text = good & " Files, " & fi & " Folders"
+            lblFileFol.Text = intFileCount & " Files, " & intFolderCount & " Folders"
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)
         End Try

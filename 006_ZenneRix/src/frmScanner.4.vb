@@ -52,7 +52,7 @@ Partial Public Class frmScanner
             ' Format index 0 forces pixel type 0 before acquisition. Other formats keep the
             ' source's own setting.
             If cmbFileFormat.SelectedIndex = 0 Then
-                EZTwain.SetPixelType(0)
+                EZTwain.SetPixelType(EZTwain.TWPT_BW)
             End If
             ' Scan mode, page size and brightness settings are only pushed when the scanner's own
             ' dialog is hidden. Otherwise the settings chosen in that dialog apply.
@@ -228,7 +228,7 @@ Partial Public Class frmScanner
                 If EZTwain.OpenDefaultSource() = True Then
                     lblSource.Text = (EZTwain.DefaultSourceName()).ToString
                     If cmbFileFormat.SelectedIndex = 0 Then
-                        EZTwain.SetPixelType(0)
+                        EZTwain.SetPixelType(EZTwain.TWPT_BW)
                     End If
                     If chkscanUI.Checked = False Then
                         SetScanMode()
@@ -258,7 +258,7 @@ Partial Public Class frmScanner
                     ' the scan.
                     Do
                         If cmbFileFormat.SelectedIndex = 0 Then
-                            EZTwain.SetPixelType(0)
+                            EZTwain.SetPixelType(EZTwain.TWPT_BW)
                         End If
                         ' Mode, page size, duplex, brightness and deskew are pushed again before
                         ' every Acquire. Keep this block in step with the setup block above.
@@ -406,7 +406,7 @@ Partial Public Class frmScanner
                     setbrithrescontra()
                 End If
                 If cmbFileFormat.SelectedIndex = 0 Then
-                    EZTwain.SetPixelType(0)
+                    EZTwain.SetPixelType(EZTwain.TWPT_BW)
                 End If
                 If cmbFileFormat.SelectedIndex = 0 Or cmbFileFormat.SelectedIndex = 1 Then
                     intptrScan = EZTwain.BeginMultipageFile(System.IO.Path.GetTempPath() & "Melranex\_tmpScan.tif")
@@ -424,7 +424,7 @@ Partial Public Class frmScanner
                             SetPageSize()
                         End If
                         If cmbFileFormat.SelectedIndex = 0 Then
-                            EZTwain.SetPixelType(0)
+                            EZTwain.SetPixelType(EZTwain.TWPT_BW)
                         End If
                         If chkscanUI.Checked = False Then
                             setbrithrescontra()
@@ -451,7 +451,7 @@ Partial Public Class frmScanner
                             If cmbFileFormat.SelectedIndex = 0 Then
                                 ' In this mode pixel type 0 is set with SetCurrentPixelType inside
                                 ' the page loop, twice, around the brightness settings.
-                                EZTwain.SetCurrentPixelType(0)
+                                EZTwain.SetCurrentPixelType(EZTwain.TWPT_BW)
                             End If
                             If blnChkDuplex = True Then
                                 EZTwain.EnableDuplex(True)
@@ -462,7 +462,7 @@ Partial Public Class frmScanner
                                 setbrithrescontra()
                             End If
                             If cmbFileFormat.SelectedIndex = 0 Then
-                                EZTwain.SetCurrentPixelType(0)
+                                EZTwain.SetCurrentPixelType(EZTwain.TWPT_BW)
                             End If
                             If blnChkDeskew = True Then
                                 EZTwain.SetAutoDeskew(1)
@@ -593,7 +593,7 @@ Partial Public Class frmScanner
                 setbrithrescontra()
             End If
             If cmbFileFormat.SelectedIndex = 0 Then
-                EZTwain.SetCurrentPixelType(0)
+                EZTwain.SetCurrentPixelType(EZTwain.TWPT_BW)
             End If
             If blnChkDeskew = True Then
                 EZTwain.SetAutoDeskew(1)

@@ -131,9 +131,7 @@ Partial Public Class frmScanner
             fbcmd.Dispose()
 
             Dim strfilepath As String = GetPath(strObjID, strtemp, 0, Nothing)
-            Dim s1 As String
-            s1 = ">"
-            Dim arr As String() = strfilepath.Split(s1)
+            Dim arr As String() = strfilepath.Split(">")
 
             ' The flag is cleared before the local copy is deleted, so a failed delete still
             ' leaves the file checked in.

@@ -566,11 +566,11 @@ Partial Public Class frmScanner
             iPixel = EZTwain.DIB_PixelType(iHandle)
             ' Pixel type 0 maps to mode 0, 1 maps to 1, and 2 or more maps to 2. A negative value
             ' leaves the selection unchanged.
-            If iPixel = 0 Then
+            If iPixel = EZTwain.TWPT_BW Then
                 cmbScanMode.SelectedIndex = 0
-            ElseIf iPixel = 1 Then
+            ElseIf iPixel = EZTwain.TWPT_GRAY Then
                 cmbScanMode.SelectedIndex = 1
-            ElseIf iPixel >= 2 Then
+            ElseIf iPixel >= EZTwain.TWPT_RGB Then
                 cmbScanMode.SelectedIndex = 2
             End If
         Catch ex As Exception

@@ -165,7 +165,7 @@ Partial Public Class frmScanner
                 Do
                     ' //SWITCH BACK TO Bitonal colors for TIFF
                     If cmbFileFormat.SelectedIndex = 0 Then
-                        EZTwain.SetCurrentPixelType(0)
+                        EZTwain.SetCurrentPixelType(EZTwain.TWPT_BW)
                     End If
                     Hdib = EZTwain.Acquire(Me.Handle)
 
@@ -381,19 +381,19 @@ OpenSource:
         Try
             If (cmbFileFormat.SelectedIndex = 1) Then
                 If (cmbScanMode.SelectedIndex = 2) Then
-                    EZTwain.SetTiffCompression(2, 5)
+                    EZTwain.SetTiffCompression(EZTwain.TWPT_RGB, 5)
                 Else
                     If (cmbScanMode.SelectedIndex = 0) Then
-                        EZTwain.SetTiffCompression(0, 5)
+                        EZTwain.SetTiffCompression(EZTwain.TWPT_BW, 5)
                     Else
                         If (cmbScanMode.SelectedIndex = 1) Then
-                            EZTwain.SetTiffCompression(1, 5)
+                            EZTwain.SetTiffCompression(EZTwain.TWPT_GRAY, 5)
                         End If
                     End If
                 End If
             End If
             If (cmbFileFormat.SelectedIndex = 0) Then
-                EZTwain.SetTiffCompression(0, 4)
+                EZTwain.SetTiffCompression(EZTwain.TWPT_BW, 4)
             End If
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)

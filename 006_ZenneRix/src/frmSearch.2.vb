@@ -75,11 +75,11 @@ Partial Public Class frmSearch
                         stCommandPathSelect.Connection = fbcon
                         stCommandPathSelect.CommandType = CommandType.StoredProcedure
                         stCommandPathSelect.Parameters.Add("@FID", dscontainer.Tables(0).Rows(k).Item("fileid"))
-                        Dim strPath As FbDataReader = stCommandPathSelect.ExecuteReader
-                        If strPath.Read Then
-                            strArr = strPath.Item(0).ToString().Split(">")
+                        Dim drPath As FbDataReader = stCommandPathSelect.ExecuteReader
+                        If drPath.Read Then
+                            strArr = drPath.Item(0).ToString().Split(">")
                         End If
-                        strPath.Close()
+                        drPath.Close()
                         stCommandPathSelect.Dispose()
 
                         If strFolPath = "" And strArr(0).ToString.Substring(0, 10) <> "FD00000001" Then
@@ -186,7 +186,7 @@ Partial Public Class frmSearch
                                         End If
                                         iconList.ColorDepth = ColorDepth.Depth32Bit
                                     Else
-                                        iconList.Images.Add(objmyimg.GetDefaultIcon(strpath, 0, True))
+                                        iconList.Images.Add(objmyimg.GetDefaultIcon(strpath, IconType.select_file, True))
                                         iconList.ColorDepth = ColorDepth.Depth32Bit
                                         IconArray.Add(strpath)
                                     End If
@@ -231,7 +231,7 @@ Partial Public Class frmSearch
             For i As Integer = 0 To strSC.Length - 1
                 strSC(i) = ""
             Next
-            btnAdvSearch.Image = CType(ImageCollection(1), Image)
+            btnAdvSearch.Image = ImageCollection(1)
             rbtnVersion.Enabled = False
             rbtnVersion.SelectedIndex = 0
             btnEditPath.Text = strEditpath.ToString.Trim

@@ -263,7 +263,7 @@ Partial Public Class frmSearch
 
     End Function
 
-    Private Sub SimpleButton1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAddCondition.Click
+    Private Sub btnAddCondition_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAddCondition.Click
         Try
             ' A condition is added only when both an operator and a value are chosen.
             If IsDBNull(Me.GridViewProp.GetDataRow(Me.GridViewProp.FocusedRowHandle).Item("Condition")) Or _

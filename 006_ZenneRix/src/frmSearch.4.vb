@@ -308,7 +308,7 @@ Partial Public Class frmSearch
                                 IconArray.Add(ext2 & "OutOthers")  ' Add to List after adding to ImageList
                             End If
                             iconList.ColorDepth = ColorDepth.Depth32Bit
-                        Else : iconList.Images.Add(objmyimg.GetDefaultIcon(ext2, 0, True))
+                        Else : iconList.Images.Add(objmyimg.GetDefaultIcon(ext2, IconType.select_file, True))
                             iconList.ColorDepth = ColorDepth.Depth32Bit
                             IconArray.Add(ext2)
                         End If

@@ -152,7 +152,7 @@ Partial Public Class frmSearch
                             End If
                             iconList.ColorDepth = ColorDepth.Depth32Bit
                         Else
-                            iconList.Images.Add(objmyimg.GetDefaultIcon(ext1, 0, True))
+                            iconList.Images.Add(objmyimg.GetDefaultIcon(ext1, IconType.select_file, True))
                             iconList.ColorDepth = ColorDepth.Depth32Bit
                             IconArray.Add(ext1)
                         End If
@@ -347,7 +347,7 @@ Partial Public Class frmSearch
             objMain.trvSearch.Enabled = False
             ' The target tab must be selected before clsSearch is built, because clsSearch is
             ' given the selected tab page.
-            If CType(objMain.tabcMain.SelectedTabPage, DevExpress.XtraTab.XtraTabPage).Tag.ToString <> "<New Tab>" Then
+            If objMain.tabcMain.SelectedTabPage.Tag.ToString <> "<New Tab>" Then
                 If objMain.selectTabPage("Search") = False Then
 
                     objMain.tabcMain.SelectedTabPage = objMain.tabcMain.TabPages(objMain.tabcMain.TabPages.Count - 1)

@@ -373,7 +373,7 @@ Partial Public Class frmSearch
             Dim strID() As String = New String(2) {}
             ' VB array bounds are upper bounds, so this holds ResultHits.Length() + 1 entries.
             Dim fileArr(ResultHits.Length()) As String
-            Dim blnSelected As Boolean
+            Dim blnCheckedOut As Boolean
             blnGroupDisp = False
             While cnt < ResultHits.Length()
                 If objMain.blnThread = False Then
@@ -391,9 +391,7 @@ Partial Public Class frmSearch
                 If Not InStr(DocSearch.Get("path"), strFolPath) = 0 Then
 
                     If CheckDateSize(DocSearch.Get("fileid"), DocSearch.Get("size"), Nothing) = True And (checkAdvSearch(DocSearch.Get("fileid"))) = True Then
-                        Dim strFileID As String
-                        strFileID = GetPath(DocSearch.Get("fileid"), DocSearch.Get("filename"), 0, Nothing)
-                        strID = strFileID.Split(New Char() {">"c})
+                        strID = GetPath(DocSearch.Get("fileid"), DocSearch.Get("filename"), 0, Nothing).Split(New Char() {">"c})
                         If Not strID(0) = "False" Then
                             cmd = New FbCommand
                             cmd.Connection = fbcon
@@ -438,12 +436,12 @@ Partial Public Class frmSearch
                                 ' Size is shown in whole KB, rounded by CInt to the nearest even
                                 ' number on halves: 1536 bytes gives 1.5 → "2 KB", 2560 gives 2.5
                                 ' → "2 KB". Anything that rounds to 0 is shown as "1 KB".
-                                If CInt(CInt(Val(DocSearch.Get("size")) / 1024)).ToString >= 1 Then
-                                    dtRow(11) = CInt(CInt(Val(DocSearch.Get("size")) / 1024)).ToString & " KB"
+                                If CInt(Val(DocSearch.Get("size")) / 1024).ToString >= 1 Then
+                                    dtRow(11) = CInt(Val(DocSearch.Get("size")) / 1024).ToString & " KB"
                                 Else
                                     dtRow(11) = "1" & " KB"
                                 End If
-                                blnSelected = objmyimg.IsCheckOut(dtRow(9))
+                                blnCheckedOut = objmyimg.IsCheckOut(dtRow(9))
                                 ext = DocSearch.Get("filename")
                                 Dim ext_name As String
                                 ' The extension runs from the last '.' and includes it: "a.b.pdf"
@@ -458,7 +456,7 @@ Partial Public Class frmSearch
                                 Dim blnChkOut As Boolean = objmyimg.IsCheckOutbyMe(dtRow(9))
                                 ' The icon key adds "me" for documents checked out by this user
                                 ' and "OutOthers" for documents checked out by others.
-                                If blnSelected Then
+                                If blnCheckedOut Then
                                     If blnChkOut = True Then
                                         ext = ext & "me"
                                     Else
@@ -467,7 +465,7 @@ Partial Public Class frmSearch
                                 End If
                                 nidx = IconArray.IndexOf(ext)
                                 If nidx = -1 Then
-                                    If blnSelected Then
+                                    If blnCheckedOut Then
                                         If blnChkOut = True Then
                                             iconList.Images.Add(objmyimg.GetDefaultIcon(ext_name, IconType.Selectedcheck, True))
                                             IconArray.Add(ext_name & "me")

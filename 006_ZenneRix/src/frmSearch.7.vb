@@ -32,7 +32,7 @@ Partial Public Class frmSearch
             Dim Show_array() As String
             Dim Value1, j As Integer
             Dim doc As Document
-            Dim Userview, Issecured As Boolean
+            Dim Userview, blnCheckedOut As Boolean
             Dim crestr, modistr, accestr As DateTime
             Dim cdt, mdt, adt, lumodifiedatetimeVal, lacessdatetimeVal, lacessdate As DateTime
             Dim ic As DisplayIcon
@@ -136,7 +136,7 @@ Partial Public Class frmSearch
                             Else
                                 dtRow(11) = "1 KB"
                             End If
-                            Issecured = objmyimg.IsCheckOut(dtRow(9))
+                            blnCheckedOut = objmyimg.IsCheckOut(dtRow(9))
                             ext = doc.Get("filename")
                             Dim sExe As String
 
@@ -152,7 +152,7 @@ Partial Public Class frmSearch
                             Userview = True
                             ' A checked-out file gets its own key suffix, so its icon is cached
                             ' apart from the plain icon for the same extension.
-                            If (Issecured) Then
+                            If (blnCheckedOut) Then
                                 If (Userview) Then
                                     ext &= "me"
                                 Else
@@ -163,7 +163,7 @@ Partial Public Class frmSearch
                             ' key's position is used as its image index.
                             nidx = IconArray.IndexOf(ext)
                             If nidx = -1 Then
-                                If (Issecured) Then
+                                If (blnCheckedOut) Then
                                     If (Userview) Then
                                         iconList.Images.Add(objmyimg.GetDefaultIcon(sExe, 2, True))
                                         IconArray.Add(sExe + "me")
@@ -173,7 +173,7 @@ Partial Public Class frmSearch
                                     End If
                                     iconList.ColorDepth = ColorDepth.Depth32Bit
                                 Else
-                                    iconList.Images.Add(objmyimg.GetDefaultIcon(sExe, 0, True))
+                                    iconList.Images.Add(objmyimg.GetDefaultIcon(sExe, IconType.select_file, True))
                                     iconList.ColorDepth = ColorDepth.Depth32Bit
                                     IconArray.Add(sExe)
                                 End If

@@ -18,9 +18,9 @@ Partial Public Class frmSearch
                 If blnOwner = True And blnChkby = True And blnDate = True And blnSize = True And blnVer = False Then
                     If rbtnDate.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <=' " & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <=' " & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <= '" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <= '" & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         End If
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
@@ -32,21 +32,21 @@ Partial Public Class frmSearch
                 ElseIf blnOwner = True And blnChkby = True And blnDate = True And blnSize = True And blnVer = True Then
                     If rbtnDate.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <=' " & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <=' " & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <=' " & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <=' " & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <=' " & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <=' " & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <= '" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <= '" & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <=' " & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <=' " & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <=' " & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <=' " & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
                         End If
@@ -74,18 +74,18 @@ Partial Public Class frmSearch
                     End If
                 ElseIf blnOwner = True And blnChkby = True And blnDate = True And blnSize = False And blnVer = False Then
                     If rbtnDate.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <= '" & CStr(Me.dtpThrough.Text) & "'"
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <= '" & Me.dtpThrough.Text & "'"
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
                     End If
                 ElseIf blnOwner = True And blnChkby = True And blnDate = True And blnSize = False And blnVer = True Then
                     If rbtnDate.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <= '" & CStr(Me.dtpThrough.Text) & "'"
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <= '" & Me.dtpThrough.Text & "'"
                         If strDateCon = "FILECREATEDDATE" Then
                             If strOption <> "VERSIONNOTE" Then
-                                strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <= '" & CStr(Me.dtpThrough.Text) & "'"
+                                strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <= '" & Me.dtpThrough.Text & "'"
                             Else
-                                strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <= '" & CStr(Me.dtpThrough.Text) & "'"
+                                strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <= '" & Me.dtpThrough.Text & "'"
                             End If
                         End If
 
@@ -135,9 +135,9 @@ Partial Public Class frmSearch
                 ElseIf blnOwner = True And blnChkby = False And blnDate = True And blnSize = True And blnVer = False Then
                     If rbtnDate.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <='" & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <='" & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         End If
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
@@ -149,21 +149,21 @@ Partial Public Class frmSearch
                 ElseIf blnOwner = True And blnChkby = False And blnDate = True And blnSize = True And blnVer = True Then
                     If rbtnDate.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <='" & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <='" & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <='" & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <='" & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <='" & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <='" & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
                         End If
@@ -191,15 +191,15 @@ Partial Public Class frmSearch
                     End If
                 ElseIf blnOwner = True And blnChkby = False And blnDate = True And blnSize = False And blnVer = False Then
                     If rbtnDate.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <= '" & CStr(Me.dtpThrough.Text) & "'"
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <= '" & Me.dtpThrough.Text & "'"
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
                     End If
                 ElseIf blnOwner = True And blnChkby = False And blnDate = True And blnSize = False And blnVer = True Then
                     If rbtnDate.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <= '" & CStr(Me.dtpThrough.Text) & "'"
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <= '" & Me.dtpThrough.Text & "'"
                         If strDateCon = "FILECREATEDDATE" Then
-                            strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and  USERID='" & strUID.Trim & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <= '" & CStr(Me.dtpThrough.Text) & "'"
+                            strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and  USERID='" & strUID.Trim & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <= '" & Me.dtpThrough.Text & "'"
                         End If
 
                     ElseIf rbtnDays.SelectedIndex = 0 Then
@@ -211,27 +211,27 @@ Partial Public Class frmSearch
                     End If
                 ElseIf blnOwner = False And blnChkby = False And blnDate = True And blnSize = False And blnVer = False Then
                     If rbtnDate.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <= '" & CStr(Me.dtpThrough.Text) & "'"
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <= '" & Me.dtpThrough.Text & "'"
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
                     End If
                 ElseIf blnOwner = False And blnChkby = False And blnDate = True And blnSize = False And blnVer = True Then
                     If rbtnDate.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <= '" & CStr(Me.dtpThrough.Text) & "'"
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <= '" & Me.dtpThrough.Text & "'"
                         If strDateCon = "FILECREATEDDATE" Then
                             If strOption <> "VERSIONNOTE" Then
-                                strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <= '" & CStr(Me.dtpThrough.Text) & "'"
+                                strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <= '" & Me.dtpThrough.Text & "'"
                             Else
-                                strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <= '" & CStr(Me.dtpThrough.Text) & "'"
+                                strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <= '" & Me.dtpThrough.Text & "'"
                             End If
                         End If
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
                         If strDateCon = "FILECREATEDDATE" Then
                             If strOption <> "VERSIONNOTE" Then
-                                strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <= '" & CStr(Me.dtpThrough.Text) & "'"
+                                strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <= '" & Me.dtpThrough.Text & "'"
                             Else
-                                strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <= '" & CStr(Me.dtpThrough.Text) & "'"
+                                strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <= '" & Me.dtpThrough.Text & "'"
                             End If
                         End If
                     End If
@@ -287,9 +287,9 @@ Partial Public Class frmSearch
                 ElseIf blnOwner = False And blnChkby = True And blnDate = True And blnSize = True And blnVer = False Then
                     If rbtnDate.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <='" & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <='" & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         End If
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
@@ -301,22 +301,22 @@ Partial Public Class frmSearch
                 ElseIf blnOwner = False And blnChkby = True And blnDate = True And blnSize = True And blnVer = True Then
                     If rbtnDate.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <='" & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <='" & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') AND " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') AND " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <='" & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
 
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <='" & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <='" & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <='" & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
                         End If
@@ -346,9 +346,9 @@ Partial Public Class frmSearch
                 ElseIf blnOwner = False And blnChkby = False And blnDate = True And blnSize = True And blnVer = False Then
                     If rbtnDate.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <='" & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <='" & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         End If
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
@@ -360,21 +360,21 @@ Partial Public Class frmSearch
                 ElseIf blnOwner = False And blnChkby = False And blnDate = True And blnSize = True And blnVer = True Then
                     If rbtnDate.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <='" & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <='" & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <='" & Me.dtpThrough.Text & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <='" & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <='" & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <='" & CStr(Me.dtpThrough.Text) & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <='" & Me.dtpThrough.Text & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
                         End If
@@ -423,18 +423,18 @@ Partial Public Class frmSearch
                     End If
                 ElseIf blnOwner = False And blnChkby = True And blnDate = True And blnSize = False And blnVer = False Then
                     If rbtnDate.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <= '" & CStr(Me.dtpThrough.Text) & "'"
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <= '" & Me.dtpThrough.Text & "'"
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
                     End If
                 ElseIf blnOwner = False And blnChkby = True And blnDate = True And blnSize = False And blnVer = True Then
                     If rbtnDate.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & CStr(Me.dtpFrom.Text) & "' AND " & strDateCon & " <= '" & CStr(Me.dtpThrough.Text) & "'"
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <= '" & Me.dtpThrough.Text & "'"
                         If strDateCon = "FILECREATEDDATE" Then
                             If strOption <> "VERSIONNOTE" Then
-                                strSqlAllVer = "SELECT * FROM FILEVERSION WHERE  SUBSTRLEN(FILEID,1,10) ='" & strFOLID & "' and USERID ='" & strUID.Trim & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <= '" & CStr(Me.dtpThrough.Text) & "'"
+                                strSqlAllVer = "SELECT * FROM FILEVERSION WHERE  SUBSTRLEN(FILEID,1,10) ='" & strFOLID & "' and USERID ='" & strUID.Trim & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <= '" & Me.dtpThrough.Text & "'"
                             Else
-                                strSqlAllVer = "SELECT * FROM FILEVERSION WHERE  (upper(" & strOption & ") like '%" & strSearch & "%') and   SUBSTRLEN(FILEID,1,10) ='" & strFOLID & "' and USERID ='" & strUID.Trim & "' and FILECREATEDATE>= '" & CStr(Me.dtpFrom.Text) & "' AND FILECREATEDATE <= '" & CStr(Me.dtpThrough.Text) & "'"
+                                strSqlAllVer = "SELECT * FROM FILEVERSION WHERE  (upper(" & strOption & ") like '%" & strSearch & "%') and   SUBSTRLEN(FILEID,1,10) ='" & strFOLID & "' and USERID ='" & strUID.Trim & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <= '" & Me.dtpThrough.Text & "'"
                             End If
                         End If
 
