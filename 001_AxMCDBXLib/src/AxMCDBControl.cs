@@ -295,9 +295,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("ImageSize", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.ImageSize();
-
-         return retVal;
+         return ocx.ImageSize();
       }
 
       /// <summary>
@@ -309,9 +307,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("EraseDisc", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.EraseDisc(quickErase);
-
-         return retVal;
+         return ocx.EraseDisc(quickErase);
       }
 
       /// <summary>
@@ -331,9 +327,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("WriteSpeed", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.WriteSpeed();
-
-         return retVal;
+         return ocx.WriteSpeed();
       }
 
       public virtual int ReadSpeed()
@@ -341,9 +335,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("ReadSpeed", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.ReadSpeed();
-
-         return retVal;
+         return ocx.ReadSpeed();
       }
 
       public virtual int BlocksWritten()
@@ -351,9 +343,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("BlocksWritten", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.BlocksWritten();
-
-         return retVal;
+         return ocx.BlocksWritten();
       }
 
       public virtual int DeviceBufferSize()
@@ -361,9 +351,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("DeviceBufferSize", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.DeviceBufferSize();
-
-         return retVal;
+         return ocx.DeviceBufferSize();
       }
 
       public virtual int DeviceBufferPosition()
@@ -371,9 +359,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("DeviceBufferPosition", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.DeviceBufferPosition();
-
-         return retVal;
+         return ocx.DeviceBufferPosition();
       }
 
       public virtual int CachePosition()
@@ -381,9 +367,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("CachePosition", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.CachePosition();
-
-         return retVal;
+         return ocx.CachePosition();
       }
 
       public virtual int SmartReferencesProgress()
@@ -391,9 +375,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("SmartReferencesProgress", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.SmartReferencesProgress();
-
-         return retVal;
+         return ocx.SmartReferencesProgress();
       }
 
       public virtual int VerifyDataSize()
@@ -401,9 +383,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("VerifyDataSize", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.VerifyDataSize();
-
-         return retVal;
+         return ocx.VerifyDataSize();
       }
 
       public virtual int VerifyProgress()
@@ -411,9 +391,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("VerifyProgress", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.VerifyProgress();
-
-         return retVal;
+         return ocx.VerifyProgress();
       }
 
       public virtual int SmartReferencesSize()
@@ -421,9 +399,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("SmartReferencesSize", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.SmartReferencesSize();
-
-         return retVal;
+         return ocx.SmartReferencesSize();
       }
 
       /// <summary>
@@ -434,9 +410,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("ImportSession", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.ImportSession(sessionNo, destinationDir);
-
-         return retVal;
+         return ocx.ImportSession(sessionNo, destinationDir);
       }
 
       public virtual int FreeBlocksOnDisc()
@@ -444,9 +418,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("FreeBlocksOnDisc", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.FreeBlocksOnDisc();
-
-         return retVal;
+         return ocx.FreeBlocksOnDisc();
       }
 
       public virtual int TotalBlocksOnDisc()
@@ -454,9 +426,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("TotalBlocksOnDisc", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.TotalBlocksOnDisc();
-
-         return retVal;
+         return ocx.TotalBlocksOnDisc();
       }
 
       /// <summary>
@@ -468,9 +438,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("CreateSmartReference", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.CreateSmartReference(referenceToFile, destinationDir, longFileName, shortFileName);
-
-         return retVal;
+         return ocx.CreateSmartReference(referenceToFile, destinationDir, longFileName, shortFileName);
       }
 
       public virtual int FilesCount()
@@ -478,9 +446,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("FilesCount", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.FilesCount();
-
-         return retVal;
+         return ocx.FilesCount();
       }
 
       /// <summary>
@@ -491,9 +457,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("SourcePath", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         string retVal = ocx.SourcePath(fileId);
-
-         return retVal;
+         return ocx.SourcePath(fileId);
       }
 
       public virtual string FileName(int fileId)
@@ -501,9 +465,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("FileName", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         string retVal = ocx.FileName(fileId);
-
-         return retVal;
+         return ocx.FileName(fileId);
       }
 
       public virtual int FileSize(int fileId)
@@ -511,22 +473,18 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("FileSize", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.FileSize(fileId);
-
-         return retVal;
+         return ocx.FileSize(fileId);
       }
 
       /// <summary>
-      /// The control's value is cast to double explicitly before it is returned.
+      /// Returns the control's double value unchanged.
       /// </summary>
       public virtual double FileSizeInDouble(int fileId)
       {
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("FileSizeInDouble", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         double retVal = (double)ocx.FileSizeInDouble(fileId);
-
-         return retVal;
+         return ocx.FileSizeInDouble(fileId);
       }
 
       public virtual string ReadVolumeLabelOfDisc(Int16 sessionNo)
@@ -534,9 +492,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("ReadVolumeLabelOfDisc", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         string retVal = ocx.ReadVolumeLabelOfDisc(sessionNo);
-
-         return retVal;
+         return ocx.ReadVolumeLabelOfDisc(sessionNo);
       }
 
       public virtual bool BootImage(string imageFile)
@@ -544,9 +500,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("BootImage", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.BootImage(imageFile);
-
-         return retVal;
+         return ocx.BootImage(imageFile);
       }
 
       public virtual int DirsCount()
@@ -554,9 +508,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("DirsCount", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.DirsCount();
-
-         return retVal;
+         return ocx.DirsCount();
       }
 
       /// <summary>
@@ -567,9 +519,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("DirName", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         string retVal = ocx.DirName(fileId);
-
-         return retVal;
+         return ocx.DirName(fileId);
       }
 
       public virtual bool IsDirectory(int fileId)
@@ -577,9 +527,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("IsDirectory", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.IsDirectory(fileId);
-
-         return retVal;
+         return ocx.IsDirectory(fileId);
       }
 
       public virtual string DestinationPath(int fileId)
@@ -587,9 +535,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("DestinationPath", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         string retVal = ocx.DestinationPath(fileId);
-
-         return retVal;
+         return ocx.DestinationPath(fileId);
       }
 
       public virtual void EnableSorting()
@@ -636,9 +582,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("InsertFile", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.InsertFile(destinationPath, fileName);
-
-         return retVal;
+         return ocx.InsertFile(destinationPath, fileName);
       }
 
       public virtual int CreateDir(string destinationPath, string dirName)
@@ -646,9 +590,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("CreateDir", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.CreateDir(destinationPath, dirName);
-
-         return retVal;
+         return ocx.CreateDir(destinationPath, dirName);
       }
 
       /// <summary>
@@ -661,9 +603,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("InsertDir", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.InsertDir(destinationPath, dirName, filesSpecs, recursive, savePath);
-
-         return retVal;
+         return ocx.InsertDir(destinationPath, dirName, filesSpecs, recursive, savePath);
       }
 
       /// <summary>
@@ -674,9 +614,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("DiscIs", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         Int16 retVal = ocx.DiscIs();
-
-         return retVal;
+         return ocx.DiscIs();
       }
 
       public virtual int Prepare()
@@ -684,9 +622,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("Prepare", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.Prepare();
-
-         return retVal;
+         return ocx.Prepare();
       }
 
       /// <summary>
@@ -698,9 +634,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("InitializeASPI", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.InitializeASPI(dontUseInternalASPI, wnASPIDLLPath, reserved1, reserved2);
-
-         return retVal;
+         return ocx.InitializeASPI(dontUseInternalASPI, wnASPIDLLPath, reserved1, reserved2);
       }
 
       public virtual bool BuildISOImage(string iSOFileName)
@@ -708,9 +642,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("BuildISOImage", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.BuildISOImage(iSOFileName);
-
-         return retVal;
+         return ocx.BuildISOImage(iSOFileName);
       }
 
       public virtual bool BurnISOImage(string iSOFileName)
@@ -718,9 +650,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("BurnISOImage", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.BurnISOImage(iSOFileName);
-
-         return retVal;
+         return ocx.BurnISOImage(iSOFileName);
       }
 
       /// <summary>
@@ -732,9 +662,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("DeviceName", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         string retVal = ocx.DeviceName(deviceId);
-
-         return retVal;
+         return ocx.DeviceName(deviceId);
       }
 
       public virtual Int16 DeviceCount()
@@ -742,9 +670,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("DeviceCount", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         Int16 retVal = ocx.DeviceCount();
-
-         return retVal;
+         return ocx.DeviceCount();
       }
 
       /// <summary>
@@ -755,9 +681,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("DeviceCan", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.DeviceCan(id);
-
-         return retVal;
+         return ocx.DeviceCan(id);
       }
 
       public virtual bool SelectDevice(Int16 deviceId)
@@ -765,9 +689,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("SelectDevice", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.SelectDevice(deviceId);
-
-         return retVal;
+         return ocx.SelectDevice(deviceId);
       }
 
       /// <summary>
@@ -779,9 +701,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("GenerateSmartReferences", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.GenerateSmartReferences();
-
-         return retVal;
+         return ocx.GenerateSmartReferences();
       }
 
       public virtual int DeviceOperationSpeed()
@@ -789,9 +709,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("DeviceOperationSpeed", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.DeviceOperationSpeed();
-
-         return retVal;
+         return ocx.DeviceOperationSpeed();
       }
 
       /// <summary>
@@ -803,9 +721,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("VerifyDisc", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.VerifyDisc(stopOnMismatch, fireEventOnAllFiles);
-
-         return retVal;
+         return ocx.VerifyDisc(stopOnMismatch, fireEventOnAllFiles);
       }
 
       /// <summary>
@@ -817,9 +733,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("InsertFileWithName", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.InsertFileWithName(destinationPath, fileName, longNameOnDisc, shortNameOnDisc);
-
-         return retVal;
+         return ocx.InsertFileWithName(destinationPath, fileName, longNameOnDisc, shortNameOnDisc);
       }
 
       /// <summary>
@@ -830,9 +744,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("SelectDeviceByLetter", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.SelectDeviceByLetter(driveLetter);
-
-         return retVal;
+         return ocx.SelectDeviceByLetter(driveLetter);
       }
 
       public virtual bool LockMedium()
@@ -840,9 +752,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("LockMedium", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.LockMedium();
-
-         return retVal;
+         return ocx.LockMedium();
       }
 
       public virtual bool UnlockMedium()
@@ -850,9 +760,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("UnlockMedium", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.UnlockMedium();
-
-         return retVal;
+         return ocx.UnlockMedium();
       }
 
       public virtual bool LoadMedium()
@@ -860,9 +768,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("LoadMedium", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.LoadMedium();
-
-         return retVal;
+         return ocx.LoadMedium();
       }
 
       public virtual bool EjectMedium()
@@ -870,9 +776,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("EjectMedium", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.EjectMedium();
-
-         return retVal;
+         return ocx.EjectMedium();
       }
 
       public virtual bool Erasable()
@@ -880,9 +784,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("Erasable", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.Erasable();
-
-         return retVal;
+         return ocx.Erasable();
       }
 
       public virtual bool Writable()
@@ -890,9 +792,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("Writable", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.Writable();
-
-         return retVal;
+         return ocx.Writable();
       }
 
       public virtual bool TestUnitReady()
@@ -900,9 +800,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("TestUnitReady", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.TestUnitReady();
-
-         return retVal;
+         return ocx.TestUnitReady();
       }
 
       public virtual bool DeviceIsBurner()
@@ -910,9 +808,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("DeviceIsBurner", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.DeviceIsBurner();
-
-         return retVal;
+         return ocx.DeviceIsBurner();
       }
 
       public virtual int DeviceMaxReadSpeed()
@@ -920,9 +816,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("DeviceMaxReadSpeed", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.DeviceMaxReadSpeed();
-
-         return retVal;
+         return ocx.DeviceMaxReadSpeed();
       }
 
       public virtual int DeviceMaxWriteSpeed()
@@ -931,9 +825,7 @@ namespace AxMCDBXLib
             throw new AxHost.InvalidActiveXStateException("DeviceMaxWriteSpeed", 
                   AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.DeviceMaxWriteSpeed();
-
-         return retVal;
+         return ocx.DeviceMaxWriteSpeed();
       }
 
       public virtual int MaxWriteSpeed()
@@ -941,9 +833,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("MaxWriteSpeed", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.MaxWriteSpeed();
-
-         return retVal;
+         return ocx.MaxWriteSpeed();
       }
 
       public virtual Int16 SessionsOnDisc()
@@ -951,9 +841,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("SessionsOnDisc", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         Int16 retVal = ocx.SessionsOnDisc();
-
-         return retVal;
+         return ocx.SessionsOnDisc();
       }
 
       /// <summary>
@@ -964,9 +852,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("Burn", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         bool retVal = ocx.Burn();
-
-         return retVal;
+         return ocx.Burn();
       }
 
       /// <summary>
@@ -977,9 +863,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("State", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         Int16 retVal = ocx.State();
-
-         return retVal;
+         return ocx.State();
       }
 
       /// <summary>
@@ -991,9 +875,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("ErrorNumber", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         int retVal = ocx.ErrorNumber();
-
-         return retVal;
+         return ocx.ErrorNumber();
       }
 
       public virtual string ErrorString()
@@ -1001,9 +883,7 @@ namespace AxMCDBXLib
          if (ocx == null)
             throw new AxHost.InvalidActiveXStateException("ErrorString", AxHost.ActiveXInvokeKind.MethodInvoke);
 
-         string retVal = ocx.ErrorString();
-
-         return retVal;
+         return ocx.ErrorString();
       }
 
       /// <summary>

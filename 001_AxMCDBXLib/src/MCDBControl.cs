@@ -99,20 +99,17 @@ namespace AxMCDBXLib
         /// </summary>
         public virtual void OnWriteDone(short deviceId, bool failed)
         {
-            AxMCDBXLib._IMCDBControlEvents_OnWriteDoneEvent e = new AxMCDBXLib._IMCDBControlEvents_OnWriteDoneEvent(deviceId, failed);
-            this.parent.RaiseOnOnWriteDone(parent, e);
+            this.parent.RaiseOnOnWriteDone(parent, new AxMCDBXLib._IMCDBControlEvents_OnWriteDoneEvent(deviceId, failed));
         }
 
         public virtual void OnEraseDone(short deviceId, bool failed)
         {
-            AxMCDBXLib._IMCDBControlEvents_OnEraseDoneEvent e = new AxMCDBXLib._IMCDBControlEvents_OnEraseDoneEvent(deviceId, failed);
-            this.parent.RaiseOnOnEraseDone(parent, e);
+            this.parent.RaiseOnOnEraseDone(parent, new AxMCDBXLib._IMCDBControlEvents_OnEraseDoneEvent(deviceId, failed));
         }
 
         public virtual void OnVerifyDone(short deviceId, int fileId, bool failed)
         {
-            AxMCDBXLib._IMCDBControlEvents_OnVerifyDoneEvent e = new AxMCDBXLib._IMCDBControlEvents_OnVerifyDoneEvent(deviceId, fileId, failed);
-            this.parent.RaiseOnOnVerifyDone(parent, e);
+            this.parent.RaiseOnOnVerifyDone(parent, new AxMCDBXLib._IMCDBControlEvents_OnVerifyDoneEvent(deviceId, fileId, failed));
         }
 
         /// <summary>
@@ -121,8 +118,7 @@ namespace AxMCDBXLib
         /// </summary>
         public virtual void OnSmartReferencesGenDone(bool failed, int savedBytes)
         {
-            AxMCDBXLib._IMCDBControlEvents_OnSmartReferencesGenDoneEvent e = new AxMCDBXLib._IMCDBControlEvents_OnSmartReferencesGenDoneEvent(failed, savedBytes);
-            this.parent.RaiseOnOnSmartReferencesGenDone(parent, e);
+            this.parent.RaiseOnOnSmartReferencesGenDone(parent, new AxMCDBXLib._IMCDBControlEvents_OnSmartReferencesGenDoneEvent(failed, savedBytes));
         }
     }
 

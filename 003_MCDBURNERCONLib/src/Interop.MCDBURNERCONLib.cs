@@ -23,14 +23,14 @@ namespace MCDBURNERCONLib
         /// This is the cookie returned by Advise. Unadvise needs it to detach exactly this sink.
         /// </summary>
         public int m_dwCookie;
-        public void OnEraseDone(bool success)
+        public void OnEraseDone(bool failed)
         {
-            if (null != m_OnEraseDoneDelegate) m_OnEraseDoneDelegate(success);
+            if (null != m_OnEraseDoneDelegate) m_OnEraseDoneDelegate(failed);
             return;
         }
-        public void OnWriteDone(bool success)
+        public void OnWriteDone(bool failed)
         {
-            if (null != m_OnWriteDoneDelegate) m_OnWriteDoneDelegate(success);
+            if (null != m_OnWriteDoneDelegate) m_OnWriteDoneDelegate(failed);
             return;
         }
         internal _DMCDBurnerEvents_SinkHelper()
@@ -48,29 +48,29 @@ namespace MCDBURNERCONLib
         private void Init()
         {
             UCOMIConnectionPoint a_ConnectionPoint = null;
-            Guid tmp;
+            Guid eventsIid;
             // These 16 bytes make up the interface ID passed to FindConnectionPoint. Guid(byte[])
             // requires exactly 16 bytes.
-            byte[] tmp_byteArray1 = new byte[16];
-            tmp_byteArray1[0] = 138;
-            tmp_byteArray1[1] = 102;
-            tmp_byteArray1[2] = 201;
-            tmp_byteArray1[3] = 222;
-            tmp_byteArray1[4] = 94;
-            tmp_byteArray1[5] = 73;
-            tmp_byteArray1[6] = 120;
-            tmp_byteArray1[7] = 79;
-            tmp_byteArray1[8] = 147;
-            tmp_byteArray1[9] = 26;
-            tmp_byteArray1[10] = 134;
-            tmp_byteArray1[11] = 16;
-            tmp_byteArray1[12] = 227;
-            tmp_byteArray1[13] = 230;
-            tmp_byteArray1[14] = 127;
-            tmp_byteArray1[15] = 201;
-            tmp = new Guid(tmp_byteArray1);
-            m_ConnectionPointContainer.FindConnectionPoint(ref tmp, out a_ConnectionPoint);
-            m_ConnectionPoint = (UCOMIConnectionPoint)a_ConnectionPoint;
+            byte[] eventsIidBytes = new byte[16];
+            eventsIidBytes[0] = 138;
+            eventsIidBytes[1] = 102;
+            eventsIidBytes[2] = 201;
+            eventsIidBytes[3] = 222;
+            eventsIidBytes[4] = 94;
+            eventsIidBytes[5] = 73;
+            eventsIidBytes[6] = 120;
+            eventsIidBytes[7] = 79;
+            eventsIidBytes[8] = 147;
+            eventsIidBytes[9] = 26;
+            eventsIidBytes[10] = 134;
+            eventsIidBytes[11] = 16;
+            eventsIidBytes[12] = 227;
+            eventsIidBytes[13] = 230;
+            eventsIidBytes[14] = 127;
+            eventsIidBytes[15] = 201;
+            eventsIid = new Guid(eventsIidBytes);
+            m_ConnectionPointContainer.FindConnectionPoint(ref eventsIid, out a_ConnectionPoint);
+            m_ConnectionPoint = a_ConnectionPoint;
             // A fresh list goes with each new connection point, so the list only ever holds sinks
             // advised on the current point.
             m_aEventSinkHelpers = new ArrayList();

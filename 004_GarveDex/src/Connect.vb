@@ -359,7 +359,7 @@ Imports Lucene.Net.Search
     Dim myTrans As FbTransaction
     Dim newfile As String
     Dim FolderId As String
-    Dim wrdapp As frmAddFileFolder
+    Dim frmAddFile As frmAddFileFolder
     Dim lnLenFile As Long
     Dim cursor_state As System.Windows.Forms.Cursor
     Dim oVault As frmOpenVault
@@ -386,13 +386,13 @@ Imports Lucene.Net.Search
       If Not FolderId Is Nothing Then
         cursor_state = System.Windows.Forms.Cursor.Current
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-        wrdapp = New frmAddFileFolder(FolderId, False, False, strFname)
+        frmAddFile = New frmAddFileFolder(FolderId, False, False, strFname)
         System.Windows.Forms.Cursor.Current = cursor_state
-        wrdapp.ShowDialog()
+        frmAddFile.ShowDialog()
       Else
         Exit Sub
       End If
-      wrdapp.Dispose()
+      frmAddFile.Dispose()
       System.Windows.Forms.Application.DoEvents()
       If blnCancel = True Then blnCancel = False : Exit Sub
       cursor_state = System.Windows.Forms.Cursor.Current
@@ -1161,7 +1161,7 @@ Imports Lucene.Net.Search
     Dim VName As String
     Dim FolderId As String
 
-    Dim mySafeMailItem As Redemption.SafeAppointmentItem
+    Dim mySafeAppointment As Redemption.SafeAppointmentItem
     Dim mySafeContact As Redemption.SafeContactItem
     Dim olSelect As Outlook.Selection
     Dim mySafeJournal As Redemption.SafeJournalItem
@@ -1215,11 +1215,11 @@ Imports Lucene.Net.Search
           mySafeContact = Nothing
         ElseIf TypeOf (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1)) Is Outlook.AppointmentItem Then
 
-          mySafeMailItem = New Redemption.SafeAppointmentItem
-          mySafeMailItem.Item = (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1))
-          strFileName = mySafeMailItem.Subject
+          mySafeAppointment = New Redemption.SafeAppointmentItem
+          mySafeAppointment.Item = (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1))
+          strFileName = mySafeAppointment.Subject
 
-          mySafeMailItem = Nothing
+          mySafeAppointment = Nothing
         End If
 
 
@@ -1245,18 +1245,18 @@ Imports Lucene.Net.Search
         cursor_state = System.Windows.Forms.Cursor.Current
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         If strFileName = String.Empty Then
-          Dim wrdapp As New frmAddFileFolder(FolderId, False, False, "Multiple Objects selected")
+          Dim frmAddFile As New frmAddFileFolder(FolderId, False, False, "Multiple Objects selected")
 
-          wrdapp.txtFileName.Properties.ReadOnly = True
+          frmAddFile.txtFileName.Properties.ReadOnly = True
           System.Windows.Forms.Cursor.Current = cursor_state
-          wrdapp.ShowDialog()
-          wrdapp.Dispose()
+          frmAddFile.ShowDialog()
+          frmAddFile.Dispose()
         Else
-          Dim wrdapp As New frmAddFileFolder(FolderId, False, False, strFileName)
-          wrdapp.txtFileName.Properties.ReadOnly = False
+          Dim frmAddFile As New frmAddFileFolder(FolderId, False, False, strFileName)
+          frmAddFile.txtFileName.Properties.ReadOnly = False
           System.Windows.Forms.Cursor.Current = cursor_state
-          wrdapp.ShowDialog()
-          wrdapp.Dispose()
+          frmAddFile.ShowDialog()
+          frmAddFile.Dispose()
         End If
 
         If InStr(FolderId, "\") Then
@@ -1567,13 +1567,13 @@ Imports Lucene.Net.Search
                 mySafeContact = Nothing
               ElseIf TypeOf (olSelect.Item(cntMail)) Is Outlook.AppointmentItem Then
 
-                mySafeMailItem = New Redemption.SafeAppointmentItem
-                mySafeMailItem.Item = olSelect.Item(cntMail)
+                mySafeAppointment = New Redemption.SafeAppointmentItem
+                mySafeAppointment.Item = olSelect.Item(cntMail)
                 If olSelect.Count <> 1 Then
-                  strFileName = mySafeMailItem.Subject
+                  strFileName = mySafeAppointment.Subject
                 End If
                 strFileName = changeString(strFileName)
-                mySafeMailItem.SaveAs(SavePath & strFileName & ".msg")
+                mySafeAppointment.SaveAs(SavePath & strFileName & ".msg")
                 MyCommand = New FbCommand("Select COUNT(*) from container where upper(filename)=@fname and Folderid = @folderid", fbcon)
                 MyCommand.Parameters.Add("@fname", strFileName.ToUpper + ".MSG")
                 MyCommand.Parameters.Add("@folderid", VName)
@@ -1614,7 +1614,7 @@ Imports Lucene.Net.Search
                   SaveToMelranex(FolderId, SavePath & strFileName & ".msg", strDesc, strVerNote)
                   AddEvent(FileId, AuditEvent.Add)
                 End If
-                mySafeMailItem = Nothing
+                mySafeAppointment = Nothing
               End If
 
             Catch ex As Exception
@@ -1729,23 +1729,23 @@ Imports Lucene.Net.Search
 
 
       If blnRetVal Then
-        Dim dNe As Lucene.Net.Store.Directory
+        Dim idxDir As Lucene.Net.Store.Directory
         ' The segments file marks an existing Lucene index. Without it, the writer is opened with
         ' create = True, which starts an empty index; otherwise documents are appended.
         If Not Directory.Exists(IndexFilePath) Then
           writer = New IndexWriter(IndexFilePath, New StandardAnalyzer, True)
-          dNe = Lucene.Net.Store.FSDirectory.GetDirectory(IndexFilePath, False)
-          myReader = IndexReader.Open(dNe)
+          idxDir = Lucene.Net.Store.FSDirectory.GetDirectory(IndexFilePath, False)
+          myReader = IndexReader.Open(idxDir)
         Else
 
           If File.Exists(IndexFilePath & "\segments") Then
             writer = New IndexWriter(IndexFilePath, New StandardAnalyzer, False)
-            dNe = Lucene.Net.Store.FSDirectory.GetDirectory(IndexFilePath, False)
-            myReader = IndexReader.Open(dNe)
+            idxDir = Lucene.Net.Store.FSDirectory.GetDirectory(IndexFilePath, False)
+            myReader = IndexReader.Open(idxDir)
           Else
             writer = New IndexWriter(IndexFilePath, New StandardAnalyzer, True)
-            dNe = Lucene.Net.Store.FSDirectory.GetDirectory(IndexFilePath, False)
-            myReader = IndexReader.Open(dNe)
+            idxDir = Lucene.Net.Store.FSDirectory.GetDirectory(IndexFilePath, False)
+            myReader = IndexReader.Open(idxDir)
           End If
         End If
 
@@ -1753,14 +1753,14 @@ Imports Lucene.Net.Search
 
           ' IndexReader.Unlock forcibly removes the index lock. The writer opened above holds the
           ' write lock, and the reader's delete below needs it.
-          IndexReader.Unlock(dNe)
+          IndexReader.Unlock(idxDir)
           If Directory.Exists(IndexFilePath) Then
             ' Removes any earlier entry for this stored file before the new one is added. The key
             ' is the same path value that addOfficeDocument writes.
             myReader.Delete(New Term("path", strPPath & "\" & strFName))
           End If
           myReader.Close()
-          dNe.Close()
+          idxDir.Close()
         Catch ex As Exception
           myReader.Close()
         End Try
@@ -1785,14 +1785,13 @@ Imports Lucene.Net.Search
     Dim p As Index_Filter.Parser = New Index_Filter.Parser
     Dim strModify As String
     Dim strDesc As String
-    Dim strNameMod As String
-    Dim strFolder As String
+    Dim strSize As String
     Dim fs As FileInfo
     Try
       Dim sr As New StreamReader(path, System.Text.Encoding.Default)
       ' Field.Text over a reader indexes the file's raw content read as text, tokenized but not
       ' stored. The parsed text below goes into the same text field, so both are searched.
-      doc.Add(Field.Text("text", CType(sr, TextReader)))
+      doc.Add(Field.Text("text", sr))
       fs = New FileInfo(path)
       Try
         If (Index_Filter.Parser.IsParseable(path)) Then
@@ -1807,17 +1806,16 @@ Imports Lucene.Net.Search
         ' The first 10 characters of the stored file name are the file id. For example,
         ' FL00000042.doc gives FL00000042.
         doc.Add(Field.Keyword("fileid", path.Substring(path.LastIndexOf("\") + 1, 10)))
-        strNameMod = filename
-        doc.Add(Field.Text("filename", strNameMod))
+        doc.Add(Field.Text("filename", filename))
         ' Index the description field of the file
         If Not fileDesc Is Nothing Then strDesc = fileDesc Else strDesc = ""
         doc.Add(Field.Text("desc", strDesc))
         If versionNotes Is Nothing Then versionNotes = ""
         doc.Add(Field.Text("versionnote", versionNotes))
         'Add the file size field of the file
-        strFolder = CStr(fs.Length)
-        strFolder = strFolder.PadLeft(10, "0")
-        doc.Add(Field.Keyword("size", strFolder))
+        strSize = CStr(fs.Length)
+        strSize = strSize.PadLeft(10, "0")
+        doc.Add(Field.Keyword("size", strSize))
         ' This must equal the term CreateIndexing deletes by: strDestPath, "Docs\", the folder and
         ' the stored name. A re-save then replaces the old entry instead of adding a second one.
         doc.Add(Field.Keyword("path", path))

@@ -67,32 +67,32 @@ Public Class frmAddFileFolder
 #Region "Get the profile "
     Private Sub GetProfile()
         Dim fbcmd As FbCommand
-        Dim bfcmdic As FbDataReader
+        Dim fbDr As FbDataReader
         Try
             'selects all profiles from PROFILE table
             fbcmd = New FbCommand("Select PROFILEID,PROFILENAME from PROFILE", fbcon)
-            bfcmdic = fbcmd.ExecuteReader
+            fbDr = fbcmd.ExecuteReader
             Dim profileid As Integer
             cmbProfile.Properties.Items.Clear()
-            While bfcmdic.Read
-                cmbProfile.Properties.Items.Add(New ComboItem(bfcmdic("PROFILENAME"), bfcmdic("PROFILEID")))
+            While fbDr.Read
+                cmbProfile.Properties.Items.Add(New ComboItem(fbDr("PROFILENAME"), fbDr("PROFILEID")))
             End While
             're sets the combo to default profile
             fbcmd = New FbCommand("select profileid,profilename from profile where profileid=(Select profileid from folderProfile where folderid=@FOLDERID and DefaultProfile='1')", fbcon)
             ' The folder id is the text after the last backslash, so "Root\Sub\42" gives "42".
             ' With no backslash, LastIndexOf returns -1 and the whole path is used.
             fbcmd.Parameters.Add("@FOLDERID", strParentpath.Substring(strParentpath.LastIndexOf("\") + 1))
-            bfcmdic = fbcmd.ExecuteReader
-            If bfcmdic.Read Then
-                cmbProfile.Text = bfcmdic("PROFILENAME")
-                profileid = bfcmdic("PROFILEID")
+            fbDr = fbcmd.ExecuteReader
+            If fbDr.Read Then
+                cmbProfile.Text = fbDr("PROFILENAME")
+                profileid = fbDr("PROFILEID")
                 intPFID = profileid
             End If
             'now the Profile will be populated
             FillProfile(profileid)
             're release
             fbcmd.Dispose()
-            bfcmdic.Close()
+            fbDr.Close()
         Catch ex As Exception
         End Try
     End Sub
@@ -521,9 +521,9 @@ Public Class frmAddFileFolder
             If view.FocusedColumn.Caption = "Value" Then
                 'Get the lookupedit for the "PROPERTYNAME" column
                 If TypeOf GridViewProp.ActiveEditor Is LookUpEdit Then
-                    Dim caption As String
+                    Dim strPropId As String
                     Dim vl, strfilter As String
-                    caption = GridViewProp.GetFocusedRowCellValue("PROPERTYID") 'Get the selected value of the PRoperty name from the current row
+                    strPropId = GridViewProp.GetFocusedRowCellValue("PROPERTYID") 'Get the selected value of the PRoperty name from the current row
 
                     vl = GridViewProp.GetFocusedDisplayText 'Here DefaultValue contains
                     Dim row As DataRow = GridViewProp.GetDataRow(view.FocusedRowHandle)
@@ -533,7 +533,7 @@ Public Class frmAddFileFolder
                     ' The filter goes on a separate view, so the shared table stays unfiltered for
                     ' other rows.
                     clone = New DataView(table)
-                    strfilter = "[PROPERTYID] =" + caption 'The filter is made for the datasource on function 
+                    strfilter = "[PROPERTYID] =" + strPropId 'The filter is made for the datasource on function 
                     clone.RowFilter = strfilter
                     ' The shown text is restored before the data source is swapped, so a typed
                     ' value that is not in the list still appears.

@@ -10,12 +10,12 @@ Public Class frmCopy
         fillForm()
     End Sub
     Public Sub fillForm()
-        Dim cmdMsg As clsGetIcon
+        Dim objIcon As clsGetIcon
         Dim cmd As FbCommand
         Dim dr As FbDataReader
         Dim strBytes As Object
         Try
-            cmdMsg = New clsGetIcon
+            objIcon = New clsGetIcon
             cmd = New FbCommand("select FILENAME,FILESIZE,filemodifieddate,folderid from CONTAINER where fileid = @fileid", fbcon)
             cmd.Parameters.Add(New FbParameter("@fileid", FileId))
             dr = cmd.ExecuteReader
@@ -24,7 +24,7 @@ Public Class frmCopy
                 ' The icon is looked up by the text from the last "." onward. A name with no dot
                 ' makes Substring throw, and the empty Catch then leaves the rest of the form
                 ' unfilled.
-                imlImage.Images.Add(cmdMsg.GetDefaultIcon(dr.Item("filename").Substring(dr.Item("filename").LastIndexOf(".")), 0, False))
+                imlImage.Images.Add(objIcon.GetDefaultIcon(dr.Item("filename").Substring(dr.Item("filename").LastIndexOf(".")), 0, False))
                 strBytes = dr.Item("filesize")
 
                 ' 1048576 is 1024 * 1024. For example, 2621440 bytes shows "2.50 MB", and 5000
@@ -62,7 +62,7 @@ Public Class frmCopy
             cmd.Dispose()
             dr = Nothing
             strBytes = Nothing
-            cmdMsg = Nothing
+            objIcon = Nothing
         End Try
     End Sub
     ''' <summary>

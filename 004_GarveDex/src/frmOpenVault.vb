@@ -291,8 +291,8 @@ Public Class frmOpenVault
 
     Private Sub trvFold_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles trvFold.Click
         Try
-            Dim strMaxLen As String = trvFold.FocusedNode.GetValue(3)
-            Dim strext As String = trvFold.FocusedNode.GetValue(1)
+            Dim strDrawerId As String = trvFold.FocusedNode.GetValue(3)
+            Dim strIdPath As String = trvFold.FocusedNode.GetValue(1)
             Dim strft As String = trvFold.FocusedNode.GetValue(2)
             Dim flindx As Integer = trvFold.FocusedNode.StateImageIndex
 
@@ -322,7 +322,7 @@ Public Class frmOpenVault
 
             ' Column 1 "0" marks the root. The tree and list are rebuilt and the location combo is
             ' reset.
-            If strext = "0" Then
+            If strIdPath = "0" Then
                 trvFold.ClearNodes()
                 filldrawer()
                 strnamepath = "Melranex"
@@ -333,18 +333,18 @@ Public Class frmOpenVault
                 imgCmbdrfl.SelectedIndex = 1
                 btnUp.Enabled = False
 
-            ElseIf "\" & strext = strfolid Then
+            ElseIf "\" & strIdPath = strfolid Then
                 btnOk.Enabled = True
             Else
                 strnamepath = "Melranex"
                 strfolid = ""
                 ' This takes the text after the last backslash. With no backslash, LastIndexOf
                 ' gives -1 and the whole string is taken; "\AAAAAAAAAA" gives "AAAAAAAAAA".
-                Dim folnm As String = strext.Substring(strext.LastIndexOf("\") + 1)
+                Dim folnm As String = strIdPath.Substring(strIdPath.LastIndexOf("\") + 1)
                 Dim ftnm As String = strft.Substring(strft.LastIndexOf("\") + 1)
                 ' An empty column 3 counts as Nothing too. Nodes with column 3 set come from
                 ' filldrawer and are reopened with that value; the others are reopened without it.
-                If strMaxLen = Nothing Then
+                If strDrawerId = Nothing Then
                     blndra = False
                     setdrawfold(folnm, ftnm)
                     imgCmbdrfl.Properties.Items.RemoveAt(1)
@@ -360,7 +360,7 @@ Public Class frmOpenVault
                     strnamepath = strft
                 Else
                     blndra = True
-                    setdrawfold(folnm, ftnm, strMaxLen)
+                    setdrawfold(folnm, ftnm, strDrawerId)
                     imgCmbdrfl.Properties.Items.RemoveAt(1)
                     imgCmbdrfl.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(ftnm, ftnm, flindx)})
                     imgCmbdrfl.SelectedIndex = 1

@@ -26,10 +26,9 @@ namespace AxMCDBURNERCONLib
         /// </summary>
         public virtual void OnEraseDone(bool failed)
         {
-            _DMCDBurnerEvents_OnEraseDoneEvent e = new _DMCDBurnerEvents_OnEraseDoneEvent(failed);
             // The wrapper itself is passed as sender, so handlers see the form component rather
             // than this multicaster.
-            parent.RaiseOnOnEraseDone(parent, e);
+            parent.RaiseOnOnEraseDone(parent, new _DMCDBurnerEvents_OnEraseDoneEvent(failed));
         }
         
         /// <summary>
@@ -37,10 +36,9 @@ namespace AxMCDBURNERCONLib
         /// </summary>
         public virtual void OnWriteDone(bool failed)
         {
-            _DMCDBurnerEvents_OnWriteDoneEvent e = new _DMCDBurnerEvents_OnWriteDoneEvent(failed);
             // A fresh argument object is built for each notification, so handlers never share
             // state between calls.
-            parent.RaiseOnOnWriteDone(parent, e);
+            parent.RaiseOnOnWriteDone(parent, new _DMCDBurnerEvents_OnWriteDoneEvent(failed));
         }
     }
 }

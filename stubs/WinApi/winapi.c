@@ -1,5 +1,5 @@
 /* Stand-in for the Windows DLL functions the program calls (kernel32, user32, shell32, ole32,
- * mpr, gdi32), loaded by Mono through the <dllmap> lines of dllmap.config.
+ * mpr, gdi32), loaded by Mono through the <dllmap> lines of App.config / GarveDex.dll.config.
  * - GetDriveTypeA answers from the path: a drive root ("C:", "C:\") or an existing folder is a
  *   fixed disk (3), anything else has no root (1).
  * - SHBrowseForFolder is the shell's folder dialog: its answer is the folder that the
