@@ -294,7 +294,7 @@ Public Class clsCheckinCheckout
                 blnFlOpen = False
                 objMain.blnChkoutFileOpen = True
                 blnDispMsg = True
-                GetFolderFile(strPath.Substring(strPath.LastIndexOf("\") + 1), 0, dtRow("Path"), blnOFile, blnsubFld, strDownPath)
+                GetFolderFile(strPath.Substring(strPath.LastIndexOf("\") + 1), enmChekinOut.Checkout, dtRow("Path"), blnOFile, blnsubFld, strDownPath)
             ElseIf strPath.Substring(strPath.LastIndexOf("\") + 1, 2) = "FL" Then
                 ' For a single file only the flag is set. No file is downloaded here.
                 strChkout = GetPath(strPath.Substring(strPath.LastIndexOf("\") + 1, 10), dtRow("Name"), 0, Nothing)
@@ -337,7 +337,7 @@ Public Class clsCheckinCheckout
             dr = Coms.ExecuteReader
             While (dr.Read())
                 blnfolderEmpty = False
-                If Checkinout = 0 Then
+                If Checkinout = enmChekinOut.Checkout Then
                     If (dr.Item("CHECKOUTFLG") = "0") Then
                         drv = ds.Tables("Container").NewRow
                         drv("fileid") = dr("FileID")
@@ -349,7 +349,7 @@ Public Class clsCheckinCheckout
                         drv("path") = strPath & "\" & dr("FileID")
                         drv("size") = dr("FileSize")
                     End If
-                ElseIf Checkinout = 1 Then
+                ElseIf Checkinout = enmChekinOut.Undocheckout Then
                     drv = ds.Tables("Container").NewRow
                     drv("fileid") = dr("FileID")
                     drv("parenttag") = dr("FolderID")
@@ -360,7 +360,7 @@ Public Class clsCheckinCheckout
                     drv("path") = strPath & "\" & dr("FileID")
                     drv("size") = dr("FileSize")
                     UndoCheckout(drv)
-                ElseIf Checkinout = 2 Then
+                ElseIf Checkinout = enmChekinOut.Checkin Then
                     If (dr.Item("CHECKOUTFLG") = "1") Then
                         drv = ds.Tables("Container").NewRow
                         drv("fileid") = dr("FileID")
@@ -372,7 +372,7 @@ Public Class clsCheckinCheckout
                         drv("path") = strPath & "\" & dr("FileID")
                         drv("size") = dr("FileSize")
                     End If
-                ElseIf Checkinout = 3 Then
+                ElseIf Checkinout = enmChekinOut.Download Then
                     drv = ds.Tables("Container").NewRow
                     drv("fileid") = dr("FileID")
                     drv("parenttag") = dr("FolderID")
@@ -389,13 +389,13 @@ Public Class clsCheckinCheckout
             Dim Coms1 As New FbCommand
             Coms1.Connection = fbcon
             Coms1.Parameters.Add("@FolderID", strFolID)
-            If Checkinout = 0 Then
+            If Checkinout = enmChekinOut.Checkout Then
                 ' In mode 0 the folder flag is set to 1 unless blnCheckout is True.
                 If Not blnCheckout Then
                     Coms1.CommandText = "Update FOLDERSTRUCTURE set CHECKOUTFLG =1 Where FOLDERID = @FolderID"
                     Coms1.ExecuteNonQuery()
                 End If
-            ElseIf Checkinout = 1 Or Checkinout = 2 Then
+            ElseIf Checkinout = enmChekinOut.Undocheckout Or Checkinout = enmChekinOut.Checkin Then
                 Coms1.CommandText = "Update FOLDERSTRUCTURE set CHECKOUTFLG =0 Where FOLDERID = @FolderID"
                 Coms1.ExecuteNonQuery()
             End If
@@ -424,14 +424,14 @@ Public Class clsCheckinCheckout
                 ' names this folder's own target here. This lets an empty leaf folder still get
                 ' its directory on download.
                 If blnfolderEmpty And Checkinout = ZenneRix.clsCheckinCheckout.enmChekinOut.Download And blnfnew Then
-                    Dim [cType] As New FbCommand()
-                    [cType].Connection = fbcon
-                    [cType].CommandText = "Select FOLDERNAME from FOLDERSTRUCTURE WHERE FOLDERID = @FolderID"
-                    [cType].Parameters.Add("@FolderID", strFolID)
-                    If Not Directory.Exists(strDestination & "\" & [cType].ExecuteScalar()) Then
+                    Dim cmdFolderName As New FbCommand()
+                    cmdFolderName.Connection = fbcon
+                    cmdFolderName.CommandText = "Select FOLDERNAME from FOLDERSTRUCTURE WHERE FOLDERID = @FolderID"
+                    cmdFolderName.Parameters.Add("@FolderID", strFolID)
+                    If Not Directory.Exists(strDestination & "\" & cmdFolderName.ExecuteScalar()) Then
                         Directory.CreateDirectory(strDestination) 'Check Null Folder
                     End If
-                    [cType].Dispose()
+                    cmdFolderName.Dispose()
                 End If
                 dr1.Close()
             End If
@@ -461,7 +461,7 @@ Public Class clsCheckinCheckout
             If FilePath.Substring(FilePath.LastIndexOf("\") + 1, 2) = "FD" Then
                 ' An empty strPath gives each row a path of "\FL..." such as "\FL00000042". That
                 ' still yields the ID, because it is taken after the last "\".
-                GetFolderFile(FilePath.Substring(FilePath.LastIndexOf("\") + 1), 1, "", blnSubFolder)
+                GetFolderFile(FilePath.Substring(FilePath.LastIndexOf("\") + 1), enmChekinOut.Undocheckout, "", blnSubFolder)
             ElseIf FilePath.Substring(FilePath.LastIndexOf("\") + 1, 2) = "FL" Then
                 Checkout = GetPath(FilePath.Substring(FilePath.LastIndexOf("\") + 1, 10), dtRow("Name"), 0, Nothing)
                 inp = Checkout.Split(">")

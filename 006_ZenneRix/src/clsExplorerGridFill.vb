@@ -151,8 +151,8 @@ Partial Public Class clsExplorerGridFill
     ''' </summary>
     Sub InitDocsDrFFGV(ByVal node As TreeListNode, Optional ByVal blnParentNode As Boolean = False)
         Dim dtb As DataRow
-        Dim fbcmd As FbCommand, fbcmdFldrs As FbCommand
-        Dim fbRdr As FbDataReader, fbRdrFldrs As FbDataReader
+        Dim fbcmd As FbCommand, fbcmdFiles As FbCommand
+        Dim fbRdr As FbDataReader, fbRdrFiles As FbDataReader
         Dim dst As DataSet = New DataSet
         Dim dt As DataTable
         Dim strFile As String, strPrimFile As String
@@ -180,8 +180,8 @@ Partial Public Class clsExplorerGridFill
             'Now add Selected Folder Comments to dt table
 
             protable = proftable()
-            fbcmdFldrs = New FbCommand
-            With fbcmdFldrs
+            fbcmdFiles = New FbCommand
+            With fbcmdFiles
                 .CommandText = "FILLFOLDERFILES"
                 .CommandType = CommandType.StoredProcedure
                 .Connection = fbcon
@@ -194,7 +194,7 @@ Partial Public Class clsExplorerGridFill
 
             End With
             ' Both readers stay open on fbcon together until the Finally block.
-            fbRdrFldrs = fbcmdFldrs.ExecuteReader
+            fbRdrFiles = fbcmdFiles.ExecuteReader
 
             dt = GridTable()
             'Added for Upper Level ..
@@ -232,15 +232,15 @@ Partial Public Class clsExplorerGridFill
             Loop
 
             '=============================================
-            Do While fbRdrFldrs.Read()
+            Do While fbRdrFiles.Read()
 
                 dtb = dt.NewRow
-                dtb(0) = fbRdrFldrs(1)
-                dtb(1) = fbRdrFldrs(2)
-                strSize = (fbRdrFldrs(3)).ToString
+                dtb(0) = fbRdrFiles(1)
+                dtb(1) = fbRdrFiles(2)
+                strSize = (fbRdrFiles(3)).ToString
                 ' The raw byte value is kept numeric in column 12, while column 2 holds only
                 ' display text.
-                dtb(12) = Val(fbRdrFldrs(3))
+                dtb(12) = Val(fbRdrFiles(3))
                 ' CInt rounds half to even. For example, 1536 bytes gives 2 KB, 2560 bytes gives 2
                 ' KB, and 300 bytes gives 0, which is shown as 1 KB.
                 strSize = CStr(CInt(Val(strSize) / 1024)) & " KB"
@@ -250,22 +250,22 @@ Partial Public Class clsExplorerGridFill
                     dtb(2) = strSize
                 End If
 
-                If fbRdrFldrs(4) IsNot DBNull.Value Then
-                    dtb(3) = fbRdrFldrs(4)
+                If fbRdrFiles(4) IsNot DBNull.Value Then
+                    dtb(3) = fbRdrFiles(4)
                 End If
-                If fbRdrFldrs(5) IsNot DBNull.Value Then
-                    dtb(4) = fbRdrFldrs(5)
+                If fbRdrFiles(5) IsNot DBNull.Value Then
+                    dtb(4) = fbRdrFiles(5)
                 End If
-                If fbRdrFldrs(6) IsNot DBNull.Value Then
-                    dtb(5) = fbRdrFldrs(6)
+                If fbRdrFiles(6) IsNot DBNull.Value Then
+                    dtb(5) = fbRdrFiles(6)
                 End If
-                dtb(6) = node.Item(1) & "\" & fbRdrFldrs(0)
-                dtb(7) = fbRdrFldrs(7)
+                dtb(6) = node.Item(1) & "\" & fbRdrFiles(0)
+                dtb(7) = fbRdrFiles(7)
                 dtb(11) = "c"
                 ' Appending "" turns a DBNull flag into an empty string.
-                dtb(10) = fbRdrFldrs("checkflag") & ""
+                dtb(10) = fbRdrFiles("checkflag") & ""
 
-                strFile = fbRdrFldrs(0)
+                strFile = fbRdrFiles(0)
                 ' The LIKE pattern matches every fileid that starts with this id. With no version
                 ' rows the scalar is DBNull, and column 8 stays empty.
                 Dim FileFcmd As New FbCommand("Select max(version) from fileversion where fileid like @FILEID", fbcon)
@@ -275,15 +275,15 @@ Partial Public Class clsExplorerGridFill
                     FileVersion = (FileFcmd.ExecuteScalar) + 1
                     dtb(8) = FileVersion
                 End If
-                blnCheckOut = objmyimg.IsCheckOut(fbRdrFldrs(0))
+                blnCheckOut = objmyimg.IsCheckOut(fbRdrFiles(0))
                 If idx = -1 Then
 
                     ' The key is the text from the last dot on, for example "plan.v2.pdf" gives
                     ' ".pdf". Names without a dot share the "Dirgh" key.
-                    If (InStr(fbRdrFldrs(1), ".")) > 0 Then
+                    If (InStr(fbRdrFiles(1), ".")) > 0 Then
 
-                        strPrimFile = fbRdrFldrs(1).Substring(fbRdrFldrs(1).LastIndexOf("."))
-                        strFileExt = fbRdrFldrs(1).Substring(fbRdrFldrs(1).LastIndexOf("."))
+                        strPrimFile = fbRdrFiles(1).Substring(fbRdrFiles(1).LastIndexOf("."))
+                        strFileExt = fbRdrFiles(1).Substring(fbRdrFiles(1).LastIndexOf("."))
                     Else
                         strPrimFile = "Dirgh"
                         strFileExt = "Dirgh"
@@ -319,7 +319,7 @@ Partial Public Class clsExplorerGridFill
                                 iconList.Images.Add(objmyimg.GetDefaultIcon(strPrimFile, 1, True))
                                 IconArray.Add(strPrimFile & "Safe")
                             Else
-                                iconList.Images.Add(objmyimg.GetDefaultIcon(strPrimFile, 0, True))
+                                iconList.Images.Add(objmyimg.GetDefaultIcon(strPrimFile, IconType.select_file, True))
                                 IconArray.Add(strPrimFile)
                             End If
                         End If
@@ -329,8 +329,8 @@ Partial Public Class clsExplorerGridFill
                     End If
                 End If
                 dtb(9) = nidx
-                dtb(14) = fbRdrFldrs(10)
-                dtb(15) = fbRdrFldrs(10)
+                dtb(14) = fbRdrFiles(10)
+                dtb(15) = fbRdrFiles(10)
                 ' nidx is set back to idx after every row, so the next row does its own lookup
                 ' instead of inheriting this icon.
                 nidx = idx
@@ -362,8 +362,8 @@ Partial Public Class clsExplorerGridFill
         Finally
             fbRdr.Close()
             fbcmd.Dispose()
-            fbRdrFldrs.Close()
-            fbcmdFldrs.Dispose()
+            fbRdrFiles.Close()
+            fbcmdFiles.Dispose()
             dt.Dispose()
             dst.Dispose()
 

@@ -239,7 +239,6 @@ Public Class clsFileFolder
     ''' it shows A186 and has already rolled back myTrans.
     ''' </summary>
     Private Function FileIsOpen(ByVal fileName As String, ByVal folderid As String) As Boolean
-        Dim Flag As Boolean
         Dim id As String
         Dim ext As String
         If InStr(fileName, ".") > 0 Then
@@ -279,8 +278,7 @@ Public Class clsFileFolder
 
                 XtraMessageBox.Show(Message("A186"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 myTrans.Rollback()
-                Flag = True
-                Return Flag
+                Return True
             End Try
         End If
 

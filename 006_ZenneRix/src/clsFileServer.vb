@@ -571,7 +571,7 @@ Public Class clsFileServer
         Dim query As Lucene.Net.Search.Query
         Dim num1 As Long = 0
         Dim num2 As Integer = 0
-        Dim num3 As Integer
+        Dim intResultCount As Integer
         Dim data As Byte()
         Dim searcher As Lucene.Net.Search.IndexSearcher
         Dim str1 As String = ""
@@ -586,7 +586,7 @@ Public Class clsFileServer
             hits = searcher.Search(query)
 
             i = 0
-            num3 = 0
+            intResultCount = 0
             j = 0
 
             ' A VB upper bound makes the array one element longer than the hit count.
@@ -594,8 +594,8 @@ Public Class clsFileServer
 
             While i < hits.Length()
                 Dim doc As Lucene.Net.Documents.Document = hits.Doc(i)
-                Ret_Search(num3) = doc.Get("filename").Substring(doc.Get("filename").LastIndexOf("\") + 1).ToString & ">" & doc.Get("filename") & ">" & doc.Get("size") & ">" & CStr(hits.Score(i)) & ">"
-                num3 += 1
+                Ret_Search(intResultCount) = doc.Get("filename").Substring(doc.Get("filename").LastIndexOf("\") + 1).ToString & ">" & doc.Get("filename") & ">" & doc.Get("size") & ">" & CStr(hits.Score(i)) & ">"
+                intResultCount += 1
                 ' This only increments i; the Math.Min result is discarded.
                 Math.Min(Threading.Interlocked.Increment(i), i - 1)
 
@@ -620,7 +620,7 @@ Public Class clsFileServer
 
             ValueArray = New Byte(512) {}
 
-            For pos = 0 To num3 - 1
+            For pos = 0 To intResultCount - 1
 
                 Try
                     If Ret_Search(pos) = vbNullString Then

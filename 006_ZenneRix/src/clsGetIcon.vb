@@ -13,7 +13,7 @@ Public Class clsGetIcon
         ''' The fixed sizes match the Win32 SHFILEINFO layout, with 260 characters for the name and
         ''' 80 for the type.
         ''' </summary>
-        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=260)> Public szDisplayName As String
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=MAX_PATH)> Public szDisplayName As String
         <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String
     End Structure
     Const SHGFI_ICON As Integer = &H100
@@ -34,7 +34,7 @@ Public Class clsGetIcon
         Try
             Dim hImg As IntPtr
             Dim shfi As New SHFILEINFO()
-            shfi.szDisplayName = New String(ControlChars.NullChar, 260)
+            shfi.szDisplayName = New String(ControlChars.NullChar, MAX_PATH)
             shfi.szTypeName = New String(ControlChars.NullChar, 80)
             If UseSmallIcon Then
 
@@ -71,7 +71,7 @@ Public Class clsGetIcon
             ' be embedded there.
             Dim CheckOutImage As Icon = New Icon(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(Me.GetType(), mstype))
             Dim curBitDepth As Integer = Image.GetPixelFormatSize(Imaging.PixelFormat.Format32bppArgb)
-            Dim myImage As Bitmap = CType(ExistingIcon.ToBitmap(), Bitmap)
+            Dim myImage As Bitmap = ExistingIcon.ToBitmap()
 
             Dim g As Graphics = Graphics.FromImage(myImage)
 

@@ -283,7 +283,7 @@ Public Class clsSearch
             If gvSearch.FocusedRowHandle < 0 Then
                 Return
             End If
-            If CType(gvSearch.CalcHitInfo(Me.HitPoint), DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo).InRow Then
+            If gvSearch.CalcHitInfo(Me.HitPoint).InRow Then
                 Dim oldWaitCursor As Cursor = Cursor.Current
                 Cursor.Current = Cursors.WaitCursor
                 If gvSearch.RowCount > 0 Then
@@ -1132,14 +1132,14 @@ Public Class clsSearch
             Dim idx As Integer
             Dim aRowsSelected As Array
             Dim ObjCheckCheckout As New clsCheckinCheckout
-            Dim UpassForm As New frmCheckin
+            Dim frmChkin As New frmCheckin
             If Me.intSelTagPage = objMain.tabcMain.SelectedTabPageIndex Then
                 aRowsSelected = gvSearch.GetSelectedRows()
                 If aRowsSelected Is Nothing Or aRowsSelected.Length = 0 Then Exit Sub
                 If Not aRowsSelected Is Nothing Then
-                    If UpassForm.ShowDialog = DialogResult.OK Then
+                    If frmChkin.ShowDialog = DialogResult.OK Then
                         Dim strVN As String
-                        strVN = UpassForm.strVN
+                        strVN = frmChkin.strVN
                         Dim ObjProgress As New frmProgress(True)
                         ' A single row uses a maximum of 10 and two steps of 5, half before
                         ' Save_File and full after. Several rows use one step per row.
@@ -1163,7 +1163,7 @@ Public Class clsSearch
 
                             ' The name must contain a dot, because Save_File receives Path plus
                             ' the extension cut from the name.
-                            ObjCheckCheckout.Save_File(gvSearch.GetDataRow(aRowsSelected(idx))("Path") & gvSearch.GetDataRow(aRowsSelected(idx))("name").ToString.Substring(gvSearch.GetDataRow(aRowsSelected(idx))("name").ToString.LastIndexOf(".")), gvSearch.GetDataRow(aRowsSelected(idx))("name"), strVN, UpassForm.blnVersion, gvSearch.GetDataRow(aRowsSelected(idx)))
+                            ObjCheckCheckout.Save_File(gvSearch.GetDataRow(aRowsSelected(idx))("Path") & gvSearch.GetDataRow(aRowsSelected(idx))("name").ToString.Substring(gvSearch.GetDataRow(aRowsSelected(idx))("name").ToString.LastIndexOf(".")), gvSearch.GetDataRow(aRowsSelected(idx))("name"), strVN, frmChkin.blnVersion, gvSearch.GetDataRow(aRowsSelected(idx)))
                             If aRowsSelected.Length = 1 Then
                                 ObjProgress.pbcFile.Increment(5)
                                 ObjProgress.pbcFile.Update()
@@ -1180,7 +1180,7 @@ Public Class clsSearch
                 ' Icons are refreshed even when the dialog is cancelled.
                 Change_Icon()
                 gdSearch.DataSource = (objMain.dtSearch.Tables(0))
-                UpassForm.Dispose()
+                frmChkin.Dispose()
             End If
         Catch ex As Exception
             If Show_Error Then
@@ -1256,7 +1256,7 @@ Public Class clsSearch
                         End If
                         iconList.ColorDepth = ColorDepth.Depth32Bit
                     Else
-                        iconList.Images.Add(objmyimg.GetDefaultIcon(drPath, 0, True))
+                        iconList.Images.Add(objmyimg.GetDefaultIcon(drPath, IconType.select_file, True))
                         iconList.ColorDepth = ColorDepth.Depth32Bit
                         IconArray.Add(drPath)
                     End If

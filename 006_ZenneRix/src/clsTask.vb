@@ -342,10 +342,10 @@ Public Class clsTask
     End Sub
 
     ''' <summary>
-    ''' Handles GotFocus and ColumnFilterChanged despite its name. It refreshes glyphs only, and
+    ''' Handles GotFocus and ColumnFilterChanged. It refreshes glyphs only, and
     ''' captions and hints keep what gvTask_FocusedRowChanged last set.
     ''' </summary>
-    Private Sub gvTask_TopRowChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles gvTask.GotFocus, gvTask.ColumnFilterChanged
+    Private Sub gvTask_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles gvTask.GotFocus, gvTask.ColumnFilterChanged
 
         Try
             If gvTask.FocusedRowHandle < 0 Then Exit Sub
@@ -425,16 +425,16 @@ Public Class clsTask
         ElseIf e.Button = MouseButtons.Right And Not (gvTask.CalcHitInfo(New Point(e.X, e.Y)).InColumn = True Or gvTask.CalcHitInfo(New Point(e.X, e.Y)).InGroupPanel = True) Then
             If gvTask.CalcHitInfo(New Point(e.X, e.Y)).InRow = True Then
                 If gvTask.GetRowCellValue(gvTask.FocusedRowHandle, "PRIORITY") = "H" Then
-                    DirectCast(Me.popupMenu.ItemLinks.Item(3), BarItemLink).Item.Caption = "Normal Priority"
+                    Me.popupMenu.ItemLinks.Item(3).Item.Caption = "Normal Priority"
                 Else
-                    DirectCast(Me.popupMenu.ItemLinks.Item(3), BarItemLink).Item.Caption = "High Priority"
+                    Me.popupMenu.ItemLinks.Item(3).Item.Caption = "High Priority"
                 End If
                 If gvTask.GetRowCellValue(gvTask.FocusedRowHandle, "STATUS") = "D" Then
-                    DirectCast(Me.popupMenu.ItemLinks.Item(4), BarItemLink).Item.Caption = "Mark Pending"
-                    DirectCast(Me.popupMenu.ItemLinks.Item(3), BarItemLink).Item.Enabled = False
+                    Me.popupMenu.ItemLinks.Item(4).Item.Caption = "Mark Pending"
+                    Me.popupMenu.ItemLinks.Item(3).Item.Enabled = False
                 Else
-                    DirectCast(Me.popupMenu.ItemLinks.Item(4), BarItemLink).Item.Caption = "Mark Done"
-                    DirectCast(Me.popupMenu.ItemLinks.Item(3), BarItemLink).Item.Enabled = True
+                    Me.popupMenu.ItemLinks.Item(4).Item.Caption = "Mark Done"
+                    Me.popupMenu.ItemLinks.Item(3).Item.Enabled = True
                 End If
 
                 If objMain.trvTask.Nodes(0).Selected = True Then
@@ -445,9 +445,9 @@ Public Class clsTask
                     ' The loop above re-enabled every item, so the priority item must be disabled
                     ' again for done tasks.
                     If gvTask.GetRowCellValue(gvTask.FocusedRowHandle, "STATUS") = "D" Then
-                        DirectCast(Me.popupMenu.ItemLinks.Item(3), BarItemLink).Item.Enabled = False
+                        Me.popupMenu.ItemLinks.Item(3).Item.Enabled = False
                     Else
-                        DirectCast(Me.popupMenu.ItemLinks.Item(3), BarItemLink).Item.Enabled = True
+                        Me.popupMenu.ItemLinks.Item(3).Item.Enabled = True
                     End If
                 Else
                     For Each subMenu As BarItemLink In popupMenu.ItemLinks
@@ -606,7 +606,7 @@ Public Class clsTask
             ' A new extension adds its icon to folImagelist, the icon combo and IconArray in one
             ' step, so its IconArray index equals the new image's index.
             If nidx = -1 Then
-                Me.folImagelist.Images.Add(objmyimg.GetDefaultIcon(Extension, 0, True))
+                Me.folImagelist.Images.Add(objmyimg.GetDefaultIcon(Extension, IconType.select_file, True))
                 objMain.iconCombo.Items.AddRange(New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", CObj(Me.folImagelist.Images.Count - 1), Me.folImagelist.Images.Count - 1)})
                 IconArray.Add(Extension)
                 nidx = IconArray.IndexOf(Extension)

@@ -19,15 +19,13 @@ Public Class clsTaskManipulation
 
     End Sub
     Public Sub DeleteTask(ByVal Recurrence As Boolean)
-        Dim fbcomtask1 As FbCommand
-        ' fbcomtask1 is the same command object as the shared fbcomTask field, not a copy, so
-        ' parameters left from an earlier call must be cleared before new ones are added.
-        fbcomtask1 = fbcomTask
+        ' fbcomTask is shared by every call, so parameters left from an earlier call must be
+        ' cleared before new ones are added.
 
         Try
 
 
-            With fbcomtask1
+            With fbcomTask
                 .Parameters.Clear()
                 .CommandText = "DELETETASK"
                 .CommandType = CommandType.StoredProcedure
@@ -54,13 +52,11 @@ Public Class clsTaskManipulation
 
     End Sub
     Public Sub SetPriority(ByVal priority As Char)
-        Dim fbcomtask1 As FbCommand
-        fbcomtask1 = fbcomTask
 
         Try
 
 
-            With fbcomtask1
+            With fbcomTask
                 .Parameters.Clear()
                 .CommandText = "SETPRIORITY"
                 .CommandType = CommandType.StoredProcedure
@@ -78,13 +74,11 @@ Public Class clsTaskManipulation
 
     End Sub
     Public Sub setstatus(ByVal status As Char)
-        Dim fbcomtask1 As FbCommand
-        fbcomtask1 = fbcomTask
 
         Try
 
 
-            With fbcomtask1
+            With fbcomTask
                 .Parameters.Clear()
                 .CommandText = "SETSTATUS"
                 .CommandType = CommandType.StoredProcedure

@@ -17,7 +17,7 @@ Public Class frmAbout
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs)
 
     End Sub
-    Private Sub PictureEdit1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblAbout.Click
+    Private Sub lblAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblAbout.Click
         Clear = 1
         ' From 1 down by 0.005 this sets about 200 opacity values before Clear drops below 0 and
         ' the form closes.

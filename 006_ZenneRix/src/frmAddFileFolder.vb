@@ -576,7 +576,7 @@ Public Class frmAddFileFolder
                 Else
                     If GridViewProp.GetRowCellValue(i, GridViewProp.Columns(3)) = "Text" Then
 
-                        If IsDBNull(CType(GridViewProp.GetRowCellDisplayText(i, GridViewProp.Columns(2)), String)) Then
+                        If IsDBNull(GridViewProp.GetRowCellDisplayText(i, GridViewProp.Columns(2))) Then
                             strPropValue = ""
 
                         ElseIf GridViewProp.GetRowCellDisplayText(i, GridViewProp.Columns(2)) = "" Then
@@ -999,27 +999,27 @@ Public Class frmAddFileFolder
             clsIcon = New clsGetIcon()
             fso = New Scripting.FileSystemObjectClass
             files = Array.ConvertAll(CType(myCLipboard.GetData(DataFormats.FileDrop), String()), Function(p) p.Replace("/", "\")) ' Mono's paths use "/"
-            intPPathLen = CStr(files(0)).LastIndexOf("\")
+            intPPathLen = files(0).LastIndexOf("\")
             firstFileCount = 0
             intFldCount = 0
             intFileCount = 0
             lbxFile.Items.Clear()
 
             For val = 0 To files.Length - 1
-                If fso.FileExists(CStr(files(val))) Then
-                    ImageList1.Images.Add(clsIcon.GetDefaultIcon("." & CStr(files(val)).Substring(CStr(files(val)).LastIndexOf(".") + 1), FileIconSize.Large, True))
-                    Me.lbxFile.Items.Add(CStr(files(val)), ImageList1.Images.Count - 1).SubItems.Add("\File")
-                    lbxFile.Items.Item(val).Tag = CStr(files(val))
+                If fso.FileExists(files(val)) Then
+                    ImageList1.Images.Add(clsIcon.GetDefaultIcon("." & files(val).Substring(files(val).LastIndexOf(".") + 1), FileIconSize.Large, True))
+                    Me.lbxFile.Items.Add(files(val), ImageList1.Images.Count - 1).SubItems.Add("\File")
+                    lbxFile.Items.Item(val).Tag = files(val)
                     firstFileCount = firstFileCount + 1
 
-                    objFile = New System.IO.FileInfo(CStr(files(val)))
+                    objFile = New System.IO.FileInfo(files(val))
                     filessize += objFile.Length
                     btnSelectAll.Enabled = True
                     intFileCount += 1
                 Else
-                    strSelectedFolderName = CStr(files(val)).ToString.Substring(CStr(files(val)).ToString.LastIndexOf("\"))
+                    strSelectedFolderName = files(val).ToString.Substring(files(val).ToString.LastIndexOf("\"))
 
-                    AddFolderFile(CStr(files(val)).ToString)
+                    AddFolderFile(files(val).ToString)
 
                     intFldCount = intFldCount + 1
                 End If
@@ -1082,27 +1082,27 @@ Public Class frmAddFileFolder
             clsIcon = New clsGetIcon()
             fso = New Scripting.FileSystemObjectClass
             files = Array.ConvertAll(files, Function(p) p.Replace("/", "\")) ' Mono's paths use "/"
-            intPPathLen = CStr(files(0)).LastIndexOf("\")
+            intPPathLen = files(0).LastIndexOf("\")
             firstFileCount = 0
             intFldCount = 0
             intFileCount = 0
             lbxFile.Items.Clear()
 
             For val = 0 To files.Length - 1
-                If fso.FileExists(CStr(files(val))) Then
-                    ImageList1.Images.Add(clsIcon.GetDefaultIcon("." & CStr(files(val)).Substring(CStr(files(val)).LastIndexOf(".") + 1), FileIconSize.Large, True))
-                    Me.lbxFile.Items.Add(CStr(files(val)), ImageList1.Images.Count - 1).SubItems.Add("\File")
-                    lbxFile.Items.Item(val).Tag = CStr(files(val))
+                If fso.FileExists(files(val)) Then
+                    ImageList1.Images.Add(clsIcon.GetDefaultIcon("." & files(val).Substring(files(val).LastIndexOf(".") + 1), FileIconSize.Large, True))
+                    Me.lbxFile.Items.Add(files(val), ImageList1.Images.Count - 1).SubItems.Add("\File")
+                    lbxFile.Items.Item(val).Tag = files(val)
                     firstFileCount = firstFileCount + 1
-                    objFile = New System.IO.FileInfo(CStr(files(val)))
+                    objFile = New System.IO.FileInfo(files(val))
                     filessize += objFile.Length
                     btnSelectAll.Enabled = True
 
                     intFileCount += 1
                 Else
-                    strSelectedFolderName = CStr(files(val)).ToString.Substring(CStr(files(val)).ToString.LastIndexOf("\"))
+                    strSelectedFolderName = files(val).ToString.Substring(files(val).ToString.LastIndexOf("\"))
 
-                    AddFolderFile(CStr(files(val)).ToString)
+                    AddFolderFile(files(val).ToString)
 
                     intFldCount = intFldCount + 1
                 End If

@@ -62,7 +62,7 @@ Public Class frmBurnToCD
                         cmdCancel.Enabled = False
                         Application.DoEvents()
                         MCDBurner.AbortOperation()
-                        Do Until MCDBurner.State() = 0
+                        Do Until MCDBurner.State() = CS_IDLE
                         Loop
                         lblMessage.Text = "Burning cancelled."
                         cmdCancel.Enabled = True
@@ -294,11 +294,11 @@ Public Class frmBurnToCD
             If cmbSpeed.Properties.Items.Count > 0 Then
                 Exit Sub
             End If
-            Dim MaxCDWriteSpeed As Int16
+            Dim CurrentSpeed As Int16
             Dim CDWriteSpeed As Int16
             Dim Divider As Int16
             Dim temp As String
-            Dim MaxWriteSpeedInt As String
+            Dim StrPrevSpeed As String
             Dim DiskType As Int16 = MCDBurner.DiscIs()
             If DiskType >= 4 Then
                 Divider = 8
@@ -312,13 +312,13 @@ Public Class frmBurnToCD
             ' "5x (750 KB/s)".
             For i As Int16 = 1 To MCDBurner.MaxWriteSpeed / 176.46
                 MCDBurner.SetDeviceSpeed(i * 176.46, i * 176.46)
-                MaxCDWriteSpeed = MCDBurner.WriteSpeed
-                temp = Math.Round(Math.Round(MaxCDWriteSpeed / 176.46) / Divider) & "x" & " (" & Math.Round(Math.Round(MaxCDWriteSpeed / 176.46) / Divider) * 150 & " KB/s)"
+                CurrentSpeed = MCDBurner.WriteSpeed
+                temp = Math.Round(Math.Round(CurrentSpeed / 176.46) / Divider) & "x" & " (" & Math.Round(Math.Round(CurrentSpeed / 176.46) / Divider) * 150 & " KB/s)"
                 ' The drive can settle several requests on the same speed, so a label is added
                 ' only when it differs from the one just before it.
-                If MaxWriteSpeedInt <> temp Then
+                If StrPrevSpeed <> temp Then
                     cmbSpeed.Properties.Items.Add(temp)
-                    MaxWriteSpeedInt = temp
+                    StrPrevSpeed = temp
                 End If
             Next
             If (MCDBurner.DiscIs() < 5 And getXml("CDWriteSpeed") = "") Or (MCDBurner.DiscIs() > 4 And getXml("DVDWriteSpeed") = "") Then

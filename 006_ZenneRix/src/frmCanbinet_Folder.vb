@@ -103,7 +103,6 @@ Public Class frmCanbinet_Folder
     ''' this runs.
     ''' </summary>
     Private Sub SetParentSettings()
-        'Function Added for MOD#50266
         Try
             Dim fwcmd As New FbCommand("select auditflag,versionflag from folderstructure where folderid = @FID", fbcon)
             fwcmd.Parameters.Add("@FID", fileFolderParentid)
@@ -415,7 +414,6 @@ Public Class frmCanbinet_Folder
         Try
             Dim cmdProfile As FbCommand
             Dim rowcount As Integer
-            'Modified for PR 1154 UAT-193
             cmdProfile = New FbCommand("NEWFOLDERPROFILE", fbcon, myTrans)
             ' Nothing is written unless the node has a non-blank Tag and the form is in "Add New"
             ' mode.
@@ -489,7 +487,7 @@ Public Class frmCanbinet_Folder
     'New Function added - Code from btnSave_Click event
     Private Function AddNewCabFol() As Boolean
         Try
-            Dim cmd As FbCommand, strAudit1, strAudit2 As String
+            Dim cmd As FbCommand
             If blnFrm Then
                 If Me.Tag = "Add New" Then
                     If Me.Tag = "Add New" Then
@@ -567,8 +565,7 @@ Public Class frmCanbinet_Folder
                 End With
                 If blnFrm Then
                     If Me.Tag = "Add New" Then
-                        strAudit1 = GetAuditFlags()
-                        mycls.Save_AuditTrail(0, "0", strFDMax, strAudit1, myTrans)
+                        mycls.Save_AuditTrail(0, "0", strFDMax, GetAuditFlags(), myTrans)
                     End If
                 End If
             Else
@@ -611,8 +608,7 @@ Public Class frmCanbinet_Folder
                 End With
                 If blnFrm = False Then
                     If Me.Tag = "Add New" Then
-                        strAudit2 = GetAuditFlags()
-                        mycls.Save_AuditTrail(0, "0", strMaxID, strAudit2, myTrans)
+                        mycls.Save_AuditTrail(0, "0", strMaxID, GetAuditFlags(), myTrans)
                     End If
                 End If
             End If
@@ -642,9 +638,7 @@ Public Class frmCanbinet_Folder
     ''' </summary>
     Private Sub SaveAuditTrail(ByVal mode As Short, ByVal DrFolId As String)
         Try
-            Dim strTemp As String
-            strTemp = GetAuditFlags()
-            mycls.Save_AuditTrail(mode, "0", DrFolId, strTemp, myTrans)
+            mycls.Save_AuditTrail(mode, "0", DrFolId, GetAuditFlags(), myTrans)
         Catch ex As Exception
             If Show_Error = True Then
                 MessageBox.Show(ex.ToString)
@@ -700,7 +694,7 @@ Public Class frmCanbinet_Folder
     ''' </summary>
     Private Function GetAuditFlags() As String
         Try
-            Dim CaptureStr, retStr As String
+            Dim CaptureStr As String
 
             If chkAdd.Checked = True Then
                 CaptureStr = "1-"
@@ -786,7 +780,6 @@ Public Class frmCanbinet_Folder
                 CaptureStr = CaptureStr + "0-"
             End If
 
-            'Fixed for MOD#30036
             If ChkAudit.Checked Then
                 ' The last flag is appended without a dash, so the full string is always 29
                 ' characters: 15 digits and 14 dashes.
@@ -795,8 +788,7 @@ Public Class frmCanbinet_Folder
                 CaptureStr = CaptureStr + "0"
             End If
 
-            retStr = CaptureStr
-            Return retStr
+            Return CaptureStr
         Catch ex As Exception
             If Show_Error = True Then
                 MessageBox.Show(ex.ToString)

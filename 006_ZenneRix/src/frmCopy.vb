@@ -14,7 +14,7 @@ Public Class frmCopy
     Public strVN As String
     Public intExistFileSize
 
-    Private Sub Label5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblInfo1.Click
+    Private Sub lblInfo1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblInfo1.Click
 
     End Sub
 
@@ -123,9 +123,9 @@ Public Class frmCopy
                             ' The extension includes the dot, e.g. "a.b.pdf" gives ".pdf". The
                             ' icon is appended after the two designer images, so it ends up at
                             ' index 2.
-                            imlImage.Images.Add(objIcon.GetDefaultIcon(myread("filefoldername").Substring(myread("filefoldername").LastIndexOf(".")), 0, False))
+                            imlImage.Images.Add(objIcon.GetDefaultIcon(myread("filefoldername").Substring(myread("filefoldername").LastIndexOf(".")), IconType.select_file, False))
                         Else
-                            imlImage.Images.Add(objIcon.GetDefaultIcon("Dirgh", 0, True))
+                            imlImage.Images.Add(objIcon.GetDefaultIcon("Dirgh", IconType.select_file, True))
                         End If
                         intExistFileSize = myread("filesize")
                         ' 1048576 bytes is one MB. 1572864 bytes shows "1.50 MB" and 3000 bytes
@@ -183,9 +183,9 @@ Public Class frmCopy
 
                         'check for extension
                         If InStr(myread("filename"), ".") Then
-                            imlImage.Images.Add(objIcon.GetDefaultIcon(myread("filename").Substring(myread("filename").LastIndexOf(".")), 0, False))
+                            imlImage.Images.Add(objIcon.GetDefaultIcon(myread("filename").Substring(myread("filename").LastIndexOf(".")), IconType.select_file, False))
                         Else
-                            imlImage.Images.Add(objIcon.GetDefaultIcon("Dirgh", 0, True))
+                            imlImage.Images.Add(objIcon.GetDefaultIcon("Dirgh", IconType.select_file, True))
                         End If
                         ' Here the row is the existing container file, which fills lblDet1 and
                         ' lblDet2. The incoming file's details come from the constructor.

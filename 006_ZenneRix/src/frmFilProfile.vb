@@ -41,7 +41,7 @@ Public Class frmFilProfile
             lblLoc.Text = strNamepath
             lblName.Text = strflname
             lblFile.Text = GetExtensionInfo(ext)
-            ptLogo.Image = IconGet.GetDefaultIcon(ext, 0, False).ToBitmap()
+            ptLogo.Image = IconGet.GetDefaultIcon(ext, IconType.select_file, False).ToBitmap()
             ' strFSize is converted implicitly to Long here, so a non-numeric size throws and is
             ' caught by Load's handler. Example: "1536" gives "1.50 KB  (1536  bytes)".
             lblbyte.Text = ConvertSize(strFSize) + "  (" + strFSize.ToString() + "  bytes)"

@@ -1606,7 +1606,6 @@ Public Class frmPreviewPdf
                 If File.Exists(strfladrs) Then
 
                     If ext.ToLower = ".pdf" Or ext.ToLower = ".tif" Or ext.ToLower = ".tiff" Then
-                        'CR 558
                         ipgcnt = EZTwain.DIB_GetFilePageCount(strfladrs)
                     Else
                         ipgcnt = 1
@@ -1616,7 +1615,6 @@ Public Class frmPreviewPdf
                     icntr = 0
                     ' The new file is unreadable, so the whole preview closes, as it does on load.
                     If ipgcnt = -1 Then
-                        'CR 558
 
                         XtraMessageBox.Show(Me, Message("A259"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Me.Close()
@@ -1691,7 +1689,6 @@ Public Class frmPreviewPdf
                 If File.Exists(strfladrs) Then
 
                     If ext.ToLower = ".pdf" Or ext.ToLower = ".tif" Or ext.ToLower = ".tiff" Then
-                        'CR 558
                         ipgcnt = EZTwain.DIB_GetFilePageCount(strfladrs)
                     Else
                         ipgcnt = 1
@@ -1699,7 +1696,6 @@ Public Class frmPreviewPdf
                     icntr = 0
 
                     If ipgcnt = -1 Then
-                        'CR 558
 
                         XtraMessageBox.Show(Me, Message("A259"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Me.Close()

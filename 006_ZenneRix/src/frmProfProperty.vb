@@ -105,7 +105,7 @@ Public Class frmProfProperty
             Dim cmdProfile As FbDataAdapter
             Dim strProfile As String
             ' Records the selected profile so the rows stored on close carry its id.
-            intPFID = CType(intProfID, Integer)
+            intPFID = intProfID
             ' Other code relies on this column order by index: 0 PROPERTYID, 1 PROPERTYNAME, 2
             ' DEFAULTVALUE, 3 DATATYPE. The Columns(n) calls in this form and in the Closing
             ' handler depend on it.

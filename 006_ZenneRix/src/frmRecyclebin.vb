@@ -62,10 +62,10 @@ Public Class frmRecyclebin
                         ' IconArray is also its image and combo item index.
                         nidx = IconArray.IndexOf(fileExtension)
                         If nidx = -1 Then
-                            iconList.Images.Add(folIconsObj.GetDefaultIcon(fileExtension, 0, True))
+                            iconList.Images.Add(folIconsObj.GetDefaultIcon(fileExtension, IconType.select_file, True))
                             IconArray.Add(fileExtension)
                             objMain.iconCombo.SmallImages = iconList
-                            objMain.iconCombo.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", CInt(iconList.Images.Count - 1), iconList.Images.Count - 1)})
+                            objMain.iconCombo.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", iconList.Images.Count - 1, iconList.Images.Count - 1)})
                             nidx = IconArray.IndexOf(fileExtension)
                         End If
                     End If
@@ -175,7 +175,7 @@ Public Class frmRecyclebin
             If objMain.iconCombo.Items.Count < 22 Then
                 ' Item 0 plus one item per remaining image gives one combo item per image. For
                 ' example, 5 images give item 0 plus items 1 to 4.
-                objMain.iconCombo.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", CInt(0), 0)})
+                objMain.iconCombo.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", 0, 0)})
                 ' Each preloaded image gets an empty key in IconArray. Extension lookups never hit
                 ' these slots, and IconArray stays aligned with iconList.
                 IconArray.Add("")

@@ -161,7 +161,7 @@ Public Class frmTask
                 rbtnPriority.SelectedIndex = 1
             Else
                 With fbcomTaskManager
-                    .CommandText = "TASKREADER"   'issue id is 1443
+                    .CommandText = "TASKREADER"
                     .CommandType = CommandType.StoredProcedure
                     .Parameters.Clear()
                     .Parameters.Add("@taskid", strTaskId.Trim)
@@ -277,7 +277,7 @@ Public Class frmTask
         If idx = -1 Then
             nidx = IconArray.IndexOf(ext)
             If nidx = -1 Then
-                folImagelist.Images.Add(objmyimg.GetDefaultIcon(ext, 0, True))
+                folImagelist.Images.Add(objmyimg.GetDefaultIcon(ext, IconType.select_file, True))
                 objMain.iconCombo.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", folImagelist.Images.Count - 1, (folImagelist.Images.Count - 1))})
                 IconArray.Add(ext)
                 nidx = IconArray.IndexOf(ext)
@@ -399,7 +399,7 @@ Public Class frmTask
             ' icon and its extension are always appended together so the two lists stay in step.
             nidx = IconArray.IndexOf(ext)
             If nidx = -1 Then
-                folImagelist.Images.Add(objmyimg.GetDefaultIcon(ext, 0, True)) ' Adds the unique icon to the ImageList onject
+                folImagelist.Images.Add(objmyimg.GetDefaultIcon(ext, IconType.select_file, True)) ' Adds the unique icon to the ImageList onject
                 objMain.iconCombo.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", folImagelist.Images.Count - 1, (folImagelist.Images.Count - 1))})
                 IconArray.Add(ext)      ' ArrayList to hold all the unique icons
                 nidx = IconArray.IndexOf(ext)

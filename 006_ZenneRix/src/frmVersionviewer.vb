@@ -141,7 +141,7 @@ Public Class frmVersionviewer
         Dim dblfilesize As Double
         Dim strVernotes As String
         Dim myVFileobj As clsFileVersion
-        Dim wait As frmSaveSearch
+        Dim frmNotes As frmSaveSearch
         Dim Cursr As Cursor
         Dim rdr1 As FbDataReader
         Dim drFile As DataRow
@@ -267,30 +267,30 @@ Public Class frmVersionviewer
             myCmd.Parameters.Add("@fileid", VerFileid)
             ' The restored version's stored size becomes the container's size in the update below.
             filesize = CStr(myCmd.ExecuteScalar)
-            wait = New frmSaveSearch(1)
-            wait.Text = "New version notes"
-            wait.CancelButton = wait.SimpleButton2
-            wait.lblMesg.Text = "Please enter notes for this version:"
-            wait.btnOK.Left = wait.SimpleButton2.Left
-            wait.SimpleButton2.Width = wait.btnOK.Width
-            wait.SimpleButton2.Left = wait.btnOK.Left
-            wait.btnOK.BringToFront()
-            wait.btnOK.DialogResult = DialogResult.OK
-            wait.AcceptButton = wait.btnOK
-            wait.tbxSavesearch.Properties.MaxLength = 250
-            wait.tbxSavesearch.Focus()
+            frmNotes = New frmSaveSearch(1)
+            frmNotes.Text = "New version notes"
+            frmNotes.CancelButton = frmNotes.SimpleButton2
+            frmNotes.lblMesg.Text = "Please enter notes for this version:"
+            frmNotes.btnOK.Left = frmNotes.SimpleButton2.Left
+            frmNotes.SimpleButton2.Width = frmNotes.btnOK.Width
+            frmNotes.SimpleButton2.Left = frmNotes.btnOK.Left
+            frmNotes.btnOK.BringToFront()
+            frmNotes.btnOK.DialogResult = DialogResult.OK
+            frmNotes.AcceptButton = frmNotes.btnOK
+            frmNotes.tbxSavesearch.Properties.MaxLength = 250
+            frmNotes.tbxSavesearch.Focus()
             ' Cancelling returns without Commit and the Finally block only disposes the
             ' transaction. By this point the rename and copy have already run.
-            If wait.ShowDialog() = DialogResult.Cancel Then
+            If frmNotes.ShowDialog() = DialogResult.Cancel Then
                 Me.Cursor = Cursr
                 Exit Sub
             Else
 
-                If wait.tbxSavesearch.Text.Length > 250 Then
+                If frmNotes.tbxSavesearch.Text.Length > 250 Then
                     DevExpress.XtraEditors.XtraMessageBox.Show(("Version notes should be less then 250 characters!"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     myTrans.Rollback()
                     Me.Cursor = Cursr
-                    wait.Dispose()
+                    frmNotes.Dispose()
                     Exit Sub
                 End If
                 ' All three dates are set to server time inside a SQL literal in MM/dd/yyyy
@@ -299,10 +299,10 @@ Public Class frmVersionviewer
                 sqlStr = sqlStr + "filemodifieddate = '" + Format(GetServerDateTime(myTrans), ("MM/dd/yyyy H:mm:ss")) & "',fileaccesseddate='" + Format(GetServerDateTime(myTrans), ("MM/dd/yyyy H:mm:ss")) & "',versionnote =@versionnote where fileid=@fileid"
                 myCmd = New FbCommand(sqlStr, fbcon, myTrans)
                 myCmd.Parameters.Add("@filesize", filesize)
-                myCmd.Parameters.Add("@versionnote", wait.tbxSavesearch.Text)
+                myCmd.Parameters.Add("@versionnote", frmNotes.tbxSavesearch.Text)
                 myCmd.Parameters.Add("@fileid", fileid)
                 myCmd.ExecuteNonQuery()
-                wait.Dispose()
+                frmNotes.Dispose()
                 ' The audit entry shares the transaction, so it is committed or discarded together
                 ' with the container update.
                 AddEvent(fileid, AuditEvent.Version, myTrans, False)
@@ -560,7 +560,7 @@ Public Class frmVersionviewer
                     If nidx = -1 Then
                         ' iconList and IconArray grow together. An extension's position in
                         ' IconArray is therefore also its image index and its combo item value.
-                        iconList.Images.Add(lookupimages.GetDefaultIcon(extension, 0, True))
+                        iconList.Images.Add(lookupimages.GetDefaultIcon(extension, IconType.select_file, True))
                         IconArray.Add(extension)
                         objMain.iconCombo.SmallImages = iconList
                         objMain.iconCombo.Items.AddRange(New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", iconList.Images.Count - 1, iconList.Images.Count - 1)})
@@ -571,7 +571,7 @@ Public Class frmVersionviewer
                 nidx = IDX
             Next
 
-            gdVersion.RepositoryItems.Add(CType(objMain.iconCombo, DevExpress.XtraEditors.Repository.RepositoryItem))
+            gdVersion.RepositoryItems.Add(objMain.iconCombo)
             gdVersion.DataSource = dsVersion.Tables(0)
             gvVersion.OptionsView.ColumnAutoWidth = False
             gvVersion.Columns.Item(4).DisplayFormat.FormatType = DevExpress.Utils.FormatType.DateTime

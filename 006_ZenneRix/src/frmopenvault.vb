@@ -772,7 +772,6 @@ Public Class frmOpenVault
             '*	Purpose	:  Enter the selected drawer or folder
             '| +--------------------------------------------------------+
             Dim drflid As String
-            Dim strvalues As String
             Dim drflname As String
             Dim imgindx As Short
             trvFold.Visible = False
@@ -819,8 +818,7 @@ Public Class frmOpenVault
                         ' drawer id. Folder rows from setdrawfold and file rows from filliconitem
                         ' carry three. A count of 5 therefore marks a cabinet, which is entered by
                         ' its drawer id.
-                        strvalues = lvdrfl.SelectedItems(0).SubItems(4).Text
-                        setdrawfold(drflid, drflname, strvalues)
+                        setdrawfold(drflid, drflname, lvdrfl.SelectedItems(0).SubItems(4).Text)
                         ' The entered item is matched by display text among the children of the
                         ' focused node. The first child with the same name wins, so duplicate
                         ' names resolve to the first one.
@@ -1268,7 +1266,7 @@ Public Class frmOpenVault
                 '@Searching the extension in the icon array collection
                 If nidx = -1 Then
                     '@If the icon is not present in the icon array collection
-                    folImagelist.Images.Add(objmyimg.GetDefaultIcon(ext, 0, True))
+                    folImagelist.Images.Add(objmyimg.GetDefaultIcon(ext, IconType.select_file, True))
                     '@Adding the icon in the imagelist
                     MainModule.objMain.iconCombo.Items.AddRange(New Object() { _
                     New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", folImagelist.Images.Count - 1, folImagelist.Images.Count - 1)})
