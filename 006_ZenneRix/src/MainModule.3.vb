@@ -247,7 +247,6 @@ Partial Module MainModule
         Try
             Dim regkey As Microsoft.Win32.RegistryKey
             Dim subKey As Microsoft.Win32.RegistryKey
-            Dim ReturnString As String
             regkey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(extension)
             If Not (regkey Is Nothing) Then
                 ' The extension key's default value names the ProgID, whose own default value is
@@ -255,8 +254,7 @@ Partial Module MainModule
                 ' returns "File".
                 subKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(regkey.GetValue(""))
 
-                ReturnString = subKey.GetValue("")
-                Return ReturnString
+                Return subKey.GetValue("")
             End If
         Catch ex As Exception
             Return "File"
@@ -288,11 +286,9 @@ Partial Module MainModule
                 Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\outlook\Addins\GarveDex.Connect").SetValue("FriendlyName", "Melranex")
                 Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\outlook\Addins\GarveDex.Connect", True).SetValue("Description", "Melranex Add-in")
                 Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\outlook\Addins\GarveDex.Connect", True).SetValue("LoadBehavior", 3)
-                Dim ShellOut As String
-                ShellOut = "regasm.exe GarveDex.dll /codebase"
                 ' This waits for regasm to finish. Shell finds regasm.exe and the dll only through
                 ' the working directory or PATH.
-                Shell(ShellOut, AppWinStyle.Hide, True, -1)
+                Shell("regasm.exe GarveDex.dll /codebase", AppWinStyle.Hide, True, -1)
             End If
 
         Catch ex As Exception
@@ -363,26 +359,26 @@ Partial Module MainModule
         Select Case Ev
             Case MainModule.AuditEvent.Add
                 strColumn = "AAdd"
-                eventindex = 0
+                eventindex = AuditEvent.Add
             Case MainModule.AuditEvent.ChangedOwner
                 strColumn = "ChangeOwner"
-                eventindex = 1
+                eventindex = AuditEvent.ChangedOwner
             Case MainModule.AuditEvent.ChangedSecurity
                 strColumn = "ChangeSecurity"
-                eventindex = 2
+                eventindex = AuditEvent.ChangedSecurity
             Case MainModule.AuditEvent.CheckedIn
                 strColumn = "CheckedIn"
-                eventindex = 3
+                eventindex = AuditEvent.CheckedIn
             Case MainModule.AuditEvent.CheckedOut
                 strColumn = "CheckedOut"
-                eventindex = 4
+                eventindex = AuditEvent.CheckedOut
             Case MainModule.AuditEvent.Copy
                 strColumn = "aCopy"
-                eventindex = 5
+                eventindex = AuditEvent.Copy
             Case MainModule.AuditEvent.Move
                 strColumn = "aMove"
                 If OverWrite = False Then
-                    eventindex = 6
+                    eventindex = AuditEvent.Move
                 Else
                     ' Move with OverWrite logs event type 17, which lies outside the 0 to 16 range
                     ' that follows the enum order.
@@ -390,34 +386,34 @@ Partial Module MainModule
                 End If
             Case MainModule.AuditEvent.Delete
                 strColumn = "MovedtoTrash"
-                eventindex = 7
+                eventindex = AuditEvent.Delete
             Case MainModule.AuditEvent.PermanentDeleted
                 strColumn = "PermanentDeleted"
-                eventindex = 8
+                eventindex = AuditEvent.PermanentDeleted
             Case MainModule.AuditEvent.ProfileChanged
                 strColumn = "ProfileChanged"
-                eventindex = 9
+                eventindex = AuditEvent.ProfileChanged
             Case MainModule.AuditEvent.Renamed
                 strColumn = "ARename"
-                eventindex = 10
+                eventindex = AuditEvent.Renamed
             Case MainModule.AuditEvent.Restore
                 strColumn = "ARestoreD"
-                eventindex = 11
+                eventindex = AuditEvent.Restore
             Case MainModule.AuditEvent.Routed
                 strColumn = "ARouted"
-                eventindex = 12
+                eventindex = AuditEvent.Routed
             Case MainModule.AuditEvent.Scanned
                 strColumn = "AScanned"
-                eventindex = 13
+                eventindex = AuditEvent.Scanned
             Case MainModule.AuditEvent.VersionChanged
                 strColumn = "VersionChanged"
-                eventindex = 14
+                eventindex = AuditEvent.VersionChanged
             Case MainModule.AuditEvent.Viewed
                 strColumn = "AViewed"
-                eventindex = 15
+                eventindex = AuditEvent.Viewed
             Case MainModule.AuditEvent.AuditTrail
                 strColumn = "Changeaudit"
-                eventindex = 16
+                eventindex = AuditEvent.AuditTrail
             Case Else
                 Exit Sub
         End Select

@@ -404,8 +404,7 @@ Partial Module MainModule
     Public Function SetNoPreviewImage() As Image
         Try
             Dim key = [Assembly].GetExecutingAssembly().GetName().Name.ToString()
-            Dim strm = [Assembly].GetExecutingAssembly().GetManifestResourceStream(objMain.GetType(), "preview.jpg")
-            SetNoPreviewImage = Image.FromStream(strm)
+            SetNoPreviewImage = Image.FromStream([Assembly].GetExecutingAssembly().GetManifestResourceStream(objMain.GetType(), "preview.jpg"))
         Catch ex As Exception
             If Show_Error = True Then
                 MessageBox.Show(ex.ToString())

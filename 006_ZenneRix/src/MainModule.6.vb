@@ -485,13 +485,12 @@ Partial Module MainModule
         ' The stream is left open because GDI+ needs it for the Bitmap's lifetime.
         If hstLargeIconList.ContainsKey(extn) Then
             Dim strmIMG As New MemoryStream(CType(hstLargeIconList(extn), Byte()))
-            Dim x_Large_Icon As New Bitmap(strmIMG)
-            Return x_Large_Icon
+            Return New Bitmap(strmIMG)
         End If
 
         ' On a cache miss the freshly rendered image is returned directly, and only its bytes are
         ' stored.
-        Dim imgIcon As System.Drawing.Icon = objGetIcon.GetDefaultIcon(extn, 0, False)
+        Dim imgIcon As System.Drawing.Icon = objGetIcon.GetDefaultIcon(extn, IconType.select_file, False)
         Dim img As Image = imgIcon.ToBitmap()
         Dim strm As New MemoryStream()
         img.Save(strm, System.Drawing.Imaging.ImageFormat.Png)

@@ -193,8 +193,7 @@ Partial Module MainModule
                 ' If the profile table is empty, ExecuteScalar yields Nothing. Nothing <> "" is
                 ' False in VB, so no row is inserted.
                 If prof_id <> "" Then
-                    Dim instr As String = "insert into folderprofile (folderid, profileid, defaultprofile) values (@folderid , @profileid , '1')"
-                    Dim scm As New FbCommand(instr, fbcon)
+                    Dim scm As New FbCommand("insert into folderprofile (folderid, profileid, defaultprofile) values (@folderid , @profileid , '1')", fbcon)
                     scm.Parameters.Add("@folderid", fid)
                     scm.Parameters.Add("@profileid", prof_id)
                     scm.ExecuteNonQuery()

@@ -57,11 +57,9 @@ Partial Public Class clsExplorer
                                 ' exactly (Windows' no association, or Mono's refusal of a file it
                                 ' cannot run). Any other failure is swallowed silently.
                                 If exc.Message = "No application is associated with the specified file for this operation" OrElse exc.Message = "Access denied" Then
-                                    Dim strvar As String
                                     ' OpenAs_RunDLL shows the Windows Open With dialog. Shell with
                                     ' Wait set to True blocks the UI thread until rundll32 exits.
-                                    strvar = "rundll32.exe shell32.dll,OpenAs_RunDLL " & val
-                                    Shell(strvar, AppWinStyle.NormalFocus, True)
+                                    Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & val, AppWinStyle.NormalFocus, True)
                                 End If
                             End Try
 
@@ -280,9 +278,7 @@ Partial Public Class clsExplorer
                                                             System.Diagnostics.Process.Start(strMainPath & "\" & strvar(0) & strFileType)
                                                         Catch exc As Exception
                                                             If exc.Message = "No application is associated with the specified file for this operation" OrElse exc.Message = "Access denied" Then
-                                                                Dim strvar1 As String
-                                                                strvar1 = "rundll32.exe shell32.dll,OpenAs_RunDLL " & strMainPath & "\" & strvar(0) & strFileType
-                                                                Shell(strvar1, AppWinStyle.NormalFocus, True)
+                                                                Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strMainPath & "\" & strvar(0) & strFileType, AppWinStyle.NormalFocus, True)
                                                             End If
                                                         End Try
                                                     End If

@@ -29,8 +29,7 @@ Partial Public Class clsExplorer
             Dim focNode As TreeListNode = trvExplorer.FindNodeByID(CInt(tpExplorer.Tag))
             ' Tabs under the "LC" root handle only Ctrl+A. Delete and Enter are ignored there.
             If focNode.RootNode.Tag = "LC" Then Exit Sub
-            ' 46 is the Delete key code.
-            If e.KeyCode = 46 Then
+            If e.KeyCode = Keys.Delete Then
                 If gvExplorer.SelectedRowsCount > 0 Then
                     ExpGrid_DeleteFileFolder(gvExplorer)
                     objMain.RefreshTree(trvExplorer.FocusedNode)

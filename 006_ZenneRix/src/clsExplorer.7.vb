@@ -23,7 +23,7 @@ Partial Public Class clsExplorer
         ' the tab holds several grids, the last one found is used.
         If objMain.selectTabPage(trvExplorer.FocusedNode.Id) Then
             Dim ctrl As Control
-            For Each ctrl In CType(objMain.tabcMain.SelectedTabPage, DevExpress.XtraTab.XtraTabPage).Controls
+            For Each ctrl In objMain.tabcMain.SelectedTabPage.Controls
                 If TypeOf ctrl Is DevExpress.XtraGrid.GridControl Then
                     objFillExplorer = New clsExplorerGridFill(objMain.tabcMain.SelectedTabPage, trvExplorer, ctrl)
                 End If

@@ -130,7 +130,7 @@ Partial Public Class clsExplorerGridFill
                         ' extension; adding to one without the other shifts every later icon.
                         nidx = IconArray.IndexOf(strfilename)
                         If nidx = -1 Then
-                            iconList.Images.Add(objmyimg.GetDefaultIcon(strfilename, 0, True))
+                            iconList.Images.Add(objmyimg.GetDefaultIcon(strfilename, IconType.select_file, True))
                             iconList.ColorDepth = ColorDepth.Depth32Bit
                             objMain.iconCombo.SmallImages = iconList
                             IconArray.Add(strfilename)
@@ -481,7 +481,7 @@ Partial Public Class clsExplorerGridFill
                             drnew.Item(13) = "File"
                         End If
                         If nidx = -1 Then
-                            iconList.Images.Add(objmyimg.GetDefaultIcon(strtmp, 0, True))
+                            iconList.Images.Add(objmyimg.GetDefaultIcon(strtmp, IconType.select_file, True))
                             objMain.iconCombo.SmallImages = iconList
                             iconList.ColorDepth = ColorDepth.Depth32Bit
                             IconArray.Add(strtmp)

@@ -321,7 +321,7 @@ Partial Public Class clsExplorerGridFill
                     If idx = -1 Then
                         nidx = IconArray.IndexOf(exten)
                         If nidx = -1 Then
-                            iconList.Images.Add(objmyimg.GetDefaultIcon(exten, 0, True))
+                            iconList.Images.Add(objmyimg.GetDefaultIcon(exten, IconType.select_file, True))
                             iconList.ColorDepth = ColorDepth.Depth32Bit
                             objMain.iconCombo.SmallImages = iconList
 

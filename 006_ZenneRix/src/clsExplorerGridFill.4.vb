@@ -21,19 +21,19 @@ Partial Public Class clsExplorerGridFill
             ' The rename flag is cleared first, so it is reset even when one of the checks below
             ' exits early.
             objMain.blnflren = False
-            Dim old As String
+            Dim strNewName As String
             Dim i, nodenamecount, tbi As Short
-            old = gvActiveView.GetRowCellValue(objMain.renfoccell, "Name")
+            strNewName = gvActiveView.GetRowCellValue(objMain.renfoccell, "Name")
             Dim pth As String
             ' In thumbnail mode the whole rename is skipped, and neither the database nor the tab
             ' page refresh runs.
             If Not blnthumbnail Then
-                If old.ToString.Trim = "" Then
+                If strNewName.ToString.Trim = "" Then
                     gvActiveView.SetFocusedValue(objMain.strcolname)
                     gvActiveView.OptionsBehavior.Editable = False
                     gvActiveView.OptionsSelection.InvertSelection = False
                     Exit Sub
-                ElseIf old.ToString.Substring(0, 1) = "." Then
+                ElseIf strNewName.ToString.Substring(0, 1) = "." Then
                     gvActiveView.OptionsBehavior.Editable = False
                     gvActiveView.OptionsSelection.InvertSelection = False
                     XtraMessageBox.Show(Message("A212"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -47,7 +47,7 @@ Partial Public Class clsExplorerGridFill
                     XtraMessageBox.Show(".\/:*?<>|"" " & Message("A191"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
 
-                ElseIf old.ToString.Length > 150 Then
+                ElseIf strNewName.ToString.Length > 150 Then
                     gvActiveView.SetFocusedValue(objMain.strcolname.ToString.Substring(0, 150))
                     gvActiveView.OptionsBehavior.Editable = False
                     gvActiveView.OptionsSelection.InvertSelection = False
@@ -56,16 +56,16 @@ Partial Public Class clsExplorerGridFill
                 End If
                 ' Trailing dots are stripped, and the grid cell is rewritten so it shows the name
                 ' that will be stored.
-                If old.ToString.Trim.EndsWith(".") Then
-                    old = old.ToString.TrimEnd("."c)
-                    gvActiveView.SetRowCellValue(objMain.renfoccell, "Name", Trim(old))
+                If strNewName.ToString.Trim.EndsWith(".") Then
+                    strNewName = strNewName.ToString.TrimEnd("."c)
+                    gvActiveView.SetRowCellValue(objMain.renfoccell, "Name", Trim(strNewName))
                 End If
 
                 ' Keeps the previous extension. If "report.pdf" is renamed to "summary", it
                 ' becomes "summary.pdf". If it is renamed to "summary.txt", it becomes
                 ' "summary.txt.pdf".
-                If Path.GetExtension(old).ToUpper <> Path.GetExtension(objMain.strcolname).ToUpper Then
-                    old = old & Path.GetExtension(objMain.strcolname)
+                If Path.GetExtension(strNewName).ToUpper <> Path.GetExtension(objMain.strcolname).ToUpper Then
+                    strNewName = strNewName & Path.GetExtension(objMain.strcolname)
                 End If
                 ' This is the duplicate check, and it is case-insensitive. The edited row is
                 ' compared to itself by name without extension, so it normally adds 1. Every other
@@ -73,10 +73,10 @@ Partial Public Class clsExplorerGridFill
                 ' or more.
                 For i = 0 To gvActiveView.RowCount - 1
                     If i = objMain.renfoccell Then
-                        If (Path.GetFileNameWithoutExtension(Trim(gvActiveView.GetRowCellValue(i, "Name")).ToString.ToUpper) = Path.GetFileNameWithoutExtension(Trim(old.ToUpper)).ToUpper) Then
+                        If (Path.GetFileNameWithoutExtension(Trim(gvActiveView.GetRowCellValue(i, "Name")).ToString.ToUpper) = Path.GetFileNameWithoutExtension(Trim(strNewName.ToUpper)).ToUpper) Then
                             nodenamecount = nodenamecount + 1
                         End If
-                    ElseIf (Trim(gvActiveView.GetRowCellValue(i, "Name").ToString.ToUpper) = Trim(old.ToUpper)) Then
+                    ElseIf (Trim(gvActiveView.GetRowCellValue(i, "Name").ToString.ToUpper) = Trim(strNewName.ToUpper)) Then
                         nodenamecount = nodenamecount + 1
                     End If
                 Next
@@ -94,16 +94,16 @@ Partial Public Class clsExplorerGridFill
                             ' exactly as typed.
                             If objMain.strcolname.LastIndexOf(".") = -1 Then
                                 Dim clsUpd1 As New FbCommand("Update container set Filename=@Filename where Fileid = @Fileid", fbcon)
-                                clsUpd1.Parameters.Add(New FbParameter("@Filename", Trim(old)))
+                                clsUpd1.Parameters.Add(New FbParameter("@Filename", Trim(strNewName)))
                                 clsUpd1.Parameters.Add(New FbParameter("@Fileid", pth))
                                 clsUpd1.ExecuteNonQuery()
                             Else
-                                If old.LastIndexOf(".") = -1 Then
+                                If strNewName.LastIndexOf(".") = -1 Then
                                     Dim strextension As String
                                     strextension = objMain.strcolname.Substring(objMain.strcolname.LastIndexOf("."))
-                                    old = old & strextension
+                                    strNewName = strNewName & strextension
                                     Dim clsUpd2 As New FbCommand("Update container set Filename=@Filename where Fileid = @Fileid", fbcon)
-                                    clsUpd2.Parameters.Add(New FbParameter("@Filename", Trim(old)))
+                                    clsUpd2.Parameters.Add(New FbParameter("@Filename", Trim(strNewName)))
                                     clsUpd2.Parameters.Add(New FbParameter("@Fileid", pth))
                                     clsUpd2.ExecuteNonQuery()
                                 Else
@@ -113,11 +113,11 @@ Partial Public Class clsExplorerGridFill
                                         ' The previous extension is appended only when it is
                                         ' missing or sits at position 0. For example, "notes.pdf"
                                         ' with ".pdf" finds it at 5 and stays as it is.
-                                        If (old.LastIndexOf(strext) <= 0) Then
-                                            old = old & strext
+                                        If (strNewName.LastIndexOf(strext) <= 0) Then
+                                            strNewName = strNewName & strext
                                         End If
                                         Dim clsUpd3 As New FbCommand("Update container set Filename=@Filename where Fileid = @Fileid", fbcon)
-                                        clsUpd3.Parameters.Add(New FbParameter("@Filename", Trim(old)))
+                                        clsUpd3.Parameters.Add(New FbParameter("@Filename", Trim(strNewName)))
                                         clsUpd3.Parameters.Add(New FbParameter("@Fileid", pth))
                                         clsUpd3.ExecuteNonQuery()
                                     End If
@@ -125,32 +125,32 @@ Partial Public Class clsExplorerGridFill
                             End If
                             ' Writes the trimmed name back so the grid matches the Filename stored
                             ' in the database.
-                            If old.StartsWith(" ") Or old.EndsWith(" ") Then
-                                gvActiveView.SetRowCellValue(objMain.renfoccell, "Name", Trim(old))
+                            If strNewName.StartsWith(" ") Or strNewName.EndsWith(" ") Then
+                                gvActiveView.SetRowCellValue(objMain.renfoccell, "Name", Trim(strNewName))
                             End If
                             ' setindex receives the file id, the full old Path and the previous
                             ' name.
                             setindex(pth, OldPath, objMain.strcolname)
                         Else
                             Dim clsUpd4 As New FbCommand("Update Folderstructure set Foldername=@Foldername where Folderid = @Folderid", fbcon)
-                            clsUpd4.Parameters.Add(New FbParameter("@Foldername", Trim(old)))
+                            clsUpd4.Parameters.Add(New FbParameter("@Foldername", Trim(strNewName)))
                             clsUpd4.Parameters.Add(New FbParameter("@Folderid", pth))
                             clsUpd4.ExecuteNonQuery()
-                            If old.StartsWith(" ") Or old.EndsWith(" ") Then
-                                gvActiveView.SetRowCellValue(objMain.renfoccell, "Name", Trim(old))
+                            If strNewName.StartsWith(" ") Or strNewName.EndsWith(" ") Then
+                                gvActiveView.SetRowCellValue(objMain.renfoccell, "Name", Trim(strNewName))
                             End If
                             ' Only a direct child of the focused tree node whose caption equals
                             ' the previous name is renamed. Tab pages whose Tag holds that node's
                             ' Id get the new name too.
                             For i = 0 To trvExplorer.FocusedNode.Nodes.Count - 1
                                 If (trvExplorer.FocusedNode.Nodes(i).GetValue(0) = Trim(objMain.strcolname)) Then
-                                    trvExplorer.FocusedNode.Nodes(i).SetValue(0, Trim(old))
+                                    trvExplorer.FocusedNode.Nodes(i).SetValue(0, Trim(strNewName))
                                     Dim chefnode As DevExpress.XtraTreeList.Nodes.TreeListNode
                                     chefnode = trvExplorer.FocusedNode.Nodes(i)
                                     ' Stops at Count - 2, so the last tab page is never renamed.
                                     For tbi = 0 To objMain.tabcMain.TabPages.Count - 2
                                         If (Trim(objMain.tabcMain.TabPages(tbi).Tag).ToString = chefnode.Id.ToString) Then
-                                            objMain.tabcMain.TabPages(tbi).Text = Trim(old)
+                                            objMain.tabcMain.TabPages(tbi).Text = Trim(strNewName)
                                         End If
                                     Next
                                     Exit For
@@ -159,28 +159,28 @@ Partial Public Class clsExplorerGridFill
                         End If
                     Else
                         Dim clsUpd4 As New FbCommand("Update Drawer set Drawername=@Drawername where Drawerid = @Drawerid", fbcon)
-                        clsUpd4.Parameters.Add(New FbParameter("@Drawername", Trim(old)))
+                        clsUpd4.Parameters.Add(New FbParameter("@Drawername", Trim(strNewName)))
                         clsUpd4.Parameters.Add(New FbParameter("@Drawerid", pth))
                         clsUpd4.ExecuteNonQuery()
                         ' Folderstructure rows whose Folderheader is this cabinet id also receive
                         ' the new name.
                         Dim clsUpd5 As New FbCommand("Update Folderstructure set Foldername=@Foldername where Folderheader = @Folderheader", fbcon)
-                        clsUpd5.Parameters.Add(New FbParameter("@Foldername", Trim(old)))
+                        clsUpd5.Parameters.Add(New FbParameter("@Foldername", Trim(strNewName)))
                         clsUpd5.Parameters.Add(New FbParameter("@Folderheader", pth))
                         clsUpd5.ExecuteNonQuery()
-                        If old.StartsWith(" ") Or old.EndsWith(" ") Then
-                            gvActiveView.SetRowCellValue(objMain.renfoccell, "Name", Trim(old))
+                        If strNewName.StartsWith(" ") Or strNewName.EndsWith(" ") Then
+                            gvActiveView.SetRowCellValue(objMain.renfoccell, "Name", Trim(strNewName))
                         End If
                         For i = 0 To trvExplorer.FocusedNode.Nodes.Count - 1
                             ' Here the node caption is compared without trimming, unlike the
                             ' folder branch.
                             If (trvExplorer.FocusedNode.Nodes(i).GetValue(0) = objMain.strcolname) Then
-                                trvExplorer.FocusedNode.Nodes(i).SetValue(0, Trim(old))
+                                trvExplorer.FocusedNode.Nodes(i).SetValue(0, Trim(strNewName))
                                 Dim chefnode As DevExpress.XtraTreeList.Nodes.TreeListNode
                                 chefnode = trvExplorer.FocusedNode.Nodes(i)
                                 For tbi = 0 To objMain.tabcMain.TabPages.Count - 2
                                     If (Trim(objMain.tabcMain.TabPages(tbi).Tag).ToString = chefnode.Id.ToString) Then
-                                        objMain.tabcMain.TabPages(tbi).Text = Trim(old)
+                                        objMain.tabcMain.TabPages(tbi).Text = Trim(strNewName)
                                     End If
                                 Next
                                 Exit For

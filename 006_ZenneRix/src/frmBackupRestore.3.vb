@@ -95,14 +95,14 @@ Partial Public Class frmBackupRestore
                     thread.Abort()
                     e.Cancel = True
                 Else
-                    If MCDBurner.State <> 0 And rbtnBackupType.SelectedIndex = 1 Then
+                    If MCDBurner.State <> CS_IDLE And rbtnBackupType.SelectedIndex = 1 Then
                         XtraMessageBox.Show(Me, Message("A150"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         lblmessage.Text = "Aborting backup..."
                         cmdCancel.Enabled = False
                         Application.DoEvents()
                         MCDBurner.AbortOperation()
                         ' This busy-waits on the UI thread until the burner reports state 0.
-                        Do Until MCDBurner.State = 0
+                        Do Until MCDBurner.State = CS_IDLE
                         Loop
                         lblmessage.Text = "Backup aborted by user"
                         cmdCancel.Enabled = True
@@ -172,30 +172,30 @@ Partial Public Class frmBackupRestore
             If Show_Error Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
-    Dim ah As String
-    Dim aj As Long
+    Dim strSizeRootPath As String
+    Dim lngTotalSize As Long
     Private Function GetFolderSize(ByVal FolderPath As String) As Long
 
-        ' ah and aj hold the state across the recursion: the first call resets the total and
-        ' records its root, and only that outermost call returns aj. Nested calls return 0 and
+        ' strSizeRootPath and lngTotalSize hold the state across the recursion: the first call resets the total and
+        ' records its root, and only that outermost call returns lngTotalSize. Nested calls return 0 and
         ' their result is ignored.
-        If ah = "" Then
-            aj = 0
-            ah = FolderPath
+        If strSizeRootPath = "" Then
+            lngTotalSize = 0
+            strSizeRootPath = FolderPath
         End If
         Dim di As New IO.DirectoryInfo(FolderPath)
         Dim aryDi() As IO.DirectoryInfo = di.GetDirectories
         Dim aryFi() As IO.FileInfo = di.GetFiles
         Dim fic As Short
         For fic = 0 To aryFi.Length - 1
-            aj = aj + aryFi(fic).Length
+            lngTotalSize = lngTotalSize + aryFi(fic).Length
         Next
         For fic = 0 To aryDi.Length - 1
             GetFolderSize(aryDi(fic).FullName) 'loop through all subfolders
         Next
-        If FolderPath = ah Then
-            ah = ""
-            Return aj
+        If FolderPath = strSizeRootPath Then
+            strSizeRootPath = ""
+            Return lngTotalSize
         End If
     End Function
     Private Sub BackUpDocs(ByVal dirName As String)

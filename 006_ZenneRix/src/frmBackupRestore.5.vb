@@ -466,12 +466,12 @@ Partial Public Class frmBackupRestore
     ''' </summary>
     Private Sub tmrProgress_Tick(ByVal state As Object)
         Try
-            If MCDBurner.State = 1 Then
+            If MCDBurner.State = CS_WRITING Then
                 editvalue = MCDBurner.BlocksWritten
                 If Math.Round(editvalue / pbarProgress.Properties.Maximum) < 100 Then
                     Invoke(up)
                 End If
-            ElseIf MCDBurner.State = 9 Then
+            ElseIf MCDBurner.State = CS_VERIFYING Then
                 editvalue = MCDBurner.VerifyProgress()
                 Invoke(up)
             End If

@@ -126,7 +126,7 @@ Partial Public Class frmOpenDesk
                             ' The new node is added under the node focused before navigation. Tag
                             ' and column 1 both hold the path, because later lookups compare
                             ' column 1.
-                            trvFold.FocusedNode = trvFold.AppendNode(New Object() {lvdrfl.SelectedItems(0).Text}, tempnode1.Id, -1, CInt(11), CInt(11))
+                            trvFold.FocusedNode = trvFold.AppendNode(New Object() {lvdrfl.SelectedItems(0).Text}, tempnode1.Id, -1, 11, 11)
                             trvFold.FocusedNode.HasChildren = True
                             trvFold.FocusedNode.Tag = strnamepath
                             trvFold.FocusedNode(1) = strnamepath
@@ -139,7 +139,7 @@ Partial Public Class frmOpenDesk
                             btnHome.Enabled = True
                             setimage("Microsoft Windows Network", CShort(9))
                             Me.Cursor = Cursors.WaitCursor
-                            trvFold.FocusedNode = trvFold.AppendNode(New Object() {"Microsoft Windows Network"}, tempnode1.Id, -1, CInt(9), CInt(9))
+                            trvFold.FocusedNode = trvFold.AppendNode(New Object() {"Microsoft Windows Network"}, tempnode1.Id, -1, 9, 9)
                             trvFold.FocusedNode.HasChildren = True
                             trvFold.FocusedNode.Tag = strnamepath
                             trvFold.FocusedNode(1) = strnamepath
@@ -164,7 +164,7 @@ Partial Public Class frmOpenDesk
                                 btnNew.Enabled = False
                                 btnUp.Enabled = True
                                 setimage("Entire Network", CShort(8))
-                                trvFold.FocusedNode = trvFold.AppendNode(New Object() {"Entire Network"}, tempnode1.Id, -1, CInt(8), CInt(8))
+                                trvFold.FocusedNode = trvFold.AppendNode(New Object() {"Entire Network"}, tempnode1.Id, -1, 8, 8)
                                 trvFold.FocusedNode.HasChildren = True
                                 trvFold.FocusedNode.Tag = strnamepath
                                 trvFold.FocusedNode(1) = strnamepath
@@ -226,9 +226,7 @@ Partial Public Class frmOpenDesk
                                 ' matched folders use their last segment.
                                 For Each strDriveexpand In strDrivesexpand
                                     If strDriveexpand = lvdrfl.SelectedItems(0).Tag.ToString Then
-                                        Dim strNamedrive As String = strDriveexpand
-                                        Dim imgdrive As Short = CShort(lvdrfl.SelectedItems(0).ImageIndex)
-                                        setimage(strNamedrive, imgdrive)
+                                        setimage(strDriveexpand, CShort(lvdrfl.SelectedItems(0).ImageIndex))
                                         Childfolder(strnamepath)
                                         Return
                                     End If
@@ -270,7 +268,7 @@ Partial Public Class frmOpenDesk
                                 ' only when blnfloppy is False.
                                 If blnfloppy = False Then
                                     trvFold.SetFocusedNode(tempnode1)
-                                    trvFold.FocusedNode = trvFold.AppendNode(New Object() {strdfid}, tempnode1.Id, -1, CInt(0), CInt(0))
+                                    trvFold.FocusedNode = trvFold.AppendNode(New Object() {strdfid}, tempnode1.Id, -1, 0, 0)
                                     trvFold.FocusedNode.HasChildren = True
                                     trvFold.FocusedNode.Tag = strnamepath
                                     trvFold.FocusedNode(1) = strnamepath
@@ -301,7 +299,7 @@ Partial Public Class frmOpenDesk
             Node.HasChildren = True
             Node(1) = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
             trvFold.SetFocusedNode(Node)
-            nd = trvFold.AppendNode(New Object() {"My Computer"}, Node.Id, -1, CInt(5), CInt(5))
+            nd = trvFold.AppendNode(New Object() {"My Computer"}, Node.Id, -1, 5, 5)
             nd.Tag = "MC"
             nd.HasChildren = True
             ' Column 1 holds each node's path or shell identifier. setfolders compares this
@@ -309,7 +307,7 @@ Partial Public Class frmOpenDesk
             nd(1) = "::{20D04FE0-3AEA-1069-A2D8-08002B30309D}"
             ndMyComp = nd
             InitMycomputer(nd)
-            nd = trvFold.AppendNode(New Object() {"My Network Places"}, Node.Id, -1, CInt(6), CInt(6))
+            nd = trvFold.AppendNode(New Object() {"My Network Places"}, Node.Id, -1, 6, 6)
             nd.Tag = "MN"
             nd.HasChildren = False
             nd(1) = "::{208D2C60-3AEA-1069-A2D7-08002B30309D}"
@@ -322,7 +320,7 @@ Partial Public Class frmOpenDesk
                 mydoc = Environment.GetFolderPath(System.Environment.SpecialFolder.Personal)
                 strfolname2 = Environment.GetFolderPath(System.Environment.SpecialFolder.Personal)
                 mydoc = strfolname2.Substring(0, strfolname2.LastIndexOf("\"))
-                nd = trvFold.AppendNode(New Object() {mydoc.Substring(mydoc.LastIndexOf("\") + 1)}, Node.Id, -1, CInt(12), CInt(12))
+                nd = trvFold.AppendNode(New Object() {mydoc.Substring(mydoc.LastIndexOf("\") + 1)}, Node.Id, -1, 12, 12)
                 nd.Tag = "MD"
                 nd.HasChildren = False
                 nd(1) = strfolname2.Substring(0, strfolname2.LastIndexOf("\"))
@@ -332,7 +330,7 @@ Partial Public Class frmOpenDesk
                 ' EndUnboundLoad.
                 trvFold.EndUnboundLoad()
             Else
-                nd = trvFold.AppendNode(New Object() {"My Documents"}, Node.Id, -1, CInt(12), CInt(12))
+                nd = trvFold.AppendNode(New Object() {"My Documents"}, Node.Id, -1, 12, 12)
                 nd.Tag = "MD"
                 nd.HasChildren = False
                 nd(1) = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
@@ -428,9 +426,7 @@ Partial Public Class frmOpenDesk
                 ' The extension is taken from the last dot with the dot included, for example
                 ' ".txt". Files with no dot are typed "File".
                 If files.LastIndexOf(".") <> -1 Then
-                    Dim stype As String
-                    stype = GetExtensionInfo(files.Substring(files.LastIndexOf(".")))
-                    listitems.SubItems.Add(stype)
+                    listitems.SubItems.Add(GetExtensionInfo(files.Substring(files.LastIndexOf("."))))
                 Else
                     listitems.SubItems.Add("File")
                 End If

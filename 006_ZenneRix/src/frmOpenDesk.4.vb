@@ -7,7 +7,7 @@ Partial Public Class frmOpenDesk
     ''' <summary>
     ''' Fills the detail list with the folders and files directly under strflname, folders first.
     ''' </summary>
-    Private Sub tr(ByVal strflname As String)
+    Private Sub ListFolderContents(ByVal strflname As String)
         Me.Cursor = Cursors.WaitCursor
 
         Dim subdir As String
@@ -314,7 +314,7 @@ Partial Public Class frmOpenDesk
                 nidx = IconArray.IndexOf(fltype)
                 If nidx = -1 Then
 
-                    folImagelist.Images.Add(objmyimg.GetDefaultIcon(fltype, 0, True))
+                    folImagelist.Images.Add(objmyimg.GetDefaultIcon(fltype, IconType.select_file, True))
                     objMain.iconCombo.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", folImagelist.Images.Count - 1, folImagelist.Images.Count - 1)})
 
                     IconArray.Add(fltype)
@@ -393,7 +393,7 @@ Partial Public Class frmOpenDesk
             Select Case ShowHiddenFolder
                 Case 2
                     For Each obSIn In arrayStringdir
-                        ' This is the same exact-match rule as in tr, with one more raw attribute
+                        ' This is the same exact-match rule as in ListFolderContents, with one more raw attribute
                         ' value excluded.
                         If FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> &H2416 Then
                             ilist = New ListViewItem(IO.Path.GetFileName(obSIn))
@@ -432,7 +432,7 @@ Partial Public Class frmOpenDesk
                         End If
                     Next
 
-                ' Unlike tr, this branch applies the same folder and file filters as Case 2.
+                ' Unlike ListFolderContents, this branch applies the same folder and file filters as Case 2.
                 Case Else
                     For Each obSIn In arrayStringdir
                         If FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> &H2416 Then

@@ -13,14 +13,14 @@ Partial Public Class frmPref
     Private Sub btnChangePass_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangePass.Click
         Try
             Dim cmd As FbCommand
-            Dim nsderes As String
+            Dim strLoginString As String
             cmd = New FbCommand("select loginstring from setting", fbcon)
             ' The & "" turns both a missing row and a null loginstring into an empty string, so
             ' one test covers both.
-            nsderes = cmd.ExecuteScalar & ""
+            strLoginString = cmd.ExecuteScalar & ""
             ' An empty loginstring is taken to mean no master password is set. Declining the offer
             ' closes the whole preferences dialog, not just this page.
-            If nsderes = "" Then
+            If strLoginString = "" Then
                 If XtraMessageBox.Show(Message("A122"), strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Asterisk) = Windows.Forms.DialogResult.Yes Then
                     SafeLogin()
                 Else

@@ -253,8 +253,8 @@ Partial Public Class frmPref
                 ' The Alluser value decides whether the Run entry goes under LocalMachine (all
                 ' users) or CurrentUser.
                 rReg1 = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True)
-                Dim aa As String = rReg1.GetValue("AllUser")
-                If aa = "True" Then
+                Dim strAllUser As String = rReg1.GetValue("AllUser")
+                If strAllUser = "True" Then
                     Dim rReg As RegistryKey
                     rReg = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\currentversion\run", True)
                     ' The path is quoted so folders with spaces work. For example, C:\Program
@@ -270,8 +270,8 @@ Partial Public Class frmPref
             Else
                 Dim rReg1 As RegistryKey
                 rReg1 = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True)
-                Dim aa As String = rReg1.GetValue("AllUser")
-                If aa = "True" Then
+                Dim strAllUser As String = rReg1.GetValue("AllUser")
+                If strAllUser = "True" Then
                     Dim rReg As RegistryKey
                     rReg = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\currentversion\run", True)
                     ' Turning start-up off writes an empty value instead of deleting the entry.
