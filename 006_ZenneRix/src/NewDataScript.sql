@@ -141,7 +141,7 @@ CREATE TABLE AUDITTRAIL (
   AROUTED CHAR(1), ASCANNED CHAR(1), VERSIONCHANGED CHAR(1), AVIEWED CHAR(1),
   CHANGEAUDIT CHAR(1), SUBSETTINGS CHAR(1));
 
-/* Event numbers as MainModule.AddEvent writes them (the AuditEvent enum of MainModule.3.vb),
+/* Event numbers as MainModule.AddEvent writes them (the AuditEvent enum of MainModule.AuditAndHelpers.vb),
    17 being a move that overwrote. */
 CREATE TABLE AUDITEVENTTYPE (
   EVENT SMALLINT NOT NULL PRIMARY KEY,

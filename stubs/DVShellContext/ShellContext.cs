@@ -18,6 +18,6 @@ namespace DVShellContext
         }
     }
 
-    // Named by an Imports line in the program (frmMain.19.vb); nothing is called on it.
+    // Named by an Imports line in the program (frmMain.MenuCommands.vb); nothing is called on it.
     public class clsShellContext { }
 }

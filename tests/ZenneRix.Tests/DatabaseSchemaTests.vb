@@ -337,7 +337,7 @@ Public Class DatabaseSchemaTests
             Assert.Equal("0", CStr(rd("checkflag")).Trim())
             Assert.False(rd.Read())
         End Using
-        ' frmSearch / frmPref.7: "IDPATH>NAMEPATH", split on ">".
+        ' frmSearch / frmPref.RepositoryIndexing: "IDPATH>NAMEPATH", split on ">".
         Using cmd = Proc("GETPATH", Nothing, "@FID", fileId), rd = cmd.ExecuteReader()
             Assert.True(rd.Read())
             Dim parts = CStr(rd(0)).Split(">"c)
