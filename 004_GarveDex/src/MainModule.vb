@@ -129,20 +129,23 @@ Module MainModule
             ' The names are concatenated into the SQL, so the query runs only when both are plain
             ' identifiers. Otherwise the result is 1.
             If Regex.IsMatch(fieldname & "", "^[A-Za-z_][A-Za-z0-9_$]*$") AndAlso Regex.IsMatch(tabname & "", "^[A-Za-z_][A-Za-z0-9_$]*$") Then
-                lngid = CType(cmd.ExecuteScalar, Long)
+                Dim objMax As Object = cmd.ExecuteScalar
+                If Not objMax Is DBNull.Value Then
+                    lngid = CType(objMax, Long)
+                End If
             End If
         Catch ex As Exception
-
+            Throw
         Finally
             cmd.Dispose()
-            ' This sits in Finally, so an empty table (MAX gives NULL, the cast throws) or a
-            ' rejected name still returns 1. A maximum of 41 returns 42.
+            ' An empty table (MAX gives NULL) or a rejected name returns 1, while a failed query
+            ' is passed to the caller. A maximum of 41 returns 42.
             Max_ID = lngid + 1
         End Try
     End Function
 
     Public Function getMax(Optional ByVal fbTran As FbTransaction = Nothing) As Integer
-        ' Any exception repeats the query. The loop ends only after a successful read.
+        ' Any exception is passed to the caller. The loop ends after one read.
         While (True)
             Dim cmd As FbCommand
             Dim intNo As Integer
@@ -162,7 +165,9 @@ Module MainModule
                 End If
                 getMax = intNo + 1
             Catch ex As Exception
-                Continue While
+                Throw
+            Finally
+                If cmd IsNot Nothing Then cmd.Dispose()
             End Try
             Exit While
         End While
@@ -175,6 +180,7 @@ Module MainModule
             End If
         
         Catch ex As Exception
+            Throw
 
         End Try
     End Sub
@@ -223,7 +229,7 @@ Module MainModule
             Pattern = Pattern.Replace("(", "((")
             Pattern = Pattern.Replace("{", "{{")
             Pattern = Pattern.Replace("}", "}}")
-            Pattern = Pattern.Replace("^", "^^")
+            Pattern = Pattern.Replace("^", "\^")
             Pattern = Pattern.Replace("+", "")
             Pattern = Pattern.Replace("""", """""")
             ' Pattern is a set of single characters. For example, "#%" becomes "([#%])" and "a#b"
