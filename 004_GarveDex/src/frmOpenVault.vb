@@ -249,7 +249,7 @@ Public Class frmOpenVault
                     Call XtraMessageBox.Show("Select atleast one item", strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 End If
-                strnamepath = "Melranex" & strnamepath
+                If Not strnamepath.StartsWith("Melranex") Then strnamepath = "Melranex" & strnamepath
                 If strfolid.StartsWith("\") Then
                     strfolid = strfolid.Substring(1)
                 End If
@@ -337,7 +337,7 @@ Public Class frmOpenVault
                 btnOk.Enabled = True
             Else
                 strnamepath = "Melranex"
-                strfolid = ""
+                strfolid = strIdPath.Substring(0, strIdPath.LastIndexOf("\"))
                 ' This takes the text after the last backslash. With no backslash, LastIndexOf
                 ' gives -1 and the whole string is taken; "\AAAAAAAAAA" gives "AAAAAAAAAA".
                 Dim folnm As String = strIdPath.Substring(strIdPath.LastIndexOf("\") + 1)
@@ -347,6 +347,7 @@ Public Class frmOpenVault
                 If strDrawerId = Nothing Then
                     blndra = False
                     setdrawfold(folnm, ftnm)
+                    blndra = True
                     imgCmbdrfl.Properties.Items.RemoveAt(1)
                     imgCmbdrfl.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(ftnm, ftnm, flindx)})
                     imgCmbdrfl.SelectedIndex = 1
@@ -682,6 +683,8 @@ Public Class frmOpenVault
 
             lvdrfl.Clear()
             If slash = 0 Then
+                dr.Close()
+                cmd.Dispose()
                 trvFold.ClearNodes()
                 filldrawer()
                 barUp.Enabled = False
@@ -709,6 +712,7 @@ Public Class frmOpenVault
 
                 End If
             End If
+            lvdrfl.Columns.Clear()
             lvdrfl.Columns.Add("Name", 125, HorizontalAlignment.Left)
             lvdrfl.Columns.Add("Description", 125, HorizontalAlignment.Left)
             lvdrfl.Columns.Add("Size", 75, HorizontalAlignment.Right)
@@ -835,6 +839,8 @@ Public Class frmOpenVault
 
             lvdrfl.Clear()
             If slash = 0 Then
+                dr.Close()
+                cmd.Dispose()
                 trvFold.ClearNodes()
                 filldrawer()
                 btnUp.Enabled = False
@@ -1013,12 +1019,12 @@ Public Class frmOpenVault
                 Else
                     string_y = item_y.SubItems(m_ColumnNumber).Text
                 End If
-                ' Size text ending in a three-character unit such as " KB" has the unit cut off
-                ' before comparing, so "120 KB" becomes "120".
-                If InStr(string_x, "KB") > 0 Then
+                ' In the Size column, text ending in " KB" has the unit cut off before
+                ' comparing, so "120 KB" becomes "120". Other text is left as it is.
+                If m_ColumnNumber = 2 AndAlso string_x.EndsWith(" KB") Then
                     string_x = item_x.SubItems(m_ColumnNumber).Text.Substring(0, item_x.SubItems(m_ColumnNumber).Text.Length - 3)
                 End If
-                If InStr(string_y, "KB") > 0 Then
+                If m_ColumnNumber = 2 AndAlso string_y.EndsWith(" KB") Then
                     string_y = item_y.SubItems(m_ColumnNumber).Text.Substring(0, item_y.SubItems(m_ColumnNumber).Text.Length - 3)
                 End If
                 ' Compare them.
