@@ -97,6 +97,12 @@ Partial Module MainModule
                 MessageBox.Show(ex.ToString)
             End If
         Finally
+            If myrec IsNot Nothing AndAlso Not myrec.IsClosed Then
+                myrec.Close()
+            End If
+            If mycom IsNot Nothing Then
+                mycom.Dispose()
+            End If
             optimizeMemory()
         End Try
     End Sub
@@ -187,9 +193,14 @@ Partial Module MainModule
                 duplicate = False
             End If
         Catch ex As Exception
-            duplicate = False
+            duplicate = True
+            If Show_Error Then
+                MessageBox.Show(ex.ToString)
+            End If
         Finally
-            cmd.Dispose()
+            If cmd IsNot Nothing Then
+                cmd.Dispose()
+            End If
         End Try
         Return duplicate
     End Function
@@ -209,9 +220,14 @@ Partial Module MainModule
                 duplicate = False
             End If
         Catch ex As Exception
-            duplicate = False
+            duplicate = True
+            If Show_Error Then
+                MessageBox.Show(ex.ToString)
+            End If
         Finally
-            cmd.Dispose()
+            If cmd IsNot Nothing Then
+                cmd.Dispose()
+            End If
         End Try
         Return duplicate
     End Function
@@ -235,11 +251,13 @@ Partial Module MainModule
         End If
 
         Try
-            irec = mycm.ExecuteScalar
+            Dim objMax As Object = mycm.ExecuteScalar
+            If Not objMax Is DBNull.Value Then irec = objMax
         Catch ex As Exception
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
+            Throw
         Finally
             mycm.Dispose()
             Max_ID = irec + 1
@@ -273,6 +291,7 @@ Partial Module MainModule
             Select Case Err.Number
                 Case 5
             End Select
+            Throw
         Finally
         End Try
     End Function
