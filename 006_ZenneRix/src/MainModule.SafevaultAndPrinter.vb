@@ -109,13 +109,10 @@ Partial Module MainModule
             report2.DataSource = ds.Tables(0)
             report2.lblDocsFooter.Text = strDPETitle
             report2.CreateDocument()
-            ' Only "/" is replaced in the category name before it is used as the file name.
-            report2.PrintingSystem.ExportToXls(path & "\" & Replace(catname, "/", "_") & ".xls")
+            ' Characters not allowed in file names are replaced by "_" in the category name
+            ' before it is used as the file name.
+            report2.PrintingSystem.ExportToXls(path & "\" & String.Join("_", catname.Split(System.IO.Path.GetInvalidFileNameChars())) & ".xls")
             Application.DoEvents()
-            report2.Dispose()
-            da.Dispose()
-            ds.Dispose()
-            optimizeMemory()
         Catch ex As Exception
             ' While archiving, the error goes to the caller instead of a message box.
             If blnArchive Then
@@ -124,6 +121,11 @@ Partial Module MainModule
             If Show_Error = True Then
                 MessageBox.Show(ex.ToString())
             End If
+        Finally
+            report2.Dispose()
+            If da IsNot Nothing Then da.Dispose()
+            ds.Dispose()
+            optimizeMemory()
         End Try
     End Sub
     ''' <summary>
@@ -209,8 +211,8 @@ Partial Module MainModule
     Public Function GetRecoveryDisk() As String
         Dim sfile As String
         Dim strline As String
+        Dim objread As StreamReader
         Try
-            Dim objread As StreamReader
             Dim objopen As New OpenFileDialog
             'Opens File Dialog box
             With objopen
@@ -240,6 +242,7 @@ Partial Module MainModule
         Finally
             ' Because this is in Finally, an error still returns whatever strline held, which is
             ' Nothing if reading failed.
+            If objread IsNot Nothing Then objread.Close()
             GetRecoveryDisk = strline
         End Try
     End Function
@@ -289,9 +292,13 @@ Partial Module MainModule
             If Not blnOpendialog Then
                 Dim strFileName As String
                 ' strPdfFilepath always lies in the temp folder, so the move source is the Dv.pdf
-                ' named by DefaultFileName. File.Move throws if the target name already exists.
+                ' named by DefaultFileName. File.Move throws if the target name already exists,
+                ' so an older file of that name is deleted first.
                 Dim strFolder As String = strPdfFilepath.Substring(0, strPdfFilepath.LastIndexOf("\"))
                 strFileName = System.IO.Path.GetFileName(strPdfFilepath)
+                If pdffile.FileExists(strPdfFilepath) AndAlso String.Compare(strPdfFilepath, strFolder & "\Dv.pdf", True) <> 0 Then
+                    Kill(strPdfFilepath)
+                End If
                 System.IO.File.Move(strFolder & "\Dv.pdf", strPdfFilepath)
                 Application.DoEvents()
                 fobjFile = New frmAddFileFolder(strPdfFolderpath, True)
@@ -310,8 +317,8 @@ Partial Module MainModule
                 Kill(System.IO.Path.GetTempPath() & "\Dv.pdf")
             End If
         Catch ex As Exception
-            ' This is matched on the full message text, including the temp path.
-            If ex.Message = "Could not find file ""C:\DOCUME~1\ADMINI~1\LOCALS~1\Temp\Dv.pdf""." Then
+            ' A missing temp file is matched on the exception type.
+            If TypeOf ex Is FileNotFoundException Then
                 XtraMessageBox.Show(Message("A203"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             ElseIf Show_Error = True Then
                 MessageBox.Show(ex.ToString())
