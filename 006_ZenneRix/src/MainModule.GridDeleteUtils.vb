@@ -159,11 +159,7 @@ Partial Module MainModule
             FileClose(No)
             CheckOpen = True
         Catch ex As Exception
-            If File.Exists(path) Then
-                Process.Start(path)
-                SendKeys.SendWait("%{F4}")
-                Application.DoEvents()
-            End If
+            CheckOpen = False
         End Try
     End Function
 
@@ -299,7 +295,6 @@ Partial Module MainModule
                     ' bar.
                     If (gdActiveView.GetRowCellValue(intSelectedRowID(Count), gdActiveView.Columns("Name")).ToString <> "..") Then
                         strPath = gdActiveView.GetRowCellValue(intSelectedRowID(Count), gdActiveView.Columns("Path")).ToString
-                        clsDeleteFF = New clsDeleteFileFolders(strPath.Substring(0, 10))
                         frmProgressDlg.lblMsg.Text = "Deleting files/folders...  " & gdActiveView.GetRowCellValue(intSelectedRowID(Count), gdActiveView.Columns("Name")).ToString
                         frmProgressDlg.lblMsg.Update()
                         ' An empty Path stops the whole loop, leaving any remaining rows
@@ -309,6 +304,7 @@ Partial Module MainModule
                             objMain.Activate()
                             Exit Sub
                         Else
+                            clsDeleteFF = New clsDeleteFileFolders(strPath.Substring(0, 10))
                             If (strPath.Length = 10) Then
                                 If (clsDeleteFF.HasChild(strPath) = True) Then
                                     ' In multi-row mode a blocked cabinet only sets the flag, so
@@ -351,6 +347,15 @@ Partial Module MainModule
                 objMain.SetRecyclebinIcon(Nothing)
             End If
         Catch ex As Exception
+            If dlgWaiting IsNot Nothing AndAlso Not dlgWaiting.IsDisposed Then
+                dlgWaiting.Close()
+            End If
+            If curCursor IsNot Nothing Then
+                Cursor.Current = curCursor
+            End If
+            If frmProgressDlg IsNot Nothing AndAlso Not frmProgressDlg.IsDisposed Then
+                frmProgressDlg.Close()
+            End If
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
@@ -412,7 +417,7 @@ Partial Module MainModule
                 Pattern = Pattern.Replace("{", "{{")
                 Pattern = Pattern.Replace("}", "}}")
 
-                Pattern = Pattern.Replace("^", "^^")
+                Pattern = Pattern.Replace("^", "\^")
                 Pattern = Pattern.Replace("+", "")
                 Pattern = Pattern.Replace("""", """""")
                 Pattern = "([" + Pattern + "])"
@@ -444,7 +449,7 @@ Partial Module MainModule
             Next
             Return -999999
         Catch ex As Exception
-
+            Return -999999
         End Try
     End Function
 
