@@ -143,8 +143,10 @@ Partial Module MainModule
                     Dim p As Process
                     p = System.Diagnostics.Process.Start(Application.StartupPath & "\extensibilityMSM.msi", "/Quiet")
                     p.WaitForExit()
+                    p.Dispose()
                     p = System.Diagnostics.Process.Start(Application.StartupPath & "\lockbackRegKey.msi", "/Quiet")
                     p.WaitForExit()
+                    p.Dispose()
                     p = System.Diagnostics.Process.Start(Application.StartupPath & "\office2003-kb907417sfxcab-ENU.exe", "/Quiet")
                     p.WaitForExit()
                     p.Dispose()
