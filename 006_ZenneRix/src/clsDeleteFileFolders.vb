@@ -27,14 +27,17 @@ Public Class clsDeleteFileFolders
 	End Sub
 	''' <summary>
 	''' True begins fbTrans on the shared fbcon, and every command in this class runs inside it.
-	''' False resets routecount and replacedparent on every recycle-bin row, clearing the markers a
-	''' restore sets, and then disposes fbTrans.
+	''' False ends fbTrans (rolling back what is left uncommitted), then resets routecount and
+	''' replacedparent on every recycle-bin row in a transaction of its own, clearing the markers a
+	''' restore sets, and commits it.
 	''' </summary>
 	Public Sub Connection(Optional ByVal blnOpenClose As Boolean = True)
 		Try
 			If blnOpenClose Then
 				fbTrans = fbcon.BeginTransaction
 			Else
+				fbTrans.Dispose()
+				fbTrans = fbcon.BeginTransaction
 				Dim fbcmd As FbCommand = New FbCommand
 				With fbcmd
 					.CommandType = CommandType.Text
@@ -44,6 +47,7 @@ Public Class clsDeleteFileFolders
 					.ExecuteNonQuery()
 					.Dispose()
 				End With
+                fbTrans.Commit()
                 fbTrans.Dispose()
             End If
 
@@ -85,6 +89,7 @@ Public Class clsDeleteFileFolders
         Dim fbcmd As FbCommand
         Dim fbdrdr As FbDataReader
         Try
+            DeletedID = Nothing
             If FileFolderFlag = 0 Then
                 If IsDulplicateID(FileFolderID, "FileID", "container") Then
                     Dim strPAth() As String
@@ -565,7 +570,7 @@ Public Class clsDeleteFileFolders
             End If
 
         Finally
-            daGetfiles.Dispose()
+            If daGetfiles IsNot Nothing Then daGetfiles.Dispose()
             dsRes.Dispose()
         End Try
     End Sub
@@ -594,7 +599,7 @@ Public Class clsDeleteFileFolders
                 MessageBox.Show(ex.ToString)
             End If
 
-            fbTrans.Rollback()
+            Throw
         Finally
             fbcmd.Dispose()
         End Try
@@ -604,7 +609,7 @@ Public Class clsDeleteFileFolders
     ''' come back first. Then the item and every row under its IDPATH are restored, folders before
     ''' files. Name conflicts are settled through frmCopy. An item that cannot be restored gets
     ''' routecount=1 and stays in the bin. All database work runs in fbTrans, is committed once at
-    ''' the end, and is rolled back on an error.
+    ''' the end (or when a conflict is cancelled), and is rolled back on an error.
     ''' </summary>
     Public Sub RestoreFileFolder(ByRef gViewRecyclebin As GridView)
         Try
@@ -773,6 +778,8 @@ Public Class clsDeleteFileFolders
                         'get file extension is files to be restore
                         If InStr(objds.Tables("Restore").Rows(intRow).Item("namePath").ToString, ".") > 0 Then 'is file
                             strFileExtension = objds.Tables("Restore").Rows(intRow).Item("namePath").ToString.Substring(objds.Tables("Restore").Rows(intRow).Item("namePath").ToString.LastIndexOf("."))
+                        Else
+                            strFileExtension = ""
                         End If
 
                         'check whether previous path exist or not
@@ -821,7 +828,7 @@ Public Class clsDeleteFileFolders
                                 End If
                                 ' "Yes" and "Yes All" overwrite the existing file, and "No" leaves
                                 ' this row alone. Any other value ends the whole restore at once,
-                                ' so the commit at the end of this method is not reached.
+                                ' committing the work already done.
                                 Select Case strMsg
                                     Case "Yes"
                                         'replaced on overwrite within existing folder id FileID
@@ -915,7 +922,7 @@ Public Class clsDeleteFileFolders
                                                         If InStr(objds.Tables("Restore").Rows(intRow).Item("FILEFOLDERNAME").ToString, ".") <> 0 Then
                                                             objFile.CreateIndexing(strMainPath & "\" & System.IO.Path.GetDirectoryName(objds.Tables("Restore").Rows(intRow).Item("IDPATH").ToString), strCurPath.Substring(strCurPath.LastIndexOf("\") + 1) & objds.Tables("Restore").Rows(intRow).Item("FILEFOLDERNAME").ToString.Substring(objds.Tables("Restore").Rows(intRow).Item("FILEFOLDERNAME").ToString.LastIndexOf(".")), True)
                                                         Else
-                                                            objFile.CreateIndexing(strMainPath & "\" & System.IO.Path.GetDirectoryName(strExistPath), strCurPath.Substring(strCurPath.LastIndexOf("\") + 1) & objds.Tables("Restore").Rows(intRow).Item("FILEFOLDERNAME").ToString.Substring(objds.Tables("Restore").Rows(intRow).Item("FILEFOLDERNAME").ToString.LastIndexOf(".")), True)
+                                                            objFile.CreateIndexing(strMainPath & "\" & System.IO.Path.GetDirectoryName(strExistPath), strCurPath.Substring(strCurPath.LastIndexOf("\") + 1), True)
                                                         End If
                                                     End If
                                                 Else
@@ -1030,6 +1037,7 @@ Public Class clsDeleteFileFolders
                                     Case "No"
                                     Case Else
                                         strMsg = ""
+                                        fbTrans.Commit()
                                         AdRest.Dispose() : objds.Dispose() : Exit Sub
                                 End Select
                             Else 'no duplicate
@@ -1233,7 +1241,7 @@ Public Class clsDeleteFileFolders
                                         blnMsgAll2 = True
                                     Case "No"
                                     Case Else
-                                        strMsg = "" : AdRest.Dispose() : objds.Dispose() : Exit Sub
+                                        strMsg = "" : fbTrans.Commit() : AdRest.Dispose() : objds.Dispose() : Exit Sub
                                 End Select
 
                             Else 'no dulipalte
@@ -1295,6 +1303,7 @@ Public Class clsDeleteFileFolders
                 ' "Yes All" survives into the next selected item; "Yes" and "No" do not.
                 If strMsg = "Yes" Or strMsg = "No" Then strMsg = ""
                 strExistPath2 = ""
+                blnMsgAll = False
 
             Next
 
@@ -1715,9 +1724,9 @@ Public Class clsDeleteFileFolders
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
-            fbTrans.Rollback()
+            Throw
         Finally
-
+            If drdr IsNot Nothing Then drdr.Close()
         End Try
     End Sub
 
@@ -1729,6 +1738,7 @@ Public Class clsDeleteFileFolders
     ''' </summary>
     Private Sub FindFile(ByVal FileID As String, ByVal DrID As String, Optional ByVal blnParentNode As Boolean = False)
         Dim fbqry As FbCommand
+        Dim drdr As FbDataReader
         Dim dblfolderflag As Boolean = False
         Try
 
@@ -1745,7 +1755,7 @@ Public Class clsDeleteFileFolders
                 End If
                 .Parameters.Add("@FFID", FileID)
             End With
-            Dim drdr As FbDataReader = fbqry.ExecuteReader
+            drdr = fbqry.ExecuteReader
             Dim fbcmd As FbCommand
             While drdr.Read
                 dblfolderflag = True
@@ -1823,9 +1833,9 @@ Public Class clsDeleteFileFolders
                 MessageBox.Show(ex.ToString)
             End If
 
-            fbTrans.Rollback()
+            Throw
         Finally
-
+            If drdr IsNot Nothing Then drdr.Close()
         End Try
     End Sub
 
@@ -1839,7 +1849,7 @@ Public Class clsDeleteFileFolders
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
-            fbTrans.Rollback()
+            Throw
         Finally
             fbcmd.Dispose()
         End Try
@@ -1855,7 +1865,7 @@ Public Class clsDeleteFileFolders
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
-            fbTrans.Rollback()
+            Throw
         Finally
             fbcmd.Dispose()
         End Try
@@ -1900,7 +1910,7 @@ Public Class clsDeleteFileFolders
 
                 MessageBox.Show(ex.ToString)
             End If
-            fbTrans.Rollback()
+            Throw
         Finally
             fbcmd.Dispose()
         End Try
@@ -1973,7 +1983,7 @@ Public Class clsDeleteFileFolders
 
                 MessageBox.Show(ex.ToString)
             End If
-            fbTrans.Rollback()
+            Throw
         Finally
             fbcmdpath.Dispose()
             fbcmd.Dispose()
