@@ -48,6 +48,7 @@ Public Class clsDocumentRouting
         secondLevelIds = checkOutPath.Split(">"c)
         'To update the record for checkout flag
         fbCommand = New FirebirdSql.Data.Firebird.FbCommand("Update container set CHECKOUTFLG='1',CHECKOUTBY =@CheckOutBy where fileid =@FileId", fbcon)
+        Try
         ' The flag update runs before the parent-folder lookup, so a later failure still leaves
         ' the document marked as checked out by this user.
         fbCommand.Parameters.Add("@CheckOutBy", strUserId.Trim)
@@ -61,6 +62,8 @@ Public Class clsDocumentRouting
         fbCommand.CommandText = "select FOLDERNAME from FOLDERSTRUCTURE where FOLDERID =@FolderId"
         fbCommand.Parameters.Add("@FolderId", ParentId)
         Dim ParentFolderName As String = fbCommand.ExecuteScalar
-        fbCommand.Dispose()
+        Finally
+            fbCommand.Dispose()
+        End Try
     End Sub
 End Class
