@@ -160,6 +160,7 @@ Public Class clsEntireNetwork
                         objobject = aList
                     Else
                         objMain.trvExplorer.BeginUpdate()
+                        Try
                         Dim nodes As DevExpress.XtraTreeList.Nodes.TreeListNode
                         For Each aListvariant In aList
                             ' Names without a leading "\\" are domains, and "\\" names are servers
@@ -183,10 +184,13 @@ Public Class clsEntireNetwork
                             End If
                         Next aListvariant
                         aList.Clear()
+                        Finally
                         objMain.trvExplorer.EndUpdate()
+                        End Try
                     End If
                 Case Else
                     objMain.trvExplorer.BeginUpdate()
+                    Try
                     ' Text containing "\\" is enumerated as a network container through its column
                     ' 1 path. Any other node is read as a folder path with
                     ' Directory.GetDirectories.
@@ -224,7 +228,9 @@ Public Class clsEntireNetwork
                             nd(1) = CurrDir
                         Next CurrDir
                     End If
+                    Finally
                     objMain.trvExplorer.EndUpdate()
+                    End Try
             End Select
         Catch ex As Exception
             'catch the error
