@@ -40,10 +40,10 @@ Partial Public Class clsExplorer
             Dim info As GridHitInfo
             Dim iData As DataObject
             Dim stExplorerChk() As String
-            Dim intExplorerChkCnt As Int16
+            Dim intExplorerChkCnt As Integer
             Dim blTrue, blnBit As Boolean
             Dim blnAutomate As Boolean
-            Dim x As Int16
+            Dim x As Integer
             Dim blMainPath As Boolean
             Dim objShell As DVShellContext.ShellContextClass
             Dim strTrimFileName As String
@@ -52,7 +52,7 @@ Partial Public Class clsExplorer
             Dim strColValue() As Object
             Dim SelectedRows() As Integer
             Dim i As Integer
-            Dim P As Int16
+            Dim P As Integer
             'Flag for restricting gv events.
             blnClickOnGrid = True
             'Get information about where user clicked in the GridView
@@ -267,7 +267,7 @@ EmptyAreaShow:
                         Dim selection As Int16 = 0
                         Dim selRows() As Integer
                         selRows = gvExplorer.GetSelectedRows() ' Here we get the selected rows
-                        Dim ckOutCount As Int16 = 0
+                        Dim ckOutCount As Integer = 0
 
                         ' A ".." row plus one real row is handled like a single selection. fpath
                         ' still comes from the focused row, not from selRows.
