@@ -62,7 +62,7 @@ Partial Public Class clsExplorer
     Private Sub gdExplorer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles gdExplorer.Click
         Dim filid As String
         Dim varpath As String
-        Dim k As Int16
+        Dim k As Integer
         If gvExplorer.SelectedRowsCount > 0 Then
             filid = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns(0)).ToString
             varpath = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns(6)).ToString()
@@ -92,8 +92,6 @@ Partial Public Class clsExplorer
             ' HitPoint is the point recorded by the grid's MouseUp handler. A click outside any
             ' row clears the selection.
             If gvExplorer.CalcHitInfo(HitPoint).InRow = False Then
-                ' k is Int16, so a grid with more than 32768 rows raises OverflowException here,
-                ' and the Catch below handles it.
                 For k = 0 To gvExplorer.RowCount - 1
                     gvExplorer.UnselectRow(k)
                 Next
@@ -106,8 +104,8 @@ Partial Public Class clsExplorer
     Private Sub settab(ByVal strfileid As String)
 
         Dim lblNew, lblOld As Label
-        Dim cmdAddRec As FbCommand
-        Dim dtrAddRec As FbDataReader
+        Dim cmdAddRec As FbCommand = Nothing
+        Dim dtrAddRec As FbDataReader = Nothing
         Try
 
             lblOld = New Label
@@ -133,10 +131,11 @@ Partial Public Class clsExplorer
             While dtrAddRec.Read
                 lblNew.Text = dtrAddRec.Item(2)
             End While
-            dtrAddRec.Close()
-            cmdAddRec.Dispose()
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)
+        Finally
+            If dtrAddRec IsNot Nothing Then dtrAddRec.Close()
+            If cmdAddRec IsNot Nothing Then cmdAddRec.Dispose()
         End Try
     End Sub
     Private Sub gdExplorer_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles gdExplorer.MouseUp
