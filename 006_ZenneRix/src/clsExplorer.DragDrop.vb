@@ -40,7 +40,7 @@ Partial Public Class clsExplorer
             If e.Data.GetDataPresent(GetType(TreeListNode)) = True Then 'for preventing the paste in same folder and sub folder and also in file
                 ptn = CType(e.Data.GetData(GetType(TreeListNode)), TreeListNode)
 
-                If hi.RowHandle > 0 AndAlso Me.gvExplorer.GetRowCellValue(hi.RowHandle, "Tag") = "b" Then
+                If hi.RowHandle >= 0 AndAlso Me.gvExplorer.GetRowCellValue(hi.RowHandle, "Tag") = "b" Then
                     ' Rejects dropping a folder onto the row for itself or for its own parent,
                     ' e.g. node "C:\A\B" onto row "C:\A".
                     If StrComp(ptn.Item(1).ToString, Me.gvExplorer.GetRowCellValue(hi.RowHandle, gvExplorer.Columns.Item("Path")).ToString, CompareMethod.Text) = 0 OrElse StrComp(ptn.ParentNode.Item(1).ToString, Me.gvExplorer.GetRowCellValue(hi.RowHandle, gvExplorer.Columns.Item("Path")).ToString, CompareMethod.Text) = 0 Then             'prevent the paste in same folder
@@ -51,8 +51,8 @@ Partial Public Class clsExplorer
                         Return
                     End If
                     ' Rejects dropping into a descendant: target "C:\A\B\C" contains source
-                    ' "C:\A\B".
-                    If InStr(Me.gvExplorer.GetRowCellValue(hi.RowHandle, gvExplorer.Columns.Item("Path")).ToString, ptn.Item(1), CompareMethod.Text) > 0 Then
+                    ' "C:\A\B\" (compared with a trailing separator, so "C:\A\B2" is allowed).
+                    If InStr(Replace(Me.gvExplorer.GetRowCellValue(hi.RowHandle, gvExplorer.Columns.Item("Path")).ToString & "\", "/", "\"), Replace(ptn.Item(1) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) > 0 Then
                         DevExpress.XtraEditors.XtraMessageBox.Show(Message("A68") & ptn.GetDisplayText(0) & Message("A71"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         MainModule.objMain.blnFlagDragDrop = False
                         MainModule.objMain.blnFlagGridDrag = False
@@ -70,7 +70,7 @@ Partial Public Class clsExplorer
 
                     ' The InStr position is used as a Boolean here, and any nonzero position
                     ' counts as a match under Option Strict Off.
-                    If InStr(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).Item(1), ptn.Item(1), CompareMethod.Text) Then
+                    If InStr(Replace(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).Item(1) & "\", "/", "\"), Replace(ptn.Item(1) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) Then
                         DevExpress.XtraEditors.XtraMessageBox.Show(Message("A68") & ptn.GetDisplayText(0) & Message("A71"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         MainModule.objMain.blnFlagDragDrop = False
                         MainModule.objMain.blnFlagGridDrag = False
@@ -182,10 +182,11 @@ Partial Public Class clsExplorer
                         ' path aborts the whole drop and nothing is written.
                         For n = 0 To filePaths.Length - 1
                             If (Me.gvExplorer.GetRowCellValue(hi.RowHandle, "Tag") = "b") Then
-                                ' InStr is a case-insensitive substring test. Dropping "C:\Docs"
-                                ' onto a row whose path is "C:\Docs\Sub" matches at position 1 and
-                                ' is rejected as a drop into its own subfolder.
-                                If InStr(CStr(Me.gvExplorer.GetRowCellValue(Me.gvExplorer.FocusedRowHandle, Me.gvExplorer.Columns.Item("Path"))), filePaths(n), CompareMethod.Text) <> 0 Then
+                                ' InStr is a case-insensitive substring test on paths ending in a
+                                ' separator. Dropping "C:\Docs" onto a row whose path is
+                                ' "C:\Docs\Sub" matches at position 1 and is rejected as a drop into
+                                ' its own subfolder; a row "C:\Docs2" does not match.
+                                If InStr(Replace(CStr(Me.gvExplorer.GetRowCellValue(Me.gvExplorer.FocusedRowHandle, Me.gvExplorer.Columns.Item("Path"))) & "\", "/", "\"), Replace(filePaths(n) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) <> 0 Then
                                     DevExpress.XtraEditors.XtraMessageBox.Show(Message("A68") & Path.GetFileName(filePaths(n)) & Message("A71"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                     MainModule.objMain.blnFlagDragDrop = False
                                     MainModule.objMain.blnFlagGridDrag = False
@@ -211,7 +212,7 @@ Partial Public Class clsExplorer
                                     MainModule.objMain.blnFlagDragDrop = False
                                     MainModule.objMain.blnFlagGridDrag = False
                                     Exit Sub
-                                ElseIf InStr(CStr(Me.trvExplorer.FocusedNode.Item(1)), filePaths(n), CompareMethod.Text) Then
+                                ElseIf InStr(Replace(CStr(Me.trvExplorer.FocusedNode.Item(1)) & "\", "/", "\"), Replace(filePaths(n) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) Then
                                     DevExpress.XtraEditors.XtraMessageBox.Show(Message("A68") & Path.GetFileName(filePaths(n)) & Message("A71"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                     MainModule.objMain.blnFlagDragDrop = False
                                     MainModule.objMain.blnFlagGridDrag = False
@@ -316,6 +317,7 @@ Partial Public Class clsExplorer
                                     MainModule.objMain.FillTabPage()
                                     strPath.Dispose()
                                 Catch ex As Exception
+                                    If frmprog IsNot Nothing Then frmprog.Dispose()
                                     If Show_Error Then MessageBox.Show(ex.ToString)
                                     Exit Try
                                 End Try
@@ -355,15 +357,17 @@ Partial Public Class clsExplorer
                             MainModule.objMain.Paste4all(1)
                             MainModule.objMain.RefreshTree(Me.trvExplorer.FocusedNode)
                         ElseIf blnFlagFolder = False Then
+                            Dim strDest As String = CStr(Me.gvExplorer.GetRowCellValue(hi.RowHandle, Me.gvExplorer.Columns.Item("Path")))
+                            If Me.gvExplorer.GetRowCellValue(hi.RowHandle, "Tag") = "c" Then strDest = CStr(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).Item(1))
 
                             For i = 0 To arr4mLtCopy.Length - 1
                                 st1 = arr4mLtCopy(i)
                                 If File.Exists(st1) Then
-                                    ' Grid-row copies always go into the drop row's Path, whatever
-                                    ' its tag.
-                                    File.Copy(st1, CStr(Me.gvExplorer.GetRowCellValue(hi.RowHandle, Me.gvExplorer.Columns.Item("Path")) & Path.DirectorySeparatorChar & Path.GetFileName(st1)), True)
+                                    ' Grid-row copies go into the drop row's Path, or into the
+                                    ' displayed folder for a "c" row.
+                                    File.Copy(st1, CStr(strDest & Path.DirectorySeparatorChar & Path.GetFileName(st1)), True)
                                 ElseIf Directory.Exists(st1) Then
-                                    MainModule.objMain.copyDirectory(st1, CStr(Me.gvExplorer.GetRowCellValue(hi.RowHandle, Me.gvExplorer.Columns.Item("Path")) & Path.DirectorySeparatorChar & Path.GetFileName(st1)))
+                                    MainModule.objMain.copyDirectory(st1, CStr(strDest & Path.DirectorySeparatorChar & Path.GetFileName(st1)))
                                 End If
                             Next
                             ' If it is a move then i am deleting the sources.
@@ -420,7 +424,7 @@ Partial Public Class clsExplorer
                                 MainModule.objMain.blnFlagDragDrop = False
                                 MainModule.objMain.blnFlagGridDrag = False
                                 Exit Sub
-                            ElseIf InStr(CStr(Me.trvExplorer.FocusedNode.Item(1)), filePaths(j), CompareMethod.Text) Then
+                            ElseIf InStr(Replace(CStr(Me.trvExplorer.FocusedNode.Item(1)) & "\", "/", "\"), Replace(filePaths(j) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) Then
                                 DevExpress.XtraEditors.XtraMessageBox.Show(Message("A68") & Path.GetFileName(filePaths(j)) & Message("A71"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 MainModule.objMain.blnFlagDragDrop = False
                                 MainModule.objMain.blnFlagGridDrag = False
@@ -487,13 +491,14 @@ Partial Public Class clsExplorer
                                 MainModule.objMain.FillTabPage()
                                 strPath.Dispose()
                             Catch ex As Exception
+                                If frmprog IsNot Nothing Then frmprog.Dispose()
                                 If Show_Error Then MessageBox.Show(ex.ToString)
                                 Exit Try
                             End Try
                         Else
 
                             If blnFlagFolder = False Then
-                                MainModule.objMain.copyDirectory(arr4mLtCopy(0), CStr(ptn.Item(1) & Path.DirectorySeparatorChar & Path.GetFileName(arr4mLtCopy(0))))
+                                MainModule.objMain.copyDirectory(arr4mLtCopy(0), CStr(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).Item(1) & Path.DirectorySeparatorChar & Path.GetFileName(arr4mLtCopy(0))))
                                 ' The drive check below reads FocusedNode, so it must point at the
                                 ' displayed folder first.
                                 Me.trvExplorer.FocusedNode = Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag)
