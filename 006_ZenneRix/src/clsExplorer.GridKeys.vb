@@ -155,7 +155,7 @@ Partial Public Class clsExplorer
             ' next row's does focus step one row down. Repeated presses then walk through a run of
             ' names with the same initial.
             If gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Name")).ToString.Substring(0, 1).ToLower = e.KeyChar.ToString.ToLower Then
-                If gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle + 1, gvExplorer.Columns("Name")).ToString.Substring(0, 1).ToLower = e.KeyChar.ToString.ToLower Then
+                If gvExplorer.IsValidRowHandle(gvExplorer.FocusedRowHandle + 1) AndAlso gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle + 1, gvExplorer.Columns("Name")).ToString.Substring(0, 1).ToLower = e.KeyChar.ToString.ToLower Then
                     gvExplorer.UnselectRow(intPrevCell)
                     intNextCell = gvExplorer.FocusedRowHandle + 1
                     gvExplorer.SelectRow(intNextCell)
