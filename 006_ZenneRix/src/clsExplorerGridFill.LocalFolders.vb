@@ -51,9 +51,9 @@ Partial Public Class clsExplorerGridFill
                 ' Compared case-insensitively; only this fill skips that folder.
                 If StrComp(dir.Name, "System Volume Information", CompareMethod.Text) <> 0 Then
                     If (ShowHiddenFolder = 2) Then
-                        ' Exact attribute match: a hidden folder carrying any other flag, such as
-                        ' Archive, is still listed. Any setting other than 2 lists every folder.
-                        If (dir.Attributes <> (FileAttributes.Hidden Or FileAttributes.Directory)) And (dir.Attributes <> (FileAttributes.ReadOnly Or FileAttributes.Hidden Or FileAttributes.Directory)) Then
+                        ' A folder with the Hidden flag is skipped, whatever other flags it
+                        ' carries. Any setting other than 2 lists every folder.
+                        If (dir.Attributes And FileAttributes.Hidden) = 0 Then
                             drnew = dtGrid.NewRow
                             drnew.Item(0) = (dir.Name)
                             drnew.Item(3) = dir.CreationTime
@@ -87,11 +87,10 @@ Partial Public Class clsExplorerGridFill
             entriesArray = Directory.GetFiles(strDirectoryName)
             For Each foldername In entriesArray
                 objfiles = New FileInfo(foldername)
-                ' And binds tighter than Or, so this reads (setting is 2 and the attributes match
-                ' none of the listed hidden sets) Or (setting is 1). Matching is exact, so a
-                ' hidden file with any further flag is still listed. Any setting other than 1 or 2
+                ' And binds tighter than Or, so this reads (setting is 2 and the file lacks the
+                ' Hidden flag) Or (setting is 1). Any setting other than 1 or 2
                 ' lists no files at all.
-                If (ShowHiddenFolder = 2) And (objfiles.Attributes <> FileAttributes.Hidden) And (objfiles.Attributes <> (FileAttributes.ReadOnly Or FileAttributes.Hidden Or FileAttributes.System Or FileAttributes.Archive)) And (objfiles.Attributes <> (FileAttributes.Hidden Or FileAttributes.System Or FileAttributes.Archive)) And (objfiles.Attributes <> (FileAttributes.Hidden Or FileAttributes.System)) Or (ShowHiddenFolder = 1) Then
+                If (ShowHiddenFolder = 2) And ((objfiles.Attributes And FileAttributes.Hidden) = 0) Or (ShowHiddenFolder = 1) Then
                     drnew = dtGrid.NewRow
                     drnew.Item(0) = (objfiles.Name)
                     drnew.Item(2) = objfiles.Length
@@ -346,6 +345,8 @@ Partial Public Class clsExplorerGridFill
                 ' parent link, "b" for folders and "c" for files.
                 drnew(11) = "z"
                 dtGrid.Rows.Add(drnew)
+                objdrives.Dispose()
+                objdrives = Nothing
             Next
             objDs.Tables.Add(dtGrid)
 
@@ -372,6 +373,7 @@ Partial Public Class clsExplorerGridFill
                 MessageBox.Show(ex.ToString)
             End If
         Finally
+            If objdrives IsNot Nothing Then objdrives.Dispose()
             objDs.Dispose()
             dtGrid.Dispose()
         End Try
@@ -407,9 +409,8 @@ Partial Public Class clsExplorerGridFill
             For Each foldername In entriesArray
                 dir = New DirectoryInfo(foldername)
                 If (ShowHiddenFolder = 2) Then
-                    ' Same exact-match rule as the file test, so hidden folders with extra flags
-                    ' still appear.
-                    If (dir.Attributes <> "&H2416") And (dir.Attributes <> (FileAttributes.Hidden Or FileAttributes.Directory)) And (dir.Attributes <> (FileAttributes.ReadOnly Or FileAttributes.Hidden Or FileAttributes.Directory)) Then
+                    ' Same Hidden-bit rule as in gdfillMycomputerFolder.
+                    If (dir.Attributes And FileAttributes.Hidden) = 0 Then
                         drnew = dtGrid.NewRow
                         drnew.Item(0) = (dir.Name)
                         drnew.Item(3) = dir.CreationTime
@@ -445,7 +446,7 @@ Partial Public Class clsExplorerGridFill
                 objfiles = New FileInfo(foldername)
                 ' Same test as in gdfillMycomputerFolder: And is applied before Or, and settings
                 ' other than 1 or 2 list no files.
-                If (ShowHiddenFolder = 2) And (objfiles.Attributes <> FileAttributes.Hidden) And (objfiles.Attributes <> (FileAttributes.ReadOnly Or FileAttributes.Hidden Or FileAttributes.System Or FileAttributes.Archive)) And (objfiles.Attributes <> (FileAttributes.Hidden Or FileAttributes.System Or FileAttributes.Archive)) And (objfiles.Attributes <> (FileAttributes.Hidden Or FileAttributes.System)) Or (ShowHiddenFolder = 1) Then
+                If (ShowHiddenFolder = 2) And ((objfiles.Attributes And FileAttributes.Hidden) = 0) Or (ShowHiddenFolder = 1) Then
                     drnew = dtGrid.NewRow
                     drnew.Item(0) = (objfiles.Name)
                     drnew.Item(2) = objfiles.Length

@@ -5,7 +5,7 @@ using System.IO;
 
 namespace System.Management
 {
-    public class ManagementObject
+    public class ManagementObject : IDisposable
     {
         readonly string path;
         Dictionary<string, object> props;
@@ -31,6 +31,9 @@ namespace System.Management
                 ["FileSystem"] = ready ? d.DriveFormat : "",
             };
         }
+
+        // Nothing is held open here; the properties read are let go.
+        public void Dispose() { props = null; }
 
         public object this[string propertyName]
         {
