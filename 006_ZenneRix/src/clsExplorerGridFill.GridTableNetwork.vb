@@ -172,6 +172,16 @@ Partial Public Class clsExplorerGridFill
                 End If
 
 
+            Finally
+                If fbrdr IsNot Nothing Then
+                    fbrdr.Close()
+                End If
+                If FbCmd IsNot Nothing Then
+                    FbCmd.Dispose()
+                End If
+                If FbCmdn IsNot Nothing Then
+                    FbCmdn.Dispose()
+                End If
             End Try
         Catch ex As Exception
             If Show_Error Then
@@ -307,10 +317,10 @@ Partial Public Class clsExplorerGridFill
                     drnet("Tag") = "c"
                     drnet("Picture") = DBNull.Value
                     drnet("Thumbnail") = DBNull.Value
-                    ' InStr returns a position, and any nonzero value counts as True. The
+                    ' Only a "." after the last "\" counts. The
                     ' extension is taken from the last "." onward; for example, "report.pdf" gives
-                    ' ".pdf". Paths with no dot all share the key "Dirgh" and so share one icon.
-                    If InStr(item.Path, ".") Then
+                    ' ".pdf". File names with no dot all share the key "Dirgh" and so share one icon.
+                    If item.Path.LastIndexOf(".") > item.Path.LastIndexOf("\") Then
                         exten = item.Path.Substring(item.Path.LastIndexOf("."))
                     Else
                         exten = "Dirgh"
