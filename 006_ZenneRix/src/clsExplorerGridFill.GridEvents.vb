@@ -48,7 +48,7 @@ Partial Public Class clsExplorerGridFill
                     Exit Sub
 
                 ElseIf strNewName.ToString.Length > 150 Then
-                    gvActiveView.SetFocusedValue(objMain.strcolname.ToString.Substring(0, 150))
+                    gvActiveView.SetFocusedValue(Left(objMain.strcolname, 150))
                     gvActiveView.OptionsBehavior.Editable = False
                     gvActiveView.OptionsSelection.InvertSelection = False
                     XtraMessageBox.Show(Message("A33"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
