@@ -84,7 +84,7 @@ Partial Public Class clsExplorerGridFill
 
             Dim myTable As DataRow
             Dim myDs As DataSet = myDataset()
-            Dim myreader As FbDataReader = myselcmd.ExecuteReader()
+            Using myreader As FbDataReader = myselcmd.ExecuteReader()
             While myreader.Read
                 ' NewRow only builds a detached row with the table's columns; it is never added to
                 ' the table.
@@ -132,6 +132,7 @@ Partial Public Class clsExplorerGridFill
             End While
 
             myreader.Close()
+            End Using
 
         Catch exp As Exception
             If Show_Error = True Then
