@@ -110,6 +110,7 @@ Public Class clsFileFolder
                 myTrans = fbcon.BeginTransaction
 
                 blnTransComp = True
+                RollbackFlag = False
                 ' A single "&" in a label marks a mnemonic, so it is doubled to show file names
                 ' literally.
                 frmpro.lblMsg.Text = ("Importing files...  " + Replace(dsFileFolder.Tables("Container").Rows(i).Item("filename"), "&", "&&"))
@@ -156,6 +157,11 @@ Public Class clsFileFolder
                             End If
                             Windows.Forms.Application.DoEvents()
                             SingleUserSocket(i, dsFileFolder.Tables("Container").Rows(i), blnVersion)
+                            If blnFileServerSucess = False Then
+                                myTrans.Rollback()
+                                objMain.Activate()
+                                Exit Sub
+                            End If
                             insertProfProp()
 
                             'Fill the progressbar
@@ -368,10 +374,11 @@ Public Class clsFileFolder
 
                                             'insert new folder in DB
                                             Do
-                                                ' A new id is drawn on every pass. Any failure of
-                                                ' NEWFOLDER is swallowed and the loop tries again
-                                                ' with the next id, so the loop ends only on a
-                                                ' successful insert or on the path-length exit.
+                                                ' A new id is drawn on every pass. A failure of
+                                                ' NEWFOLDER on an id that is already taken makes
+                                                ' the loop try again with the next id. Any other
+                                                ' failure is raised, so the loop ends on a
+                                                ' successful insert, an error or the path-length exit.
                                                 strMaxID = GetMaxNo("FOLDERID", "FOLDERSTRUCTURE", "FD", 10, myTran)
                                                 ' The full server path must fit in 250 characters:
                                                 ' server root length, then the parent tag, one
@@ -406,6 +413,9 @@ Public Class clsFileFolder
                                                         .ExecuteNonQuery()
                                                         Exit Do
                                                     Catch ex As Exception
+                                                        If Not IdExists("select count(FOLDERID) from FOLDERSTRUCTURE where FOLDERID =@ID", strMaxID.Trim, myTran) Then
+                                                            Throw
+                                                        End If
                                                     End Try
                                                 End With
                                             Loop
@@ -710,6 +720,7 @@ Public Class clsFileFolder
                     frmCopy.ShowDialog(objMain)
                     strVersion = frmCopy.strVN
                     StrCurrentSize = frmCopy.intExistFileSize
+                    frmCopy.Dispose()
                 Else
                     StrCurrentSize = intCurrentsize
                 End If
@@ -886,6 +897,12 @@ Public Class clsFileFolder
                                     .ExecuteNonQuery()
                                     Exit Do
                                 Catch ex As Exception
+                                    ' A failure not caused by a taken id cancels the row, so
+                                    ' its files are not placed in the parent folder instead.
+                                    If Not IdExists("select count(FOLDERID) from FOLDERSTRUCTURE where FOLDERID =@ID", strFolderId.Trim, myTrans) Then
+                                        blnCancel = True
+                                        Exit Sub
+                                    End If
                                 End Try
                             End With
                         Loop
@@ -978,7 +995,9 @@ Public Class clsFileFolder
                                             End If
                                         End If
                                     End If
-                                    dtmodify = CType(fbRead.Item("FOLDERMODIFIEDDATE"), Date)
+                                    If Not IsDBNull(fbRead.Item("FOLDERMODIFIEDDATE")) Then
+                                        dtmodify = CType(fbRead.Item("FOLDERMODIFIEDDATE"), Date)
+                                    End If
                                     If Not IsDBNull(fbRead.Item("FOLDERDESC")) Then
                                         strDscr = (fbRead.Item("FOLDERDESC"))
                                     Else
@@ -987,6 +1006,7 @@ Public Class clsFileFolder
 
                                 Loop
 
+                                fbRead.Close()
                                 fbcmd1.Dispose()
 
                                 ' The folder prompt is shown only when the folder is not checked
@@ -1020,7 +1040,7 @@ Public Class clsFileFolder
                             fbcmd1 = New FirebirdSql.Data.Firebird.FbCommand
                             fbcmd1.Connection = fbcon
                             fbcmd1.Transaction = myTrans
-                            fbcmd1.CommandText = "Update folderstructure set FOLDERMODIFIEDDATE ='" + Format(dtmodify, "MM/dd/yyyy hh:mm:ss") + "' where folderid =@FOLDERID"
+                            fbcmd1.CommandText = "Update folderstructure set FOLDERMODIFIEDDATE ='" + Format(dtmodify, "MM/dd/yyyy H:mm:ss") + "' where folderid =@FOLDERID"
                             fbcmd1.Parameters.Add("@FOLDERID", strParentTag)
                             fbcmd1.ExecuteNonQuery()
                             fbcmd1.Dispose()
@@ -1106,7 +1126,7 @@ Public Class clsFileFolder
                     FirebirdCmd.Transaction = myTrans
                     Dim Fileen As Byte()
                     Do While True
-                        ' The loop retries NEWFILE with a fresh id until the insert succeeds.
+                        ' The loop retries NEWFILE with a fresh id while the id is already taken.
                         ' blnAuditAdd is set only on success, and CopyIn relies on it to decide
                         ' whether to log Created.
                         strMaxID = GetMaxNo("FILEID", "CONTAINER", "FL", 10, myTrans)
@@ -1147,6 +1167,9 @@ Public Class clsFileFolder
                                 blnAuditAdd = True
                                 Exit Do
                             Catch ex As Exception
+                                If Not IdExists("select count(FILEID) from CONTAINER where FILEID =@ID", strMaxID.Trim, myTrans) Then
+                                    Throw
+                                End If
                             End Try
                         End With
                     Loop
@@ -1284,6 +1307,18 @@ Public Class clsFileFolder
 
         End Try
     End Sub
+    ''' <summary>
+    ''' Returns True when the count query in strSQL finds a row for strId.
+    ''' </summary>
+    Private Function IdExists(ByVal strSQL As String, ByVal strId As String, ByVal trans As FirebirdSql.Data.Firebird.FbTransaction) As Boolean
+        Dim cmd As New FirebirdSql.Data.Firebird.FbCommand(strSQL, fbcon)
+        If Not trans Is Nothing Then
+            cmd.Transaction = trans
+        End If
+        cmd.Parameters.Add("@ID", strId)
+        IdExists = CInt(cmd.ExecuteScalar()) > 0
+        cmd.Dispose()
+    End Function
     Private Sub setParentTag(ByVal i As Integer)
         Try
             strParentTag = dsFileFolder.Tables("Container").Rows(i).Item("parenttag")
@@ -1418,6 +1453,10 @@ Public Class clsFileFolder
                                             DeleteVersion(strFileid, dsFileFolder.Tables("Container").Rows(i).Item("SFilePath").ToString.Substring(dsFileFolder.Tables("Container").Rows(i).Item("SFilePath").ToString.LastIndexOf(".")), myTrans)
                                         Else
                                             DeleteVersion(strFileid, , myTrans)
+                                        End If
+                                        If blnCancel Then
+                                            blnCancel = False
+                                            Exit Sub
                                         End If
                                         ' These audit events go to the source file id. The new
                                         ' file's Created event uses strMaxID.
@@ -1567,6 +1606,7 @@ Public Class clsFileFolder
                                             End If
                                         Catch ex As Exception
                                             XtraMessageBox.Show(Message("A186"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                            blnCancel = True
                                             mytrans.Rollback()
                                             Exit Sub
                                         End Try
@@ -1675,6 +1715,7 @@ Public Class clsFileFolder
                         Catch ex As Exception
 
                             XtraMessageBox.Show(Message("A186"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            blnCancel = True
                             mytrans.Rollback()
 
                             Exit Sub
@@ -1825,6 +1866,7 @@ Exitpath:
                     checkFileExists = False
                 End If
             End While
+            FbReadFil.Close()
             fbCmdFil.Dispose()
         Catch ex As Exception
 
@@ -1845,6 +1887,7 @@ Exitpath:
         Dim strFileName As String
         Dim FirebirdCmdFil As FirebirdSql.Data.Firebird.FbCommand
         Try
+            blnFileServerSucess = False
             If blnCrossPathLength Then
                 Exit Sub
             End If
@@ -1853,12 +1896,12 @@ Exitpath:
             strFilepath = dsFileFolder.Tables("Container").Rows(i).Item("SFilePath")
             blnsocketConnect = True
             If InStr(strFilepath.Trim, ".") <> 0 Then
-                If InStr(strFileName.Substring(strFileName.LastIndexOf(".")), "?") = 0 OrElse _
-                   InStr(strFileName.Substring(strFileName.LastIndexOf(".")), "\") = 0 OrElse _
-                   InStr(strFileName.Substring(strFileName.LastIndexOf(".")), "/") = 0 OrElse _
-                   InStr(strFileName.Substring(strFileName.LastIndexOf(".")), "*") = 0 OrElse _
-                   InStr(strFileName.Substring(strFileName.LastIndexOf(".")), "<") = 0 OrElse _
-                   InStr(strFileName.Substring(strFileName.LastIndexOf(".")), ">") = 0 OrElse _
+                If InStr(strFileName.Substring(strFileName.LastIndexOf(".")), "?") = 0 AndAlso _
+                   InStr(strFileName.Substring(strFileName.LastIndexOf(".")), "\") = 0 AndAlso _
+                   InStr(strFileName.Substring(strFileName.LastIndexOf(".")), "/") = 0 AndAlso _
+                   InStr(strFileName.Substring(strFileName.LastIndexOf(".")), "*") = 0 AndAlso _
+                   InStr(strFileName.Substring(strFileName.LastIndexOf(".")), "<") = 0 AndAlso _
+                   InStr(strFileName.Substring(strFileName.LastIndexOf(".")), ">") = 0 AndAlso _
                    InStr(strFileName.Substring(strFileName.LastIndexOf(".")), "|") = 0 Then
                     If Not strVersion Is Nothing Then
                         objServer.strVersionNote = strVersion
@@ -1990,6 +2033,7 @@ Exitpath:
         Dim FirebirdCmdFil As FirebirdSql.Data.Firebird.FbCommand
         Try
             Dim objServer As New clsFileServer
+            blnFileServerSucess = True
             If blnCrossPathLength Then
                 Exit Sub
             End If
@@ -2023,7 +2067,7 @@ Exitpath:
                         objServer.DoAction(clsFileServer.Action.Rename, strVerPathArr(0) + strFileName.Substring(strFileName.LastIndexOf(".")), strDestPath + "\" + maxVersion + strFileName.Substring(strFileName.LastIndexOf(".")), dtRow)
                         objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strDsfp + strFileName.Substring(strFileName.LastIndexOf(".")), dtRow)
                     Else
-                        objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strMaxID + strFileName.Substring(strFileName.LastIndexOf(".")), dtRow)
+                        blnFileServerSucess = objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strMaxID + strFileName.Substring(strFileName.LastIndexOf(".")), dtRow)
                     End If
 
                     Windows.Forms.Application.DoEvents()
@@ -2046,7 +2090,7 @@ Exitpath:
                     objServer.DoAction(clsFileServer.Action.Rename, strVerPathArr(0), strDestPath + "\" + maxVersion, dtRow)
                     objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strDsfp, dtRow)
                 Else
-                    objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strMaxID, dtRow)
+                    blnFileServerSucess = objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strMaxID, dtRow)
                 End If
                 If Not strVersion Is Nothing Then
                     objServer.strVersionNote = strVersion
