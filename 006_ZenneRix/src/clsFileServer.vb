@@ -123,24 +123,24 @@ Public Class clsFileServer
                     'Purpose: To Delete file and from specified location
                     If srcPath.Substring(srcPath.LastIndexOf("\") + 1, 2) = "FL" Then
                         If System.IO.File.Exists(strMainPath & "\" & srcPath) = True Then
-                            'Purpose: Delete the indexing of file from kazaa Index
-                            CreateIndexing(strMainPath & "\" & System.IO.Path.GetDirectoryName(srcPath), srcPath.ToString.Substring(srcPath.ToString.LastIndexOf("\") + 1))
-                            Application.DoEvents()
                             System.IO.File.SetAttributes(strMainPath & "\" & srcPath, IO.FileAttributes.Normal)
                             Application.DoEvents()
 
                             Try
                                 ' FreeFile returns the same number until a file is opened, so
                                 ' NumFile matches the handle opened on the next line. If the open
-                                ' fails, True is returned with the file still on disk and its
-                                ' index entry already removed.
+                                ' fails, False is returned with the file and its index entry
+                                ' left in place.
                                 NumFile = FreeFile()
                                 FileOpen(FreeFile(), strMainPath & "\" & srcPath, OpenMode.Random, OpenAccess.Read, OpenShare.LockRead)
                                 FileClose(NumFile)
                             Catch ex As Exception
-                                Return True
+                                Return False
                             End Try
                             System.IO.File.Delete(strMainPath & "\" & srcPath)
+                            Application.DoEvents()
+                            'Purpose: Delete the indexing of file from kazaa Index
+                            CreateIndexing(strMainPath & "\" & System.IO.Path.GetDirectoryName(srcPath), srcPath.ToString.Substring(srcPath.ToString.LastIndexOf("\") + 1))
                             Application.DoEvents()
                             Return True
                         Else
@@ -482,7 +482,7 @@ Public Class clsFileServer
                 strFName = CStr(dtFileRow("filename"))
                 doc.Add(Lucene.Net.Documents.Field.Text("filename", strFName))
 
-                If Not dtFileRow("filedesc") Is Nothing Then
+                If Not dtFileRow("filedesc") Is Nothing AndAlso Not IsDBNull(dtFileRow("filedesc")) Then
                     strdesc = CStr(dtFileRow("filedesc"))
                 Else
                     strdesc = ""
@@ -525,30 +525,31 @@ Public Class clsFileServer
                     doc.Add(Lucene.Net.Documents.Field.Text("modifydate", strDate))
                 ElseIf intAction = Action.Download Then
                     Dim dtConv As DateTime
-                    dtConv = CDate(Format(CDate(dtFileRow("CREATEDDATE")), "MM/dd/yyyy HH:mm:ss"))
+                    dtConv = CDate(dtFileRow("CREATEDDATE"))
                     doc.Add(Lucene.Net.Documents.Field.Text("createddate", Format(dtConv, "yyyyMMddHHmmss")))
-                    dtConv = CDate(Format(CDate(dtFileRow("ACCESSEDDATE")), "MM/dd/yyyy HH:mm:ss"))
+                    dtConv = CDate(dtFileRow("ACCESSEDDATE"))
                     doc.Add(Lucene.Net.Documents.Field.Text("accessdate", Format(dtConv, "yyyyMMddHHmmss")))
-                    dtConv = CDate(Format(CDate(dtFileRow("MODIFIEDDATE")), "MM/dd/yyyy HH:mm:ss"))
+                    dtConv = CDate(dtFileRow("MODIFIEDDATE"))
                     doc.Add(Lucene.Net.Documents.Field.Text("modifydate", Format(dtConv, "yyyyMMddHHmmss")))
                 Else
                     Dim dtConv As DateTime
                     dtConv = formatDateTimeConv(dtFileRow("CREATEDDATE").ToString)
                     doc.Add(Lucene.Net.Documents.Field.Text("createddate", Format(dtConv, "yyyyMMddHHmmss")))
-                    doc.Add(Lucene.Net.Documents.Field.Text("accessdate", Format(Now, "yyyyMMddHHmmss")))
                     dtConv = formatDateTimeConv(dtFileRow("ACCESSEDDATE").ToString)
+                    doc.Add(Lucene.Net.Documents.Field.Text("accessdate", Format(dtConv, "yyyyMMddHHmmss")))
+                    dtConv = formatDateTimeConv(dtFileRow("MODIFIEDDATE").ToString)
                     strDate = Format(dtConv, "yyyyMMddHHmmss")
                     doc.Add(Lucene.Net.Documents.Field.Text("modifydate", strDate))
                 End If
                 writer.AddDocument(doc)
 
+            Catch ex As Exception
+
+            Finally
                 'Purpose: clossing Index writer again if  new index is added.
                 writer.Close()
 
                 streamReader.Close()
-
-            Catch ex As Exception
-
             End Try
         Catch ex As Exception
 
