@@ -48,7 +48,7 @@ Public Class clsFileVersion
                 .Parameters.Add("@filepath", filepath)
                 .Parameters.Add("@filesize", filesize)
                 ' The date is sent as text in month-first order, not as a timestamp value.
-                .Parameters.Add("@filecreatedate", Format(Fdate, "MM/dd/yyyy H:mm:ss"))
+                .Parameters.Add("@filecreatedate", Fdate.ToString("MM/dd/yyyy H:mm:ss", System.Globalization.CultureInfo.InvariantCulture))
                 .Parameters.Add("@vernote", Vnote)
                 .ExecuteNonQuery()
             End With
@@ -119,6 +119,7 @@ Public Class clsFileVersion
                 versionno = s("version")
                 filesize = s("filesize")
             End While
+            s.Close()
             ' Copy adds a new record under NewFileId with the same version number. No creation
             ' date or note is passed.
             If flag = CutCopy.Copy Then
