@@ -25,6 +25,7 @@ Public Class clsGetIcon
     Const SHGFI_UseFileAttributes As Integer = &H10
 
     Private Declare Auto Function SHGetFileInfo Lib "shell32.dll" (ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
+    Private Declare Auto Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
     Dim nIndex As Integer = 0
     ''' <summary>
@@ -42,7 +43,8 @@ Public Class clsGetIcon
             Else
                 hImg = SHGetFileInfo(extension, 0, shfi, Marshal.SizeOf(shfi), SHGFI_ICON Or SHGFI_LARGEICON Or SHGFI_UseFileAttributes)
             End If
-            GetDefaultIcon = System.Drawing.Icon.FromHandle(shfi.hIcon)
+            GetDefaultIcon = CType(System.Drawing.Icon.FromHandle(shfi.hIcon).Clone(), Icon)
+            DestroyIcon(shfi.hIcon)
             ' flgMode 0 means no overlay. 1 means checked out, 2 means checked out by another
             ' user, and 3 means routed.
             If flgMode <> 0 Then GetDefaultIcon = CustomizeImage(GetDefaultIcon, flgMode)
@@ -69,7 +71,8 @@ Public Class clsGetIcon
             Dim mainAsm As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name.ToString()
             ' The resource name is looked up under this class's namespace, so the .ico files must
             ' be embedded there.
-            Dim CheckOutImage As Icon = New Icon(System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(Me.GetType(), mstype))
+            Dim resStream As System.IO.Stream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(Me.GetType(), mstype)
+            Dim CheckOutImage As Icon = New Icon(resStream)
             Dim curBitDepth As Integer = Image.GetPixelFormatSize(Imaging.PixelFormat.Format32bppArgb)
             Dim myImage As Bitmap = ExistingIcon.ToBitmap()
 
@@ -77,7 +80,13 @@ Public Class clsGetIcon
 
             ' The overlay is drawn unscaled into the top-left 16×16 area of the base icon.
             g.DrawIconUnstretched(CheckOutImage, New Rectangle(0, 0, 16, 16))
-            CustomizeImage = Icon.FromHandle(myImage.GetHicon)
+            Dim hNewIcon As IntPtr = myImage.GetHicon
+            CustomizeImage = CType(Icon.FromHandle(hNewIcon).Clone(), Icon)
+            DestroyIcon(hNewIcon)
+            g.Dispose()
+            myImage.Dispose()
+            CheckOutImage.Dispose()
+            resStream.Dispose()
 
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)

@@ -7,6 +7,7 @@
  *   SHGetPathFromIDList copies that path.
  * - SHGetFileInfo gives a blank icon (a GDI+ bitmap made through libgdiplus, which is what Mono's
  *   Icon.FromHandle reads here), 16x16 or 32x32.
+ * - DestroyIcon frees such an icon (a GDI+ image).
  * - The WNet enumeration finds no network resources.
  * - The rest do nothing and report success. */
 #include <string.h>
@@ -79,6 +80,17 @@ intptr_t SHGetFileInfo(const void *path, int attributes, void *info, int infoSiz
 }
 intptr_t SHGetFileInfoA(const void *p, int a, void *i, int s, int f) { return SHGetFileInfo(p, a, i, s, f); }
 intptr_t SHGetFileInfoW(const void *p, int a, void *i, int s, int f) { return SHGetFileInfo(p, a, i, s, f); }
+
+/* user32 */
+int DestroyIcon(void *icon)
+{
+    static int (*disposeImage)(void *);
+    if (!disposeImage) {
+        void *gdiplus = dlopen("libgdiplus.so.0", RTLD_LAZY);
+        if (gdiplus) disposeImage = dlsym(gdiplus, "GdipDisposeImage");
+    }
+    return icon && disposeImage && disposeImage(icon) == 0;
+}
 
 /* ole32 */
 void CoTaskMemFree(int mem) { }
