@@ -448,7 +448,7 @@ Public Class clsMyInfo
         Dim row As DataRow
         Dim dtblFolder As New DataTable
         Dim ds As New DataSet
-        Dim curCurrent As Cursor
+        Dim curCurrent As Cursor = Cursor.Current
         Try
             blnDrawSolidLine = True
             gvExplorer.OptionsView.EnableAppearanceEvenRow = False
@@ -534,7 +534,7 @@ Public Class clsMyInfo
         Dim row As DataRow
         Dim dtblFolder As New DataTable
         Dim ds As New DataSet
-        Dim curCurrent As Cursor
+        Dim curCurrent As Cursor = Cursor.Current
         Try
             blnDrawSolidLine = False
             CloseConnection()
@@ -772,6 +772,7 @@ Public Class clsMyInfo
                     ' own catid and itemid from the hidden columns 2 and 3.
                     CatItemID = MainModule.GetMyInfoMaxNo("catitemid", "categoryitemvalue", "CI", 7)
                     For i = 0 To gvExplorer.RowCount - 1
+                        cmdec.Dispose()
                         cmdec = New FbCommand("insert into categoryitemvalue (catitemid,catid, itemid,itemvalue) values  (@catitemid, @catid, @itemid, @itemvalue) ", fbcon)
                         cmdec.Parameters.Add("@catitemid", CatItemID)
                         cmdec.Parameters.Add("@catid", gvExplorer.GetRowCellValue(i, gvExplorer.Columns(2)))
@@ -786,6 +787,7 @@ Public Class clsMyInfo
                         ' The catitemid comes from the focused tree node, which
                         ' FillMyInformationDetails focused through FolderGV. Rows are matched by
                         ' itemid, so the row order does not matter here.
+                        cmdec.Dispose()
                         cmdec = New FbCommand("update categoryitemvalue set itemvalue=@itemvalue where catitemid = @catitemid and itemid=@itemid", fbcon)
                         cmdec.Parameters.Add("@itemvalue", PassFile(gvExplorer.GetRowCellValue(j, gvExplorer.Columns(1)).ToString.Trim, True, ""))
                         cmdec.Parameters.Add("@catitemid", trvExplorer.FocusedNode.Item(1))
@@ -1069,6 +1071,7 @@ Public Class clsMyInfo
     End Sub
 
     Private Sub gdExplorer_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles gdExplorer.MouseDown
+        j = Int16.MinValue
         HitPoint.X = e.X
         HitPoint.Y = e.Y
     End Sub
@@ -1235,7 +1238,7 @@ Public Class clsMyInfo
                 Exit Sub
             ElseIf e.Column.FieldName = "Desc" Then
                 If blnLock = False Then
-                    e.Graphics.DrawRectangle(New Pen(Color.DimGray, 1), e.Bounds)
+                    e.Graphics.DrawRectangle(Pens.DimGray, e.Bounds)
                 End If
                 If IsDBNull(gvExplorer.GetRowCellValue(e.RowHandle, gvExplorer.Columns("Hiddenflag"))) Then
                     Exit Sub
