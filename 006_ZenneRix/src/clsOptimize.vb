@@ -20,7 +20,11 @@ Public Class clsOptimize
             ' The third argument False opens the existing index instead of creating an empty one.
             ' Any index error is swallowed so the file and database cleanup still runs.
             Dim writer As New IndexWriter(strIdxPath, New StandardAnalyzer(), False)
-            writer.Optimize()
+            Try
+                writer.Optimize()
+            Finally
+                writer.Close()
+            End Try
         Catch ex As Exception
         End Try
 
@@ -83,9 +87,9 @@ Public Class clsOptimize
             ' IgnoreLimbo lets the backup proceed past limbo transactions instead of failing on
             ' them.
             fbbackupsvc.Options = FbBackupFlags.IgnoreLimbo
-            ' CInt throws OverflowException when the database file is larger than Integer.MaxValue
-            ' bytes.
-            fbbackupsvc.BackupFiles.Add(New FbBackupFile(Path.GetTempPath() & "Melranex\" & "DVPSDB.gbk", CInt(FileLen(Path.GetDirectoryName(strMainPath) & "\Tab\DVPSDB.FDB"))))
+            ' The length is capped at Integer.MaxValue so CInt does not overflow for database files
+            ' larger than that.
+            fbbackupsvc.BackupFiles.Add(New FbBackupFile(Path.GetTempPath() & "Melranex\" & "DVPSDB.gbk", CInt(Math.Min(FileLen(Path.GetDirectoryName(strMainPath) & "\Tab\DVPSDB.FDB"), CLng(Integer.MaxValue)))))
             fbbackupsvc.Execute()
         Catch ex As Exception
             Throw ex
@@ -110,12 +114,12 @@ Public Class clsOptimize
 
         Catch ex As Exception
             If Show_Error Then MessageBox.Show(ex.ToString)
-            ' On an IOException, Tab1 is left in place and is not moved back.
+            ' On an IOException, a warning is shown before Tab1 is moved back.
             If TypeOf ex Is IOException Then
                 DevExpress.XtraEditors.XtraMessageBox.Show(objMain, Message("A211"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                Throw ex
             End If
             RestoreSafePoint()
+            OpenConnection()
             Throw ex
         End Try
     End Sub
@@ -152,7 +156,7 @@ Public Class clsOptimize
             ' file is absent.
             fbrestoresvc.Options = FbRestoreFlags.Create
             fbrestoresvc.PageSize = 8192
-            fbrestoresvc.BackupFiles.Add(New FbBackupFile(Path.GetTempPath() & "Melranex\" & "DVPSDB.gbk", CInt(FileLen(Path.GetTempPath() & "Melranex\" & "DVPSDB.gbk"))))
+            fbrestoresvc.BackupFiles.Add(New FbBackupFile(Path.GetTempPath() & "Melranex\" & "DVPSDB.gbk", CInt(Math.Min(FileLen(Path.GetTempPath() & "Melranex\" & "DVPSDB.gbk"), CLng(Integer.MaxValue)))))
             fbrestoresvc.Verbose = True
             fbrestoresvc.ConnectionString = "Local Server=" & Environment.MachineName & _
             ";Database=" & Path.GetDirectoryName(strMainPath) & "\Tab\DVPSDB.FDB;User=SYSDBA;Password=" & dbPwd
