@@ -162,7 +162,7 @@ Public Class clsTreeviewMain
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString())
         Finally
-            dr.Close()
+            If Not dr Is Nothing Then dr.Close()
             cmd.Dispose()
         End Try
     End Sub
@@ -261,7 +261,7 @@ Public Class clsTreeviewMain
             If Show_Error = True Then MessageBox.Show(ex.ToString())
         Finally
             cmd.Dispose()
-            dr.Close()
+            If Not dr Is Nothing Then dr.Close()
         End Try
 
     End Sub
@@ -286,10 +286,9 @@ Public Class clsTreeviewMain
                 For Each eachdir In dir
                     dinf = New DirectoryInfo(eachdir)
                     If ShowHiddenFolder = 2 Then
-                        ' Only exact attribute sets are hidden: Hidden+Directory (2+16=18) or
-                        ' ReadOnly+Hidden+Directory (1+2+16=19). A hidden folder with any further
-                        ' flag, such as System, is still listed.
-                        If (dinf.Attributes <> FileAttributes.Hidden + FileAttributes.Directory) And (dinf.Attributes <> FileAttributes.ReadOnly + FileAttributes.Hidden + FileAttributes.Directory) Then
+                        ' A folder with the Hidden flag is skipped, whatever other flags it
+                        ' carries.
+                        If (dinf.Attributes And FileAttributes.Hidden) = 0 Then
                             ' This system folder is skipped by name, case-insensitively, in both
                             ' branches.
                             If StrComp(Path.GetFileName(eachdir), "System Volume Information", CompareMethod.Text) <> 0 Then
@@ -386,7 +385,7 @@ Public Class clsTreeviewMain
 
                 dinf = New DirectoryInfo(eachdir)
                 If ShowHiddenFolder = 2 Then
-                    If (dinf.Attributes <> FileAttributes.Hidden + FileAttributes.Directory) And (dinf.Attributes <> FileAttributes.ReadOnly + FileAttributes.Hidden + FileAttributes.Directory) Then
+                    If (dinf.Attributes And FileAttributes.Hidden) = 0 Then
                         strd = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, dtfnode.Id, -1, 0, 0)
                         strd.Tag = "DT"
                         strd.HasChildren = HasFolder(eachdir)
@@ -438,9 +437,9 @@ Public Class clsTreeviewMain
             For Each eachdir In dir
                 dinf = New DirectoryInfo(eachdir)
                 If ShowHiddenFolder = 2 Then
-                    ' Folders whose attributes equal &H2416 exactly are skipped in both branches,
-                    ' whatever ShowHiddenFolder is.
-                    If (dinf.Attributes <> &H2416) And (dinf.Attributes <> FileAttributes.Hidden + FileAttributes.Directory) And (dinf.Attributes <> FileAttributes.ReadOnly + FileAttributes.Hidden + FileAttributes.Directory) Then
+                    ' A folder with the Hidden flag is skipped here (this covers &H2416); the
+                    ' other branch skips only attributes equal to &H2416 exactly.
+                    If (dinf.Attributes And FileAttributes.Hidden) = 0 Then
                         strd = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, mdfnode.Id, 0, -1, 0)
                         strd.Tag = "MD"
                         strd.HasChildren = HasFolder(eachdir)
