@@ -90,6 +90,9 @@ Public Class clsAudit_Trail
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
+        Finally
+            If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
+            If cmdComm IsNot Nothing Then cmdComm.Dispose()
         End Try
     End Sub
 
@@ -118,6 +121,9 @@ Public Class clsAudit_Trail
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
+        Finally
+            If myReader IsNot Nothing AndAlso Not myReader.IsClosed Then myReader.Close()
+            If cmdComm IsNot Nothing Then cmdComm.Dispose()
         End Try
     End Sub
 
@@ -198,8 +204,8 @@ Public Class clsAudit_Trail
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
-            ' Any failure skips the deletes and leaves MYtrans open for the caller.
-            Exit Sub
+            ' Any failure skips the deletes, leaves MYtrans open and is passed on to the caller.
+            Throw
         End Try
     End Sub
 End Class
