@@ -12,8 +12,8 @@ Public Class cmbtreeCtrl
     End Sub
 
     Private Sub cmbFileOpen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbFileOpen.Click
-        trvFold.Visible = False
-        pnlFile.Height = trvFold.Height
+        trvFold.Visible = True
+        pnlFile.Height = trvFold.Bottom + cmbFileOpen.Top
     End Sub
 
 End Class
