@@ -33,7 +33,10 @@ Public Class frmAbout
 
         LoadApplicationIcon(Me)
         key = LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser")
-        strVersion = key.GetValue("Version")
+        If key IsNot Nothing Then
+            strVersion = key.GetValue("Version")
+            key.Close()
+        End If
         lblAbout.Text = vbCrLf & "ZenneRix " & strVersion & vbCrLf & vbCrLf & " ©2007. Fabrikam Software. All rights reserved." & vbCrLf & vbCrLf & "Warning: This computer program is protected by copyright laws and international" & vbCrLf & "treaties. Unauthorized reproduction or distribution of this program, or any portion" & vbCrLf & "of it, is strictly prohibited." & vbCrLf & vbCrLf & "MELRANEX and the MELRANEX logo are trademarks of Fabrikam Software, " & vbCrLf & "LLC and may be registered in certain jurisdictions. All other names and marks are" & vbCrLf & "property of their respective owners."
         If blnRegister = True Then
             lblKey.Text = strDecryptedKey
