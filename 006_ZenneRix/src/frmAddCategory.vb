@@ -78,7 +78,7 @@ Public Class frmAddCategory
         Try
             LoadApplicationIcon(Me)
             ' OpenMode "E" loads an existing category and "N" starts a new one. Any other value
-            ' leaves the form empty, and errors here are swallowed.
+            ' leaves the form empty. An error here is shown and saving is turned off.
             If OpenMode = "E" Then
                 Me.Text = strDPETitle & " - Edit Category"
                 FillProperty(mCatID)
@@ -101,6 +101,9 @@ Public Class frmAddCategory
                 btnDelete.Enabled = False
             End If
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            btnOk.Enabled = False
+            btnReorder.Enabled = False
         End Try
     End Sub
 
@@ -180,7 +183,7 @@ Public Class frmAddCategory
                     Loop
 
                     ''Assign row of data table
-                    dr = ds.Tables("ITEM").DefaultView(gvCategory.FocusedRowHandle).Row
+                    dr = gvCategory.GetDataRow(gvCategory.FocusedRowHandle)
 
                 Case "D"
                     ''If user selects NOTE and NOTES column then can not able delete.
@@ -194,7 +197,7 @@ Public Class frmAddCategory
 
                         ''Delete Row.
                         ''--delete in such way so maintain column position.
-                        ds.Tables("ITEM").DefaultView(gvCategory.FocusedRowHandle).Delete()
+                        gvCategory.GetDataRow(gvCategory.FocusedRowHandle).Delete()
 
                         ''Change SrNo.
                         For i = 0 To ds.Tables("ITEM").DefaultView.Count - 1
@@ -242,6 +245,7 @@ Public Class frmAddCategory
             gdCategory.Refresh()
             gdCategory.DataSource = ds.Tables("ITEM")
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -493,6 +497,7 @@ Public Class frmAddCategory
         ' Confirmation comes first because the category and its properties are written to the
         ' database before the reorder dialog opens. Cancelling this form later does not undo that.
         If XtraMessageBox.Show(Message("A117"), strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+            If CheckValidData() Then Exit Sub
             ''It checks no duplicate item.
             If ExistName.ToUpper <> txtCatName.Text.Trim.ToUpper AndAlso IsDuplicate(txtCatName.Text.Trim, "catname", "category", 0) Then
                 XtraMessageBox.Show("Category " & Message("A9"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -580,11 +585,10 @@ Public Class frmAddCategory
                     ExistName = txtCatName.Text
                 End If
                 Dim objFrmReOrder As New frmReorder(OpenMode, catid)
-                If objFrmReOrder.ShowDialog = Windows.Forms.DialogResult.OK Then
-                    ' Reloading replaces both tables with the saved rows, all Unchanged, so a
-                    ' later OK does not write the same changes again.
-                    FillProperty(catid)
-                End If
+                objFrmReOrder.ShowDialog()
+                ' Reloading replaces both tables with the saved rows, all Unchanged, so a
+                ' later OK does not write the same changes again.
+                FillProperty(catid)
             Catch ex As Exception
                 If Show_Error Then MessageBox.Show(ex.ToString)
             Finally
