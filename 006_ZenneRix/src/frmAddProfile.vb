@@ -61,7 +61,7 @@ Partial Public Class frmAddProfile
             dgridViewProf.Columns("Data Type").OptionsColumn.AllowEdit = False
             dgridViewProf.Columns("PropertyID").VisibleIndex = -1
             dgridViewProf.Columns("Description").VisibleIndex = -1
-            dgridViewProf.Columns("Default Value").VisibleIndex = -1
+            dgridViewProf.Columns("Default Value").Visible = True
             dgridViewProf.Columns("Property Name").Caption = "Property"
             dgridViewProf.Columns("Data Type").Caption = "Type"
             dgridViewProf.Columns("Property Name").Width = 150
@@ -96,6 +96,7 @@ Partial Public Class frmAddProfile
                 ' Rows are deleted from the highest selected handle down. Deleting a row shifts
                 ' the handles after it, so going downward keeps the remaining lower handles
                 ' pointing at the same rows.
+                Array.Sort(aintSelectedRowHandles)
                 For i = aintSelectedRowHandles.Length - 1 To 0 Step -1
                     dgridViewProp.DeleteRow(aintSelectedRowHandles(i))
                 Next
@@ -123,6 +124,7 @@ Partial Public Class frmAddProfile
                     dgridViewProp.SetRowCellValue(dgridViewProp.FocusedRowHandle, "DATATYPE", dgridViewProf.GetRowCellValue(aintSelectedRowHandles(i), dgridViewProf.Columns("Data Type")))
                 Next
 
+                Array.Sort(aintSelectedRowHandles)
                 For i = aintSelectedRowHandles.Length - 1 To 0 Step -1
                     dgridViewProf.DeleteRow(aintSelectedRowHandles(i))
                 Next
@@ -198,8 +200,8 @@ Partial Public Class frmAddProfile
     End Function
     ''' <summary>
     ''' Returns True, after showing message A14, when another profile already has the trimmed name,
-    ''' ignoring case. Returns False when none matches. Single quotes are doubled to keep the SQL
-    ''' literal intact.
+    ''' ignoring case, and also when the check itself fails. Returns False when none matches. Single
+    ''' quotes are doubled to keep the SQL literal intact.
     ''' </summary>
     Private Function namevalidation(Optional ByVal strID As String = "") As Boolean
         'check if the entered name is already exists
@@ -207,9 +209,9 @@ Partial Public Class frmAddProfile
 
         Try
             If strID = "" Then
-                cmdcheck = New FbCommand("select PROFILENAME from PROFILE where Upper(profilename) like '" & Replace(UCase(Trim(txtProfile.Text)), "'", "''") & "'", MainModule.fbcon)
+                cmdcheck = New FbCommand("select PROFILENAME from PROFILE where Upper(profilename) = '" & Replace(UCase(Trim(txtProfile.Text)), "'", "''") & "'", MainModule.fbcon)
             Else
-                cmdcheck = New FbCommand("select PROFILENAME from PROFILE where Upper(profilename) like '" & Replace(UCase(Trim(txtProfile.Text)), "'", "''") & "' and profileid <> '" & strID & "'", MainModule.fbcon)
+                cmdcheck = New FbCommand("select PROFILENAME from PROFILE where Upper(profilename) = '" & Replace(UCase(Trim(txtProfile.Text)), "'", "''") & "' and profileid <> '" & strID & "'", MainModule.fbcon)
             End If
 
             If Not (cmdcheck.ExecuteScalar Is DBNull.Value Or cmdcheck.ExecuteScalar Is Nothing) Then
@@ -219,9 +221,11 @@ Partial Public Class frmAddProfile
                 Return True
 
             End If
+            cmdcheck.Dispose()
 
         Catch enamevalidation As Exception
             If Show_Error = True Then MessageBox.Show(enamevalidation.ToString)
+            Return True
         End Try
     End Function
     ''' <summary>
@@ -430,6 +434,7 @@ Partial Public Class frmAddProfile
                     End With
                     For i = 0 To dgridViewProf.RowCount - 1
                         intpropertyid = dgridViewProf.GetRowCellValue(i, dgridViewProf.Columns("PropertyID"))
+                        strdefaultvalue = Nothing
                         If IsDBNull(dgridViewProf.GetRowCellValue(i, dgridViewProf.Columns("Default Value"))) = False Then
                             strdefaultvalue = dgridViewProf.GetRowCellValue(i, dgridViewProf.Columns("Default Value"))
                         End If
@@ -440,6 +445,7 @@ Partial Public Class frmAddProfile
                         ' into an empty string before it is sent.
                         fbdaprop.InsertCommand.Parameters.Add("@DEFVAL", strdefaultvalue & "")
                         fbdaprop.InsertCommand.ExecuteNonQuery()
+                        fbdaprop.InsertCommand.Dispose()
                     Next i
                 Else
                     XtraMessageBox.Show(Message("A20"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -465,6 +471,7 @@ Partial Public Class frmAddProfile
                     End With
                     For i = 0 To dgridViewProf.RowCount - 1
                         intpropertyid = dgridViewProf.GetRowCellValue(i, dgridViewProf.Columns("PropertyID"))
+                        strdefaultvalue = Nothing
                         If IsDBNull(dgridViewProf.GetRowCellValue(i, dgridViewProf.Columns("Default Value"))) = False Then
                             strdefaultvalue = dgridViewProf.GetRowCellValue(i, dgridViewProf.Columns("Default Value"))
                         End If
@@ -473,6 +480,7 @@ Partial Public Class frmAddProfile
                         fbdaprop.InsertCommand.Parameters.Add("@PROPID", intpropertyid)
                         fbdaprop.InsertCommand.Parameters.Add("@DEFVAL", strdefaultvalue & "")
                         fbdaprop.InsertCommand.ExecuteNonQuery()
+                        fbdaprop.InsertCommand.Dispose()
                     Next i
                 Else
                     XtraMessageBox.Show(Message("A20"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -482,6 +490,8 @@ Partial Public Class frmAddProfile
             End If
         Catch eSave As Exception
             If Show_Error = True Then MessageBox.Show(eSave.ToString)
+        Finally
+            If fbdaprop IsNot Nothing Then fbdaprop.Dispose()
         End Try
 
         fbdapprop.Dispose()
