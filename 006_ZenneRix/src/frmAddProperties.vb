@@ -98,10 +98,10 @@ Public Class frmAddProperties
             Else
                 'Static
                 If intSaveMode = 2 Then
+                    If namevalidation(intPropID) Then Exit Sub
                     editstaticdata()
                 Else
                     If namevalidation() = True Then
-                        DevExpress.XtraEditors.XtraMessageBox.Show(Message("A13"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         txtProperty.Focus()
                         Exit Sub
                     End If
@@ -110,6 +110,7 @@ Public Class frmAddProperties
             End If
             Me.Close()
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -383,6 +384,7 @@ Public Class frmAddProperties
 
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString())
+            Throw
         End Try
     End Function
 
@@ -405,6 +407,7 @@ Public Class frmAddProperties
             End With
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString())
+            Throw
         End Try
     End Function
 
@@ -448,6 +451,7 @@ Public Class frmAddProperties
 
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString())
+            Throw
         End Try
     End Function
 
@@ -484,6 +488,7 @@ Public Class frmAddProperties
             fbadp.Dispose()
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString())
+            Throw
         End Try
     End Function
 
@@ -497,12 +502,11 @@ Public Class frmAddProperties
             Dim fbcmd As FbCommand
             Try
                 If strID = "" Then
-                    ' LIKE treats % and _ typed in the name as wildcards, so "A_C" also matches
-                    ' "ABC".
-                    fbcmd = New FbCommand("select propertyname from PROPERTIES where Upper(propertyname) like @PNAME", fbcon)
+                    ' An exact comparison, so % and _ typed in the name match only themselves.
+                    fbcmd = New FbCommand("select propertyname from PROPERTIES where Upper(propertyname) = @PNAME", fbcon)
                     fbcmd.Parameters.Add("@PNAME", UCase(Trim(txtProperty.Text)))
                 Else
-                    fbcmd = New FbCommand("select propertyname from PROPERTIES where Upper(propertyname) like @PNAME" & _
+                    fbcmd = New FbCommand("select propertyname from PROPERTIES where Upper(propertyname) = @PNAME" & _
                                           " and propertyid <> @PID", fbcon)
                     fbcmd.Parameters.Add("@PNAME", UCase(Trim(txtProperty.Text)))
                     fbcmd.Parameters.Add("@PID", strID)
@@ -581,10 +585,13 @@ Public Class frmAddProperties
                     lbxValue.SetItemValue(Trim(txtAdd.Text), lbxValue.SelectedIndex)
                     txtAdd.Text = ""
                     btnAdd.Text = "&Add"
+                    btnEdit.Text = "&Edit"
                     If lbxValue.Focus = False Then
                         btnEdit.Enabled = False
+                        btnDelete.Enabled = False
                     Else
                         btnEdit.Enabled = True
+                        btnDelete.Enabled = True
                     End If
                     blnflag2 = True
                 End If
