@@ -429,6 +429,13 @@ Public Class frmAdd_EditRepository
                     If copyDirectory(strLoc, strLoc1) = False Then
                         wait.Dispose()
                         XtraMessageBox.Show(Message("A252"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        If dsRep.Tables("tbRep").Rows(dtRowIndex).Item("CURR") = 1 Then
+                            Try
+                                fbcon.Open()
+                            Catch ex1 As Exception
+
+                            End Try
+                        End If
                         Me.DialogResult = DialogResult.Cancel
                         Exit Sub
                     End If
