@@ -81,7 +81,7 @@ Partial Public Class frmBackupRestore
                                 str(1) = SR.ReadLine()
                                 b = SR.ReadLine()
 
-                                If InStr(b, "M", CompareMethod.Text) < 0 Then
+                                If InStr(b, "M", CompareMethod.Text) = 0 Then
                                     Dim dat As DateTime = New Date(CInt(b.Substring(6, 4)), CInt(b.Substring(0, 2)), CInt(b.Substring(3, 2)), CInt(b.Substring(11, 2)), CInt(b.Substring(14, 2)), 0)
                                     b = dat.ToString
                                     ' Drops the last three characters of the culture-formatted
@@ -97,6 +97,7 @@ Partial Public Class frmBackupRestore
                                 ' and the file was found. If it is still Nothing later, the
                                 ' restore is blocked with A256.
                                 strBackupVersion = SR.ReadLine()
+                                SR.Close()
 
                                 lblfiledescription1.Text = "Restore Type: " & IIf(str(0) = "1", "Single disk restore", "Multiple disk restore")
                                 lblfilename1.Text = "Backup Name: " & str(1)
