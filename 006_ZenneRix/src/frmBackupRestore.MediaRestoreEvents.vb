@@ -14,14 +14,20 @@ Partial Public Class frmBackupRestore
 
 #Region "Restoration of data"
     Private Sub MediaRestore()
-        ' This is set only in the Catch block, so the Finally block reports success and ejects the
-        ' disc only when no exception occurred.
+        ' This is set in the Catch block or when the backup configuration file is missing, so the
+        ' Finally block reports success and ejects the disc only when the restore completed.
         Dim finish_stage As Boolean
         Try
             strLabelMessage = "Restoring data. This may take longer time depending on the size of documents repository"
             Invoke(wl)
 
             cmdCancel.Text = "&Cancel"
+
+            If File.Exists(strRestoreSubDirectory + "\DVbackconf.dvf") = False Then
+                DevExpress.XtraEditors.XtraMessageBox.Show(Me, Message("A154"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                finish_stage = True
+                Exit Sub
+            End If
 
             ' With a safe point, a failed restore is rolled back in the Catch block. Without one,
             ' the connection is closed and the Firebird pools are cleared so no pooled connection
@@ -33,11 +39,6 @@ Partial Public Class frmBackupRestore
                     fbcon.Close()
                     FirebirdSql.Data.Firebird.FbConnection.ClearAllPools()
                 End If
-            End If
-
-            If File.Exists(strRestoreSubDirectory + "\DVbackconf.dvf") = False Then
-                DevExpress.XtraEditors.XtraMessageBox.Show(Me, Message("A154"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Exit Sub
             End If
 
             Dim fileReader As StreamReader
@@ -402,8 +403,15 @@ Partial Public Class frmBackupRestore
                         MCDBurner.LoadMedium()
 
                         Application.DoEvents()
+                        ' The form is disabled while the drive loads, so no click re-enters its
+                        ' handlers. Without a ready disc after a minute, A152 is asked again.
+                        Me.Enabled = False
+                        Dim readyBy As Date = Now.AddMinutes(1)
                         Do
-                        Loop Until MCDBurner.TestUnitReady
+                            Application.DoEvents()
+                        Loop Until MCDBurner.TestUnitReady Or Now > readyBy
+                        Me.Enabled = True
+                        If Not MCDBurner.TestUnitReady Then Continue Do
 
                         If cbxEraseDisk.Checked Then
                             ' A blank disc, with all blocks free or no sessions, is burned
