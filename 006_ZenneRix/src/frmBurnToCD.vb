@@ -63,6 +63,7 @@ Public Class frmBurnToCD
                         Application.DoEvents()
                         MCDBurner.AbortOperation()
                         Do Until MCDBurner.State() = CS_IDLE
+                            Application.DoEvents()
                         Loop
                         lblMessage.Text = "Burning cancelled."
                         cmdCancel.Enabled = True
@@ -143,12 +144,15 @@ Public Class frmBurnToCD
                         cmdfolder.Parameters.Add("@fdnt", 1)
                         cmdfolder.Parameters.Add("@flnt", 1)
                         dtrfolder = cmdfolder.ExecuteReader
-                        dtrfolder.Read()
-                        ' Writes the folder size back into the row as well as adding it to the
-                        ' total.
-                        dtTable.Rows(i)("size") = dtrfolder("size2")
-                        SelectedSize = SelectedSize + dtrfolder("size2")
-                        dtrfolder.Close()
+                        Try
+                            dtrfolder.Read()
+                            ' Writes the folder size back into the row as well as adding it to the
+                            ' total.
+                            dtTable.Rows(i)("size") = dtrfolder("size2")
+                            SelectedSize = SelectedSize + dtrfolder("size2")
+                        Finally
+                            dtrfolder.Close()
+                        End Try
                     Else
                         SelectedSize = SelectedSize + dtTable.Rows(i)("Size")
                     End If
@@ -235,7 +239,7 @@ Public Class frmBurnToCD
             End If
         Catch Exp As Exception
             If TypeOf (Exp) Is Threading.ThreadAbortException Then
-                Me.Close()
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
             Else
                 If Show_Error Then
                     System.Windows.Forms.MessageBox.Show(Exp.ToString)
@@ -266,7 +270,8 @@ Public Class frmBurnToCD
             cmbDevices.Properties.ReadOnly = True
             cmbSpeed.Properties.ReadOnly = True
             cbxVerifyDisk.Properties.ReadOnly = True
-            MCDBurner.SetDeviceSpeed(Val(cmbSpeed.Text), Val(cmbSpeed.Text))
+            Dim Speed As Double = Val(cmbSpeed.Text) * 176.46 * If(MCDBurner.DiscIs() > 4, 8, 1)
+            MCDBurner.SetDeviceSpeed(Speed, Speed)
             thread = New Threading.Thread(AddressOf StartCdburning)
             thread.Start()
         Else
@@ -300,7 +305,7 @@ Public Class frmBurnToCD
             Dim temp As String
             Dim StrPrevSpeed As String
             Dim DiskType As Int16 = MCDBurner.DiscIs()
-            If DiskType >= 4 Then
+            If DiskType > 4 Then
                 Divider = 8
             Else
                 Divider = 1
@@ -485,20 +490,23 @@ Public Class frmBurnToCD
 
     Private Sub lblUsedSpace_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim rect = e.ClipRectangle
-        Dim brush As LinearGradientBrush = New LinearGradientBrush(rect, Color.Blue, Color.Blue, LinearGradientMode.Horizontal)
-        e.Graphics.FillRectangle(brush, rect)
+        Using brush As LinearGradientBrush = New LinearGradientBrush(rect, Color.Blue, Color.Blue, LinearGradientMode.Horizontal)
+            e.Graphics.FillRectangle(brush, rect)
+        End Using
     End Sub
 
     Private Sub lblSelectedSpace_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim rect = e.ClipRectangle
-        Dim brush As LinearGradientBrush = New LinearGradientBrush(rect, Color.Yellow, Color.Azure, LinearGradientMode.ForwardDiagonal)
-        e.Graphics.FillRectangle(brush, rect)
+        Using brush As LinearGradientBrush = New LinearGradientBrush(rect, Color.Yellow, Color.Azure, LinearGradientMode.ForwardDiagonal)
+            e.Graphics.FillRectangle(brush, rect)
+        End Using
     End Sub
 
     Private Sub lblExceedSize_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim rect = e.ClipRectangle
-        Dim brush As LinearGradientBrush = New LinearGradientBrush(rect, Color.Red, Color.Azure, LinearGradientMode.ForwardDiagonal)
-        e.Graphics.FillRectangle(brush, rect)
+        Using brush As LinearGradientBrush = New LinearGradientBrush(rect, Color.Red, Color.Azure, LinearGradientMode.ForwardDiagonal)
+            e.Graphics.FillRectangle(brush, rect)
+        End Using
     End Sub
     ''' <summary>
     ''' Deletes depth first, because Directory.Delete without the recursive flag needs an empty
