@@ -120,6 +120,8 @@ Public Class frmCanbinet_Folder
                     Me.chkSetVersion.Checked = True
                 End If
             End While
+            fbReader.Close()
+            fwcmd.Dispose()
             fwcmd = New FbCommand("select subsettings,Aadd,acopy,amove,aviewed,arename,movedtotrash,arestored,versionchanged,ascanned,checkedin,checkedout,profilechanged,permanentdeleted,subsettings,changeaudit from audittrail where fileid=@FID", fbcon)
             fwcmd.Parameters.Add("@FID", fileFolderParentid)
             fbReader = fwcmd.ExecuteReader()
@@ -209,6 +211,8 @@ Public Class frmCanbinet_Folder
                     ChkAudit.Checked = True
                 End If
             End While
+            fbReader.Close()
+            fwcmd.Dispose()
         Catch ex As Exception
             If Show_Error = True Then
                 MessageBox.Show(ex.ToString)
@@ -419,7 +423,7 @@ Public Class frmCanbinet_Folder
             ' mode.
             If node.Tag.Trim <> "" And Me.Tag = "Add New" Then
                 For rowcount = 0 To dgridviewprof.RowCount - 1
-                    If dgridviewprof.GetRowCellValue(rowcount, dgridviewprof.Columns("Default")) = True Then
+                    If dgridviewprof.GetRowCellValue(rowcount, dgridviewprof.Columns("Add")) = True Then
                         With cmdProfile
                             .Parameters.Clear()
                             .CommandType = CommandType.StoredProcedure
@@ -441,6 +445,7 @@ Public Class frmCanbinet_Folder
             If Show_Error = True Then
                 MessageBox.Show(ex.ToString)
             End If
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -500,7 +505,7 @@ Public Class frmCanbinet_Folder
                         ' Only rows with drflag 'D' count as existing cabinets, matching the @FLG
                         ' "D" that NEWDRAWER receives below. Both sides are upper-cased, so the
                         ' name check ignores case.
-                        cmd = New FbCommand("select drawername from drawer where Upper(drawername) like @CNAME and  drflag='D' ", fbcon)
+                        cmd = New FbCommand("select drawername from drawer where Upper(drawername) = @CNAME and  drflag='D' ", fbcon)
                         cmd.Parameters.Add("@CNAME", UCase(Trim(txtName.Text)))
                         lblFolProf.Text = "Cabinet Profile"
                     End If
@@ -513,7 +518,7 @@ Public Class frmCanbinet_Folder
                     End If
                     ' A folder name only has to be unique among folders with the same
                     ' FOLDERHEADER, compared without regard to case.
-                    cmd = New FbCommand("select FOLDERNAME from FOLDERSTRUCTURE where Upper(FOLDERNAME) like @FNAME and FOLDERHEADER=@FHEAD", fbcon)
+                    cmd = New FbCommand("select FOLDERNAME from FOLDERSTRUCTURE where Upper(FOLDERNAME) = @FNAME and FOLDERHEADER=@FHEAD", fbcon)
                     cmd.Parameters.Add("@FNAME", UCase(Trim(txtName.Text)))
                     ' The header compared is the last ten characters of the node's column 1 value.
                     cmd.Parameters.Add("@FHEAD", Strings.Right(node.Item(1).Trim.ToString(), 10))
@@ -625,7 +630,10 @@ Public Class frmCanbinet_Folder
             myTrans.Commit()
             Return True
         Catch ex As Exception
-            myTrans.Rollback()
+            If Not myTrans Is Nothing Then
+                myTrans.Rollback()
+                myTrans = Nothing
+            End If
             If Show_Error = True Then
                 MessageBox.Show(ex.ToString)
             End If
