@@ -36,7 +36,7 @@ Public Class frmColumnChooser
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         Try
-            Dim catcom As New FbCommand("UPDATECOLUMN")
+            Using catcom As New FbCommand("UPDATECOLUMN")
             catcom.CommandType = CommandType.StoredProcedure
             catcom.Connection = fbcon
 
@@ -96,7 +96,7 @@ Public Class frmColumnChooser
             ' The grid columns are changed before saving. If this call throws, they stay changed
             ' and the dialog stays open.
             catcom.ExecuteNonQuery()
-            catcom.Dispose()
+            End Using
             Me.Close()
         Catch excep As Exception
             If Show_Error Then MessageBox.Show(excep.ToString)
@@ -109,9 +109,10 @@ Public Class frmColumnChooser
     Private Sub createtable()
         Try
 
-            Dim catcom As New FbCommand("Select Description,size1,createddate,modifieddate,accesseddate,versionno from selcolumn", fbcon)
+            Using catcom As New FbCommand("Select Description,size1,createddate,modifieddate,accesseddate,versionno from selcolumn", fbcon)
             Dim objread As FbDataReader
             objread = catcom.ExecuteReader
+            Using objread
             ' With several rows the last one wins. With none, the boxes keep their designer state.
             While objread.Read
                 ClboxColumn.Items.Item(0).CheckState = IIf(objread.Item("description") = "1", CheckState.Checked, CheckState.Unchecked)
@@ -122,6 +123,8 @@ Public Class frmColumnChooser
                 ClboxColumn.Items.Item(5).CheckState = IIf(objread.Item("versionno") = "1", CheckState.Checked, CheckState.Unchecked)
             End While
             objread.Close()
+            End Using
+            End Using
         Catch excep As Exception
             If Show_Error Then MessageBox.Show(excep.ToString)
         End Try
