@@ -37,9 +37,16 @@ Public Class frmDocsLocation
         ' because this button is the CancelButton.
         blnClose = True
 
-        ' The key must already exist, because OpenSubKey does not create it.
-        Dim rwKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True)
-        rwKey.SetValue("DocsLocation", txtPath.Text)
+        ' OpenSubKey does not create the key. Without it only DVP.xml gets the location.
+        Try
+            Dim rwKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True)
+            If rwKey IsNot Nothing Then
+                rwKey.SetValue("DocsLocation", txtPath.Text)
+                rwKey.Close()
+            End If
+        Catch ex As Exception
+            If Show_Error = True Then MessageBox.Show(ex.ToString)
+        End Try
 
         Directory.CreateDirectory(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex")
         If System.IO.File.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\DVP.xml") = False Then
@@ -69,7 +76,8 @@ Public Class frmDocsLocation
                 End If
                 dtsDV.WriteXml(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\DVP.xml")
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message)
+                Exit Sub
             End Try
         End If
         editXml("DocsLocation", txtPath.Text)
