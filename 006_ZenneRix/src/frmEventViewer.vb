@@ -126,7 +126,7 @@ Public Class frmEventViewer
                     Dim top As Single = ptop + fdiff2
                     btnOk.Location = New System.Drawing.Point(335, top)
                 End If
-                sqlStr = "select c.filename,e.eventtime ,case e.event when '0' then 'Created'when '3' then 'Checked In'when '4' then 'Checked Out'when '5' then 'Copied'when '6' then 'Moved'when '7' then 'Moved to Recycle Bin'when '8' then 'Permanently Deleted'when '9' then 'Profile Changed'when '10' then 'Renamed'when '11' then 'Restored from Recycle Bin'when '13' then 'Create(Scanned)'when '14' then 'Version Changed' when '15' then 'Viewed'when '16' then 'Change AuditTrail'when '17' then 'Overwritten'end Event from auditevent e,container c where c.fileid = e.fileid and e.fileid= @fileid order by e.eventtime desc"
+                sqlStr = "select c.filename,e.eventtime ,case e.event when '0' then 'Created'when '3' then 'Checked In'when '4' then 'Checked Out'when '5' then 'Copied'when '6' then 'Moved'when '7' then 'Moved to Recycle Bin'when '8' then 'Permanently Deleted'when '9' then 'Profile Changed'when '10' then 'Renamed'when '11' then 'Restored from Recycle Bin'when '12' then 'Routed'when '13' then 'Create(Scanned)'when '14' then 'Version Changed' when '15' then 'Viewed'when '16' then 'Change AuditTrail'when '17' then 'Overwritten'end Event from auditevent e,container c where c.fileid = e.fileid and e.fileid= @fileid order by e.eventtime desc"
 
                 fbAdp = New FirebirdSql.Data.Firebird.FbDataAdapter(sqlStr, fbcon)
                 fbAdp.SelectCommand.Parameters.Add("@fileid", fileid1)
@@ -217,9 +217,9 @@ Public Class frmEventViewer
                 fbAdp = New FirebirdSql.Data.Firebird.FbDataAdapter(sqlStr, fbcon)
                 If chkFrom.Checked = True Then
                     fbAdp.SelectCommand.Parameters.Add("@trailfrom", CDate(dtpTrailFrom.EditValue).Date)
-                    ' Adds 23 hours 59 minutes to the To date. For example, a To date of the 5th
-                    ' gives the 5th at 23:59, so BETWEEN covers that day up to 23:59:00.
-                    fbAdp.SelectCommand.Parameters.Add("@trailto", dtpTrailto.DateTime.Date.AddMinutes(23 * 60 + 59))
+                    ' Uses the last instant of the To date. For example, a To date of the 5th
+                    ' gives the 5th at 23:59:59.9999, so BETWEEN covers that whole day.
+                    fbAdp.SelectCommand.Parameters.Add("@trailto", dtpTrailto.DateTime.Date.AddDays(1).AddTicks(-1000))
                 End If
                 fbAdp.Fill(dsEvent, "Container")
 
@@ -270,7 +270,7 @@ Public Class frmEventViewer
         ' rows and leaves the container rows already converted by Fill_Container.
         Dim RowIndex As Integer = dsEvent.Tables("Container").Rows.Count
         Try
-            Dim i As Short
+            Dim i As Integer
             Try
                 sqlStr = "select case r.file_folderid when '0' then 'R' " & _
                          "else 'Files in Recyclebin' end Status,r.filefoldername as filename," & _
@@ -290,13 +290,12 @@ Public Class frmEventViewer
                 fbAdp = New FirebirdSql.Data.Firebird.FbDataAdapter(sqlStr, fbcon)
                 If chkFrom.Checked = True Then
                     fbAdp.SelectCommand.Parameters.Add("@trailfrom", CDate(dtpTrailFrom.EditValue).Date)
-                    fbAdp.SelectCommand.Parameters.Add("@trailto", dtpTrailto.DateTime.Date.AddMinutes(23 * 60 + 59))
+                    fbAdp.SelectCommand.Parameters.Add("@trailto", dtpTrailto.DateTime.Date.AddDays(1).AddTicks(-1000))
                 End If
                 fbAdp.Fill(dsEvent, "Container")
 
 
-                ' i is a Short, so this loop only works while the combined table stays under 32768
-                ' rows.
+                ' i is an Integer, so this loop covers every row of the combined table.
                 For i = RowIndex To dsEvent.Tables("Container").Rows.Count - 1
                     path = dsEvent.Tables("Container").Rows(i).Item("Filepath")
                     path = path.Substring(0, path.LastIndexOf("\"))
@@ -335,7 +334,7 @@ Public Class frmEventViewer
                 fbAdp = New FirebirdSql.Data.Firebird.FbDataAdapter(sqlStr, fbcon)
                 If chkFrom.Checked = True Then
                     fbAdp.SelectCommand.Parameters.Add("@trailfrom", CDate(dtpTrailFrom.EditValue).Date)
-                    fbAdp.SelectCommand.Parameters.Add("@trailto", dtpTrailto.DateTime.Date.AddMinutes(23 * 60 + 59))
+                    fbAdp.SelectCommand.Parameters.Add("@trailto", dtpTrailto.DateTime.Date.AddDays(1).AddTicks(-1000))
                 End If
                 fbAdp.Fill(dsEvent, "Container")
 
@@ -415,6 +414,7 @@ Public Class frmEventViewer
             If Trim(dtpPurgeDate.Text) <> "" AndAlso IsDate(dtpPurgeDate.DateTime) Then
                 If DevExpress.XtraEditors.XtraMessageBox.Show("Are you sure you want to continue?", MainModule.strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                     Dim fbCmd As New FirebirdSql.Data.Firebird.FbCommand
+                    Try
                     fbCmd.Connection = fbcon
                     fbCmd.CommandText = "delete from auditevent where auditevent.eventtime < @purgedate"
                     ' Uses midnight of the chosen date, so events on that date are kept. The
@@ -424,7 +424,9 @@ Public Class frmEventViewer
                     fbCmd.CommandText = "delete from permanentdeltrail where eventtime < @purgedate"
                     fbCmd.ExecuteNonQuery()
                     DevExpress.XtraEditors.XtraMessageBox.Show("Audit log events older than " & dtpPurgeDate.DateTime & " purged successfully.", MainModule.strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    fbCmd.Dispose()
+                    Finally
+                        fbCmd.Dispose()
+                    End Try
                     ' Reloads the all-files view so the purged rows disappear from the grid.
                     btnShowTrail_Click(sender, e)
                 End If
