@@ -84,6 +84,7 @@ Public Class frmExportToCD
                             MCDBurner.AbortOperation()
                             Application.DoEvents()
                             Do
+                                Application.DoEvents()
                             Loop Until MCDBurner.State = CS_IDLE
                             lblMessage.Text = "Archive aborted by user."
                             cmdCancel.Enabled = True
@@ -259,7 +260,7 @@ Public Class frmExportToCD
                 Exit Sub
             End If
             i = MCDBurner.DiscIs
-            If i >= 4 Then
+            If i > 4 Then
                 combineWith = 8  'Return in multiples of 8x
             Else
                 combineWith = 1  'Return in multiples of 1x
@@ -344,10 +345,11 @@ Public Class frmExportToCD
                     blnSplit = True
                 End If
             End If
-            MCDBurner.SetDeviceSpeed(Val(cmbSpeed.Text), Val(cmbSpeed.Text))
+            Dim burnSpeed As Double = Math.Round(Val(cmbSpeed.Text) * IIf(MCDBurner.DiscIs > 4, 8, 1) * 176.46)
+            MCDBurner.SetDeviceSpeed(burnSpeed, burnSpeed)
             MCDBurner.FinalizeDisc = cbxVerifyDisk.Checked
             ' ExportDocs starts a new DiskN folder as soon as its running total passes this value.
-            splitSize = MCDBurner.FreeBlocksOnDisc * 2048L
+            splitSize = (MCDBurner.FreeBlocksOnDisc * 2048L) - (5 * 1024 * 1024)
             ' Polling stops before the burn, because MediaCheck talks to the same control and
             ' would re-enable cmdBurn.
             tmrMediaCheck.Stop()
@@ -507,15 +509,18 @@ Public Class frmExportToCD
             Else
                 ' The inserted disc is too small for this DiskN folder. The disc is ejected and a
                 ' new one requested; OK reloads it and runs BurnMedia again on this thread. Cancel
-                ' repeats the request until the A153 question is answered Yes.
+                ' repeats the request until the A153 question is answered Yes, which is also asked
+                ' when the new disc is not ready within a minute.
                 Do
                     strLabelMessage = ""
                     MCDBurner.EjectMedium()
                     If DevExpress.XtraEditors.XtraMessageBox.Show(Message("A164"), strDPETitle, MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = DialogResult.OK Then
                         MCDBurner.LoadMedium()
                         Application.DoEvents()
+                        Dim readyBy As Date = Now.AddMinutes(1)
                         Do
-                        Loop Until MCDBurner.TestUnitReady = True
+                        Loop Until MCDBurner.TestUnitReady = True Or Now > readyBy
+                        If MCDBurner.TestUnitReady = False Then Continue Do
                         Call BurnMedia()
                         Exit Sub
                     End If
@@ -748,11 +753,11 @@ Public Class frmExportToCD
                                             If rbtnArchiveType.SelectedIndex = 0 Then
                                                 DevExpress.XtraEditors.XtraMessageBox.Show(Message("A221"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                                 Me.blnCancel = True
-                                                Me.Close()
+                                                Me.Invoke(New MethodInvoker(AddressOf Me.Close))
                                             Else
                                                 DevExpress.XtraEditors.XtraMessageBox.Show(Message("A222"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                                 Me.blnCancel = True
-                                                Me.Close()
+                                                Me.Invoke(New MethodInvoker(AddressOf Me.Close))
                                             End If
                                             Exit Sub
                                         End If
@@ -818,11 +823,11 @@ Public Class frmExportToCD
                                         If rbtnArchiveType.SelectedIndex = 0 Then
                                             DevExpress.XtraEditors.XtraMessageBox.Show(Message("A221"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                             Me.blnCancel = True
-                                            Me.Close()
+                                            Me.Invoke(New MethodInvoker(AddressOf Me.Close))
                                         Else
                                             DevExpress.XtraEditors.XtraMessageBox.Show(Message("A222"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                             Me.blnCancel = True
-                                            Me.Close()
+                                            Me.Invoke(New MethodInvoker(AddressOf Me.Close))
                                         End If
                                         Exit Sub
                                     End If
@@ -994,8 +999,15 @@ Public Class frmExportToCD
                     If DevExpress.XtraEditors.XtraMessageBox.Show(Me, Message("A152"), strDPETitle, MessageBoxButtons.OKCancel, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = DialogResult.OK Then
                         MCDBurner.LoadMedium()
                         Application.DoEvents()
+                        ' The form is disabled while the drive loads, so no click re-enters its
+                        ' handlers. Without a ready disc after a minute, A153 is asked.
+                        Me.Enabled = False
+                        Dim readyBy As Date = Now.AddMinutes(1)
                         Do
-                        Loop Until MCDBurner.TestUnitReady = True
+                            Application.DoEvents()
+                        Loop Until MCDBurner.TestUnitReady = True Or Now > readyBy
+                        Me.Enabled = True
+                        If MCDBurner.TestUnitReady = False Then Continue Do
                         thread = New System.Threading.Thread(AddressOf BurnMedia)
                         thread.Start()
                         Exit Sub
@@ -1086,6 +1098,12 @@ Public Class frmExportToCD
             Else
                 'Case if an true exception has occured
                 picCDBurning.Visible = False
+                lblMessage.Text = "Burning failed."
+                cmdCancel.Text = "&Close"
+                tmrProgress.Change(-1, 500)
+                If Show_Error Then
+                    MessageBox.Show(ex.ToString)
+                End If
             End If
         End Try
     End Sub
