@@ -92,12 +92,15 @@ Public Class frmFilProfile
             ' A missing default value becomes Nothing, which VB treats as equal to "", so the type
             ' lookup is skipped.
             Dim strFileType As String = CType(rkeyExt.GetValue(""), String)
+            rkeyExt.Close()
             If strFileType <> "" Then
                 rkeyFile = Registry.ClassesRoot.OpenSubKey(strFileType)
                 'Check if the file type exists
                 If Not rkeyFile Is Nothing Then
                     'Get the description
-                    Return CType(rkeyFile.GetValue(""), String)
+                    Dim strDesc As String = CType(rkeyFile.GetValue(""), String)
+                    rkeyFile.Close()
+                    Return strDesc
                 End If
             End If
         End If
