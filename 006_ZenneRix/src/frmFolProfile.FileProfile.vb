@@ -193,7 +193,7 @@ Partial Public Class frmFolProfile
                 Exit Sub
             End If
             ' Shows only the lookup rows whose propertyvalue starts with the typed character.
-            ds.Tables(0).DefaultView.RowFilter = "propertyvalue like '" & e.KeyChar & "%'"
+            ds.Tables(0).DefaultView.RowFilter = "propertyvalue like '" & EscapeLikeChar(e.KeyChar) & "%'"
             lkuptemp.DataSource = ds.Tables(0).DefaultView
             lkuptemp.ImmediatePopup = True
         Catch ex As Exception
@@ -202,6 +202,17 @@ Partial Public Class frmFolProfile
             End If
         End Try
     End Sub
+
+    Private Function EscapeLikeChar(ByVal c As Char) As String
+        Select Case c
+            Case "'"c
+                Return "''"
+            Case "["c, "]"c, "*"c, "%"c
+                Return "[" & c & "]"
+            Case Else
+                Return CStr(c)
+        End Select
+    End Function
 
     Private Sub cmbProfile_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbProfile.Leave
         Try
