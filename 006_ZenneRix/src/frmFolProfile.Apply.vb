@@ -16,12 +16,14 @@ Partial Public Class frmFolProfile
         Cursor = Cursors.WaitCursor
         Dim IsProfileUpdate As Boolean = False
         Dim cm As FbCommand
+        Dim blnInTrans As Boolean = False
         Try
 
             If strTag.StartsWith("FD") Then
                 Asgn_def_Prof(strTag)
             End If
             myTrans = fbcon.BeginTransaction
+            blnInTrans = True
             Do While k < GridViewProp.RowCount
                 k += 1
             Loop
@@ -29,7 +31,6 @@ Partial Public Class frmFolProfile
 
             If bolGenaral Then
                 btnApply.Enabled = False
-                Dim shNodeIndex As Short
                 If txtName.Text.Trim = "" Then
 
                     XtraMessageBox.Show(Me, Message("A15"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -60,7 +61,7 @@ Partial Public Class frmFolProfile
                 End If
 
                 If txtName.Text.Trim().EndsWith(".") Then
-                    txtName.Text = txtName.Text.TrimEnd(".")
+                    txtName.Text = txtName.Text.Trim().TrimEnd(".")
                 End If
 
 
@@ -104,16 +105,6 @@ Partial Public Class frmFolProfile
                         Exit Sub
 
                     End If
-                    If SetNode Is Nothing = False Then
-                        SetNode.SetValue(0, txtName.Text.Trim)
-                        Dim tnode As DevExpress.XtraTreeList.Nodes.TreeListNode = SetNode
-                        For shNodeIndex = 0 To objMain.tabcMain.TabPages.Count - 2
-                            If Trim(CType(objMain.tabcMain.TabPages(shNodeIndex).Tag, String)).ToString = tnode.Id.ToString Then
-                                objMain.tabcMain.TabPages(shNodeIndex).Text = txtName.Text.Trim
-                                Exit For
-                            End If
-                        Next
-                    End If
                 ElseIf strTag.StartsWith("FD") Then
                     Dim s As String = strpath.Substring(strpath.ToString.LastIndexOf("\") - 10, 10)
                     cm = New FbCommand("select count(*) from folderstructure where folderid = @folderid and folderheader = @header", fbcon, myTrans)
@@ -147,16 +138,6 @@ Partial Public Class frmFolProfile
                         Exit Sub
 
                     End If
-                    If SetNode Is Nothing = False Then
-                        SetNode.SetValue(0, txtName.Text.Trim)
-                        Dim tnode As DevExpress.XtraTreeList.Nodes.TreeListNode = SetNode
-                        For shNodeIndex = 0 To objMain.tabcMain.TabPages.Count - 2
-                            If Trim(CType(objMain.tabcMain.TabPages(shNodeIndex).Tag, String)).ToString = tnode.Id.ToString Then
-                                objMain.tabcMain.TabPages(shNodeIndex).Text = txtName.Text.Trim
-                                Exit For
-                            End If
-                        Next
-                    End If
                 Else
                     btnApply.Enabled = False
                     Dim s As String = strpath.Substring(strpath.ToString.LastIndexOf("\") - 10, 10)
@@ -183,12 +164,12 @@ Partial Public Class frmFolProfile
                         myDataRow(odt.Tables("Container").Columns("ACCESSEDDATE")) = lblacd.Text
                         Dim cls As New clsFileServer
                         cls.dtFileRow = myDataRow
-                        cls.CreateIndexing(strMainPath & "\" & strpath.Substring(0, strpath.LastIndexOf("\")), strpath.Substring(strpath.LastIndexOf("\") + 1, 10) & strFName.Substring(strFName.LastIndexOf(".")), False)
-                        myDataRow(odt.Tables("Container").Columns("filename")) = txtName.Text & strFName.Substring(strFName.LastIndexOf("."))
+                        cls.CreateIndexing(strMainPath & "\" & strpath.Substring(0, strpath.LastIndexOf("\")), strpath.Substring(strpath.LastIndexOf("\") + 1, 10) & GetFileExt(strFName), False)
+                        myDataRow(odt.Tables("Container").Columns("filename")) = txtName.Text & GetFileExt(strFName)
                         cls.dtFileRow = myDataRow
                         cls.strVersionNote = txtVer.Text.Trim
                         cls.intAction = 4
-                        cls.CreateIndexing(strMainPath & "\" & strpath.Substring(0, strpath.LastIndexOf("\")), strpath.Substring(strpath.LastIndexOf("\") + 1, 10) & strFName.Substring(strFName.LastIndexOf(".")), True)
+                        cls.CreateIndexing(strMainPath & "\" & strpath.Substring(0, strpath.LastIndexOf("\")), strpath.Substring(strpath.LastIndexOf("\") + 1, 10) & GetFileExt(strFName), True)
                         cls = Nothing
                     Else
                         cm.Dispose()
@@ -252,6 +233,7 @@ Partial Public Class frmFolProfile
             btnApply.Enabled = False
 
             myTrans.Commit()
+            blnInTrans = False
 
             If cmbIcon.Visible Or blnChangeIcon Then
                 objMain.Tree_IconChange()
@@ -259,6 +241,16 @@ Partial Public Class frmFolProfile
 
 
             If bolGenaral Then
+                If (strpath.StartsWith("DR") OrElse strTag.StartsWith("FD")) AndAlso SetNode Is Nothing = False Then
+                    SetNode.SetValue(0, txtName.Text.Trim)
+                    Dim tnode As DevExpress.XtraTreeList.Nodes.TreeListNode = SetNode
+                    For shTabIndex As Short = 0 To objMain.tabcMain.TabPages.Count - 2
+                        If Trim(CType(objMain.tabcMain.TabPages(shTabIndex).Tag, String)).ToString = tnode.Id.ToString Then
+                            objMain.tabcMain.TabPages(shTabIndex).Text = txtName.Text.Trim
+                            Exit For
+                        End If
+                    Next
+                End If
 
                 If objMain.tabcMain.SelectedTabPage.Tag.ToString <> "Search" Then
                     objMain.FillTabPage()
@@ -275,7 +267,7 @@ Partial Public Class frmFolProfile
         Catch ex As Exception
 
             If Show_Error Then MessageBox.Show(ex.ToString)
-            myTrans.Rollback()
+            If blnInTrans Then myTrans.Rollback()
 
         Finally
 
@@ -286,6 +278,11 @@ Partial Public Class frmFolProfile
 
 
     End Sub
+
+    Private Function GetFileExt(ByVal strFile As String) As String
+        If strFile.LastIndexOf(".") < 0 Then Return ""
+        Return strFile.Substring(strFile.LastIndexOf("."))
+    End Function
 
 #End Region
 
