@@ -135,6 +135,8 @@ Partial Public Class frmFolProfile
                 End If
 
             End While
+            subdr.Close()
+            cmdSub.Dispose()
 
             ' Setting the boxes above raises their CheckedChanged, which marks the audit settings
             ' as changed. Clearing the flag here keeps freshly loaded values from counting as
@@ -160,7 +162,7 @@ Partial Public Class frmFolProfile
             Dim strFirst As String = GetAuditFlags()
 
             ' Ids starting with "FL" are saved with "1", all others with "0". An id shorter than
-            ' two characters throws here; the catch only reports it, so nothing is saved.
+            ' two characters throws here; the catch reports it and passes it on, so nothing is saved.
             If DrFolId.Substring(0, 2) = "FL" Then
                 ObjAudit_Trail.Save_AuditTrail(mode, "1", DrFolId, strFirst, mytrans)
             Else
@@ -171,6 +173,7 @@ Partial Public Class frmFolProfile
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
+            Throw
 
         End Try
     End Sub
@@ -394,12 +397,13 @@ Partial Public Class frmFolProfile
                         .Parameters.Add("@PFID", intpfid)
                         .Parameters.Add("@PRID", proId)
                         .Parameters.Add("@PFVAL", proVal)
-                        ' A failing row is skipped silently so the others are still written. Its
-                        ' old value was already deleted above and is not put back here.
+                        ' A failing row stops the save and the error is passed on. The
+                        ' caller then rolls back, which puts back the values deleted above.
                         Try
 
                             .ExecuteNonQuery()
                         Catch ex As Exception
+                            Throw
 
                         End Try
 
@@ -409,10 +413,11 @@ Partial Public Class frmFolProfile
                 ' Runs once after all rows, in the same transaction as the deletes and inserts.
                 stoprofile(strTag, strpath, strflname, myTrans)
             End If
-            ' Any error in the steps above lands in the empty catch. The function then ends
+            ' Any error in the steps above lands in the catch, which shows it. The function then ends
             ' without a return and yields False, the Boolean default.
             Return True
         Catch ex As Exception
+            XtraMessageBox.Show(ex.ToString, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Function
@@ -421,9 +426,8 @@ Partial Public Class frmFolProfile
         'Checking the property existence
         Dim cmdCheck As FbCommand
         Try
-            ' The match ignores case on both sides and uses LIKE, so a % or _ in the entered value
-            ' acts as a wildcard.
-            cmdCheck = New FbCommand("select PROPERTYVALUE from PROPERTYVALUE where PROPERTYID=" & intPropID & " and  Upper(PROPERTYVALUE) like @PVAL", fbcon, myTrans)
+            ' The match ignores case on both sides and compares the whole value exactly.
+            cmdCheck = New FbCommand("select PROPERTYVALUE from PROPERTYVALUE where PROPERTYID=" & intPropID & " and  Upper(PROPERTYVALUE) = @PVAL", fbcon, myTrans)
             cmdCheck.Parameters.Add("@PVAL", UCase(Trim(strPropValue)))
             ' If no matching row exists, or the query fails, this falls through and returns False.
             ' The caller then inserts the value as new.
