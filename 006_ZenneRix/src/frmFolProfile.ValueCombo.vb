@@ -40,12 +40,12 @@ Partial Public Class frmFolProfile
     Private Sub GridViewProp_FocusedRowChanged(ByVal sender As Object, _
                 ByVal e As DevExpress.XtraGrid.Views.Base.FocusedRowChangedEventArgs) Handles GridViewProp.FocusedRowChanged
         Dim strSQL, strProperty As String
-        Dim dtsProPro As DataSet
-        Dim dtadProPro As FbDataAdapter
-        Dim fcomProPro As FbCommand
-        Dim dtadProvalDef As FbDataAdapter
-        Dim dtsProvalDef As DataSet
-        Dim fcomProvalDef As FbCommand
+        Dim dtsProPro As DataSet = Nothing
+        Dim dtadProPro As FbDataAdapter = Nothing
+        Dim fcomProPro As FbCommand = Nothing
+        Dim dtadProvalDef As FbDataAdapter = Nothing
+        Dim dtsProvalDef As DataSet = Nothing
+        Dim fcomProvalDef As FbCommand = Nothing
 
         Dim i, j As Integer
 
@@ -55,7 +55,7 @@ Partial Public Class frmFolProfile
             End If
             ' The combo is shown only for the DEFAULTVALUE cell of rows whose DATATYPE is "Text".
             ' Any other focus hides it.
-            If (GridViewProp.FocusedColumn Is GridViewProp.Columns.Item("DEFAULTVALUE")) And GridViewProp.GetRowCellValue(GridViewProp.FocusedRowHandle, GridViewProp.Columns.Item("DATATYPE")) = "Text" Then
+            If (GridViewProp.FocusedColumn Is GridViewProp.Columns.Item("DEFAULTVALUE")) AndAlso Convert.ToString(GridViewProp.GetRowCellValue(GridViewProp.FocusedRowHandle, GridViewProp.Columns.Item("DATATYPE"))) = "Text" Then
 
                 strProperty = CStr(GridViewProp.GetRowCellValue(GridViewProp.FocusedRowHandle, GridViewProp.Columns.Item("PROPERTYNAME")))
                 ' Items are cleared so values from the previously focused property do not carry
@@ -86,10 +86,6 @@ Partial Public Class frmFolProfile
                         cmbtemp3.Properties.Items.Add(dtsProvalDef.Tables("ProValueDef").Rows(j).Item(1))
                     End If
                 Next
-                dtsProvalDef.Dispose()
-                fcomProPro.Dispose()
-                dtadProPro.Dispose()
-                dtadProvalDef.Dispose()
                 cmbtemp3.EditValue = GridViewProp.GetRowCellValue(GridViewProp.FocusedRowHandle, GridViewProp.Columns.Item("DEFAULTVALUE")).ToString
                 cmbtemp3.Width = GridViewProp.Columns.Item("DEFAULTVALUE").VisibleWidth
                 Dim vi As DevExpress.XtraGrid.Views.Grid.ViewInfo.GridViewInfo
@@ -114,6 +110,13 @@ Partial Public Class frmFolProfile
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
+        Finally
+            If dtadProPro IsNot Nothing Then dtadProPro.Dispose()
+            If dtadProvalDef IsNot Nothing Then dtadProvalDef.Dispose()
+            If fcomProPro IsNot Nothing Then fcomProPro.Dispose()
+            If fcomProvalDef IsNot Nothing Then fcomProvalDef.Dispose()
+            If dtsProPro IsNot Nothing Then dtsProPro.Dispose()
+            If dtsProvalDef IsNot Nothing Then dtsProvalDef.Dispose()
         End Try
 
 
