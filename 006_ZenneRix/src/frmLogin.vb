@@ -17,9 +17,13 @@ Public Class frmLogin
             End If
             passPhrase = txtpasswd.Text
             Application.DoEvents()
-            Dim daFbLoginDecrypted As New FirebirdSql.Data.Firebird.FbDataAdapter
-            daFbLoginDecrypted.SelectCommand = New FirebirdSql.Data.Firebird.FbCommand("select loginstring from setting", fbcon)
-            Dim strtemp As String = CStr(daFbLoginDecrypted.SelectCommand.ExecuteScalar())
+            Dim strtemp As String = Nothing
+            Using daFbLoginDecrypted As New FirebirdSql.Data.Firebird.FbDataAdapter
+                Using cmdLogin As New FirebirdSql.Data.Firebird.FbCommand("select loginstring from setting", fbcon)
+                    daFbLoginDecrypted.SelectCommand = cmdLogin
+                    strtemp = CStr(daFbLoginDecrypted.SelectCommand.ExecuteScalar())
+                End Using
+            End Using
             strtemp = PassFile(strtemp, False, "")
             ' A null decryption result skips this mismatch test on purpose and is rejected by the
             ' separate check below, so both failures show the same message.
