@@ -417,10 +417,12 @@ Partial Public Class frmMain
                 mycon = New FbCommand("select folderid from folderstructure where folderheader=@Drid", fbcon)
                 mycon.Parameters.Add("@Drid", Drid)
                 Drid = CStr(mycon.ExecuteScalar())
+                mycon.Dispose()
             End If
             mycon = New FbCommand("select count(*) from container where folderid=@Drid", fbcon)
             mycon.Parameters.Add("@Drid", Drid)
             drcontid = mycon.ExecuteScalar()
+            mycon.Dispose()
             mycon = New FbCommand("select count(*) from folderstructure where folderheader=@Drid", fbcon)
             mycon.Parameters.Add("@Drid", Drid)
             drstrid = mycon.ExecuteScalar()
