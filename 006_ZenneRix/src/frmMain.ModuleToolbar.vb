@@ -95,7 +95,7 @@ Partial Public Class frmMain
                 fbcom.Parameters.Add(New FbParameter("@folderheader", objid))
                 objid = fbcom.ExecuteScalar
                 fbcom.Dispose()
-                strPath = gdActiveView.GetRowCellValue(gdActiveView.FocusedRowHandle, gdActiveView.Columns(6)).ToString
+                strPath = objid.ToString
 
                 fobjFile = New frmAddFileFolder(strPath, False)
                 ' LastIndexOf returns -1 when there is no backslash, so the whole string is kept.
@@ -199,12 +199,14 @@ Partial Public Class frmMain
             Dim objCommand As New FirebirdSql.Data.Firebird.FbCommand("select count(*) from auditevent where fileid = @fileid", fbcon)
             objCommand.Parameters.Add(New FbParameter("@fileid", strsubId))
             intcount = objCommand.ExecuteScalar
+            objCommand.Dispose()
             ' The viewer opens only when at least one audit event exists for the file id.
             If intcount <= 0 Then
                 XtraMessageBox.Show(Message("A66"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
                 Dim objAuditViewer As New frmEventViewer(strsubId)
                 objAuditViewer.ShowDialog()
+                objAuditViewer.Dispose()
             End If
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)
@@ -429,6 +431,7 @@ Partial Public Class frmMain
             ' viewer opens.
             objVersionview.dtCdate = CDate(Me.gvActiveView.GetRowCellValue(Me.gvActiveView.FocusedRowHandle, Me.gvActiveView.Columns("Created Date")).ToString)
             objVersionview.ShowDialog()
+            objVersionview.Dispose()
             ' The tab page is rebuilt after the viewer closes, so the grid shows the current
             ' state.
             FillTabPage()
