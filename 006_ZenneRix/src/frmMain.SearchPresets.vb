@@ -71,10 +71,10 @@ Partial Public Class frmMain
                 fobjSearch.strDateCon = "FILECREATEDDATE"
                 fobjSearch.cbkDate.Checked = True
                 fobjSearch.blnDate = True
-                ' Formatting to a date-only string and parsing it back drops the time of day, so
+                ' Taking only the date part drops the time of day, so
                 ' the range covers today from midnight (14:30 becomes 00:00 of the same day).
-                fobjSearch.dtpFrom.DateTime = CDate(Format(DateAdd(DateInterval.Day, 0, Date.Now), "MM/dd/yyyy"))
-                fobjSearch.dtpThrough.DateTime = CDate(Format(Date.Now, "MM/dd/yyyy"))
+                fobjSearch.dtpFrom.DateTime = DateAdd(DateInterval.Day, 0, Date.Now).Date
+                fobjSearch.dtpThrough.DateTime = Date.Now.Date
                 fobjSearch.blnChkby = False
                 fobjSearch.blnDate = True
                 fobjSearch.blnOwner = True
@@ -158,6 +158,7 @@ Partial Public Class frmMain
             Dim cnt As Integer = 0
             ' Only the first SSPROFILE row chooses the profile, so every row for this search set
             ' is taken to share one PROFILEID.
+            Try
             While fbread.Read
                 If cnt = 0 Then
                     prfid = CInt(fbread("PROFILEID"))
@@ -179,9 +180,12 @@ Partial Public Class frmMain
                 fobjSearch.GridViewProp.SetRowCellValue(cnt, fobjSearch.GridViewProp.Columns(2), fbread("VAL"))
                 cnt = cnt + 1
             End While
+            Finally
+                If fbrsread IsNot Nothing AndAlso Not fbrsread.IsClosed Then fbrsread.Close()
+                fbread.Close()
+            End Try
 
             fbcomm.Dispose()
-            fbread.Close()
             fbrscomm.Dispose()
 
         Catch exp As Exception
@@ -195,8 +199,8 @@ Partial Public Class frmMain
     Private Sub mi_popFolderDlg_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles mi_popFolderDlg.ItemClick
         Dim objSelrows As System.Array
         Dim folderDlg As New System.Windows.Forms.FolderBrowserDialog
+        Dim objfilestat As frmProgress = Nothing
         Try
-            Dim objfilestat As frmProgress
             Dim i As Int16
             Dim intFolFileCount As Integer
             Dim strFilePath As String
@@ -301,6 +305,8 @@ Partial Public Class frmMain
 
             Me.Cursor = Cursors.Default
         Catch exp As Exception
+            Me.Cursor = Cursors.Default
+            If objfilestat IsNot Nothing Then objfilestat.Close()
             If Show_Error Then
                 MessageBox.Show(exp.ToString)
             End If
