@@ -119,6 +119,9 @@ Partial Public Class frmMain
                 e.Item.Enabled = False
             End If
         Catch ex As Exception
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString)
+            End If
         End Try
     End Sub
 
@@ -212,7 +215,9 @@ Partial Public Class frmMain
                     cmd.Connection = fbcon
                     strName = cmd.ExecuteScalar
                 Catch ex As Exception
+                    Continue For
                 End Try
+                If String.IsNullOrEmpty(strName) Then Continue For
                 s = Split(strName, ">")
                 node.StateImageIndex = s(0)   'open folder
                 node.SelectImageIndex = s(0)  'open folder
@@ -303,8 +308,8 @@ Partial Public Class frmMain
             Else
                 ' copyStr must already be allocated here, because Length on an unallocated array
                 ' throws; that error ends up in the Catch below.
-                ReDim Preserve copyStr(copyStr.Length + 1)
-                copyStr(copyStr.Length - 1) = Src
+                ReDim Preserve copyStr(copyStr.Length)
+                copyStr(copyStr.Length - 1) = Src.TrimEnd(DirectorySeparatorChar)
                 Exit Sub
             End If
 
@@ -315,7 +320,7 @@ Partial Public Class frmMain
                 If IO.Directory.Exists(file) Then
                     copyDirLC(file)
                 Else
-                    ReDim Preserve copyStr(copyStr.Length + 1)
+                    ReDim Preserve copyStr(copyStr.Length)
                     copyStr(copyStr.Length - 1) = file
                 End If
             Next file
