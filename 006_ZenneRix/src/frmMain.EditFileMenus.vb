@@ -69,8 +69,8 @@ Partial Public Class frmMain
     End Function
     'Check Vault file is open or not
     Private Function SafeVaultFilecheckout(ByVal intStage As Int16) As Boolean
-        Dim fbCmd As FirebirdSql.Data.Firebird.FbCommand
-        Dim fbdr As FirebirdSql.Data.Firebird.FbDataReader
+        Dim fbCmd As FirebirdSql.Data.Firebird.FbCommand = Nothing
+        Dim fbdr As FirebirdSql.Data.Firebird.FbDataReader = Nothing
         Dim strFile(1) As String
         Try
             If intStage = 1 Then
@@ -93,9 +93,12 @@ Partial Public Class frmMain
                 Return True
             End If
         Catch ex As Exception
-            ' A query or path failure is treated as nothing checked out, so the caller goes on to
-            ' delete without asking.
-            Return True
+            ' A query or path failure is treated as a checked-out file, so the caller asks before
+            ' deleting.
+            Return False
+        Finally
+            If fbdr IsNot Nothing Then fbdr.Close()
+            If fbCmd IsNot Nothing Then fbCmd.Dispose()
         End Try
     End Function
 
@@ -280,10 +283,12 @@ Partial Public Class frmMain
                     Dim strNodeKey As String = trvExplorer.FocusedNode(1).Substring(trvExplorer.FocusedNode(1).LastIndexOf("\") + 1)
                     'Selected file is checkout file or not
                     If IsCheckOut(strNodeKey, blnFlag) Then
+                        miCheckOutFile.Visibility = BarItemVisibility.Never
                         miCheckInFile.Visibility = BarItemVisibility.Always
                         miUndocheckOut.Enabled = True
                     Else
-                        miCheckOutFile.Visibility = BarItemVisibility.Never
+                        miCheckInFile.Visibility = BarItemVisibility.Never
+                        miCheckOutFile.Visibility = BarItemVisibility.Always
                         miUndocheckOut.Enabled = False
                     End If
                     miPrint.Enabled = False
