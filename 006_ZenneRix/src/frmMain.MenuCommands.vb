@@ -59,6 +59,7 @@ Partial Public Class frmMain
                 MessageBox.Show(ex.ToString)
             End If
         Finally
+            objfrmRecylebin.Dispose()
 
         End Try
     End Sub
@@ -73,7 +74,9 @@ Partial Public Class frmMain
             ExpTreeList_Add_Docs()
             FillTabPage()
         Catch ex As Exception
-            ex.ToString()
+            If Show_Error Then
+                MessageBox.Show(ex.ToString)
+            End If
         End Try
     End Sub
     ''' <summary>
@@ -376,6 +379,7 @@ Partial Public Class frmMain
             Dim objfrmEventViewer As New frmEventViewer
             objfrmEventViewer.pnAdminView.Visible = True
             objfrmEventViewer.ShowDialog()
+            objfrmEventViewer.Dispose()
         Catch ex As Exception
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
@@ -487,6 +491,7 @@ Partial Public Class frmMain
             strPath = strPath.Substring(strPath.LastIndexOf(">") + 1)
             Dim objfrmscan As New frmScanner(spath, strPath, False)
             objfrmscan.ShowDialog()
+            objfrmscan.Dispose()
             Call FillTabPage()
         Catch ex As Exception
             If Show_Error Then
@@ -513,6 +518,7 @@ Partial Public Class frmMain
                 strDestination = strDestination.Substring(strDestination.LastIndexOf(">") + 1)
                 Dim objfrmscan As New frmScanner(strSourcePath, strDestination, False)
                 objfrmscan.ShowDialog()
+                objfrmscan.Dispose()
                 Call FillTabPage()
             Catch ex As Exception
                 If Show_Error Then
@@ -545,6 +551,7 @@ Partial Public Class frmMain
             strDestination = strDestination.Substring(strDestination.LastIndexOf(">") + 1)
             Dim objfrmscan As New frmScanner(strSourcePath, strDestination, False)
             objfrmscan.ShowDialog()
+            objfrmscan.Dispose()
             Call FillTabPage()
         Catch ex As Exception
             If Show_Error Then
@@ -561,6 +568,7 @@ Partial Public Class frmMain
     Private Sub miPopup_SentToFolder_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles miPopup_SentToFolder.ItemClick
         Dim objfbd As New FolderBrowserDialog
         Dim dt As New DataTable
+        Dim objfrmProgress As frmProgress = Nothing
         Try
             dt.Columns.Add("Path")
             dt.Columns.Add("Name")
@@ -575,7 +583,7 @@ Partial Public Class frmMain
                 trvExplorer.SetFocusedNode(preNode)
                 Exit Sub
             End If
-            Dim objfrmProgress As New frmProgress(False)
+            objfrmProgress = New frmProgress(False)
             objfrmProgress.lblMsg.Text = "Exporting..."
             ' fileCount is reset before counting so the progress bar maximum reflects only this
             ' export.
@@ -603,9 +611,13 @@ Partial Public Class frmMain
             objfrmProgress.Dispose()
             trvExplorer.SetFocusedNode(preNode)
         Catch ex As Exception
+            If Not objfrmProgress Is Nothing Then
+                objfrmProgress.Dispose()
+            End If
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
+            trvExplorer.SetFocusedNode(preNode)
         End Try
     End Sub
 
