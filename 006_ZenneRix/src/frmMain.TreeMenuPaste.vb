@@ -141,6 +141,7 @@ Partial Public Class frmMain
             ' Errors are only displayed when Show_Error is set. Otherwise they are dropped
             ' silently.
             If Show_Error = True Then MessageBox.Show(ex.ToString)
+            If frmPB IsNot Nothing Then frmPB.Dispose()
         End Try
     End Sub
 
@@ -319,11 +320,13 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Copies clipboard files and folders into strDestPath. Returning True is what lets a cut go on
     ''' to delete its sources. Any early exit or exception returns False, so the sources are kept.
+    ''' Items the user declines to overwrite are taken out of copyObject, so a cut keeps them too.
     ''' </summary>
     Public Function PastLC(ByRef strDestPath As String, ByRef copyObject As DataObject) As Boolean
         Dim MyStringCollection() As String
         Dim Path As String
         Dim strMsg() As String
+        Dim lstSkipped As New List(Of String)
         Try
             MyStringCollection = copyObject.GetData(DataFormats.FileDrop)
 
@@ -335,7 +338,7 @@ Partial Public Class frmMain
                 End If
                 ' Case-insensitive containment test. It stops a folder being pasted into itself or
                 ' below itself.
-                If InStr(strDestPath, Path, CompareMethod.Text) <> 0 Then
+                If InStr(Replace(strDestPath & "\", "/", "\"), Replace(Path & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) = 1 Then
                     XtraMessageBox.Show(Message("A60"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Function
                 End If
@@ -347,6 +350,8 @@ Partial Public Class frmMain
                         ' Answering No skips only this item. The loop carries on with the rest.
                         If XtraMessageBox.Show(String.Concat(strMsg), strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             copyDirectory(Path, strDestPath & "\" & IO.Path.GetFileName(Path))
+                        Else
+                            lstSkipped.Add(Path)
                         End If
                     Else
                         copyDirectory(Path, strDestPath & "\" & IO.Path.GetFileName(Path))
@@ -359,6 +364,8 @@ Partial Public Class frmMain
                             ' read-only target.
                             IO.File.SetAttributes(strDestPath & "\" & IO.Path.GetFileName(Path), IO.FileAttributes.Normal)
                             IO.File.Copy(Path, strDestPath & "\" & IO.Path.GetFileName(Path), True)
+                        Else
+                            lstSkipped.Add(Path)
                         End If
                     Else
                         IO.File.Copy(Path, strDestPath & "\" & IO.Path.GetFileName(Path), True)
@@ -370,6 +377,7 @@ Partial Public Class frmMain
                     Return False
                 End If
             Next
+            If lstSkipped.Count > 0 Then copyObject = New DataObject(DataFormats.FileDrop, Array.FindAll(MyStringCollection, Function(s) Not lstSkipped.Contains(s)))
             Return True
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)
@@ -427,7 +435,7 @@ Partial Public Class frmMain
                                 Exit Sub
                             End If
                         End If
-                        If cutCopyFlag = "Cut" Then
+                        If cutCopyFlag = "Cut" AndAlso IO.Directory.Exists(strPath) Then
                             DeleteLC(copyObject)
                             RefreshLocalComputer(parentNode)
                         End If
@@ -445,7 +453,7 @@ Partial Public Class frmMain
 
                             ' A cut from the vault removes the database records and the stored
                             ' files after everything has been pasted.
-                            If cutCopyFlag = "Cut" Then
+                            If cutCopyFlag = "Cut" AndAlso blnChrLimit = False Then
                                 Dim dt As New DataTable
                                 Dim strParentPath As String
                                 Dim strFDID As String
@@ -492,6 +500,7 @@ Partial Public Class frmMain
                                     e.Item.Enabled = False
                                     dsCutCopy.Clear()
                                 Catch ex As Exception
+                                    XtraMessageBox.Show(ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                                 End Try
                             End If
                         Catch ex As Exception
@@ -535,6 +544,8 @@ Partial Public Class frmMain
             End With
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)
+        Finally
+            If fbcToDel IsNot Nothing Then fbcToDel.Dispose()
         End Try
     End Sub
 
