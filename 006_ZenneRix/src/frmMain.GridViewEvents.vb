@@ -30,13 +30,13 @@ Partial Public Class frmMain
 
     Public Sub GetFolderFiles(ByVal FolerPath As String, ByVal FolderId As String, ByRef indexTable As DataTable)
         Dim objCommand As FbCommand
+        Dim dReader As FbDataReader = Nothing
+        Dim dReaderChild As FbDataReader = Nothing
         Try
             objCommand = New FbCommand("select fileid,filename from container where folderid=@FolderId")
             objCommand.Parameters.Add("@FolderId", FolderId)
             objCommand.Connection = fbcon
             Dim objDataRow As DataRow
-            Dim dReader As FbDataReader
-            Dim dReaderChild As FbDataReader
             Dim strFileName As String
 
             dReader = objCommand.ExecuteReader()
@@ -69,6 +69,12 @@ Partial Public Class frmMain
                 MessageBox.Show(ex.ToString())
             End If
         Finally
+            If Not dReader Is Nothing AndAlso Not dReader.IsClosed Then
+                dReader.Close()
+            End If
+            If Not dReaderChild Is Nothing AndAlso Not dReaderChild.IsClosed Then
+                dReaderChild.Close()
+            End If
             If Not objCommand Is Nothing Then
                 objCommand.Dispose()
                 objCommand = Nothing
@@ -352,10 +358,15 @@ Partial Public Class frmMain
             objFrmprogress.Dispose()
             objFrm = New frmBurnToCD(tableexport, False)
             objFrm.ShowDialog()
+            objFrm.Dispose()
 
         Catch ex As Exception
             If Show_Error = True Then
                 MessageBox.Show(ex.ToString())
+            End If
+        Finally
+            If Not objFrmprogress Is Nothing Then
+                objFrmprogress.Dispose()
             End If
         End Try
     End Sub
@@ -426,7 +437,9 @@ Partial Public Class frmMain
             End If
 
         Catch ex As Exception
-
+            If Show_Error = True Then
+                MessageBox.Show(ex.ToString())
+            End If
         End Try
     End Sub
 
