@@ -81,10 +81,11 @@ Partial Public Class frmMain
                         ' Shorter ids update both Drawer and Folderstructure.
                         If strNodeID.Length > 10 Then
                             strNodeID = strNodeID.Substring(strNodeID.LastIndexOf("\") + 1)
-                            Dim fbcmd As New FbCommand("Update Folderstructure set Foldername=@Foldername where Folderid = @Folderid", fbcon)
-                            fbcmd.Parameters.Add("@Foldername", Trim(strName))
-                            fbcmd.Parameters.Add("@Folderid", strNodeID)
-                            fbcmd.ExecuteNonQuery()
+                            Using fbcmd As New FbCommand("Update Folderstructure set Foldername=@Foldername where Folderid = @Folderid", fbcon)
+                                fbcmd.Parameters.Add("@Foldername", Trim(strName))
+                                fbcmd.Parameters.Add("@Folderid", strNodeID)
+                                fbcmd.ExecuteNonQuery()
+                            End Using
                             ' The database always gets the trimmed name. The node text is
                             ' rewritten only when it has leading or trailing spaces, so both stay
                             ' the same.
@@ -93,15 +94,17 @@ Partial Public Class frmMain
                             End If
                         Else
 
-                            Dim fbcmd As New FbCommand("Update Drawer set Drawername=@Drawername where folderid = @Folderid", fbcon)
-                            fbcmd.Parameters.Add("@Drawername", Trim(strName))
-                            fbcmd.Parameters.Add("@Folderid", strNodeID)
-                            fbcmd.ExecuteNonQuery()
+                            Using fbcmd As New FbCommand("Update Drawer set Drawername=@Drawername where folderid = @Folderid", fbcon)
+                                fbcmd.Parameters.Add("@Drawername", Trim(strName))
+                                fbcmd.Parameters.Add("@Folderid", strNodeID)
+                                fbcmd.ExecuteNonQuery()
+                            End Using
 
-                            Dim fbcmdStruct As New FbCommand("Update Folderstructure set Foldername=@Foldername where Folderid = @Folderid", fbcon)
-                            fbcmdStruct.Parameters.Add("@Foldername", Trim(strName))
-                            fbcmdStruct.Parameters.Add("@Folderid", strNodeID)
-                            fbcmdStruct.ExecuteNonQuery()
+                            Using fbcmdStruct As New FbCommand("Update Folderstructure set Foldername=@Foldername where Folderid = @Folderid", fbcon)
+                                fbcmdStruct.Parameters.Add("@Foldername", Trim(strName))
+                                fbcmdStruct.Parameters.Add("@Folderid", strNodeID)
+                                fbcmdStruct.ExecuteNonQuery()
+                            End Using
 
                             If strName.StartsWith(" ") = True Or strName.EndsWith(" ") = True Then
                                 tempnode.SetValue(0, Trim(strName))
@@ -193,7 +196,7 @@ Partial Public Class frmMain
 
                 Dim objClsSearch As New clsSearch
                 objClsSearch.gvSearch = gvActiveView
-                If objClsSearch.gvSearch.FocusedRowHandle >= 0 OrElse Not objClsSearch.gvSearch.GetDataRow(objClsSearch.gvSearch.FocusedRowHandle)("Path") Is Nothing Then
+                If objClsSearch.gvSearch.FocusedRowHandle >= 0 AndAlso Not objClsSearch.gvSearch.GetDataRow(objClsSearch.gvSearch.FocusedRowHandle)("Path") Is Nothing Then
                     If Not objClsSearch.gvSearch.GetDataRow(objClsSearch.gvSearch.FocusedRowHandle)("Path") Is Nothing Then
 
 
