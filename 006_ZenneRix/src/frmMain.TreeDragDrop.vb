@@ -70,6 +70,7 @@ Partial Public Class frmMain
                         fobjFile = New frmAddFileFolder(trvExplorer.FocusedNode(1), True) 'fobjFile is globally declared in MainModule. Instantiate the file object for the same
                         fobjFile.fillList(strFile)
                         fobjFile.ShowDialog()
+                        fobjFile.Dispose()
                         RefreshTree(trvExplorer.FocusedNode)
                         FillTabPage()
 
@@ -96,7 +97,7 @@ Partial Public Class frmMain
                                     blnFlagDragDrop = False
                                     blnFlagGridDrag = False
                                     Exit Sub
-                                ElseIf InStr(hit.Node(1), strFile(intCountFile), CompareMethod.Text) <> 0 Then
+                                ElseIf InStr(hit.Node(1).ToString.TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar, strFile(intCountFile).TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar, CompareMethod.Text) = 1 Then
                                     XtraMessageBox.Show(Message("A68") & strDirectory & Message("A71"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                     blnFlagDragDrop = False
                                     blnFlagGridDrag = False
@@ -129,7 +130,7 @@ Partial Public Class frmMain
                     blnFlagGridDrag = False
                     Exit Sub
                 End If
-                If InStr(hit.Node(1), node(1), CompareMethod.Text) <> 0 Then
+                If InStr(Replace(hit.Node(1) & "\", "/", "\"), Replace(node(1) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) <> 0 Then
 
                     XtraMessageBox.Show(Me, Message("A68") & node.GetDisplayText(0) & Message("A71"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     blnFlagDragDrop = False
@@ -161,6 +162,7 @@ Partial Public Class frmMain
                                 fobjFile = New frmAddFileFolder(trvExplorer.FocusedNode(1), True)
                                 fobjFile.fillList(strFiles)
                                 fobjFile.ShowDialog()
+                                fobjFile.Dispose()
                                 fobjFile = Nothing
                                 RefreshTree(trvExplorer.FocusedNode)
                                 FillTabPage()
@@ -168,6 +170,7 @@ Partial Public Class frmMain
                                 ' The copy is one blocking call, so the bar only shows two steps:
                                 ' 5 of 10 before the copy and 10 of 10 after it.
                                 fobjProgress = New frmProgress(True)
+                                Try
                                 fobjProgress.pbcFile.Properties.Maximum = 10
                                 fobjProgress.Show()
                                 fobjProgress.pbcFile.Increment(5)
@@ -175,7 +178,9 @@ Partial Public Class frmMain
                                 copyDirectory(node(1), hit.Node(1) & System.IO.Path.DirectorySeparatorChar & Path.GetFileName(node(1).ToString)) 'this is also absolute path
                                 fobjProgress.pbcFile.Increment(5)
                                 fobjProgress.pbcFile.Update()
-                                fobjProgress.Dispose()
+                                Finally
+                                    fobjProgress.Dispose()
+                                End Try
                                 trvExplorer.FocusedNode = hit.Node
                                 ' The first two characters are the drive, e.g. "C:". Only a
                                 ' same-drive drop without Ctrl is a move. A drop across drives
@@ -227,10 +232,11 @@ Partial Public Class frmMain
                                 Dim dtblExport As New DataTable
                                 ' Export errors are caught here and not passed on, so the flag
                                 ' reset after the Select still runs.
+                                Dim fobjProgress As frmProgress = Nothing
                                 Try
                                     dtblExport.Columns.Add("Path")
                                     dtblExport.Columns.Add("Name")
-                                    Dim fobjProgress As New frmProgress(True)
+                                    fobjProgress = New frmProgress(True)
                                     fobjProgress.lblMsg.Text = "Exporting..."
                                     ' fileCount must be zero before GetFileCount adds to it, or
                                     ' the bar maximum would include an earlier count.
@@ -255,6 +261,7 @@ Partial Public Class frmMain
                                     FillTabPage()
                                     dtblExport.Dispose()
                                 Catch ex As Exception
+                                    If fobjProgress IsNot Nothing Then fobjProgress.Dispose()
                                     If Show_Error Then
                                         MessageBox.Show(ex.ToString)
                                     End If
@@ -276,7 +283,7 @@ Partial Public Class frmMain
                             blnFlagDragDrop = False
                             blnFlagGridDrag = False
                             Exit Sub
-                        ElseIf InStr(hit.Node(1), strDirectory, CompareMethod.Text) <> 0 Then
+                        ElseIf InStr(Replace(hit.Node(1) & "\", "/", "\"), Replace(strDirectory & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) <> 0 Then
                             ' Vault rows are named from their Name column. Other rows use the last
                             ' segment of their path.
                             If UCase(Mid(hit.Node.RootNode.Tag, 1, 2)) = "DV" Then
@@ -406,6 +413,7 @@ Partial Public Class frmMain
                                 fobjFile = New frmAddFileFolder(trvExplorer.FocusedNode(1), True)
                                 fobjFile.fillList(strFile)
                                 fobjFile.ShowDialog()
+                                fobjFile.Dispose()
                                 fobjFile = Nothing
                                 RefreshTree(trvExplorer.FocusedNode)
                                 FillTabPage()
@@ -422,7 +430,8 @@ Partial Public Class frmMain
                                 Next
                                 ' Unlike a desktop drop, a local-to-local grid drop asks before
                                 ' replacing an existing file or folder. Answering No skips the
-                                ' copy of that item.
+                                ' copy of that item, and a move then keeps its source.
+                                Dim blnSkipped(ArrayofRowHandles.Length - 1) As Boolean
                                 For intCountSrc = 0 To ArrayofRowHandles.Length - 1
                                     strDirectory = gvActiveView.GetRowCellValue(ArrayofRowHandles(intCountSrc), gvActiveView.Columns("Path"))
                                     If File.Exists(strDirectory) = True Then 'fle
@@ -440,6 +449,8 @@ Partial Public Class frmMain
                                             ' followed by messages A9 and A177.
                                             If XtraMessageBox.Show(String.Concat(strMsg), strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                                                 File.Copy(strDirectory, hit.Node(1) & System.IO.Path.DirectorySeparatorChar & Path.GetFileName(strDirectory), True)
+                                            Else
+                                                blnSkipped(intCountSrc) = True
                                             End If
                                         Else
 
@@ -458,6 +469,8 @@ Partial Public Class frmMain
 
                                             If XtraMessageBox.Show(String.Concat(strMsg), strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                                                 copyDirectory(strDirectory, hit.Node(1) & System.IO.Path.DirectorySeparatorChar & Path.GetFileName(strDirectory))
+                                            Else
+                                                blnSkipped(intCountSrc) = True
                                             End If
                                         Else
                                             copyDirectory(strDirectory, hit.Node(1) & System.IO.Path.DirectorySeparatorChar & Path.GetFileName(strDirectory))
@@ -472,7 +485,7 @@ Partial Public Class frmMain
                                         strDirectory = gvActiveView.GetRowCellValue(ArrayofRowHandles(intCountSrc), gvActiveView.Columns("Path"))
                                         ' Same drive rule as for tree nodes. Sources on another
                                         ' drive than the target are kept.
-                                        If trvExplorer.FocusedNode(1).ToString.StartsWith(strDirectory.Substring(0, 2)) Then 'make sure that the files are dragged from the source drive
+                                        If Not blnSkipped(intCountSrc) AndAlso trvExplorer.FocusedNode(1).ToString.StartsWith(strDirectory.Substring(0, 2)) Then 'make sure that the files are dragged from the source drive
                                             If File.Exists(strDirectory) = True Then 'fle
                                                 File.Delete(strDirectory)
                                             ElseIf IO.Directory.Exists(strDirectory) = True Then 'fld 
@@ -494,6 +507,8 @@ Partial Public Class frmMain
             blnFlagDragDrop = False
             blnFlagGridDrag = False
         Catch ex As Exception
+            blnFlagDragDrop = False
+            blnFlagGridDrag = False
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
