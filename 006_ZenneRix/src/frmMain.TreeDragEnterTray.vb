@@ -56,10 +56,10 @@ Partial Public Class frmMain
                     End If
 
                     ' Rules key off the first two characters of the tag, upper-cased, so "mc12"
-                    ' counts as "MC". Sources starting DV, LC, DR, MN, MI or SV can never be
+                    ' counts as "MC". Sources starting DV, LC, DR, MW, MN, MI or SV can never be
                     ' dragged.
                     Select Case UCase(Mid(transferedNode.Tag, 1, 2))
-                        Case "DV", "LC", "DR", "MWN", "MN", "MI", "SV"
+                        Case "DV", "LC", "DR", "MW", "MN", "MI", "SV"
 
 
                             e.Effect = DragDropEffects.None
@@ -85,7 +85,7 @@ Partial Public Class frmMain
 
                                     Else
                                         Select Case UCase(Mid(currentNode.Tag, 1, 2))
-                                            Case "DV", "MN", "MWN", "LC"
+                                            Case "DV", "MN", "MW", "LC"
                                                 e.Effect = DragDropEffects.None
 
                                             Case "MC"
@@ -130,7 +130,7 @@ Partial Public Class frmMain
                                 Else
 
                                     Select Case UCase(Mid(currentNode.Tag, 1, 2))
-                                        Case "DV", "MN", "MWN", "LC"
+                                        Case "DV", "MN", "MW", "LC"
                                             e.Effect = DragDropEffects.None
                                         Case "MC"
                                             If currentNode.Level = 1 Then
@@ -177,7 +177,7 @@ Partial Public Class frmMain
                         Case Else
 
                             Select Case UCase(Mid(currentNode.Tag, 1, 2))
-                                Case "DV", "MN", "MWN", "LC"
+                                Case "DV", "MN", "MW", "LC"
 
                                     e.Effect = DragDropEffects.None
 
@@ -221,7 +221,7 @@ Partial Public Class frmMain
             ElseIf e.Data.GetDataPresent(DataFormats.FileDrop) Then
                 If Not currentNode Is Nothing Then
                     Select Case UCase(Mid(currentNode.Tag, 1, 2))
-                        Case "DV", "MN", "MWN", "LC", "MI", "SV"
+                        Case "DV", "MN", "MW", "LC", "MI", "SV"
                             e.Effect = DragDropEffects.None
                             Exit Sub
 
@@ -264,8 +264,8 @@ Partial Public Class frmMain
                 ' Neither a tree node nor files: the focused tree node stands in as the source.
                 transferedNode = trvExplorer.FocusedNode
 
-                Select Case trvExplorer.FocusedNode.Tag
-                    Case "DV", "MN", "MNW", "LC"
+                Select Case UCase(Mid(trvExplorer.FocusedNode.Tag, 1, 2))
+                    Case "DV", "MN", "MW", "LC"
                         e.Effect = DragDropEffects.None
 
                     Case Else
@@ -280,7 +280,7 @@ Partial Public Class frmMain
                             ' several rows are selected.
                             If Not (Me.gvActiveView.SelectedRowsCount = 1 And gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Path")) Is DBNull.Value) Then
                                 Select Case UCase(Mid(currentNode.Tag, 1, 2))
-                                    Case "DV", "MN", "MWN", "LC", "MI", "SV"
+                                    Case "DV", "MN", "MW", "LC", "MI", "SV"
                                         e.Effect = DragDropEffects.None
 
                                         Exit Sub
