@@ -77,6 +77,7 @@ Partial Public Class frmMain
                 fbcom.Parameters.Add("@SSNAME", trvSearch.FocusedNode.GetDisplayText(0))
                 fbcom.ExecuteNonQuery()
                 fbcom.Dispose()
+                fbcom = Nothing
                 ' The node is removed only after the database delete succeeds; if ExecuteNonQuery
                 ' throws, the tree is left unchanged.
                 trvSearch.DeleteNode(trvSearch.FocusedNode)
@@ -89,6 +90,8 @@ Partial Public Class frmMain
             If ZenneRix.MainModule.Show_Error Then
                 MessageBox.Show(ex.ToString())
             End If
+        Finally
+            If fbcom IsNot Nothing Then fbcom.Dispose()
         End Try
     End Sub
 
@@ -235,7 +238,9 @@ Partial Public Class frmMain
         Try
             ArSlctRows = gvActiveView.GetSelectedRows()
             For i As Short = 0 To ArSlctRows.Length - 1
-                DeletePermanent(IO.Path.GetFileName(CStr(gvActiveView.GetRowCellValue(ArSlctRows(i), "Path"))), CStr(gvActiveView.GetRowCellValue(ArSlctRows(i), "Path")))
+                If gvActiveView.GetRowCellValue(ArSlctRows(i), "Path") IsNot DBNull.Value Then
+                    DeletePermanent(IO.Path.GetFileName(CStr(gvActiveView.GetRowCellValue(ArSlctRows(i), "Path"))), CStr(gvActiveView.GetRowCellValue(ArSlctRows(i), "Path")))
+                End If
             Next
         Catch ex As Exception
             If ZenneRix.MainModule.Show_Error Then
@@ -274,10 +279,12 @@ Partial Public Class frmMain
             ' Commits only after the procedure succeeds; any failure rolls the whole delete back.
             fbtran.Commit()
         Catch ex As Exception
-            fbtran.Rollback()
+            If fbtran IsNot Nothing Then fbtran.Rollback()
             If ZenneRix.MainModule.Show_Error Then
                 MessageBox.Show(ex.ToString())
             End If
+        Finally
+            If cocmdDel IsNot Nothing Then cocmdDel.Dispose()
         End Try
     End Sub
 
@@ -422,8 +429,10 @@ Partial Public Class frmMain
                     Linear = New System.Drawing.Drawing2D.LinearGradientBrush(b, Color.WhiteSmoke, Color.WhiteSmoke, System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
                 End If
 
-                e.Graphics.FillRectangle(New SolidBrush(Color.Brown), e.RealBounds)
+                e.Graphics.FillRectangle(Brushes.Brown, e.RealBounds)
                 e.Graphics.FillRectangle(Linear, b)
+                Linear.Dispose()
+                sf.Dispose()
 
             End If
         Catch ex As Exception
