@@ -124,12 +124,12 @@ Partial Public Class frmMain
                                         blnFlagGridDrag = False
                                         Exit Sub
                                     End If
-                                    ' InStr is nonzero when the dropped folder's path appears
-                                    ' anywhere inside the target path, compared
-                                    ' case-insensitively. For example, dropping C:\Data onto
-                                    ' C:\Data\Sub finds a match at position 1, so the drop is
-                                    ' refused with A71.
-                                    If InStr(nodeget(1), fls(ix), CompareMethod.Text) <> 0 Then
+                                    ' InStr is nonzero when the dropped folder's path plus a
+                                    ' separator appears inside the target path plus a separator,
+                                    ' compared case-insensitively with "/" read as "\". For
+                                    ' example, dropping C:\Data onto C:\Data\Sub finds a match at
+                                    ' position 1, so the drop is refused with A71.
+                                    If InStr(Replace(nodeget(1) & "\", "/", "\"), Replace(fls(ix) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) <> 0 Then
                                         XtraMessageBox.Show(Message("A68") & strfilename & Message("A71"), strDPETitle, MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information)
                                         blnFlagDragDrop = False
                                         blnFlagGridDrag = False
@@ -170,7 +170,7 @@ Partial Public Class frmMain
                     Dim strtemp As String = CType(nodeget(1), String)
                     ' This is the same containment rule as for external folders. It also rejects
                     ' dropping a node onto itself, since InStr of two equal strings returns 1.
-                    If InStr(strtemp, CType(nodechild(1), String), CompareMethod.Text) <> 0 Then
+                    If InStr(Replace(strtemp & "\", "/", "\"), Replace(nodechild(1) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) <> 0 Then
                         XtraMessageBox.Show(Message("A68") & nodechild.GetDisplayText(0) & Message("A71"), strDPETitle, MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information)
                         blnFlagDragDrop = False
                         blnFlagGridDrag = False
@@ -209,16 +209,19 @@ Partial Public Class frmMain
                                     ' and after the copy. It shows a start and a finish, not
                                     ' per-file progress.
                                     Dim fdrcopy As New frmProgress(True)
-                                    fdrcopy.pbcFile.Properties.Maximum = 10
-                                    fdrcopy.Show()
-                                    fdrcopy.pbcFile.Increment(5)
-                                    fdrcopy.pbcFile.Update()
-                                    ' Local-to-local always copies first; a move is this copy
-                                    ' followed by the delete below.
-                                    copyDirectory(CType(nodechild(1), String), CType(nodeget(1) & Path.DirectorySeparatorChar & Path.GetFileName(nodechild(1).ToString), String))
-                                    fdrcopy.pbcFile.Increment(5)
-                                    fdrcopy.pbcFile.Update()
-                                    fdrcopy.Dispose()
+                                    Try
+                                        fdrcopy.pbcFile.Properties.Maximum = 10
+                                        fdrcopy.Show()
+                                        fdrcopy.pbcFile.Increment(5)
+                                        fdrcopy.pbcFile.Update()
+                                        ' Local-to-local always copies first; a move is this copy
+                                        ' followed by the delete below.
+                                        copyDirectory(CType(nodechild(1), String), CType(nodeget(1) & Path.DirectorySeparatorChar & Path.GetFileName(nodechild(1).ToString), String))
+                                        fdrcopy.pbcFile.Increment(5)
+                                        fdrcopy.pbcFile.Update()
+                                    Finally
+                                        fdrcopy.Dispose()
+                                    End Try
                                     trvExplorer.FocusedNode = nodeget
 
                                     'Checking Move or Copy on same drive
@@ -273,11 +276,12 @@ Partial Public Class frmMain
 
                                     Dim dtab As DataTable = New DataTable
                                     Dim drow As DataRow
+                                    Dim fdrcopy As frmProgress = Nothing
                                     Try
                                         dtab.Columns.Add("Path")
                                         dtab.Columns.Add("Name")
 
-                                        Dim fdrcopy As New frmProgress(True)
+                                        fdrcopy = New frmProgress(True)
                                         fdrcopy.lblMsg.Text = "Exporting..."
                                         ' fileCount is reset before GetFileCount so that the
                                         ' progress maximum reflects this export only.
@@ -308,10 +312,13 @@ Partial Public Class frmMain
 
                                         dtab.Dispose()
                                     Catch ex As Exception
-                                        ' Export errors are shown only when Show_Error is set.
-                                        ' Execution continues to the flag reset at the end either
-                                        ' way.
-                                        If Show_Error Then MessageBox.Show(ex.ToString)
+                                        ' Export errors are always shown; full details appear only
+                                        ' when Show_Error is set. Execution continues to the flag
+                                        ' reset at the end either way.
+                                        If Show_Error Then MessageBox.Show(ex.ToString) Else XtraMessageBox.Show(ex.Message, strDPETitle, MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
+                                    Finally
+                                        If fdrcopy IsNot Nothing Then fdrcopy.Dispose()
+                                        dtab.Dispose()
                                     End Try
                             End Select
                     End Select
@@ -335,7 +342,7 @@ Partial Public Class frmMain
                             End If
                             ' DV targets name the row by its Name column; other targets name it by
                             ' the file name of its path.
-                            If InStr(CType(nodeget(1), String), strpath, CompareMethod.Text) <> 0 Then
+                            If InStr(Replace(nodeget(1) & "\", "/", "\"), Replace(strpath & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) <> 0 Then
                                 If UCase(Mid(CType(nodeget.RootNode.Tag, String), 1, 2)) = "DV" Then
                                     XtraMessageBox.Show(Message("A68") & gvActiveView.GetRowCellValue(arrSelectedRows(i), gvActiveView.Columns("Name")) & Message("A71"), strDPETitle, MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information)
                                 Else
@@ -511,8 +518,11 @@ Partial Public Class frmMain
             blnFlagGridDrag = False
 
         Catch ex As Exception
-            ' Errors are shown only when Show_Error is set; otherwise the drop ends silently.
-            If Show_Error Then MessageBox.Show(ex.ToString)
+            ' The flags are reset and the error is shown; full details appear only when
+            ' Show_Error is set.
+            blnFlagDragDrop = False
+            blnFlagGridDrag = False
+            If Show_Error Then MessageBox.Show(ex.ToString) Else XtraMessageBox.Show(ex.Message, strDPETitle, MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
         End Try
     End Sub
 
