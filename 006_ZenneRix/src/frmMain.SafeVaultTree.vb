@@ -191,10 +191,11 @@ Partial Public Class frmMain
     End Sub
 
     Public Sub FillCateroty(ByVal e As DevExpress.XtraTreeList.Nodes.TreeListNode)
+        Dim fbcom As FbCommand = Nothing
+        Dim fbRd As FbDataReader = Nothing
         Try
             Dim menuNode As TreeListNode
-            Dim fbcom As New FbCommand("select * from category", fbcon)
-            Dim fbRd As FbDataReader
+            fbcom = New FbCommand("select * from category", fbcon)
             fbRd = fbcom.ExecuteReader
             Do While fbRd.Read
                 ' Category nodes use image 23 and keep catid in column 1. catid must fit in Int16
@@ -212,6 +213,9 @@ Partial Public Class frmMain
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
+        Finally
+            If fbRd IsNot Nothing AndAlso Not fbRd.IsClosed Then fbRd.Close()
+            If fbcom IsNot Nothing Then fbcom.Dispose()
         End Try
 
     End Sub
@@ -335,6 +339,8 @@ Partial Public Class frmMain
                 End If
                 FillTabPage()
             Catch ex As Exception
+                If fbRd IsNot Nothing AndAlso Not fbRd.IsClosed Then fbRd.Close()
+                If fbcom IsNot Nothing Then fbcom.Dispose()
                 If Show_Error Then
                     MessageBox.Show(ex.ToString)
                 End If
@@ -549,6 +555,7 @@ Partial Public Class frmMain
                     If SafeLogin() = True Then
                         objMangeci = New frmAddCategory("E", trvExplorer.FocusedNode.Item(1))
                         objMangeci.ShowDialog()
+                        objMangeci.Dispose()
                         ' The parent list is refreshed because categories are matched by name and
                         ' an edit may rename one.
                         objMain.RefreshSafevault(trvExplorer.FocusedNode.ParentNode)
@@ -556,7 +563,7 @@ Partial Public Class frmMain
                 Case 3
                     objsVault = New clsMyInfo(tabcMain.SelectedTabPage, trvExplorer, 1, objMain.svPopupGrid, objMain.popupPrint)
                     objsVault.FillMyInformationDetails(trvExplorer.FocusedNode.Item(1), "")
-                    tabcMain.Text = trvExplorer.FocusedNode.GetDisplayText(0)
+                    tabcMain.SelectedTabPage.Text = Replace(trvExplorer.FocusedNode.GetDisplayText(0), "&", "&&")
 
                     objsVault.btnEdit.ToolTip = "Update"
                     objsVault.btnEdit.Text = "&Update"
