@@ -102,6 +102,7 @@ Partial Public Class frmMain
                     Dim CategoryName As String = gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Name"))
                     Dim objform As Form = New frmAddCategory("E", gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Name")))
                     objform.ShowDialog()
+                    objform.Dispose()
                     objMain.RefreshSafevault(trvExplorer.FocusedNode)
                 Case 2
                     Dim strItemId As String = CStr(gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Name")))
