@@ -68,16 +68,16 @@ Partial Public Class frmMain
                                         ' step.
                                         Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strMainPath & "\" & s(0) & j, AppWinStyle.NormalFocus, True)
                                         AddEvent(strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1), AuditEvent.ViewFile, Nothing, False)
-                                        Dim fbcom As New FbCommand
-                                        fbcom.Connection = fbcon
-                                        ' The access time is taken from GetServerDateTime rather
-                                        ' than the local clock and is written as MM/dd/yyyy
-                                        ' H:mm:ss text. The file is matched on both name and id.
-                                        fbcom.CommandText = "update container set FILEACCESSEDDATE = '" & Format(GetServerDateTime(Nothing), "MM/dd/yyyy H:mm:ss") & "' where FILENAME = @FileName AND FILEID = @FileId"
-                                        fbcom.Parameters.Add("@FileName", CStr(gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle)("Name")))
-                                        fbcom.Parameters.Add("@FileId", strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1))
-                                        fbcom.ExecuteNonQuery()
-                                        fbcom.Dispose()
+                                        Using fbcom As New FbCommand
+                                            fbcom.Connection = fbcon
+                                            ' The access time is taken from GetServerDateTime rather
+                                            ' than the local clock and is written as MM/dd/yyyy
+                                            ' H:mm:ss text. The file is matched on both name and id.
+                                            fbcom.CommandText = "update container set FILEACCESSEDDATE = '" & Format(GetServerDateTime(Nothing), "MM/dd/yyyy H:mm:ss") & "' where FILENAME = @FileName AND FILEID = @FileId"
+                                            fbcom.Parameters.Add("@FileName", CStr(gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle)("Name")))
+                                            fbcom.Parameters.Add("@FileId", strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1))
+                                            fbcom.ExecuteNonQuery()
+                                        End Using
                                     ElseIf trnLoop.RootNode.Tag = "SV" Then
                                         clsFS = New clsFileServer
                                         clsFS.blnAskOWMsg = False
@@ -92,13 +92,13 @@ Partial Public Class frmMain
                                             If System.IO.File.Exists(System.IO.Path.GetTempPath & "Melranex\" & s(0) & j) Then
                                                 Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & System.IO.Path.GetTempPath & "Melranex\" & s(0) & j, AppWinStyle.NormalFocus, True)
                                                 AddEvent(strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1), AuditEvent.ViewFile, Nothing, False)
-                                                Dim fbcom As New FbCommand
-                                                fbcom.Connection = fbcon
-                                                fbcom.CommandText = "update container set FILEACCESSEDDATE = '" & Format(GetServerDateTime(Nothing), "MM/dd/yyyy H:mm:ss") & "' where FILENAME = @FileName AND " & "FILEID = @FileId"
-                                                fbcom.Parameters.Add("@FileName", CStr(gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle)("Name")))
-                                                fbcom.Parameters.Add("@FileId", strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1))
-                                                fbcom.ExecuteNonQuery()
-                                                fbcom.Dispose()
+                                                Using fbcom As New FbCommand
+                                                    fbcom.Connection = fbcon
+                                                    fbcom.CommandText = "update container set FILEACCESSEDDATE = '" & Format(GetServerDateTime(Nothing), "MM/dd/yyyy H:mm:ss") & "' where FILENAME = @FileName AND " & "FILEID = @FileId"
+                                                    fbcom.Parameters.Add("@FileName", CStr(gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle)("Name")))
+                                                    fbcom.Parameters.Add("@FileId", strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1))
+                                                    fbcom.ExecuteNonQuery()
+                                                End Using
                                             Else
                                                 XtraMessageBox.Show(Message("A93"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                                                 Exit Sub
