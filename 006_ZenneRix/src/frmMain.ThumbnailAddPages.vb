@@ -179,8 +179,12 @@ Partial Public Class frmMain
                         gvActiveView.Columns("Picture").OptionsColumn.AllowEdit = False
                         gvActiveView.OptionsSelection.EnableAppearanceFocusedCell = False
                         gvActiveView.RefreshData()
+                        Dim grdPictures As DevExpress.XtraGrid.GridControl = CType(tabcMain.SelectedTabPage.Controls.Item(0), DevExpress.XtraGrid.GridControl)
+                        If pic IsNot Nothing AndAlso CType(grdPictures.RepositoryItems, System.Collections.IList).Contains(pic) Then
+                            CType(grdPictures.RepositoryItems, System.Collections.IList).Remove(pic)
+                        End If
                         pic = New RepositoryItemPictureEdit
-                        CType(tabcMain.SelectedTabPage.Controls.Item(0), DevExpress.XtraGrid.GridControl).RepositoryItems.Add(pic)
+                        grdPictures.RepositoryItems.Add(pic)
                         gvActiveView.Columns("Picture").ColumnEdit = pic
                         gvActiveView.Columns("Picture").Width = 110
                         gvActiveView.Columns("Picture").AppearanceCell.BackColor = Color.Gray
@@ -224,6 +228,8 @@ Partial Public Class frmMain
                             FillTabPage()
                         End If
                         blnthumbnail = False
+                        Dim grdDetails As DevExpress.XtraGrid.GridControl = CType(tabcMain.SelectedTabPage.Controls.Item(0), DevExpress.XtraGrid.GridControl)
+                        If CType(grdDetails.RepositoryItems, System.Collections.IList).Contains(pic) Then CType(grdDetails.RepositoryItems, System.Collections.IList).Remove(pic)
                         pic.Dispose()
                     End If
                 End If
@@ -261,7 +267,7 @@ Partial Public Class frmMain
                 If strContainer.Substring(0, 2) = "FL" Then
                     Dim strDVTitle As String
                     strDVTitle = GetPath(strContainer, ActualFileName, 0, Nothing)
-                    If strDVTitle.Split(">") Is "False" Then
+                    If strDVTitle.Split(">")(0) = "False" Then
                         Exit Sub
                     Else
                         strSplitPath = strDVTitle.Split(">")
