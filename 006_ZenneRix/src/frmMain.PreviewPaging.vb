@@ -105,6 +105,7 @@ Partial Public Class frmMain
                     hBitmap = System.IntPtr.Zero
                     Exit Sub
                 End If
+                If Not hBitmap.Equals(System.IntPtr.Zero) Then EZTwain.DIB_Free(hBitmap)
                 If noofpages <> 1 Then
                     ' Never steps below page 0.
                     If intNoOfPages <> 0 Then
@@ -264,6 +265,7 @@ Partial Public Class frmMain
                     Exit Sub
                 End If
 
+                If Not hBitmap.Equals(System.IntPtr.Zero) Then EZTwain.DIB_Free(hBitmap)
                 If noofpages <> 1 Then
 
                     ' There is no upper clamp here. Past the last page the index equals noofpages,
