@@ -189,8 +189,7 @@ Inherits DevExpress.XtraEditors.XtraForm
                     miUndocheckOut.Visibility = BarItemVisibility.Never
 
                     ' Under a "DV" node the item is treated as a cabinet: no import or scan, and
-                    ' the caption offers a new cabinet. This branch does not set the paste items,
-                    ' so they keep the state from the previous call.
+                    ' the caption offers a new cabinet. This branch switches the paste items off.
                     If trvExplorer.FocusedNode.Tag = "DV" Then
                         miOpenInNewTab.Enabled = True
                         miNewCabFolder.Caption = "New &Cabinet"
@@ -217,6 +216,8 @@ Inherits DevExpress.XtraEditors.XtraForm
                         btnRecyclebin.Enabled = True
                         btnCut.Enabled = False
                         btnCopy.Enabled = False
+                        btnPaste.Enabled = False
+                        miPaste.Enabled = False
                     Else
                         miOpenInNewTab.Enabled = True
                         miNewCabFolder.Caption = "New &Folder"
