@@ -10,13 +10,20 @@ Partial Public Class frmOpenDesk
     Private Sub frmOpenDesk_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             'For FileLocation From Registry
-            If Registry.LocalMachine.OpenSubKey("Software\OpenDLG", True) Is Nothing Then
-                'This will execute if there is no file in the local location of registry
-                Registry.LocalMachine.CreateSubKey("Software\OpenDLG")
-                Registry.LocalMachine.OpenSubKey("Software\OpenDLG", True).SetValue("DefaultLoc", "")
-            Else
-                DefaultLocation = CStr(Registry.LocalMachine.OpenSubKey("Software\OpenDLG", False).GetValue("DefaultLoc")) 'Getting the default location from registry
-            End If
+            Using regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\OpenDLG", False)
+                If regKey Is Nothing Then
+                    'This will execute if there is no file in the local location of registry
+                    Try
+                        Using newKey As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\OpenDLG")
+                            newKey.SetValue("DefaultLoc", "")
+                        End Using
+                    Catch regEx As UnauthorizedAccessException
+                    Catch regEx As System.Security.SecurityException
+                    End Try
+                Else
+                    DefaultLocation = CStr(regKey.GetValue("DefaultLoc")) 'Getting the default location from registry
+                End If
+            End Using
             ' On first run DefaultLocation is still Nothing, and a stored empty DefaultLoc reads
             ' back as "". Directory.Exists returns False for both, so any missing or stale
             ' location falls back to the Desktop.
@@ -321,7 +328,7 @@ Partial Public Class frmOpenDesk
                         trvFold.SetFocusedNode(trvFold.MoveFirst())
                         Call delnodes()
                         trvFold.SetFocusedNode(ndFocus)
-                        System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+                        System.Windows.Forms.Cursor.Current = Cursors.Default
                         btnUp.Enabled = True : btnHome.Enabled = True
                         strnamepath = trvFold.FocusedNode(1).ToString
                     End If
