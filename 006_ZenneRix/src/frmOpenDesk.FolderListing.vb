@@ -41,11 +41,9 @@ Partial Public Class frmOpenDesk
             Select Case ShowHiddenFolder
                 Case 2
                     For Each obSIn In arrayStringdir
-                        ' The filter compares the whole attribute value for equality, so a folder
-                        ' is dropped only when its attributes are exactly
-                        ' ReadOnly+Hidden+Directory, Hidden+System+Directory or Hidden+Directory.
-                        ' Any other combination, even one that includes Hidden, is listed.
-                        If FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.Directory Then
+                        ' The filter tests the Hidden bit, so a folder is dropped whenever its
+                        ' attributes include Hidden, whatever other attributes it also has.
+                        If (FileSystem.GetAttr(obSIn) And FileAttribute.Hidden) = 0 Then
                             ilist = New ListViewItem(obSIn.Substring(obSIn.LastIndexOf("\") + 1))
                             ilist.ImageIndex = 0
 
@@ -58,10 +56,9 @@ Partial Public Class frmOpenDesk
                     Next
 
                     For Each obSIn In arrayStringfile
-                        ' The same exact-value rule applies to files: only Hidden,
-                        ' ReadOnly+Hidden+System+Archive, Hidden+System+Archive and Hidden+System
-                        ' are left out.
-                        If FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System Then
+                        ' The same rule applies to files: any file whose attributes include
+                        ' Hidden is left out.
+                        If (FileSystem.GetAttr(obSIn) And FileAttribute.Hidden) = 0 Then
                             files = obSIn.Substring(obSIn.LastIndexOf("\") + 1)
                             ilist1 = New ListViewItem(files)
                             ilist1.Tag = obSIn
@@ -131,7 +128,7 @@ Partial Public Class frmOpenDesk
             lvdrfl.Columns.Add("Name", 200, HorizontalAlignment.Left)
             lvdrfl.Columns.Add("Size", 75, HorizontalAlignment.Right)
             lvdrfl.Columns.Add("Type", 100, HorizontalAlignment.Left)
-            lvdrfl.Columns.Add("Modified", 150, HorizontalAlignment.Left)
+            lvdrfl.Columns.Add("Created", 150, HorizontalAlignment.Left)
 
         Catch ex As Exception
             DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -157,9 +154,10 @@ Partial Public Class frmOpenDesk
 
             lvdrfl.Clear()
 
-            ' The whole loop sits in one Try, so a failure on one drive skips the remaining drives
-            ' and the column headers.
+            ' Each drive has its own Try, so a failure on one drive does not skip the remaining
+            ' drives or the column headers.
             For objss = 0 To logicaldrivecollection.Length - 1
+                Try
                 ' Win32_LogicalDisk is keyed by DeviceID in the form "C:", so the trailing
                 ' backslash of "C:\" is cut off.
                 objdrives = New ManagementObject("win32_logicaldisk.deviceid=" & "'" + Strings.Left(logicaldrivecollection(objss), 2) + "'")
@@ -188,6 +186,11 @@ Partial Public Class frmOpenDesk
                 lvittem.SubItems.Add((Math.Round((CType(CType(objdrives("Size"), ULong).ToString(), Long) / 1.073741824E+09), 2)).ToString + "  GB")
                 lvittem.SubItems.Add((Math.Round((CType(CType(objdrives("FreeSpace"), ULong).ToString(), Long) / 1.073741824E+09), 2)).ToString + "  GB")
                 lvdrfl.Items.Add(lvittem)
+                Catch ex As Exception
+                    If Show_Error = True Then
+                        MessageBox.Show(ex.ToString)
+                    End If
+                End Try
             Next
             lvdrfl.Columns.Add("Name", 200, HorizontalAlignment.Left)
             lvdrfl.Columns.Add("Type", 100, HorizontalAlignment.Left)
@@ -393,9 +396,8 @@ Partial Public Class frmOpenDesk
             Select Case ShowHiddenFolder
                 Case 2
                     For Each obSIn In arrayStringdir
-                        ' This is the same exact-match rule as in ListFolderContents, with one more raw attribute
-                        ' value excluded.
-                        If FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> &H2416 Then
+                        ' This is the same Hidden-bit rule as in ListFolderContents.
+                        If (FileSystem.GetAttr(obSIn) And FileAttribute.Hidden) = 0 Then
                             ilist = New ListViewItem(IO.Path.GetFileName(obSIn))
                             ilist.ImageIndex = 0
 
@@ -408,7 +410,7 @@ Partial Public Class frmOpenDesk
                     Next
 
                     For Each obSIn In arrayStringfile
-                        If FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System Then
+                        If (FileSystem.GetAttr(obSIn) And FileAttribute.Hidden) = 0 Then
                             files = IO.Path.GetFileName(obSIn)
                             ilist1 = New ListViewItem(files)
                             ilist1.Tag = obSIn
@@ -432,7 +434,8 @@ Partial Public Class frmOpenDesk
                         End If
                     Next
 
-                ' Unlike ListFolderContents, this branch applies the same folder and file filters as Case 2.
+                ' Unlike ListFolderContents, this branch still leaves out folders and files whose
+                ' attributes are exactly one of these hidden combinations.
                 Case Else
                     For Each obSIn In arrayStringdir
                         If FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> &H2416 Then
@@ -476,7 +479,7 @@ Partial Public Class frmOpenDesk
             lvdrfl.Columns.Add("Name", 200, HorizontalAlignment.Left)
             lvdrfl.Columns.Add("Size", 75, HorizontalAlignment.Right)
             lvdrfl.Columns.Add("Type", 100, HorizontalAlignment.Left)
-            lvdrfl.Columns.Add("Modified", 150, HorizontalAlignment.Left)
+            lvdrfl.Columns.Add("Created", 150, HorizontalAlignment.Left)
 
         Catch ex As Exception
             DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
