@@ -122,12 +122,13 @@ Partial Public Class frmOpenDesk
                 lvdrfl.Items(lvdrfl.Items.Count - 1).Selected = True
                 lvdrfl.Items(lvdrfl.Items.Count - 1).Focused = True
                 ' With other items present, the parent path is taken from the item before the new
-                ' one. AfterLabelEdit trims it to its folder.
+                ' one. AfterLabelEdit trims it to its folder (on the Desktop it uses node1's path).
                 strdrname = lvdrfl.Items(lvdrfl.Items.Count - 2).Tag
                 lvdrfl.Items(lvdrfl.Items.Count - 1).BeginEdit()
             Else
-                ' With no other items, the parent path comes from node1's tag as it is.
-                strdrname = node1.Tag
+                ' With no other items, the parent path is node1's column 1, the listed folder's
+                ' path; its tag may be a marker such as "MD".
+                strdrname = CStr(node1(1))
                 lvdrfl.Items(lvdrfl.Items.Count - 1).BeginEdit()
             End If
             ' AfterLabelEdit acts only while this flag is set, so ordinary renames of existing
@@ -203,14 +204,15 @@ Partial Public Class frmOpenDesk
         Try
             If blnflgnew = True Then
                 ' Cleared first so that the folder is created once per edit. It is set again only
-                ' when a duplicate name asks for another try.
+                ' when a rejected name asks for another try.
                 blnflgnew = False
 
                 ' A label containing any of \ / : * ? | < > or " is rejected and the edit
-                ' cancelled. The flag stays cleared.
+                ' cancelled. The flag is set again so the next edit is taken as a new-folder name.
                 If e.Label IsNot Nothing AndAlso Checkstring(e.Label, "\/:*?|<>""") Then
                     XtraMessageBox.Show(Me, "\/:*?<>|"" " & Message("A191"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                     e.CancelEdit = True
+                    blnflgnew = True
                     Exit Sub
                 End If
 
@@ -228,16 +230,16 @@ Partial Public Class frmOpenDesk
                                 Exit Sub
                             End If
                         Next
-                        ' Trims the sibling's full path to its parent with the trailing separator:
-                        ' "C:\Docs\Old" becomes "C:\Docs\".
-                        strdrname = strdrname.Substring(0, strdrname.LastIndexOfAny("\/".ToCharArray()) + 1)
+                        ' The Desktop's own path with a trailing separator is the parent, since the
+                        ' item before may be a marker such as "MN".
+                        strdrname = CStr(node1(1)) & IO.Path.DirectorySeparatorChar
                         ' A Nothing label means the edit ended without new text, so the default
                         ' name in strnew is used.
                         If e.Label = Nothing Then
                             lvdrfl.Items(lvdrfl.Items.Count - 1).Text = strnew
                             lvdrfl.EndUpdate()
                             IO.Directory.CreateDirectory(strdrname & strnew)
-                            lvdrfl.SelectedItems(0).Tag = strdrname & strnew
+                            lvdrfl.Items(lvdrfl.Items.Count - 1).Tag = strdrname & strnew
                             trvFold.ClearNodes()
                             ' The tree is rebuilt after a folder is created under "DT".
                             initsystem()
@@ -245,7 +247,7 @@ Partial Public Class frmOpenDesk
                             lvdrfl.Items(lvdrfl.Items.Count - 1).Text = e.Label
                             lvdrfl.EndUpdate()
                             IO.Directory.CreateDirectory(strdrname & e.Label)
-                            lvdrfl.SelectedItems(0).Tag = strdrname & e.Label
+                            lvdrfl.Items(lvdrfl.Items.Count - 1).Tag = strdrname & e.Label
                             trvFold.ClearNodes()
                             initsystem()
                         End If
@@ -269,22 +271,22 @@ Partial Public Class frmOpenDesk
                             strdrname = strdrname.Substring(0, strdrname.LastIndexOfAny("\/".ToCharArray()) + 1)
                             If e.Label = vbNullString Then
                                 System.IO.Directory.CreateDirectory(strdrname & strnew)
-                                lvdrfl.SelectedItems(0).Tag = strdrname & strnew
+                                lvdrfl.Items(lvdrfl.Items.Count - 1).Tag = strdrname & strnew
                             Else
                                 System.IO.Directory.CreateDirectory(strdrname & e.Label)
-                                lvdrfl.SelectedItems(0).Tag = strdrname & e.Label
+                                lvdrfl.Items(lvdrfl.Items.Count - 1).Tag = strdrname & e.Label
                             End If
                             lvdrfl.LabelEdit = False
                         Else
                             If e.Label = vbNullString Then
 
-                                ' node1's tag is joined with "\", so "C:\Docs" and "Report" give
+                                ' node1's path is joined with "\", so "C:\Docs" and "Report" give
                                 ' "C:\Docs\Report".
                                 System.IO.Directory.CreateDirectory(strdrname & "\" & strnew)
-                                lvdrfl.SelectedItems(0).Tag = strdrname & "\" & strnew
+                                lvdrfl.Items(lvdrfl.Items.Count - 1).Tag = strdrname & "\" & strnew
                             Else
                                 System.IO.Directory.CreateDirectory(strdrname & "\" & e.Label)
-                                lvdrfl.SelectedItems(0).Tag = strdrname & "\" & e.Label
+                                lvdrfl.Items(lvdrfl.Items.Count - 1).Tag = strdrname & "\" & e.Label
                             End If
                             lvdrfl.LabelEdit = False
                         End If
@@ -303,20 +305,20 @@ Partial Public Class frmOpenDesk
                             strdrname = strdrname.Substring(0, strdrname.LastIndexOfAny("\/".ToCharArray()) + 1)
                             If e.Label = vbNullString Then
                                 IO.Directory.CreateDirectory(strdrname & strnew)
-                                lvdrfl.SelectedItems(0).Tag = strdrname & strnew
+                                lvdrfl.Items(lvdrfl.Items.Count - 1).Tag = strdrname & strnew
                             Else
                                 IO.Directory.CreateDirectory(strdrname & e.Label)
-                                lvdrfl.SelectedItems(0).Tag = strdrname & e.Label
+                                lvdrfl.Items(lvdrfl.Items.Count - 1).Tag = strdrname & e.Label
                             End If
                             lvdrfl.LabelEdit = False
                         Else
                             If e.Label = vbNullString Then
 
                                 IO.Directory.CreateDirectory(strdrname & "\" & strnew)
-                                lvdrfl.SelectedItems(0).Tag = strdrname & "\" & strnew
+                                lvdrfl.Items(lvdrfl.Items.Count - 1).Tag = strdrname & "\" & strnew
                             Else
                                 IO.Directory.CreateDirectory(strdrname & "\" & e.Label)
-                                lvdrfl.SelectedItems(0).Tag = strdrname & "\" & e.Label
+                                lvdrfl.Items(lvdrfl.Items.Count - 1).Tag = strdrname & "\" & e.Label
                             End If
                             lvdrfl.LabelEdit = False
                         End If
@@ -325,6 +327,13 @@ Partial Public Class frmOpenDesk
         Catch ex As Exception
             If Show_Error = True Then
                 MessageBox.Show(ex.ToString)
+            Else
+                XtraMessageBox.Show(ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+            End If
+            ' A placeholder whose folder was not created is taken off the list.
+            If lvdrfl.Items.Count > 0 AndAlso CStr(lvdrfl.Items(lvdrfl.Items.Count - 1).Tag) = "New Folder" Then
+                e.CancelEdit = True
+                lvdrfl.Items.RemoveAt(lvdrfl.Items.Count - 1)
             End If
         End Try
     End Sub
@@ -382,8 +391,20 @@ Partial Public Class frmOpenDesk
                 Dim reg As RegistryKey
                 ' The focused node's column 1 value is stored under DefaultLoc before the dialog
                 ' closes.
-                reg = Registry.LocalMachine.OpenSubKey("Software\OpenDLG", True)
-                reg.SetValue("DefaultLoc", trvFold.FocusedNode(1).ToString)
+                Try
+                    reg = Registry.LocalMachine.OpenSubKey("Software\OpenDLG", True)
+                    If reg IsNot Nothing Then
+                        Try
+                            reg.SetValue("DefaultLoc", trvFold.FocusedNode(1).ToString)
+                        Finally
+                            reg.Close()
+                        End Try
+                    End If
+                Catch ex As Exception
+                    If Show_Error = True Then
+                        MessageBox.Show(ex.ToString)
+                    End If
+                End Try
                 Me.Close()
             End If
         Catch ex As Exception
