@@ -360,9 +360,9 @@ Partial Public Class frmOpenDesk
                         Next
                     End If
                 Else
-                    ' For any other node with children, only its first child is removed, and the
-                    ' method returns at once.
-                    If trvFold.FocusedNode.Nodes(lngcnt).HasChildren Then trvFold.DeleteNode(trvFold.FocusedNode.Nodes(lngcnt).Nodes(0)) : Exit Sub
+                    ' For any other node with children, only its first child is removed. "MN"
+                    ' nodes are handled below.
+                    If trvFold.FocusedNode.Nodes(lngcnt).Tag <> "MN" AndAlso trvFold.FocusedNode.Nodes(lngcnt).HasChildren Then trvFold.DeleteNode(trvFold.FocusedNode.Nodes(lngcnt).Nodes(0))
 
                 End If
                 If trvFold.FocusedNode.Nodes(lngcnt).Tag = "MN" Then
@@ -552,11 +552,11 @@ Partial Public Class frmOpenDesk
 
                 ' Size text such as "12 KB" loses its last three characters, leaving "12", so Val
                 ' can read it as a number.
-                If InStr(string_x, "KB") > 0 Then
+                If m_ColumnNumber = 1 AndAlso string_x.EndsWith(" KB") Then
                     string_x = item_x.SubItems(m_ColumnNumber).Text.Substring(0, item_x.SubItems(m_ColumnNumber).Text.Length - 3)
                 End If
 
-                If InStr(string_y, "KB") > 0 Then
+                If m_ColumnNumber = 1 AndAlso string_y.EndsWith(" KB") Then
                     string_y = item_y.SubItems(m_ColumnNumber).Text.Substring(0, item_y.SubItems(m_ColumnNumber).Text.Length - 3)
                 End If
 
