@@ -17,6 +17,7 @@ Partial Public Class frmoptimize
     Dim tmpDirPath As String = Nothing
     Dim dbsize As Double
     Dim closewin As Boolean
+    Dim closingNow As Boolean
 
     Public Sub New()
         MyBase.New()
@@ -43,21 +44,23 @@ Partial Public Class frmoptimize
         Dim bkpath As String
         Dim BufferSize As Long
         Dim bkFileName As String = "_tmpdocsbk"
+        Dim renamed As Boolean = False
 
         bakFileSize = FileLen(Application.StartupPath & "\tab\dvpsdb.fdb")
 
 
-        bkFile = New FbBackupFile(tmpDirPath & bkFileName, bakFileSize)
+        bkFile = New FbBackupFile(tmpDirPath & bkFileName, CInt(Math.Min(bakFileSize, Integer.MaxValue)))
         i = 0
         l = 0
 
         Try
             Application.DoEvents()
             ' The bar spans backup plus restore. It is set to half once the backup finishes.
-            pbcOpt.Properties.Maximum = bakFileSize * 2
+            pbcOpt.Properties.Maximum = CInt(Math.Min(bakFileSize * 2, Integer.MaxValue))
             ' The live file is renamed so the restore can create a new dvpsdb.fdb under the old
             ' name. The renamed copy is deleted only after the restore returns.
             Rename(Application.StartupPath & "\tab\dvpsdb.fdb", Application.StartupPath & "\tab\restorepoint.111")
+            renamed = True
 
             fcsb.Database = Application.StartupPath & "\tab\restorepoint.111"
             fcsb.UserID = "SYSDBA"
@@ -158,7 +161,8 @@ Partial Public Class frmoptimize
             End If
 
         Catch ex1 As Exception
-            ' Only error number 5 gets a message. Any other error is passed over without one.
+            ' Only error number 5 gets the abort message. Any other error shows its text. Either
+            ' way, a live file that this run renamed gets its name back below.
             Select Case Err.Number
                 Case 5
                     Windows.Forms.MessageBox.Show(Me, "Optimization aborted by user.", "Melranex", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -168,7 +172,24 @@ Partial Public Class frmoptimize
                     If fbcon.State = ConnectionState.Closed Then
                           fbcon.Open()
                     End If
+                Case Else
+                    Windows.Forms.MessageBox.Show(Me, "Optimization failed." & vbCrLf & ex1.Message, "Melranex", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    If fbcon.State = ConnectionState.Closed Then
+                        fbcon.Open()
+                    End If
             End Select
+            ' Only a file renamed by this run is put back; a restorepoint.111 left by an earlier run
+            ' is not touched.
+            Try
+                If renamed AndAlso IO.File.Exists(Application.StartupPath & "\tab\restorepoint.111") Then
+                    If IO.File.Exists(Application.StartupPath & "\tab\dvpsdb.fdb") Then
+                        IO.File.Delete(Application.StartupPath & "\tab\dvpsdb.fdb")
+                    End If
+                    Rename(Application.StartupPath & "\tab\restorepoint.111", Application.StartupPath & "\tab\dvpsdb.fdb")
+                End If
+            Catch ex2 As Exception
+                If Show_Error = True Then MessageBox.Show(ex2.ToString)
+            End Try
         Finally
             ' If the failure came before the split loop, i is 0 and nothing is deleted.
             For l = 0 To (i - 1)
@@ -195,16 +216,19 @@ Partial Public Class frmoptimize
             If btnStart.Text = "&Start Now ..." Then
 
                 Dim progressfrm As New WaitDialogForm("", "Optimization is in progress." + vbCrLf + "Please wait...", New System.Drawing.Size(250, 75), Me)
-                Dim optm As New clsOptimize(getXml("docslocation") & "Docs")
-                optm.Optimize(False)
-                btnStart.Text = "&Close"
-                btnStart.Enabled = False
-                ' Here the Optmonth digit is added directly as months from today.
-                editXml("Optdate", Format(DateAdd(DateInterval.Month, Val(getXml("Optmonth").ToString.Substring(0, 1)), Today.Date), "MM/dd/yyyy").ToString)
-                progressfrm.Close()
+                Try
+                    Dim optm As New clsOptimize(getXml("docslocation") & "Docs")
+                    optm.Optimize(False)
+                    btnStart.Text = "&Close"
+                    btnStart.Enabled = False
+                    ' Here the Optmonth digit is added directly as months from today.
+                    editXml("Optdate", Format(DateAdd(DateInterval.Month, Val(getXml("Optmonth").ToString.Substring(0, 1)), Today.Date), "MM/dd/yyyy").ToString)
+                Finally
+                    progressfrm.Close()
+                End Try
                 btnStart.Enabled = True
             ElseIf btnStart.Text = "&Close" Then
-                Me.Close()
+                If Not closingNow Then Me.Close()
             ElseIf btnStart.Text = "&Cancel" Then
                 If XtraMessageBox.Show(Message("A197") & vbCrLf & vbCrLf & Message("A198"), strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
 
@@ -256,7 +280,9 @@ Partial Public Class frmoptimize
 
         Try
             If btnStart.Text = "&Close" Then
+                closingNow = True
                 btnStart.PerformClick()
+                closingNow = False
                 Exit Sub
             End If
             If objMain Is Nothing Then
