@@ -701,8 +701,8 @@ Public Class frmOpenVault
                 '@enabling the ok button as this is the same folder which is open
             Else
                 '@When we are clicking on the other folders rather than open folders
-                strfolid = ""
-                '@setting null id as its nt the open folder
+                strfolid = strtitle.Substring(0, Math.Max(strtitle.LastIndexOf("\"), 0))
+                '@keeping the parent ids of the clicked folder
                 Dim strname As String = strtitle.Substring(strtitle.LastIndexOf("\") + 1)
                 '@Setting the title name of the cicked `folder
                 Dim strpath1 As String = strpath.Substring(strpath.LastIndexOf("\") + 1)
@@ -712,10 +712,11 @@ Public Class frmOpenVault
                     blndra = False
                     ' With no drawer id the node is a folder below cabinet level, and setdrawfold
                     ' lists it with @INTID 2. With blndra False it also appends and focuses a new
-                    ' node. strfolid was cleared above, so afterwards it holds "\" plus the
-                    ' clicked id only, while strnamepath is set to the full name path from column
-                    ' 2.
+                    ' node. strfolid keeps the parent ids (set above), so afterwards it holds the
+                    ' clicked node's whole id path, while strnamepath is set to the full name path
+                    ' from column 2.
                     setdrawfold(strname, strpath1)
+                    blndra = True
                     '@Enntering the folder which is clicked
                     imgCmbdrfl.Properties.Items.RemoveAt(1) '@Removing secod index
                     imgCmbdrfl.Properties.Items.AddRange(New Object() { _
@@ -1422,6 +1423,8 @@ Public Class frmOpenVault
             If Occurat = 0 Then
                 ' At one level deep, going up means the cabinet list: filldrawer rebuilds both
                 ' tree and list, and Up is disabled.
+                listData.Close()
+                cmdGoupListview.Dispose()
                 trvFold.ClearNodes()
                 filldrawer()
                 barUp.Enabled = False
@@ -1485,6 +1488,7 @@ Public Class frmOpenVault
                     '@diposing the resources
                 End If
             End If
+            lvdrfl.Columns.Clear()
             lvdrfl.Columns.Add("Name", 125, HorizontalAlignment.Left)
             lvdrfl.Columns.Add("Description", 125, HorizontalAlignment.Left)
             lvdrfl.Columns.Add("Size", 75, HorizontalAlignment.Right)
@@ -1889,6 +1893,8 @@ Public Class frmOpenVault
             Dim listitem As ListViewItem
             '@Declaring the listview item
             If Occurat = 0 Then
+                listData.Close()
+                cmdGoupListview.Dispose()
                 trvFold.ClearNodes()
                 filldrawer()
                 btnHome.Enabled = False
@@ -2544,12 +2550,12 @@ Public Class frmOpenVault
                 Else
                     string_y = item_y.SubItems(m_ColumnNumber).Text
                 End If
-                ' Removes the last three characters, " KB", so "12 KB" becomes "12". Any text
-                ' containing "KB" is cut the same way.
-                If InStr(string_x, "KB") > 0 Then
+                ' In the Size column, text ending in " KB" loses those three characters, so
+                ' "12 KB" becomes "12". Other text is left as it is.
+                If m_ColumnNumber = 2 AndAlso string_x.EndsWith(" KB") Then
                     string_x = item_x.SubItems(m_ColumnNumber).Text.Substring(0, item_x.SubItems(m_ColumnNumber).Text.Length - 3)
                 End If
-                If InStr(string_y, "KB") > 0 Then
+                If m_ColumnNumber = 2 AndAlso string_y.EndsWith(" KB") Then
                     string_y = item_y.SubItems(m_ColumnNumber).Text.Substring(0, item_y.SubItems(m_ColumnNumber).Text.Length - 3)
                 End If
                 'Compare the two items.
