@@ -19,7 +19,7 @@ Partial Public Class frmBackupRestore
             If cmbSpeed.Properties.Items.Count > 0 Then Exit Sub
 
             tmode = MCDBurner.DiscIs
-            If tmode >= 4 Then
+            If tmode > 4 Then
                 tmp1 = 8
             Else
                 tmp1 = 1
@@ -101,8 +101,10 @@ Partial Public Class frmBackupRestore
                         cmdCancel.Enabled = False
                         Application.DoEvents()
                         MCDBurner.AbortOperation()
-                        ' This busy-waits on the UI thread until the burner reports state 0.
+                        ' This waits on the UI thread, pumping messages, until the burner reports
+                        ' state 0.
                         Do Until MCDBurner.State = CS_IDLE
+                            Application.DoEvents()
                         Loop
                         lblmessage.Text = "Backup aborted by user"
                         cmdCancel.Enabled = True
@@ -281,9 +283,9 @@ Partial Public Class frmBackupRestore
                 ' network drive in Win32_LogicalDisk, and for these targets the .gbk is first
                 ' written to the local temp folder and then copied.
                 If strBackupSubDirectory.StartsWith("\\") OrElse Disk("DriveType").ToString = 4 Then
-                    ' CInt throws OverflowException once the database file is larger than
-                    ' Integer.MaxValue bytes.
-                    svc.BackupFiles.Add(New FirebirdSql.Data.Firebird.Services.FbBackupFile(Path.GetTempPath & "DVPSDB.gbk", CInt(FileLen(Path.GetDirectoryName(strMainPath) & "\Tab\DVPSDB.FDB")))) ' Database file
+                    ' The length is capped at Integer.MaxValue so CInt does not overflow for
+                    ' database files larger than that.
+                    svc.BackupFiles.Add(New FirebirdSql.Data.Firebird.Services.FbBackupFile(Path.GetTempPath & "DVPSDB.gbk", CInt(Math.Min(FileLen(Path.GetDirectoryName(strMainPath) & "\Tab\DVPSDB.FDB"), CLng(Integer.MaxValue))))) ' Database file
                     svc.Execute()
                     File.Copy(Path.GetTempPath & "DVPSDB.gbk", strBackupSubDirectory.Trim & "\" & strFileName.Trim & "\DVPSDB.gbk")
                     Application.DoEvents() 'Cooling down a bit
@@ -295,7 +297,7 @@ Partial Public Class frmBackupRestore
 
                     End Try
                 Else
-                    svc.BackupFiles.Add(New FirebirdSql.Data.Firebird.Services.FbBackupFile(strBackupSubDirectory.Trim & "\" & strFileName.Trim & "\DVPSDB.gbk", CInt(FileLen(Path.GetDirectoryName(strMainPath) & "\Tab\DVPSDB.FDB")))) ' Database file
+                    svc.BackupFiles.Add(New FirebirdSql.Data.Firebird.Services.FbBackupFile(strBackupSubDirectory.Trim & "\" & strFileName.Trim & "\DVPSDB.gbk", CInt(Math.Min(FileLen(Path.GetDirectoryName(strMainPath) & "\Tab\DVPSDB.FDB"), CLng(Integer.MaxValue))))) ' Database file
                     svc.Execute()
                     filesize += FileLen(strBackupSubDirectory.Trim & "\" & strFileName.Trim & "\DVPSDB.gbk") 'Add the totalsize to filesize variable
                 End If

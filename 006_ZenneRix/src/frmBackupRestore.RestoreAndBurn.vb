@@ -190,10 +190,10 @@ Partial Public Class frmBackupRestore
             ' is copied to the temp folder first, and the restore runs against that local copy.
             If strRestoreSubDirectory.StartsWith("\\") OrElse objDisk("DriveType").ToString = 4 Then
                 System.IO.File.Copy(strRestoreSubDirectory.Trim & "\DVPSDB.gbk", System.IO.Path.GetTempPath & "\DVPSDB.gbk", True)
-                fbr.BackupFiles.Add(New FirebirdSql.Data.Firebird.Services.FbBackupFile(System.IO.Path.GetTempPath & "\DVPSDB.gbk", CInt(FileLen(System.IO.Path.GetTempPath & "\DVPSDB.gbk"))))
+                fbr.BackupFiles.Add(New FirebirdSql.Data.Firebird.Services.FbBackupFile(System.IO.Path.GetTempPath & "\DVPSDB.gbk", CInt(Math.Min(FileLen(System.IO.Path.GetTempPath & "\DVPSDB.gbk"), CLng(Integer.MaxValue)))))
 
             Else
-                fbr.BackupFiles.Add(New FirebirdSql.Data.Firebird.Services.FbBackupFile(strRestoreSubDirectory.Trim & "\DVPSDB.gbk", CInt(FileLen(strRestoreSubDirectory & "\DVPSDB.gbk"))))
+                fbr.BackupFiles.Add(New FirebirdSql.Data.Firebird.Services.FbBackupFile(strRestoreSubDirectory.Trim & "\DVPSDB.gbk", CInt(Math.Min(FileLen(strRestoreSubDirectory & "\DVPSDB.gbk"), CLng(Integer.MaxValue)))))
             End If
             fbr.Verbose = True
             fbr.ConnectionString = "Local Server=" & Environment.MachineName & ";Database=" & System.IO.Path.GetDirectoryName(strMainPath) & "\Tab\DVPSDB.FDB;User=SYSDBA;Password=" & dbPwd
@@ -244,7 +244,7 @@ Partial Public Class frmBackupRestore
                     sColl(1) = strStream.ReadLine
                     strLine = strStream.ReadLine
 
-                    If InStr(strLine, "M", CompareMethod.Text) < 0 Then
+                    If InStr(strLine, "M", CompareMethod.Text) = 0 Then
                         Dim dt As DateTime
                         dt = New DateTime(strLine.Substring(6, 4), strLine.Substring(0, 2), strLine.Substring(3, 2), strLine.Substring(11, 2), strLine.Substring(14, 2), 0)
                         Dim dtx As DateTime
@@ -259,6 +259,7 @@ Partial Public Class frmBackupRestore
                     End If
                     sColl(3) = strStream.ReadLine
                     strBackupVersion = strStream.ReadLine
+                    strStream.Close()
 
 
                     ' A split count of "1" means a single-part backup. Any other value is shown as
@@ -415,7 +416,8 @@ Partial Public Class frmBackupRestore
             Me.Invoke(wl)
 
 
-            MCDBurner.SetDeviceSpeed(Val(cmbSpeed.Text), Val(cmbSpeed.Text))
+            Dim burnSpeed As Double = Math.Round(Val(cmbSpeed.Text) * IIf(MCDBurner.DiscIs > 4, 8, 1) * 176.46)
+            MCDBurner.SetDeviceSpeed(burnSpeed, burnSpeed)
 
             ' SplitsBurnOnDisk counts parts already burned, and the name gets the next part
             ' number. Example: at 2, "Backup1" becomes "Backup2". At 0 the name is left as is.
@@ -594,12 +596,13 @@ Partial Public Class frmBackupRestore
             sColl(2) = strStream.ReadLine()
             sColl(3) = strStream.ReadLine
             strBackupVersion = strStream.ReadLine
+            strStream.Close()
             Me.lblfiledescription.Text = "Restore Type: " & IIf(sColl(0) = "1", "Single disk restore", "Multiple disk restore")
             Me.lblfilename.Text = "Backup Name: " & sColl(1)
             strLine = sColl(2)
             ' Unlike the folder path, the date line here is only reformatted inside this branch.
             ' Otherwise it is shown as stored.
-            If InStr(strLine, "M", CompareMethod.Text) < 0 Then
+            If InStr(strLine, "M", CompareMethod.Text) = 0 Then
                 Dim dt As DateTime
                 dt = New DateTime(strLine.Substring(6, 4), strLine.Substring(0, 2), strLine.Substring(3, 2), strLine.Substring(11, 2), strLine.Substring(14, 2), 0)
                 Dim dtx As DateTime
