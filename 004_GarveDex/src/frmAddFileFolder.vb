@@ -258,7 +258,7 @@ Public Class frmAddFileFolder
         Try
             ' The match is case-insensitive and uses the trimmed value. Quotes are doubled so a
             ' value containing ' stays inside the literal.
-            fbCmd = New FbCommand("select PROPERTYVALUE from PROPERTYVALUE where PROPERTYID=" & intPropID & " and  Upper(PROPERTYVALUE) like '" & Replace(UCase(Trim(strPropValue)), "'", "''") & "'", fbcon)
+            fbCmd = New FbCommand("select PROPERTYVALUE from PROPERTYVALUE where PROPERTYID=" & intPropID & " and  Upper(PROPERTYVALUE) = '" & Replace(UCase(Trim(strPropValue)), "'", "''") & "'", fbcon)
             ' With no row, or on an exception, the function ends without Return and yields False.
             If Not (fbCmd.ExecuteScalar Is DBNull.Value Or fbCmd.ExecuteScalar Is Nothing) Then
                 fbCmd.Dispose()

@@ -624,7 +624,7 @@ Public Class frmAddFileFolder
     Private Function CheckPropertyExists(ByVal strPropValue As String, ByVal intPropID As Integer) As Boolean
         Dim fbCmdSearch As FbCommand
         Try
-            fbCmdSearch = New FbCommand("select PROPERTYVALUE from PROPERTYVALUE where PROPERTYID=" & CStr(intPropID) & " and " & " Upper(PROPERTYVALUE) like '" & Replace(UCase(Trim(strPropValue)), "'", "''") & "'", fbcon)
+            fbCmdSearch = New FbCommand("select PROPERTYVALUE from PROPERTYVALUE where PROPERTYID=" & CStr(intPropID) & " and " & " Upper(PROPERTYVALUE) = '" & Replace(UCase(Trim(strPropValue)), "'", "''") & "'", fbcon)
             If Not (fbCmdSearch.ExecuteScalar Is DBNull.Value Or fbCmdSearch.ExecuteScalar Is Nothing) Then
                 fbCmdSearch.Dispose()
                 Return True

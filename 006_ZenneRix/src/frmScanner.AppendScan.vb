@@ -517,7 +517,7 @@ OpenSource:
         Try
 
 
-            cmd = New FbCommand("select PROPERTYVALUE from PROPERTYVALUE where PROPERTYID=@PROPERTYID and  Upper(PROPERTYVALUE) like @PROPERTYVALUE", fbcon)
+            cmd = New FbCommand("select PROPERTYVALUE from PROPERTYVALUE where PROPERTYID=@PROPERTYID and  Upper(PROPERTYVALUE) = @PROPERTYVALUE", fbcon)
             cmd.Parameters.Add("@PROPERTYID", strPropID)
             cmd.Parameters.Add("@PROPERTYVALUE", UCase(Trim(strPropValue)))
             strOutput = cmd.ExecuteScalar()
