@@ -82,7 +82,7 @@ Partial Public Class clsExplorer
                 Select Case UCase(Mid(objExplorerNode.Tag, 1, 2))
                     ' DV = Department Version, LC = Lifecycle DR = Drawer ,MWN = MetaDataWindowNode
                     ' MN = Metadata Node,SV = Shared Version ,SD = Shared Drawer ,MI = Drawer Index
-                    Case "DV", "LC", "DR", "MWN", "MN", "SV", "SD", "MI"
+                    Case "DV", "LC", "DR", "MW", "MN", "SV", "SD", "MI"
                         e.Effect = DragDropEffects.None
 
                     Case "MC" '' Metadata Choice
@@ -236,7 +236,7 @@ Partial Public Class clsExplorer
                     End If
                 Else
                     'Windows Drag and Drop
-                    If Not trvExplorer.FocusedNode.Tag = "DV" AndAlso Not trvExplorer.FocusedNode.Tag = "MN" AndAlso Not trvExplorer.FocusedNode.Tag = "MNW" Then
+                    If Not trvExplorer.FocusedNode.Tag = "DV" AndAlso Not trvExplorer.FocusedNode.Tag = "MN" AndAlso Not trvExplorer.FocusedNode.Tag = "MWN" Then
                         ' The focused row is selected first so that it is included in the
                         ' selected-row checks below.
                         gvExplorer.SelectRow(gvExplorer.FocusedRowHandle)

@@ -169,7 +169,7 @@ Partial Public Class frmMain
                     Else
                         ' Only the first two characters of the source tag pick the rule.
                         Select Case UCase(Mid(draggedNode.Tag, 1, 2))
-                            Case "DV", "LC", "DR", "MWN", "MN", "SV", "MI"
+                            Case "DV", "LC", "DR", "MW", "MN", "SV", "MI"
                                 e.Effect = DragDropEffects.None
                             Case "MC", "DT", "MD"
                                 ' MC, DT and MD nodes at level 1 cannot be dragged. For MC, level
