@@ -253,8 +253,9 @@ Partial Module MainModule
                 ' the description. An unregistered extension returns Nothing, and any error
                 ' returns "File".
                 subKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(regkey.GetValue(""))
-
-                Return subKey.GetValue("")
+                regkey.Close()
+                GetExtensionInfo = subKey.GetValue("")
+                subKey.Close()
             End If
         Catch ex As Exception
             Return "File"
