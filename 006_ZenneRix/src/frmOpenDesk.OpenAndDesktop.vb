@@ -438,7 +438,7 @@ Partial Public Class frmOpenDesk
             lvdrfl.Columns.Add("Name", 200, HorizontalAlignment.Left)
             lvdrfl.Columns.Add("Size", 75, HorizontalAlignment.Right)
             lvdrfl.Columns.Add("Type", 100, HorizontalAlignment.Left)
-            lvdrfl.Columns.Add("Modified", 150, HorizontalAlignment.Left)
+            lvdrfl.Columns.Add("Created", 150, HorizontalAlignment.Left)
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)
         End Try
