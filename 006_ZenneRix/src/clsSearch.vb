@@ -1954,7 +1954,7 @@ Public Class clsSearch
             CurrPos = gvSearch.FocusedRowHandle
             ' Compares the first character of the focused row's name with the key, ignoring case.
             If gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, gvSearch.Columns("Name")).ToString.Substring(0, 1).ToLower = e.KeyChar.ToString.ToLower Then
-                If gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle + 1, gvSearch.Columns("Name")).ToString.Substring(0, 1).ToLower = e.KeyChar.ToString.ToLower Then
+                If gvSearch.IsValidRowHandle(gvSearch.FocusedRowHandle + 1) AndAlso gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle + 1, gvSearch.Columns("Name")).ToString.Substring(0, 1).ToLower = e.KeyChar.ToString.ToLower Then
                     gvSearch.UnselectRow(CurrPos)
                     NewPoz = gvSearch.FocusedRowHandle + 1
                     gvSearch.SelectRow(NewPoz)
