@@ -199,6 +199,36 @@ Public Class SaveFromOfficeTests
         connect.OnBeginShutdown(custom)
     End Sub
 
+    <Fact>
+    Public Sub SubFolderPickedFromTheLocationTreeIsSavedInto()
+        vault.Scalar("insert into folderstructure (folderid, folderheader, foldername) values ('FD00000901', 'FD00000002', 'Clients')")
+        vault.Scalar("insert into folderstructure (folderid, folderheader, foldername) values ('FD00000902', 'FD00000901', 'Acme')")
+        Dim connect As New GarveDex.Connect()
+        Dim custom As Array = New Object() {}
+        Dim save = SaveInWord(New OfficeHost.WordApplication(), "Offer.doc", "Offer for Acme", connect, custom)
+
+        ' Save: the user opens My Cabinet, Clients and Acme, goes back to Clients in the location
+        ' combo's tree and saves there with nothing selected.
+        ClickAndAnswer(save,
+            Sub(f)
+                Dim list = Find(Of ListView)(f, "lvdrfl")
+                Dim raise = Sub(c As Control, e As String) GetType(Control).GetMethod(e, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+                For Each name In {"My Cabinet", "Clients", "Acme"}
+                    list.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = name).Selected = True
+                    raise(list, "OnDoubleClick")
+                Next
+                raise(Find(Of ImageComboBoxEdit)(f, "imgCmbdrfl"), "OnClick")
+                Dim tree = Find(Of DevExpress.XtraTreeList.TreeList)(f, "trvFold").Controls.OfType(Of TreeView)().Single()
+                ClickAt(tree, tree.Nodes(0).Nodes(0).Nodes(0).Bounds)
+                Find(Of Button)(f, "btnOk").PerformClick()
+            End Sub,
+            Sub(f) Find(Of Button)(f, "btnOk").PerformClick())
+
+        Dim fileId = CStr(vault.Scalar("select fileid from container where filename = @p0 and folderid = @p1", "Offer.doc", "FD00000901"))
+        Assert.Equal("Offer for Acme", File.ReadAllText(vault.Folder & "Docs/FD00000002/FD00000901/" & fileId & ".doc"))
+        connect.OnBeginShutdown(custom)
+    End Sub
+
     ''' <summary>A window message handed to c as the message loop hands it (a key first to the dialog keys).</summary>
     Private Shared Sub Send(c As Control, msg As Integer, wParam As Integer, Optional x As Integer = 0, Optional y As Integer = 0)
         Dim m = Message.Create(c.Handle, msg, New IntPtr(wParam), New IntPtr(y << 16 Or x))

@@ -105,6 +105,27 @@ Public Class BrowseJobsTests
         Dim id = CStr(Scalar("select fileid from container where filename='a.txt' and folderid='FD00000002'"))
         Assert.Equal("from the desktop", File.ReadAllText(Path.Combine(strMainPath, "FD00000002", id & ".txt")))
     End Sub
+
+    ''' <summary>A local file cut and pasted beside one of its name, the replace declined: both stay as they were.</summary>
+    <Fact>
+    Public Sub ALocalFileCutButNotReplacedStaysWhereItWas()
+        Dim main = Start()
+        Dim a = DesktopFolder(), b = DesktopFolder()
+        File.WriteAllText(Path.Combine(b, "a.txt"), "two")
+        Try
+            Focus(main, Node(main, "LC", "Desktop", Path.GetFileName(a)))
+            SelectRow(main, "a.txt")
+            Click(main.miCut)
+            Focus(main, Node(main, "LC", "Desktop", Path.GetFileName(b)))
+            Answer = "No"
+            Click(main.miPaste)
+            Assert.Equal("from the desktop", File.ReadAllText(Path.Combine(a, "a.txt")))
+            Assert.Equal("two", File.ReadAllText(Path.Combine(b, "a.txt")))
+        Finally
+            Directory.Delete(a, True)
+            Directory.Delete(b, True)
+        End Try
+    End Sub
 #End Region
 
 #Region "Vault items"
@@ -281,6 +302,21 @@ Public Class BrowseJobsTests
         Assert.Contains(shown, Function(l) l.Text = "Melranex\My Cabinet")
         Assert.Contains(shown, Function(l) l.Text.EndsWith("(12  bytes)"))
         Assert.All(shown, Sub(l) Assert.True(drawn(l), l.Text & " is not drawn"))
+        Assert.Empty(boxes)
+    End Sub
+
+    ''' <summary>A file without an extension renamed in Edit > Properties keeps the new name.</summary>
+    <Fact>
+    Public Sub PropertiesRenameAFileWithoutAnExtension()
+        Dim main = Start()
+        Dim id = Import(main, LocalFile("readme", Sub(f) File.WriteAllText(f, "read me")))
+        SelectRow(main, "readme")
+        Click(main.miProfile)
+        Dim form = Application.OpenForms.OfType(Of frmFolProfile)().Single()
+        form.txtName.Focus()
+        form.txtName.Text = "notes"
+        form.btnOk.PerformClick()
+        Assert.Equal("notes", Scalar("select filename from container where fileid=@p0", id))
         Assert.Empty(boxes)
     End Sub
 

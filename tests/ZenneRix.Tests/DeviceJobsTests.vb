@@ -54,6 +54,7 @@ Public Class DeviceJobsTests
     <Fact>
     Public Sub PrintedDocumentLandsInTheVault()
         Dim main = Start()
+        File.WriteAllText(Path.Combine(Path.GetTempPath(), "Invoice.pdf"), "left from an earlier print")
         PrintToVault("Invoice")
         Assert.Equal("FD00000002", CStr(Scalar("select folderid from container where filename='Invoice.pdf'")))
         Assert.Empty(Boxes)

@@ -67,6 +67,9 @@ Public Class VaultJobsTests
         ' A second folder of the same name under the same parent is refused.
         NewCabinetOrFolder(main, Node(main, "Letters"), "2024")
         Assert.Equal(1, Count("select count(*) from folderstructure where foldername='2024'"))
+        ' A name that "2024" only matches as a LIKE pattern ("_" is any character) is no duplicate.
+        NewCabinetOrFolder(main, Node(main, "Letters"), "20_4")
+        Assert.Equal(1, Count("select count(*) from folderstructure where foldername='20_4'"))
         Vault.Stop()
     End Sub
 
@@ -232,6 +235,29 @@ Public Class VaultJobsTests
         Assert.Equal(0, Count("select count(*) from recyclebin"))
         Assert.Equal(0, Count("select count(*) from container where fileid=@p0", id))
         Assert.False(File.Exists(stored))
+        Vault.Stop()
+    End Sub
+
+    ''' <summary>Two files restored together, a.txt's row (deleted last) first: README, without a dot, is found too.</summary>
+    <Fact>
+    Public Sub RestoreAFileWithoutExtensionAfterOneWithIt()
+        Dim main = Start()
+        Dim cab = Node(main, "My Cabinet")
+        For Each name In {"README", "a.txt"}
+            AddFile(main, cab, TextFile(name, name))
+            SelectRow(main, name)
+            Vault.ClickWhenShown(Of frmTemp)(Function(f) f.btnYes)
+            Click(main.miDeletefile)
+        Next
+        WhenShown(Of frmRecyclebin)(Sub(f)
+                                        f.gViewRecyclebin.SelectAll()
+                                        f.btnRestore.PerformClick()
+                                        f.btnClose.PerformClick()
+                                    End Sub)
+        Click(main.miRecycle_Bin)
+        Assert.Equal(2, Count("select count(*) from container where filename in ('a.txt', 'README')"))
+        Assert.Equal(0, Count("select count(*) from recyclebin"))
+        Assert.DoesNotContain(Message("A93"), Boxes)
         Vault.Stop()
     End Sub
 End Class
