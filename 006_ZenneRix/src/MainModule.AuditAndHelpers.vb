@@ -262,6 +262,14 @@ Partial Module MainModule
         End Try
 
     End Function
+    ''' <summary>
+    ''' Where strFolder begins in strPath, both read as folders, or 0 when strPath does not lie in
+    ''' strFolder. The test ignores case, reads "/" as "\" and gives both a closing "\", so "C:\Data"
+    ''' lies in "C:\Data\Sub" (at 1) and in itself, but not in "C:\Data2".
+    ''' </summary>
+    Public Function FolderPosition(ByVal strPath As String, ByVal strFolder As String) As Integer
+        Return InStr(Replace(strPath & "\", "/", "\"), Replace(strFolder & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text)
+    End Function
     Private Sub RegisterAddin()
         ' HKEY_CURRENT_USER\Software\Microsoft\Office\Excel\Addins
         Try

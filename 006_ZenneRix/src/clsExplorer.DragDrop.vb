@@ -52,7 +52,7 @@ Partial Public Class clsExplorer
                     End If
                     ' Rejects dropping into a descendant: target "C:\A\B\C" contains source
                     ' "C:\A\B\" (compared with a trailing separator, so "C:\A\B2" is allowed).
-                    If InStr(Replace(Me.gvExplorer.GetRowCellValue(hi.RowHandle, gvExplorer.Columns.Item("Path")).ToString & "\", "/", "\"), Replace(ptn.Item(1) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) > 0 Then
+                    If FolderPosition(Me.gvExplorer.GetRowCellValue(hi.RowHandle, gvExplorer.Columns.Item("Path")).ToString, ptn.Item(1)) > 0 Then
                         DevExpress.XtraEditors.XtraMessageBox.Show(Message("A68") & ptn.GetDisplayText(0) & Message("A71"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         MainModule.objMain.blnFlagDragDrop = False
                         MainModule.objMain.blnFlagGridDrag = False
@@ -68,9 +68,9 @@ Partial Public Class clsExplorer
                         Return
                     End If
 
-                    ' The InStr position is used as a Boolean here, and any nonzero position
+                    ' The FolderPosition is used as a Boolean here, and any nonzero position
                     ' counts as a match under Option Strict Off.
-                    If InStr(Replace(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).Item(1) & "\", "/", "\"), Replace(ptn.Item(1) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) Then
+                    If FolderPosition(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).Item(1), ptn.Item(1)) Then
                         DevExpress.XtraEditors.XtraMessageBox.Show(Message("A68") & ptn.GetDisplayText(0) & Message("A71"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         MainModule.objMain.blnFlagDragDrop = False
                         MainModule.objMain.blnFlagGridDrag = False
@@ -182,11 +182,11 @@ Partial Public Class clsExplorer
                         ' path aborts the whole drop and nothing is written.
                         For n = 0 To filePaths.Length - 1
                             If (Me.gvExplorer.GetRowCellValue(hi.RowHandle, "Tag") = "b") Then
-                                ' InStr is a case-insensitive substring test on paths ending in a
-                                ' separator. Dropping "C:\Docs" onto a row whose path is
-                                ' "C:\Docs\Sub" matches at position 1 and is rejected as a drop into
-                                ' its own subfolder; a row "C:\Docs2" does not match.
-                                If InStr(Replace(CStr(Me.gvExplorer.GetRowCellValue(Me.gvExplorer.FocusedRowHandle, Me.gvExplorer.Columns.Item("Path"))) & "\", "/", "\"), Replace(filePaths(n) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) <> 0 Then
+                                ' FolderPosition compares the paths as folders. Dropping "C:\Docs"
+                                ' onto a row whose path is "C:\Docs\Sub" matches at position 1 and
+                                ' is rejected as a drop into its own subfolder; a row "C:\Docs2"
+                                ' does not match.
+                                If FolderPosition(CStr(Me.gvExplorer.GetRowCellValue(Me.gvExplorer.FocusedRowHandle, Me.gvExplorer.Columns.Item("Path"))), filePaths(n)) <> 0 Then
                                     DevExpress.XtraEditors.XtraMessageBox.Show(Message("A68") & Path.GetFileName(filePaths(n)) & Message("A71"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                     MainModule.objMain.blnFlagDragDrop = False
                                     MainModule.objMain.blnFlagGridDrag = False
@@ -212,7 +212,7 @@ Partial Public Class clsExplorer
                                     MainModule.objMain.blnFlagDragDrop = False
                                     MainModule.objMain.blnFlagGridDrag = False
                                     Exit Sub
-                                ElseIf InStr(Replace(CStr(Me.trvExplorer.FocusedNode.Item(1)) & "\", "/", "\"), Replace(filePaths(n) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) Then
+                                ElseIf FolderPosition(CStr(Me.trvExplorer.FocusedNode.Item(1)), filePaths(n)) Then
                                     DevExpress.XtraEditors.XtraMessageBox.Show(Message("A68") & Path.GetFileName(filePaths(n)) & Message("A71"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                     MainModule.objMain.blnFlagDragDrop = False
                                     MainModule.objMain.blnFlagGridDrag = False
@@ -424,7 +424,7 @@ Partial Public Class clsExplorer
                                 MainModule.objMain.blnFlagDragDrop = False
                                 MainModule.objMain.blnFlagGridDrag = False
                                 Exit Sub
-                            ElseIf InStr(Replace(CStr(Me.trvExplorer.FocusedNode.Item(1)) & "\", "/", "\"), Replace(filePaths(j) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) Then
+                            ElseIf FolderPosition(CStr(Me.trvExplorer.FocusedNode.Item(1)), filePaths(j)) Then
                                 DevExpress.XtraEditors.XtraMessageBox.Show(Message("A68") & Path.GetFileName(filePaths(j)) & Message("A71"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 MainModule.objMain.blnFlagDragDrop = False
                                 MainModule.objMain.blnFlagGridDrag = False

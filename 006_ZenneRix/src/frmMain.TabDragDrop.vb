@@ -124,12 +124,11 @@ Partial Public Class frmMain
                                         blnFlagGridDrag = False
                                         Exit Sub
                                     End If
-                                    ' InStr is nonzero when the dropped folder's path plus a
-                                    ' separator appears inside the target path plus a separator,
-                                    ' compared case-insensitively with "/" read as "\". For
-                                    ' example, dropping C:\Data onto C:\Data\Sub finds a match at
-                                    ' position 1, so the drop is refused with A71.
-                                    If InStr(Replace(nodeget(1) & "\", "/", "\"), Replace(fls(ix) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) <> 0 Then
+                                    ' FolderPosition is nonzero when the target path lies in the
+                                    ' dropped folder. For example, dropping C:\Data onto
+                                    ' C:\Data\Sub finds a match at position 1, so the drop is
+                                    ' refused with A71.
+                                    If FolderPosition(nodeget(1), fls(ix)) <> 0 Then
                                         XtraMessageBox.Show(Message("A68") & strfilename & Message("A71"), strDPETitle, MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information)
                                         blnFlagDragDrop = False
                                         blnFlagGridDrag = False
@@ -170,7 +169,7 @@ Partial Public Class frmMain
                     Dim strtemp As String = CType(nodeget(1), String)
                     ' This is the same containment rule as for external folders. It also rejects
                     ' dropping a node onto itself, since InStr of two equal strings returns 1.
-                    If InStr(Replace(strtemp & "\", "/", "\"), Replace(nodechild(1) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) <> 0 Then
+                    If FolderPosition(strtemp, nodechild(1)) <> 0 Then
                         XtraMessageBox.Show(Message("A68") & nodechild.GetDisplayText(0) & Message("A71"), strDPETitle, MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information)
                         blnFlagDragDrop = False
                         blnFlagGridDrag = False
@@ -342,7 +341,7 @@ Partial Public Class frmMain
                             End If
                             ' DV targets name the row by its Name column; other targets name it by
                             ' the file name of its path.
-                            If InStr(Replace(nodeget(1) & "\", "/", "\"), Replace(strpath & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) <> 0 Then
+                            If FolderPosition(nodeget(1), strpath) <> 0 Then
                                 If UCase(Mid(CType(nodeget.RootNode.Tag, String), 1, 2)) = "DV" Then
                                     XtraMessageBox.Show(Message("A68") & gvActiveView.GetRowCellValue(arrSelectedRows(i), gvActiveView.Columns("Name")) & Message("A71"), strDPETitle, MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information)
                                 Else

@@ -97,7 +97,7 @@ Partial Public Class frmMain
                                     blnFlagDragDrop = False
                                     blnFlagGridDrag = False
                                     Exit Sub
-                                ElseIf InStr(hit.Node(1).ToString.TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar, strFile(intCountFile).TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar, CompareMethod.Text) = 1 Then
+                                ElseIf FolderPosition(hit.Node(1).ToString, strFile(intCountFile)) = 1 Then
                                     XtraMessageBox.Show(Message("A68") & strDirectory & Message("A71"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                     blnFlagDragDrop = False
                                     blnFlagGridDrag = False
@@ -130,7 +130,7 @@ Partial Public Class frmMain
                     blnFlagGridDrag = False
                     Exit Sub
                 End If
-                If InStr(Replace(hit.Node(1) & "\", "/", "\"), Replace(node(1) & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) <> 0 Then
+                If FolderPosition(hit.Node(1), node(1)) <> 0 Then
 
                     XtraMessageBox.Show(Me, Message("A68") & node.GetDisplayText(0) & Message("A71"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     blnFlagDragDrop = False
@@ -283,7 +283,7 @@ Partial Public Class frmMain
                             blnFlagDragDrop = False
                             blnFlagGridDrag = False
                             Exit Sub
-                        ElseIf InStr(Replace(hit.Node(1) & "\", "/", "\"), Replace(strDirectory & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) <> 0 Then
+                        ElseIf FolderPosition(hit.Node(1), strDirectory) <> 0 Then
                             ' Vault rows are named from their Name column. Other rows use the last
                             ' segment of their path.
                             If UCase(Mid(hit.Node.RootNode.Tag, 1, 2)) = "DV" Then

@@ -338,7 +338,7 @@ Partial Public Class frmMain
                 End If
                 ' Case-insensitive containment test. It stops a folder being pasted into itself or
                 ' below itself.
-                If InStr(Replace(strDestPath & "\", "/", "\"), Replace(Path & "\", "/", "\").TrimEnd("\"c) & "\", CompareMethod.Text) = 1 Then
+                If FolderPosition(strDestPath, Path) = 1 Then
                     XtraMessageBox.Show(Message("A60"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Function
                 End If
