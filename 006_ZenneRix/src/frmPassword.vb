@@ -57,8 +57,6 @@ Public Class frmPassword
                     txtCurrPass.Focus()
                     txtCurrPass.SelectAll()
                     Exit Sub
-                Else
-                    passPhrase = txtCurrPass.Text.Trim
                 End If
 
                 'Confirm the password with that in database
@@ -68,7 +66,7 @@ Public Class frmPassword
                 cmd = New FbCommand("select loginstring from setting", fbcon)
 
                 Dim logchk As String = cmd.ExecuteScalar & ""
-                logchk = PassFile(logchk, False, "")
+                logchk = PassFile(logchk, False, txtCurrPass.Text.Trim)
                 If Not logchk Is Nothing Then
                     If StrComp(logchk, "This is login text to check that user is correct or not.") Then
                         XtraMessageBox.Show(Me, Message("A104"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -86,6 +84,7 @@ Public Class frmPassword
                     txtCurrPass.Focus()
                     Exit Sub
                 End If
+                passPhrase = txtCurrPass.Text.Trim
 
                 If Not logchk Is Nothing Then
                     If StrComp(Trim(txtNPassword.Text), Trim(txtCPassword.Text)) = 0 Then
@@ -162,11 +161,13 @@ Public Class frmPassword
                         Me.Close()
                     Catch ex As Exception
                         frm.Close()
+                        If Not drs Is Nothing AndAlso Not drs.IsClosed Then drs.Close()
                         trs.Rollback()
                         If Directory.Exists(strMainPath & "\FD00000001_SavePoint") Then
                             Directory.Delete(strMainPath & "\FD00000001", True)
                             Directory.Move(strMainPath & "\FD00000001_SavePoint", strMainPath & "\FD00000001")
                         End If
+                        XtraMessageBox.Show(Me, ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
                     End Try
                 End If
@@ -208,7 +209,7 @@ Public Class frmPassword
                 End If
             End If
         Catch ex As Exception
-            frm.Close()
+            If Not frm Is Nothing Then frm.Close()
             If Show_Error Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
@@ -216,11 +217,12 @@ Public Class frmPassword
         Dim conv As New TextBox
         Try
             conv.Text = PassFile(StrData, False, oldpasswd1)
+            If blnDecrypt AndAlso StrData <> "" Then Throw New Exception(Message("A135"))
             System.Windows.Forms.Application.DoEvents()
             conv.Text = PassFile(conv.Text, True, newpasswd1)
             Return conv.Text
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
@@ -241,6 +243,7 @@ Public Class frmPassword
             For Each F In lst
                 If Directory.Exists(F) Then
                     ChangeSafevault(F, Dst & Path.GetFileName(F), oldpass, newpass)
+                    If blnDecrypt Then Exit Sub
                 Else
                     File.Copy(F, Dst & Path.GetFileName(F), True)
                     SecureFile(Dst & Path.GetFileName(F), False, oldpass)
@@ -250,6 +253,7 @@ Public Class frmPassword
 
             Next
         Catch ex As Exception
+            blnDecrypt = True
             If Show_Error Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
