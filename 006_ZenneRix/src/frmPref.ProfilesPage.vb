@@ -313,14 +313,25 @@ Partial Public Class frmPref
                     If XtraMessageBox.Show(Message("A134") & vbNewLine & Message("A37") & " Profile?", strDPETitle, MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = DialogResult.OK Then
                         del = New FbCommand
                         del.Connection = fbcon
-                        ' The three deletes run as separate statements with no transaction. If one
-                        ' throws, the deletes before it stay done, and the grid row is kept.
-                        del.CommandText = "Delete from fileprofile where profileid=" & profid
-                        del.ExecuteNonQuery()
-                        del.CommandText = "Delete from profile where profileid=" & profid
-                        del.ExecuteNonQuery()
-                        del.CommandText = "Delete from PROFILEPROPERTIES where profileid=" & profid
-                        del.ExecuteNonQuery()
+                        ' The three deletes run in one transaction. If one throws, all of them are
+                        ' rolled back, and the grid row is kept.
+                        Dim tx As FbTransaction = fbcon.BeginTransaction()
+                        Try
+                            del.Transaction = tx
+                            del.CommandText = "Delete from fileprofile where profileid=" & profid
+                            del.ExecuteNonQuery()
+                            del.CommandText = "Delete from profile where profileid=" & profid
+                            del.ExecuteNonQuery()
+                            del.CommandText = "Delete from PROFILEPROPERTIES where profileid=" & profid
+                            del.ExecuteNonQuery()
+                            tx.Commit()
+                        Catch
+                            tx.Rollback()
+                            Throw
+                        Finally
+                            tx.Dispose()
+                            del.Dispose()
+                        End Try
                         ' The row is removed from the grid directly instead of reloading, so the
                         ' grid keeps its sort and position.
                         dgridViewPfgr.DeleteRow(dgridViewPfgr.FocusedRowHandle)
