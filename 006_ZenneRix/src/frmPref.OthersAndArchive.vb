@@ -206,7 +206,6 @@ Partial Public Class frmPref
         Try
             ' Marks the indexing settings as changed, as a checkbox click on chkindex does.
             blnindex = True
-            If gvFilter.RowCount = 1 Then btnRemove.Enabled = False
             ' Nothing is deleted unless the user answers Yes. The default button is No.
             If XtraMessageBox.Show(Message("A37") & " Extension?", strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
                 cmd = New FbCommand
@@ -222,6 +221,7 @@ Partial Public Class frmPref
                     ' The grid row is removed only after the stored procedure succeeds, so a
                     ' database failure leaves it visible.
                     gvFilter.DeleteRow(gvFilter.FocusedRowHandle)
+                    If gvFilter.RowCount = 0 Then btnRemove.Enabled = False
                 End With
             End If
         Catch ex As Exception
@@ -236,6 +236,7 @@ Partial Public Class frmPref
         Dim primarycolumn1(1) As DataColumn
         Dim validatepass As Boolean
         Dim blnSkipDuplicate As Boolean = True
+        Dim waitdialog As DevExpress.Utils.WaitDialogForm = Nothing
         blnExport = False
         Try
             ' Index 0 hands the export to frmExportToCD. Any other index exports to a folder
@@ -290,7 +291,7 @@ Partial Public Class frmPref
 
                     Me.Cursor = Cursors.WaitCursor
                     DocFolderPath = getXml("docslocation") & "\Docs"
-                    Dim waitdialog As DevExpress.Utils.WaitDialogForm = New DevExpress.Utils.WaitDialogForm("", "Archive in progress..." & ControlChars.NewLine & "Please wait...", New System.Drawing.Size(250, 75), Me)
+                    waitdialog = New DevExpress.Utils.WaitDialogForm("", "Archive in progress..." & ControlChars.NewLine & "Please wait...", New System.Drawing.Size(250, 75), Me)
                     Application.DoEvents()
                     Dim objOptimize As New clsOptimize(DocFolderPath)
                     objOptimize.Optimize(True)
@@ -328,6 +329,8 @@ Partial Public Class frmPref
                 End If
             End If
         Catch ex As Exception
+            If waitdialog IsNot Nothing Then waitdialog.Dispose()
+            Me.Cursor = Cursors.Arrow
             If Show_Error Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
@@ -379,11 +382,14 @@ Partial Public Class frmPref
                 Dim fbOption As New FbCommand
                 fbOption = New FbCommand("select * from category", fbcon)
                 Dim dr As FbDataReader = fbOption.ExecuteReader()
-                While dr.Read()
-                    Export_SafeInfo(dr("catid"), dr("catname"), stExport & "\SafeInfo")
-                End While
-                dr.Close()
-                fbOption.Dispose()
+                Try
+                    While dr.Read()
+                        Export_SafeInfo(dr("catid"), dr("catname"), stExport & "\SafeInfo")
+                    End While
+                Finally
+                    dr.Close()
+                    fbOption.Dispose()
+                End Try
                 blnSafeInfo1 = False
             End If
 
@@ -434,6 +440,7 @@ Partial Public Class frmPref
             ' Any failure in any folder sets blnExport. The caller then shows the error message
             ' A226 instead of A225.
             blnExport = True
+            If foldRow IsNot Nothing Then stExport = stExport.Substring(0, stExport.LastIndexOf("\"))
             If Show_Error Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
