@@ -42,6 +42,7 @@ Partial Public Class frmPref
                         result = IIf(IsDBNull(command.ExecuteScalar), 0, command.ExecuteScalar)
                         If Not result = 0 Then
                             XtraMessageBox.Show(Message("A39"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                            command.Dispose()
                             Exit Sub
                         Else
                             If XtraMessageBox.Show(Message("A37") & " Property?", strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
@@ -323,11 +324,12 @@ Partial Public Class frmPref
     ''' Moves every checked-out CONTAINER file from strPrevPath into the folder now in txtPath.
     ''' </summary>
     Private Sub TransferFile(ByVal strPrevPath As String)
+        Dim fbCmd As New FbCommand
+        Dim fbdr As FbDataReader = Nothing
         Try
-            Dim fbCmd As New FbCommand
             fbCmd.Connection = fbcon
             fbCmd.CommandText = "SELECT FILENAME,FILEID from CONTAINER where CHECKOUTFLG ='1' "
-            Dim fbdr As FbDataReader = fbCmd.ExecuteReader
+            fbdr = fbCmd.ExecuteReader
             While fbdr.Read
                 ' A null FILENAME ends the whole transfer, not just this row, and the remaining
                 ' files stay in the old folder.
@@ -349,6 +351,9 @@ Partial Public Class frmPref
             End While
         Catch ex As Exception
             If Show_Error Then MessageBox.Show(ex.ToString)
+        Finally
+            If fbdr IsNot Nothing Then fbdr.Close()
+            fbCmd.Dispose()
         End Try
     End Sub
     'set prefenence for check in and possibilities of the user selection
