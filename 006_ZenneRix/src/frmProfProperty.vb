@@ -67,30 +67,37 @@ Public Class frmProfProperty
                 ' The folder id is the text after the last backslash, so a path ending in
                 ' "\123" binds "123". With no backslash the whole path is bound.
                 cmdProf.Parameters.Add("@FolderId", strParentpath.Substring(strParentpath.LastIndexOf("\") + 1))
-                drProf1 = cmdProf.ExecuteReader()
-                ' The loop keeps the last row, so the preselected profile is the one that
-                ' sorts last by DEFAULTPROFILE. With no rows the name stays Nothing and the id
-                ' stays 0, which loads an empty grid.
-                While drProf1.Read
-                    strProfile = drProf1.Item("PROFILENAME")
-                    intprofile = drProf1.Item("PROFILEID")
-                End While
+                Try
+                    drProf1 = cmdProf.ExecuteReader()
+                    ' The loop keeps the last row, so the preselected profile is the one that
+                    ' sorts last by DEFAULTPROFILE. With no rows the name stays Nothing and the id
+                    ' stays 0, which loads an empty grid.
+                    While drProf1.Read
+                        strProfile = drProf1.Item("PROFILENAME")
+                        intprofile = drProf1.Item("PROFILEID")
+                    End While
+                Finally
+                    If Not drProf1 Is Nothing Then drProf1.Close()
+                    cmdProf.Dispose()
+                End Try
                 cmdProf = New FbCommand
                 cmdProf.Connection = fbcon
                 cmdProf.CommandText = "Select pf.Profileid,pf.Profilename from Profile pf,folderprofile fp where (fp.folderid = @FolderTag) and (pf.profileid = fp.profileid)"
-                cmdProf.Parameters.Add("@FolderTag", strPTag)
-                drProf2 = cmdProf.ExecuteReader()
-                cmbProfile.Properties.Items.Clear()
-                While drProf2.Read()
-                    cmbProfile.Properties.Items.Add(New DataItem(CStr(drProf2.Item("PROFILENAME")), CStr(drProf2.Item("PROFILEID")), Nothing))
-                End While
+                cmdProf.Parameters.Add("@FolderTag", strPTag.Substring(strPTag.LastIndexOf("\") + 1))
+                Try
+                    drProf2 = cmdProf.ExecuteReader()
+                    cmbProfile.Properties.Items.Clear()
+                    While drProf2.Read()
+                        cmbProfile.Properties.Items.Add(New DataItem(CStr(drProf2.Item("PROFILENAME")), CStr(drProf2.Item("PROFILEID")), Nothing))
+                    End While
+                Finally
+                    If Not drProf2 Is Nothing Then drProf2.Close()
+                    cmdProf.Dispose()
+                End Try
 
                 cmbProfile.Text = strProfile
                 intPFID = intprofile
                 FillProfile(intprofile)
-                cmdProf.Dispose()
-                drProf1.Close()
-                drProf2.Close()
             End If
         Catch ex As Exception
             If Show_Error = True Then
@@ -267,7 +274,7 @@ Public Class frmProfProperty
                         End If
                     End If
                 Else
-                    strVal = GridViewProp.GetRowCellValue(i, GridViewProp.Columns(2))
+                    strVal = Convert.ToString(GridViewProp.GetRowCellValue(i, GridViewProp.Columns(2)))
                 End If
                 If blnOK = True Then
                     FillProfile(propertyid, strVal)
