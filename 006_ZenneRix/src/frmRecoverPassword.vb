@@ -41,9 +41,9 @@ Public Class frmRecoverPassword
                 IO.File.SetAttributes(strFile, IO.FileAttributes.Normal)
             End If
             ' False overwrites rather than appends.
-            Dim sw As New IO.StreamWriter(strFile, False)
-            sw.WriteLine(PassFile(passPhrase, True, "Password Recover Disk.prd"))
-            sw.Close()
+            Using sw As New IO.StreamWriter(strFile, False)
+                sw.WriteLine(PassFile(passPhrase, True, "Password Recover Disk.prd"))
+            End Using
             ' Reached only after a successful write; on an exception the dialog stays open.
             Me.Close()
         Catch ex As Exception
