@@ -8,6 +8,7 @@ Public Class frmRecyclebin
     Private fbcomRecycle As New FbCommand
     Private ds As DataSet = New DataSet()
     Private blnMouseDown As Boolean = False
+    Private blnNewDrag As Boolean = False
     Private folImagelist As New ImageList
     Private IDX As Integer = -1
     Private nidx As Integer = -1
@@ -216,19 +217,19 @@ Public Class frmRecyclebin
             If nComparison = 0 Then
                 ' Drops the trailing " KB" (3 characters), so "12 KB" compares as 12 and sorts
                 ' above 9 KB. Val of an empty size is 0.
-                If InStr(e.Value1, "KB") > 0 Then
-                    strFirst = CStr(e.Value1).Substring(0, CStr(e.Value1).Length - 3)
-                Else
-                    strFirst = e.Value1
+                strFirst = Convert.ToString(e.Value1)
+                strSecond = Convert.ToString(e.Value2)
+                If InStr(strFirst, "KB") > 0 Then
+                    strFirst = strFirst.Substring(0, strFirst.Length - 3)
                 End If
-                If InStr(e.Value2, "KB") > 0 Then
-                    strSecond = CStr(e.Value2).Substring(0, CStr(e.Value2).Length - 3)
-                Else
-                    strSecond = e.Value2
+                If InStr(strSecond, "KB") > 0 Then
+                    strSecond = strSecond.Substring(0, strSecond.Length - 3)
                 End If
 
                 If e.Column.FieldName = "FILESIZE" Then
                     nComparison = Comparer.Default.Compare(Val(strFirst), Val(strSecond))
+                ElseIf e.Column.FieldName = "DELETEDDATE" Then
+                    nComparison = Comparer.Default.Compare(e.Value1, e.Value2)
                 Else
                     nComparison = Comparer.Default.Compare(strFirst, strSecond)
                 End If
@@ -310,14 +311,16 @@ Public Class frmRecyclebin
                 btnClose.Enabled = False
                 Me.Cursor = Cursors.WaitCursor
 
-                objFile.RestoreFileFolder(gViewRecyclebin)
+                Try
+                    objFile.RestoreFileFolder(gViewRecyclebin)
+                Finally
+                    objFile.Connection(False)
+                    objFile = Nothing
+                    Me.Cursor = Cursors.Default
+                    FillGrid()
 
-                objFile.Connection(False)
-                objFile = Nothing
-                FillGrid()
-
-                gdRecyclebin.Refresh()
-                Me.Cursor = Cursors.Default
+                    gdRecyclebin.Refresh()
+                End Try
                 objMain.SetRecyclebinIcon(Nothing)
 
                 CloseConnection()
@@ -348,14 +351,16 @@ Public Class frmRecyclebin
                 btnClose.Enabled = False
                 Me.Cursor = Cursors.WaitCursor
 
-                objFile.PermanentDelete(gViewRecyclebin, intAll)
+                Try
+                    objFile.PermanentDelete(gViewRecyclebin, intAll)
+                Finally
+                    objFile.Connection(False)
+                    objFile = Nothing
+                    Me.Cursor = Cursors.Default
+                    FillGrid()
 
-                objFile.Connection(False)
-                objFile = Nothing
-                FillGrid()
-
-                gdRecyclebin.Refresh()
-                Me.Cursor = Cursors.Default
+                    gdRecyclebin.Refresh()
+                End Try
 
                 objMain.SetRecyclebinIcon(Nothing)
 
@@ -395,6 +400,7 @@ Public Class frmRecyclebin
     Private Sub gdRecyclebin_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles gdRecyclebin.MouseDown
         Try
             blnMouseDown = True
+            blnNewDrag = True
             HitPoint.X = e.X
             HitPoint.Y = e.Y
         Catch ex As Exception
@@ -404,11 +410,15 @@ Public Class frmRecyclebin
     End Sub
     Private Sub gdRecyclebin_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles gdRecyclebin.MouseMove
         ' Static keeps the last toggled row across calls, so dragging inside one row toggles it
-        ' only once.
+        ' only once. A new press starts it at the pressed row, which the press itself selected.
         Static bb As Short
         Dim hitinfo1 As DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo
         Try
             If blnMouseDown = True Then
+                If blnNewDrag = True Then
+                    bb = gViewRecyclebin.CalcHitInfo(HitPoint).RowHandle
+                    blnNewDrag = False
+                End If
                 hitinfo1 = New DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo
                 hitinfo1 = gViewRecyclebin.CalcHitInfo(New Point(e.X, e.Y))
                 ' While the button is held, entering a row toggles its selection.
