@@ -134,6 +134,8 @@ Public Class frmReminder
 
             If TypeOf (ex) Is InvalidOperationException Then
                 XtraMessageBox.Show(Me, Message("A192"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Else
+                XtraMessageBox.Show(Me, ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
 
         End Try
@@ -173,6 +175,8 @@ Public Class frmReminder
 
             If TypeOf (ex) Is InvalidOperationException Then
                 XtraMessageBox.Show(Me, Message("A192"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Else
+                XtraMessageBox.Show(Me, ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
 
         End Try
@@ -199,6 +203,8 @@ Public Class frmReminder
 
             If TypeOf (ex) Is InvalidOperationException Then
                 XtraMessageBox.Show(Me, Message("A192"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Else
+                XtraMessageBox.Show(Me, ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
 
         End Try
