@@ -172,6 +172,9 @@ Public Class frmReorder
         Try
             ' Mode "N" writes nothing but still closes with OK; only mode "E" saves and commits.
             If openmode = "N" Then
+                fbTrans.Rollback()
+                fbTrans.Dispose()
+                blnCancel = True
 
             ElseIf openmode = "E" Then
                 Me.Cursor = Cursors.WaitCursor
@@ -189,14 +192,15 @@ Public Class frmReorder
                     cmdCheck.Parameters.Add("@srno", ds.Tables("ITEM").Rows(i).Item("SRNO"))
                     cmdCheck.Parameters.Add("@itemid", ds.Tables("ITEM").Rows(i).Item("ITEMID"))
                     cmdCheck.ExecuteNonQuery()
+                    cmdCheck.Dispose()
                 Next i
                 fbTrans.Commit()
                 fbTrans.Dispose()
                 Me.Cursor = Cursors.Default
                 optimizeMemory()
 
-                ' Mode "N" leaves this false, so closing the form rolls back its still-open
-                ' transaction.
+                ' Both modes end the transaction here, so closing the form does not roll it back
+                ' again.
                 blnCancel = True
             End If
             Me.DialogResult = DialogResult.OK
@@ -204,6 +208,7 @@ Public Class frmReorder
             If Show_Error = True Then MessageBox.Show(ex.ToString)
             fbTrans.Rollback()
             fbTrans.Dispose()
+            blnCancel = True
         Finally
             If cmdCheck IsNot Nothing Then cmdCheck.Dispose()
             CloseConnection()
@@ -212,10 +217,12 @@ Public Class frmReorder
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        ' Undoes every swap made since the form loaded.
-        fbTrans.Rollback()
-        fbTrans.Dispose()
-        blnCancel = True
+        ' Undoes every swap made since the form loaded, unless a failed OK already rolled back.
+        If blnCancel = False Then
+            fbTrans.Rollback()
+            fbTrans.Dispose()
+            blnCancel = True
+        End If
         CloseConnection()
         OpenConnection()
     End Sub
