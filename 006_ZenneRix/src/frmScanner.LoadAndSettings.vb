@@ -119,13 +119,11 @@ Partial Public Class frmScanner
                 cmdsaveto.Enabled = False
                 SetScanDetails_Apnd()
                 SetcmbFileFormatText(strSaveto)
-                ' This comparison is case-sensitive, unlike SetcmbFileFormatText; an upper-case
-                ' extension matches neither branch and leaves the format list as that method set
-                ' it.
-                If System.IO.Path.GetExtension(cmdsaveto.Text) = ".pdf" Then
+                ' The extension is compared in lower case, as in SetcmbFileFormatText.
+                If System.IO.Path.GetExtension(cmdsaveto.Text).ToLower = ".pdf" Then
                     cmbFileFormat.Properties.ReadOnly = True
                     cmbFileFormat.Enabled = False
-                ElseIf System.IO.Path.GetExtension(cmdsaveto.Text) = ".tif" Or System.IO.Path.GetExtension(cmdsaveto.Text) = ".tiff" Then
+                ElseIf System.IO.Path.GetExtension(cmdsaveto.Text).ToLower = ".tif" Or System.IO.Path.GetExtension(cmdsaveto.Text).ToLower = ".tiff" Then
                     cmbFileFormat.Properties.ReadOnly = False
                     cmbFileFormat.Enabled = True
                 End If
@@ -352,11 +350,11 @@ Partial Public Class frmScanner
                 Case 6
                     intPaperSize = EZTwain.TWSS_B6
                 Case 7
-                    intPaperSize = 8
+                    intPaperSize = EZTwain.TWSS_USLEDGER
                 Case 8
-                    intPaperSize = 9
+                    intPaperSize = EZTwain.TWSS_USEXECUTIVE
                 Case 9
-                    intPaperSize = 10
+                    intPaperSize = EZTwain.TWSS_A3
                 ' No selection skips SetPaperSize entirely, keeping the scanner's current size.
                 Case Else
                     Exit Sub

@@ -24,7 +24,7 @@ public class EZTwain
 {
     public const int TWPT_BW = 0, TWPT_GRAY = 1, TWPT_RGB = 2;
     public const int TWSS_A4LETTER = 1, TWSS_B5LETTER = 2, TWSS_USLETTER = 3, TWSS_USLEGAL = 4,
-        TWSS_A5 = 5, TWSS_B4 = 6, TWSS_B6 = 7;
+        TWSS_A5 = 5, TWSS_B4 = 6, TWSS_B6 = 7, TWSS_USLEDGER = 9, TWSS_USEXECUTIVE = 10, TWSS_A3 = 11;
 
     // ---- image handles ----
     private static readonly Dictionary<IntPtr, Bitmap> dibs = new Dictionary<IntPtr, Bitmap>();
