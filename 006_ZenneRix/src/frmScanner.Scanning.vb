@@ -30,7 +30,7 @@ Partial Public Class frmScanner
             ElseIf cmbFileFormat.SelectedIndex = 4 Then
                 strFilename = "_tmpScan.bmp"
             ElseIf cmbFileFormat.SelectedIndex = 5 Then
-                strFilename = "_tmpscan.png"
+                strFilename = "_tmpScan.png"
             End If
             ' When the scanner cannot be opened nothing is begun or written. The caller's Finally
             ' block still restores the controls and cursor.
@@ -123,6 +123,7 @@ Partial Public Class frmScanner
                             Dim targetRect As New System.Drawing.Rectangle(50, 50, 1100, 130)
                             graphic.DrawImage(sourceImg, targetRect)
                             pbxImagePreview.Image = image
+                            graphic.Dispose()
                         Catch ex As Exception
                             If Show_Error = True Then MsgBox(ex.ToString)
                             pbxImagePreview.Image = image
@@ -145,9 +146,9 @@ Partial Public Class frmScanner
             End If
             EZTwain.EndMultipageFile()
             Application.DoEvents()
-            ' The Tag set above decides what happens to the temp file. A blank page deletes it,
-            ' because the file begun earlier received no page.
-            If Not pbxImagePreview.Tag = "blank" Then
+            ' The Tag set above decides what happens to the temp file. A blank page or no page at
+            ' all deletes it, because the file begun earlier received no page.
+            If Not pbxImagePreview.Tag = "blank" AndAlso Not Hdib.Equals(System.IntPtr.Zero) Then
                 ' For JPEG, BMP and PNG the file EZTwain wrote is deleted and replaced by
                 ' Image.Save of the preview. The file on disk therefore comes from GDI+, not from
                 ' EZTwain's writer or its JPEG quality setting.
@@ -363,6 +364,14 @@ Partial Public Class frmScanner
                             Exit Do
                         End If
                         EZTwain.CloseSource()
+                        ' Reopened but not enabled, so the settings pushed in the next pass can
+                        ' still be set; Acquire enables it, as in the single-file mode.
+                        If EZTwain.OpenDefaultSource() = True Then
+                            EZTwain.SetXferCount(-1)
+                            EZTwain.SetMultiTransfer(True)
+                            EZTwain.SelectFeeder(True)
+                            EZTwain.SetAutoFeed(True)
+                        End If
                         If intCount = spnNoOfPages.Value Then
                             EZTwain.EndMultipageFile()
                             intCount = 0 'reset the count to zero
@@ -394,6 +403,7 @@ Partial Public Class frmScanner
                     optimizeMemory()
                 Else
                     DevExpress.XtraEditors.XtraMessageBox.Show(Me, Message("A49"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    EZTwain.EndMultipageFile()
                     EnableDisableItems(0)
                     Exit Sub
                 End If
