@@ -324,6 +324,8 @@ Partial Public Class frmScanner
                         cmbProfile.Properties.Items.Add(New DataItem(fbrd("PROFILENAME"), fbrd("PROFILEID"), Nothing))
 
                     End While
+                    fbrd.Close()
+                    fbcmd.Dispose()
                 Else
                     fbcmd1 = New FirebirdSql.Data.Firebird.FbCommand("Select Profileid,Profilename from Profile ", fbcon)
                     fbrd = fbcmd1.ExecuteReader()
@@ -436,6 +438,10 @@ Partial Public Class frmScanner
         Catch ex As Exception
             If Show_Error = True Then
                 MsgBox(ex.ToString)
+            End If
+        Finally
+            If fbcmd IsNot Nothing Then
+                fbcmd.Dispose()
             End If
         End Try
 
