@@ -206,7 +206,7 @@ Partial Public Class frmScanner
                                 If fname.Name Like "_tmpScan*.tif" Or fname.Name Like "_tmpScan*.tiff" Then
                                     If fname.Name.Substring(fname.Name.LastIndexOf(".") - 1, 1) <> "n" Then
                                         'Rename the file here
-                                        iFileNo = fname.Name.Substring(fname.Name.LastIndexOf(".") - 1, 1)
+                                        iFileNo = fname.Name.Substring("_tmpScan".Length, fname.Name.LastIndexOf(".") - "_tmpScan".Length)
                                         Chk_File_Exist(iFileNo, txtFlname.Text.Trim, arlFileName)
                                         ' The chosen name is recorded at once, so later files in
                                         ' this loop are not given the same name.
@@ -226,7 +226,7 @@ Partial Public Class frmScanner
                                 If fname.Name Like "_tmpScan*.pdf" Or fname.Name Like "_tmpScan*.Pdf" Then
                                     If fname.Name.Substring(fname.Name.LastIndexOf(".") - 1, 1) <> "n" Then
                                         'Rename the file here
-                                        iFileNo = fname.Name.Substring(fname.Name.LastIndexOf(".") - 1, 1)
+                                        iFileNo = fname.Name.Substring("_tmpScan".Length, fname.Name.LastIndexOf(".") - "_tmpScan".Length)
                                         Chk_File_Exist(iFileNo, txtFlname.Text.Trim, arlFileName)
                                         arlFileName.Add(strFiletosave.ToLower)
                                         If EZTwain.DIB_GetFilePageCount(IO.Path.GetTempPath & "Melranex\_tmpScan" & iFileNo.ToString & ".pdf") > 0 Then
@@ -366,16 +366,16 @@ Partial Public Class frmScanner
                                     Rename(IO.Path.GetTempPath() & "Melranex\" & strFiletosave, IO.Path.GetTempPath() & "Melranex\_tmpScan.pdf")
                                 End If
                             Case 3
-                                If Not IO.File.Exists(IO.Path.GetTempPath() & "Melranex\_tmpScan.Jpeg") Then
-                                    Rename(IO.Path.GetTempPath() & "Melranex\" & strFiletosave, IO.Path.GetTempPath() & "Melranex\_tmpScan.Jpeg")
+                                If Not IO.File.Exists(IO.Path.GetTempPath() & "Melranex\_tmpScan.jpg") Then
+                                    Rename(IO.Path.GetTempPath() & "Melranex\" & strFiletosave, IO.Path.GetTempPath() & "Melranex\_tmpScan.jpg")
                                 End If
                             Case 4
-                                If Not IO.File.Exists(IO.Path.GetTempPath() & "Melranex\_tmpScan.Bmp") Then
-                                    Rename(IO.Path.GetTempPath() & "Melranex\" & strFiletosave, IO.Path.GetTempPath() & "Melranex\_tmpScan.Bmp")
+                                If Not IO.File.Exists(IO.Path.GetTempPath() & "Melranex\_tmpScan.bmp") Then
+                                    Rename(IO.Path.GetTempPath() & "Melranex\" & strFiletosave, IO.Path.GetTempPath() & "Melranex\_tmpScan.bmp")
                                 End If
                             Case 5
-                                If Not IO.File.Exists(IO.Path.GetTempPath() & "Melranex\_tmpScan.Png") Then
-                                    Rename(IO.Path.GetTempPath() & "Melranex\" & strFiletosave, IO.Path.GetTempPath() & "Melranex\_tmpScan.Png")
+                                If Not IO.File.Exists(IO.Path.GetTempPath() & "Melranex\_tmpScan.png") Then
+                                    Rename(IO.Path.GetTempPath() & "Melranex\" & strFiletosave, IO.Path.GetTempPath() & "Melranex\_tmpScan.png")
                                 End If
                             Case Else
 
@@ -564,6 +564,7 @@ Partial Public Class frmScanner
             iHandle = EZTwain.DIB_LoadFromFilename(strfladrs)
             Dim iPixel As Integer
             iPixel = EZTwain.DIB_PixelType(iHandle)
+            EZTwain.DIB_Free(iHandle)
             ' Pixel type 0 maps to mode 0, 1 maps to 1, and 2 or more maps to 2. A negative value
             ' leaves the selection unchanged.
             If iPixel = EZTwain.TWPT_BW Then
