@@ -50,13 +50,14 @@ Partial Public Class frmScanner
     Private Sub cmdflname_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles cmdFlName.ButtonClick
         Dim objCheck As New clsCheckinCheckout
         Dim strSource As String
+        Dim blnFlagged As Boolean = False
         Try
             frmOpVault = New frmOpenVault(True) ' Initialize Open Vault Form
             frmOpVault.blnfile = True           ' Set Nested Form Property
             If frmOpVault.ShowDialog() = DialogResult.OK Then
                 ' Only paths ending in .pdf, .tif or .tiff can be appended to. Any other path
                 ' shows message A266.
-                If frmOpVault.strnamepath.EndsWith(".pdf") Or frmOpVault.strnamepath.EndsWith(".tif") Or frmOpVault.strnamepath.EndsWith(".tiff") Then
+                If frmOpVault.strnamepath.ToLower.EndsWith(".pdf") Or frmOpVault.strnamepath.ToLower.EndsWith(".tif") Or frmOpVault.strnamepath.ToLower.EndsWith(".tiff") Then
                     strflnm = frmOpVault.strnamepath
                     strflnm = strflnm.Substring(strflnm.LastIndexOf("\") + 1)
                     strFlNamePath = frmOpVault.strnamepath.ToString
@@ -105,6 +106,7 @@ Partial Public Class frmScanner
                         fbcommand.Parameters.Add("@fileid", strFullParentIDPath.Substring((strFullParentIDPath.LastIndexOf("\") + 1), 10))
                         fbcommand.Connection = fbcon
                         fbcommand.ExecuteNonQuery()
+                        blnFlagged = True
                         fbcommand.Dispose()
                         objCheck.EditFile(strFullParentIDPath & Path.GetExtension(strfladrs), Path.GetFileName(strFlNamePath), True)
                         Application.DoEvents()
@@ -123,6 +125,7 @@ Partial Public Class frmScanner
 
                                 ' A file that cannot be loaded must not stay checked out.
                                 UndoCheckout_fromScanner(Path.GetFileName(strFullParentIDPath), "")
+                                strApndFileId = Nothing
                                 EZTwain.DIB_Free(Hdib)
                                 Exit Sub
                             End If
@@ -148,12 +151,14 @@ Partial Public Class frmScanner
 
                         ' The description of the chosen file is shown read-only, because the file
                         ' already exists.
-                        txtdesc.Text = fbcommand.ExecuteScalar
+                        txtdesc.Text = fbcommand.ExecuteScalar.ToString
                         txtdesc.Enabled = False
 
                         fbcommand.Dispose()
 
                     Else
+                        strApndFileId = Nothing
+                        cmdFlName.Text = ""
                         XtraMessageBox.Show("File" & Message("A63"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 Else
@@ -162,8 +167,17 @@ Partial Public Class frmScanner
             End If
 
         Catch exp As Exception
+            ' A checkout set by this click is undone, as the load-failure branch does.
+            If blnFlagged = True Then
+                UndoCheckout_fromScanner(Path.GetFileName(strFullParentIDPath), "")
+                strApndFileId = Nothing
+            End If
             If Show_Error = True Then
                 MsgBox(exp.ToString)
+            End If
+        Finally
+            If frmOpVault IsNot Nothing Then
+                frmOpVault.Dispose()
             End If
         End Try
     End Sub
@@ -394,9 +408,9 @@ Partial Public Class frmScanner
                     ' becomes 0.05. The previous value is kept while blank-page skipping is off.
                     dblInkCoverage = Convert.ToDouble(objfrmAdvancedSettings.spnInkCoverage.Value / 100)
                 End If
-                objfrmAdvancedSettings.Dispose()
 
             End If
+            objfrmAdvancedSettings.Dispose()
 
         Catch exp As Exception
             If Show_Error = True Then
