@@ -142,6 +142,8 @@ Partial Public Class frmSearch
                                         dtRow(7) = "Content"
                                         dtRow(12) = "b"
                                         dtRow(9) = drsearch.Item("FILEID")
+                                    Else
+                                        Continue While
                                     End If
                                 ElseIf btnEditPath.Text.Trim = "Melranex" Then
                                     dtRow(0) = drsearch.Item("FILENAME")
@@ -207,6 +209,8 @@ Partial Public Class frmSearch
                 If Show_Error Then MessageBox.Show(ex.ToString())
             End Try
         Finally
+            If drsearch IsNot Nothing Then drsearch.Close()
+            If objcommand IsNot Nothing Then objcommand.Dispose()
         End Try
     End Sub
 
@@ -268,8 +272,8 @@ Partial Public Class frmSearch
         Catch ex As Exception
             If Show_Error Then MessageBox.Show(ex.ToString())
         Finally
-            tvCommand.Dispose()
-            tvReader.Close()
+            If tvCommand IsNot Nothing Then tvCommand.Dispose()
+            If tvReader IsNot Nothing Then tvReader.Close()
         End Try
     End Sub
 
@@ -290,8 +294,8 @@ Partial Public Class frmSearch
         Catch ex As Exception
             If Show_Error Then MessageBox.Show(ex.ToString())
         Finally
-            fbcommand.Dispose()
-            fbDataReader.Close()
+            If fbcommand IsNot Nothing Then fbcommand.Dispose()
+            If fbDataReader IsNot Nothing Then fbDataReader.Close()
         End Try
     End Sub
 
