@@ -199,6 +199,8 @@ Partial Public Class frmSearch
             ' AddSearchProp reads the condition table both as Tables("Table1") and as Tables(1).
             ' Those match only while this "Profile" table is first in dsSearch and dtSearch is the
             ' first unnamed table added after it.
+            If dsSearch.Tables.Contains("Table1") Then dsSearch.Tables.Remove("Table1")
+            If dsSearch.Tables.Contains("Profile") Then dsSearch.Tables("Profile").Clear()
             dataAdapter.Fill(dsSearch, "Profile")
             ' Condition is added after Fill, so it sits at index 4, after the four query columns.
             dsTemp.Tables("Profile").Columns.Add(clmTemp)
@@ -223,13 +225,14 @@ Partial Public Class frmSearch
             col2 = New System.Data.DataColumn("Condition", System.Type.GetType("System.String"))
             col3 = New System.Data.DataColumn("Default Value", System.Type.GetType("System.String"))
             col4 = New System.Data.DataColumn("Property ID", System.Type.GetType("System.String"))
+            dtSearch.Columns.Add(col4)
             dtSearch.Columns.Add(col1)
             dtSearch.Columns.Add(col2)
             dtSearch.Columns.Add(col3)
-            dtSearch.Columns.Add(col4)
-            ' An unnamed table gets a default name such as "Table1" when added. Each call adds one
-            ' more such table.
+            ' An unnamed table gets a default name such as "Table1" when added. Each call removes
+            ' the previous such table first.
             dsSearch.Tables.Add(dtSearch)
+            If gdSearch.DataSource IsNot Nothing Then gdSearch.DataSource = dtSearch
             gdProfile.Refresh()
             dataAdapter.Dispose()
         Catch ex As Exception
@@ -286,8 +289,7 @@ Partial Public Class frmSearch
             Dim drowRow As DataRow
             drowRow = dsSearch.Tables("Table1").NewRow
             ' Values are stored by position in this order: id, name, condition, value. The
-            ' captions set in FillPropfile read differently, so code reading this table must go by
-            ' position.
+            ' column order set in FillPropfile matches this order.
             drowRow(0) = GridViewProp.GetRowCellValue(Me.GridViewProp.FocusedRowHandle, GridViewProp.Columns(0))
             drowRow(1) = Me.GridViewProp.GetRowCellValue(Me.GridViewProp.FocusedRowHandle, Me.GridViewProp.Columns(1))
             drowRow(2) = Me.GridViewProp.GetRowCellValue(Me.GridViewProp.FocusedRowHandle, Me.GridViewProp.Columns(4))
@@ -306,9 +308,9 @@ Partial Public Class frmSearch
 
     Private Sub btnRemove_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRemove.Click
         Try
-            ' Rows are matched by position. The grid's row handle equals the DefaultView index
-            ' only while the search grid is neither sorted nor filtered.
-            dsSearch.Tables("Table1").DefaultView(GridViewSearch.FocusedRowHandle).Delete()
+            ' The focused grid row is resolved to its data row, so sorting or filtering does not
+            ' change which condition is removed.
+            GridViewSearch.GetDataRow(GridViewSearch.FocusedRowHandle).Delete()
             gdSearch.Refresh()
         Catch ex As Exception
             If Show_Error Then
