@@ -152,7 +152,11 @@ Partial Public Class frmSearch
                 cmd.Connection = fbcon
                 cmd.CommandText = "select count(A.FileID) from " & strlink & " where " & strCriteria & " and A.Fileid=@FileID"
                 cmd.Parameters.Add("@FileID", strFileID.ToString)
-                strResult = cmd.ExecuteScalar()
+                Try
+                    strResult = cmd.ExecuteScalar()
+                Finally
+                    cmd.Dispose()
+                End Try
 
                 If strResult > 0 Then
                     checkAdvSearch = True
