@@ -248,6 +248,7 @@ Partial Public Class frmSearch
                     "Container.filename, fileversion.filesize,fileversion.versionnote,fileversion.FileCreateDate  from fileversion,CONTAINER " & _
                     " where (" & strMul & ") and container.Fileid = substrlen(fileversion.fileid,1,10)"
             fbdrSearch = fbcmd.ExecuteReader
+            Try
             Application.DoEvents()
             While fbdrSearch.Read
                 Dim fbcmd2 As New FbCommand
@@ -293,8 +294,10 @@ Partial Public Class frmSearch
                 End If
 
             End While
+            Finally
             fbdrSearch.Close()
             fbcmd.Dispose()
+            End Try
         Catch ex As Exception
 
             If Show_Error Then MessageBox.Show(ex.ToString)
