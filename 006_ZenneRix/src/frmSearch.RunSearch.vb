@@ -125,8 +125,9 @@ Partial Public Class frmSearch
                             If arrStr(i).ToString.Trim <> "" Then
                                 ' The whole text is checked against the listed characters before
                                 ' any query is built, and the search stops with message A126. They
-                                ' are query parser syntax characters.
-                                If Checkstring(tbxSearchText.Text.Trim, "~!&|^:'{}[?()-+") = True Then
+                                ' are query parser syntax characters. "\" stays first: after "-" it
+                                ' would make a range that takes in letters and digits.
+                                If Checkstring(tbxSearchText.Text.Trim, "\~!&|^:'{}[]?()-+") = True Then
                                     XtraMessageBox.Show(Me, Message("A126") + "' + - && || ! ( ) { } [ ] ^ ~ ? : \ ", strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                     blnSearchCont = False
                                     Exit Sub
@@ -189,12 +190,13 @@ Partial Public Class frmSearch
     ''' stops as soon as objMain.blnThread is cleared.
     ''' </summary>
     Private Sub SeachbyDateSize()
+        Dim cmdPath As New FbCommand
+        Dim odr As FbDataReader = Nothing
         Try
-            Dim cmdPath As New FbCommand
             Dim strID() As String = New String(1) {}
             cmdPath.Connection = fbcon
             cmdPath.CommandText = "Select * from CONTAINER"
-            Dim odr As FbDataReader = cmdPath.ExecuteReader
+            odr = cmdPath.ExecuteReader
             While odr.Read
                 If objMain.blnThread = False Then
                     Exit Sub
@@ -224,6 +226,9 @@ Partial Public Class frmSearch
             If Show_Error = True Then
                 MessageBox.Show(ex.ToString)
             End If
+        Finally
+            If odr IsNot Nothing Then odr.Close()
+            cmdPath.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -292,15 +297,17 @@ Partial Public Class frmSearch
                         End If
                     Next
                 ElseIf rbtnOpt.SelectedIndex = 1 Then 'And
+                    strSearchText = ""
                     For i As Int16 = 0 To arrStr.Length - 1
                         If arrStr(i).ToString.Trim <> "" Then
                             ' AND mode removes every leading '*' instead of expanding it.
-                            Do While arrStr(i).ToString.Substring(0, 1) = "*"
+                            Do While arrStr(i).ToString.StartsWith("*")
                                 If arrStr(i).ToString.Substring(0, 1) = "*" Then
                                     arrStr(i) = arrStr(i).Remove(0, 1)
                                 End If
                             Loop
-                            If i = 0 Then
+                            If arrStr(i) = "" Then
+                            ElseIf strSearchText = "" Then
                                 If InStr(arrStr(i), "*") = 0 Then
                                     strSearchText = arrStr(i) + "*"
                                 Else
@@ -349,13 +356,14 @@ Partial Public Class frmSearch
     ''' </summary>
     Public Function GetIndexResult(ByVal strCond As String, ByVal strFld() As String, ByVal intFlag() As Integer) As String
         'Searching Index file
+        Dim Searchr As IndexSearcher = Nothing
         Try
             ' Without a segments file there is no index yet, so the method returns before
             ' IndexSearcher is opened.
             If Not System.IO.File.Exists(strIdxPath & "\segments") Then
                 Return ""
             End If
-            Dim Searchr As New IndexSearcher(strIdxPath)
+            Searchr = New IndexSearcher(strIdxPath)
             Dim Querys As Query
             ' Several fields use MultiFieldQueryParser; a single field is parsed against strFld(0)
             ' alone.
@@ -489,6 +497,8 @@ Partial Public Class frmSearch
                                 ' index, has been set.
                                 objMain.dtSearch.Tables(0).Rows.Add(dtRow)
                             Else
+                                dr.Close()
+                                cmd.Dispose()
                                 ' A hit whose location starts with FD00000001 is not shown but is
                                 ' deleted from the index by its path term.
                                 Dim Dir As Store.Directory
@@ -506,12 +516,13 @@ Partial Public Class frmSearch
                     End If
                 End If
             End While
-            Searchr.Close()
         Catch ex As Exception
             blnSearchCont = False
             If Show_Error = True Then
                 MessageBox.Show(ex.ToString)
             End If
+        Finally
+            If Searchr IsNot Nothing Then Searchr.Close()
         End Try
     End Function
 #End Region
