@@ -25,9 +25,9 @@ Partial Public Class frmSearch
     ''' returns Nothing.
     ''' </summary>
     Function GetIndexResult(ByVal strCond As String) As String
+        Dim idxSearcher As IndexSearcher = Nothing
         Try
             Dim objhit As Hits, i As Integer, objQuery As Query
-            Dim idxSearcher As IndexSearcher
             Dim Dir_array() As String
             Dim Show_array() As String
             Dim Value1, j As Integer
@@ -207,12 +207,14 @@ Partial Public Class frmSearch
                 End If
             End While
             idxSearcher.Close()
+            idxSearcher = Nothing
             Return ""
         Catch ex As Exception
             blnSearchCont = False
             ' The error is shown only when Show_Error is set.
             If Show_Error = True Then MessageBox.Show(ex.ToString)
         Finally
+            If idxSearcher IsNot Nothing Then idxSearcher.Close()
         End Try
     End Function
 
@@ -297,7 +299,7 @@ Partial Public Class frmSearch
     ''' or an error occurs.
     ''' </summary>
     Private Function checkDate(ByVal strFileID As String, Optional ByVal dtRow As DataRow = Nothing) As Boolean
-        Dim dt As FbCommand
+        Dim dt As FbCommand = Nothing
         Dim cnt As Int16
         Try
             ' strDateCon names the CONTAINER column compared below; strDateConFld is set to the
@@ -327,7 +329,7 @@ Partial Public Class frmSearch
                         Return False
                     End If
                 Else
-                    If Format$(dtRow(strDateCon), "MM/dd/yyyy hh:mm:ss") >= Format(CDate(dtpFrom.Text.Trim), "MM/dd/yyyy 00:00:00") And Format$(dtRow(strDateCon), "MM/dd/yyyy hh:mm:ss") <= Format(CDate(dtpThrough.Text.Trim), "MM/dd/yyyy 23:59:00") Then
+                    If CDate(dtRow(strDateCon)) >= CDate(dtpFrom.Text.Trim).Date And CDate(dtRow(strDateCon)) <= CDate(dtpThrough.Text.Trim).Date.AddHours(23).AddMinutes(59) Then
                         Return True
                     Else
                         Return False
@@ -346,7 +348,7 @@ Partial Public Class frmSearch
                         Return False
                     End If
                 Else
-                    If Format$(dtRow(strDateCon), "MM/dd/yyyy hh:mm:ss") >= Format(Microsoft.VisualBasic.DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") And Format$(dtRow(strDateCon), "MM/dd/yyyy hh:mm:ss") <= Format(Today.Date, "MM/dd/yyyy HH:mm:ss") Then
+                    If CDate(dtRow(strDateCon)) >= Microsoft.VisualBasic.DateAdd(DateInterval.Day, -spnDays.Value, Today.Date) And CDate(dtRow(strDateCon)) <= Today.Date Then
                         Return True
                     Else
                         Return False
@@ -358,6 +360,8 @@ Partial Public Class frmSearch
             End If
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)
+        Finally
+            If dt IsNot Nothing Then dt.Dispose()
         End Try
     End Function
 
