@@ -27,17 +27,17 @@ Partial Public Class frmSearch
             End If
             If cbkDescription.Checked = True And strSearchText.ToString <> "" Then
                 If strSearchQuery.ToString <> "" Then
-                    ' When the text contains AND, each term after " AND " gets the field prefix;
+                    ' When the text contains " AND ", each term after " AND " gets the field prefix;
                     ' otherwise terms after " OR " do. For example, "report AND budget" becomes
                     ' "desc:report AND desc:budget". A term joined by the other operator keeps no
                     ' prefix.
-                    If InStr(strSearchText, "AND") Then
+                    If InStr(strSearchText, " AND ") Then
                         strSearchQuery = strSearchQuery.ToString + " OR ((desc:" + strSearchText.ToString.Replace(" AND ", " AND desc:") + "))"
                     Else
                         strSearchQuery = strSearchQuery.ToString + " OR ((desc:" + strSearchText.ToString.Replace(" OR ", " OR desc:") + "))"
                     End If
                 Else
-                    If InStr(strSearchText, "AND") Then
+                    If InStr(strSearchText, " AND ") Then
                         strSearchQuery = "(desc:" + strSearchText.ToString.Replace(" AND ", " AND desc:") + ")"
                     Else
                         strSearchQuery = "(desc:" + strSearchText.ToString.Replace(" OR ", " OR desc:") + ")"
@@ -47,7 +47,7 @@ Partial Public Class frmSearch
 
             If cbkContent.Checked = True And strSearchText.ToString <> "" Then
                 If strSearchQuery.ToString <> "" Then
-                    If InStr(strSearchText, "AND") Then
+                    If InStr(strSearchText, " AND ") Then
                         ' Asterisks are removed from the content terms only. The other fields pass
                         ' wildcards through to the query unchanged.
                         strSearchQuery = strSearchQuery.ToString + " OR ((text:" + Replace(strSearchText.ToString, "*", "").Replace(" AND ", " AND text:") + "))"
@@ -55,7 +55,7 @@ Partial Public Class frmSearch
                         strSearchQuery = strSearchQuery.ToString + " OR ((text:" + Replace(strSearchText.ToString, "*", "").Replace(" OR ", " OR text:") + "))"
                     End If
                 Else
-                    If InStr(strSearchText, "AND") Then
+                    If InStr(strSearchText, " AND ") Then
                         strSearchQuery = "(text:" + Replace(strSearchText.ToString, "*", "").Replace(" AND ", " AND text:") + ")"
                     Else
                         strSearchQuery = "(text:" + Replace(strSearchText.ToString, "*", "").Replace(" OR ", " OR text:") + ")"
@@ -64,13 +64,13 @@ Partial Public Class frmSearch
             End If
             If cbkVersionNote.Checked = True And strSearchText.ToString <> "" Then
                 If strSearchQuery.ToString <> "" Then
-                    If InStr(strSearchText, "AND") Then
+                    If InStr(strSearchText, " AND ") Then
                         strSearchQuery = strSearchQuery.ToString + " OR ((versionnote:" + strSearchText.ToString.Replace(" AND ", " AND versionnote:") + "))"
                     Else
                         strSearchQuery = strSearchQuery.ToString + " OR ((versionnote:" + strSearchText.ToString.Replace(" OR ", " OR versionnote:") + "))"
                     End If
                 Else
-                    If InStr(strSearchText, "AND") Then
+                    If InStr(strSearchText, " AND ") Then
                         strSearchQuery = "(versionnote:" + strSearchText.ToString.Replace(" AND ", " AND versionnote:") + ")"
                     Else
                         strSearchQuery = "(versionnote:" + strSearchText.ToString.Replace(" OR ", " OR versionnote:") + ")"
