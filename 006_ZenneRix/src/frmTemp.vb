@@ -45,20 +45,24 @@ Public Class frmTemp
                 Case "F"
                     Dim objWaitDialog As WaitDialogForm
                     objWaitDialog = New WaitDialogForm("", "Deleting files/folders..." + ControlChars.NewLine + "Please wait...", New Size(250, 75), Me)
-                    objWaitDialog.Owner = objMain
-                    ' Hiding this dialog and pumping messages lets the wait dialog paint before
-                    ' the blocking delete.
-                    Me.Visible = False
-                    Application.DoEvents()
-                    Dim cDelete As New clsDeleteFileFolders(objMain.trvExplorer.FocusedNode(1).ToString)
-                    ' Takes the ten characters just before the last backslash in column 1, plus
-                    ' its first ten. For "0123456789\x\ABCDEFGHIJ\doc" that gives "ABCDEFGHIJ" and
-                    ' "0123456789".
-                    cDelete.DeleteFileFolder(objMain.trvExplorer.FocusedNode.Tag, objMain.trvExplorer.FocusedNode(0).ToString, 1, objMain.trvExplorer.FocusedNode.Item(1).substring(objMain.trvExplorer.FocusedNode.Item(1).lastindexof("\") - 10).substring(0, 10), objMain.trvExplorer.FocusedNode.Item(1).Substring(0, 10), "0")
-                    objMain.Activate()
-                    objWaitDialog.Close()
-                    cDelete.Connection(False)
-                    cDelete = Nothing
+                    Dim cDelete As clsDeleteFileFolders = Nothing
+                    Try
+                        objWaitDialog.Owner = objMain
+                        ' Hiding this dialog and pumping messages lets the wait dialog paint before
+                        ' the blocking delete.
+                        Me.Visible = False
+                        Application.DoEvents()
+                        cDelete = New clsDeleteFileFolders(objMain.trvExplorer.FocusedNode(1).ToString)
+                        ' Takes the ten characters just before the last backslash in column 1, plus
+                        ' its first ten. For "0123456789\x\ABCDEFGHIJ\doc" that gives "ABCDEFGHIJ" and
+                        ' "0123456789".
+                        cDelete.DeleteFileFolder(objMain.trvExplorer.FocusedNode.Tag, objMain.trvExplorer.FocusedNode(0).ToString, 1, objMain.trvExplorer.FocusedNode.Item(1).substring(objMain.trvExplorer.FocusedNode.Item(1).lastindexof("\") - 10).substring(0, 10), objMain.trvExplorer.FocusedNode.Item(1).Substring(0, 10), "0")
+                        objMain.Activate()
+                    Finally
+                        objWaitDialog.Close()
+                        If cDelete IsNot Nothing Then cDelete.Connection(False)
+                        cDelete = Nothing
+                    End Try
                 Case "Grid"
                     Call Grid_DeleteFileFolder(Me.intSelectedRowID, gdActiveView)
             End Select
