@@ -11,6 +11,7 @@ Public Class frmforget
             End If
             Dim cmdAnswer As FbCommand = New FbCommand("select spassword from setting", fbcon)
             strEncanswer = CStr(cmdAnswer.ExecuteScalar())
+            cmdAnswer.Dispose()
             strAnswer = Encrypt(txtAnswer.Text.Trim, "<PASS_PHRASE>", "<SALT_VALUE>", "MD5", 9, "<INIT_VECTOR>", 192)
             strEncanswer = Decrypt(strEncanswer, strAnswer, "<SALT_VALUE>", "MD5", 9, "<INIT_VECTOR>", 192)
             If strEncanswer Is Nothing Then
@@ -24,6 +25,8 @@ Public Class frmforget
                 Dim ada As New FbDataAdapter
                 ada.SelectCommand = New FbCommand("select loginstring from setting", fbcon)
                 Dim login As String = CStr(ada.SelectCommand.ExecuteScalar)
+                ada.SelectCommand.Dispose()
+                ada.Dispose()
                 login = Decrypt(login, strEncanswer, "<SALT_VALUE>", "MD5", 2, "<INIT_VECTOR>", 128)
                 If login Is Nothing Then
                     txtAnswer.Text = ""
@@ -50,7 +53,9 @@ Public Class frmforget
             LoadApplicationIcon(Me)
             Me.Text = strDPETitle
             Dim cmdSQ As FbCommand = New FbCommand("select SQUESTION from setting", fbcon)
-            strQuesting = CStr(cmdSQ.ExecuteScalar())
+            Dim objSQ As Object = cmdSQ.ExecuteScalar()
+            cmdSQ.Dispose()
+            strQuesting = If(IsDBNull(objSQ), Nothing, CStr(objSQ))
             If strQuesting IsNot Nothing Then
                 LblQuesting.Text = Decrypt(strQuesting, "<PASS_PHRASE>", "<SALT_VALUE>", "MD5", 9, "<INIT_VECTOR>", 192) & "?"
             Else
