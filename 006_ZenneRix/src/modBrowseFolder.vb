@@ -45,10 +45,10 @@ Module modBrowseFolder
                 .hwndOwner = hwndOwner
                 .lpszTitle = sPrompt
                 .ulFlags = BIF_RETURNONLYFSDIRS
-                ' The new dialog style replaces the file-system-only flag instead of combining
-                ' with it. With blnCheck set, the network checks below are skipped.
+                ' The new dialog style is combined with the file-system-only flag. With
+                ' blnCheck set, the network checks below are skipped.
                 If blnCheck = True Then
-                    .ulFlags = BIF_NEWDIALOGSTYLE
+                    .ulFlags = BIF_RETURNONLYFSDIRS Or BIF_NEWDIALOGSTYLE
                 End If
             End With
 
@@ -115,6 +115,7 @@ Module modBrowseFolder
                         End If
                     End If
                 Else
+                    Cursor.Current = wt
                     Return sPath
                 End If
             Loop
@@ -148,6 +149,7 @@ Module modBrowseFolder
 
         objLogDisk.Get()
         ActualDrive = objLogDisk("DriveType").ToString()
+        objLogDisk.Dispose()
         Select Case ActualDrive
             Case "0"
                 Return False
