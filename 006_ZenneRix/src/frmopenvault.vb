@@ -736,6 +736,7 @@ Public Class frmOpenVault
                     blndra = True
                     ' A drawer id marks a cabinet-level node. setdrawfold lists it with @INTID 3
                     ' and the drawer id, and because blndra is True it adds no tree node.
+                    strnamepath = "Melranex"
                     setdrawfold(strname, strpath1, strdrid)
                     imgCmbdrfl.Properties.Items.RemoveAt(1) '@Removing secod index
                     imgCmbdrfl.Properties.Items.AddRange(New Object() { _
@@ -746,7 +747,7 @@ Public Class frmOpenVault
                     Dim i As Integer
                     If trvFold.FocusedNode.HasChildren = True Then
                         '@checking if child is present
-                        For i = 0 To trvFold.FocusedNode.Nodes.Count - 1
+                        For i = trvFold.FocusedNode.Nodes.Count - 1 To 0 Step -1
                             trvFold.DeleteNode(trvFold.FocusedNode.Nodes(i))
                         Next
                     End If
@@ -2088,6 +2089,8 @@ Public Class frmOpenVault
                 Dim drawFocusednode As DevExpress.XtraTreeList.Nodes.TreeListNode
                 drawFocusednode = trvFold.FocusedNode
                 '@taking the focused node
+                Dim safeTag As Object = drawFocusednode.Tag
+                Dim safePath As Object = drawFocusednode.Item(1)
                 drawFocusednode.Tag = "FD00000001"
                 drawFocusednode.Item(1) = "FD00000001"
                 Dim subjectfrm As New frmCanbinet_Folder(False, drawFocusednode)
@@ -2099,6 +2102,8 @@ Public Class frmOpenVault
                 '@Showing form as dialog
                 strMaxTag = subjectfrm.strmaxTag
                 subjectfrm.Dispose()
+                drawFocusednode.Tag = safeTag
+                drawFocusednode.Item(1) = safePath
                 imgCmbdrfl.Properties.Items.RemoveAt(1) '@Removing secod index
                 imgCmbdrfl.Properties.Items.AddRange(New Object() { _
                     New DevExpress.XtraEditors.Controls.ImageComboBoxItem("Safe Docs", "Safe Docs", 20)})
@@ -2145,7 +2150,6 @@ Public Class frmOpenVault
                     setdrawfold(strName, strTitle, strdrid)
                     strfolid = strfolid.Substring(0, strfolid.LastIndexOf("\"))
                     strnamepath = strnamepath.Substring(0, strnamepath.LastIndexOf("\"))
-                    strfolid = strfolid.Substring(0, strfolid.LastIndexOf("\"))
                     imgCmbdrfl.Properties.Items.RemoveAt(1) '@Removing secod index
                     imgCmbdrfl.Properties.Items.AddRange(New Object() { _
                         New DevExpress.XtraEditors.Controls.ImageComboBoxItem(strTitle, strTitle, 0)})
