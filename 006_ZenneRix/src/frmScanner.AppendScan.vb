@@ -45,8 +45,8 @@ Partial Public Class frmScanner
 
                         UndoCheckout_fromScanner(System.IO.Path.GetFileName(strFullParentIDPath), "")
 
-                        Return False
                     End If
+                    Return False
                 End If
             End If
 
@@ -339,7 +339,6 @@ OpenSource:
             EnableDisableItems(0)
             Me.Cursor = System.Windows.Forms.Cursors.Default
             If pbxImagePreview.Image Is Nothing = False Then cmdSave.Enabled = True
-            cmdSave.Enabled = True
             EZTwain.CloseSource()
             EZTwain.CloseSourceManager(Me.Handle)
 
@@ -663,6 +662,7 @@ OpenSource:
 
             If pbxImagePreview.Image Is Nothing = False Then
                 pbxImagePreview.Image.Dispose()
+                pbxImagePreview.Image = Nothing
             End If
 
             If Hdib.Equals(IntPtr.Zero) = False Then
