@@ -367,7 +367,7 @@ Public Class frmOpenVault
                     imgCmbdrfl.SelectedIndex = 1
                     If trvFold.FocusedNode.HasChildren = True Then
                         Dim j As Integer
-                        For j = 0 To trvFold.FocusedNode.Nodes.Count - 1
+                        For j = trvFold.FocusedNode.Nodes.Count - 1 To 0 Step -1
                             trvFold.DeleteNode(trvFold.FocusedNode.Nodes(j))
                         Next
                     End If
