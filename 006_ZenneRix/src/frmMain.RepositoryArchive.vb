@@ -285,6 +285,7 @@ NextLoop:
             strDocPath = strDocPath.Substring(0, strDocPath.LastIndexOf("\"))
         Catch ex As Exception
             blnExport = True
+            If dirName <> DocFolderPath Then strDocPath = strDocPath.Substring(0, strDocPath.LastIndexOf(""))
             If Show_Error Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
