@@ -46,6 +46,8 @@ Public Class clsSearch
     ''' no coordinates, so those handlers hit-test this point.
     ''' </summary>
     Private HitPoint As New System.Drawing.Point
+    ' The last row toggled by the drag-select; a new press starts it at the pressed row.
+    Private rowindex As Short
     ''' <summary>
     ''' Sort direction flags for the Name, Modified and Size headers, used only in gdSearch_MouseUp.
     ''' </summary>
@@ -491,6 +493,7 @@ Public Class clsSearch
         Try
             If e.Button = MouseButtons.Left Then
                 Me.hitInfo = gvSearch.CalcHitInfo(New Point(e.X, e.Y))
+                rowindex = hitInfo.RowHandle
                 If hitInfo.RowHandle < 0 Then
                     hitInfo = Nothing
                     blnDragDrop = False
@@ -1619,11 +1622,10 @@ Public Class clsSearch
     End Sub
     ''' <summary>
     ''' Drag-select: while the left button is held, each row the pointer enters has its selection
-    ''' toggled. The Static rowindex keeps the last toggled handle between calls, so moving within
-    ''' the same row does not flip it again.
+    ''' toggled. rowindex keeps the last toggled handle between calls, so moving within the same
+    ''' row does not flip it again.
     ''' </summary>
     Private Sub gdSearch_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles gdSearch.MouseMove
-        Static rowindex As Short
         Try
             If e.Button <> MouseButtons.Left Then Exit Sub
             Dim ghInfo As DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo
