@@ -178,6 +178,17 @@ Public Class AuditSearchTests
                                      f.GridViewProp.SetRowCellValue(0, f.GridViewProp.Columns(4), "Is")
                                  End Sub)
         Assert.Equal({"Acme.txt"}, found)
+        ' Created from a day short of a year ago up to today: the range crosses a new year.
+        found = Search(main, Sub(f)
+                                 f.btnAdvSearch.PerformClick()
+                                 Pick(f.cmbProfile, "Invoices")
+                                 f.GridViewProp.SetRowCellValue(0, f.GridViewProp.Columns(2), "Acme")
+                                 f.GridViewProp.SetRowCellValue(0, f.GridViewProp.Columns(4), "Is")
+                                 f.cbkDate.Checked = True
+                                 f.dtpFrom.DateTime = Today.AddYears(-1).AddDays(1)
+                                 f.dtpThrough.DateTime = Today
+                             End Sub)
+        Assert.Equal({"Acme.txt"}, found)
         Vault.Stop()
     End Sub
 

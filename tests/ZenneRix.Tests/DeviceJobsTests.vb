@@ -226,6 +226,22 @@ Public Class DeviceJobsTests
         Click(main.miScanDocs)
         Assert.Equal("FD00000002", CStr(Scalar("select folderid from container where filename like 'Scan1.%'")))
         Assert.Equal({Message("A50")}, Boxes)
+        ' Eleven pages filed one a file: each page file lands under its own number.
+        For i = 2 To 11
+            File.Copy(Path.Combine(pages, "page1.png"), Path.Combine(pages, "page" & i & ".png"))
+        Next
+        WhenShown(Of frmScanner)(Sub(f)
+                                     f.chkMultiplePage.Checked = True
+                                     f.chkMakeNewFile.Checked = True
+                                     f.spnNoOfPages.Value = 1
+                                     f.cmdScan.PerformClick()
+                                     f.txtFlname.Text = "Page"
+                                     f.cmdSave.PerformClick()
+                                     f.cmdClose.PerformClick()
+                                 End Sub, Function(f) f.chkNewFile.Checked)
+        Click(main.miScanDocs)
+        Assert.Equal(11, CInt(Scalar("select count(distinct filename) from container where folderid = 'FD00000002' and filename like 'Page%'")))
+        Assert.Equal({Message("A50"), Message("A50")}, Boxes)
         Vault.Stop()
     End Sub
 End Class

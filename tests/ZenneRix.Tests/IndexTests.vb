@@ -46,6 +46,13 @@ Public Class IndexTests
         AddFile(main, "beta.txt", "The wombat memo")
         Assert.Equal({"alpha.txt"}, Search(main, "quokka"))
         Assert.Equal({"beta.txt"}, Search(main, "wombat"))
+        ' All words, a lone "*" among them: the word finds its document.
+        RunSearch(main, Sub(f)
+                            f.tbxSearchText.Text = "* wombat"
+                            f.cbkContent.Checked = True
+                            f.rbtnOpt.SelectedIndex = 1
+                        End Sub)
+        Assert.Equal({"beta.txt"}, main.dtSearch.Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(0))))
         Vault.Stop()
     End Sub
 

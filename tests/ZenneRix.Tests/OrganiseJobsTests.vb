@@ -168,6 +168,26 @@ Public Class OrganiseJobsTests
         Dim back = Path.GetTempPath() & "Melranex\FL00000009.txt"
         Assert.True(server.DoAction(clsFileServer.Action.Download, "FD00000001\FL00000009.txt", back))
         Assert.Equal("my bank pin", File.ReadAllText(back))
+        ' Change Master Password with a wrong current password: A104 is answered, and the password stays.
+        WhenShown(Of frmPassword)(Sub(f)
+                                      f.txtCurrPass.Text = "wrong12"
+                                      f.txtNPassword.Text = "secret2"
+                                      f.txtCPassword.Text = "secret2"
+                                      f.txtQuestion.Text = "Pet?"
+                                      f.txtAnswer.Text = "Rex"
+                                      f.btnOk.PerformClick()
+                                      f.Close()
+                                  End Sub)
+        WhenShown(Of frmPref)(Sub(f)
+                                  OpenPage(f, "Safevault")
+                                  f.btnChangePass.PerformClick()
+                                  f.Close()
+                              End Sub)
+        main.miPreferences.PerformClick()
+        Assert.Equal("secret1", passPhrase)
+        File.Delete(back)
+        Assert.True(server.DoAction(clsFileServer.Action.Download, "FD00000001\FL00000009.txt", back))
+        Assert.Equal("my bank pin", File.ReadAllText(back))
 
         Dim export = Path.Combine(Vault.DataFolder, "SafeInfo")
         Export_SafeInfo("1", "Banks", export)

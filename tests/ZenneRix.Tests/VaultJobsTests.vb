@@ -249,6 +249,18 @@ Public Class VaultJobsTests
             Vault.ClickWhenShown(Of frmTemp)(Function(f) f.btnYes)
             Click(main.miDeletefile)
         Next
+        ' Sorted up by the Deleted column, the file deleted on the year's last day comes first.
+        Scalar("update recyclebin set deleteddate=@p0 where filefoldername='README'", New Date(2025, 12, 31, 10, 0, 0))
+        Scalar("update recyclebin set deleteddate=@p0 where filefoldername='a.txt'", New Date(2026, 1, 1, 9, 0, 0))
+        Dim sorted As String() = Nothing
+        WhenShown(Of frmRecyclebin)(Sub(f)
+                                        Dim v = f.gViewRecyclebin
+                                        v.Columns("DELETEDDATE").SortOrder = DevExpress.Data.ColumnSortOrder.Ascending
+                                        sorted = Enumerable.Range(0, v.RowCount).Select(Function(h) CStr(v.GetRowCellValue(h, "FILEFOLDERNAME"))).ToArray()
+                                        f.btnClose.PerformClick()
+                                    End Sub)
+        Click(main.miRecycle_Bin)
+        Assert.Equal({"README", "a.txt"}, sorted)
         WhenShown(Of frmRecyclebin)(Sub(f)
                                         f.gViewRecyclebin.SelectAll()
                                         f.btnRestore.PerformClick()
