@@ -172,9 +172,7 @@ Public Class frmReorder
         Try
             ' Mode "N" writes nothing but still closes with OK; only mode "E" saves and commits.
             If openmode = "N" Then
-                fbTrans.Rollback()
-                fbTrans.Dispose()
-                blnCancel = True
+                RollbackSwaps()
 
             ElseIf openmode = "E" Then
                 Me.Cursor = Cursors.WaitCursor
@@ -206,9 +204,7 @@ Public Class frmReorder
             Me.DialogResult = DialogResult.OK
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)
-            fbTrans.Rollback()
-            fbTrans.Dispose()
-            blnCancel = True
+            RollbackSwaps()
         Finally
             If cmdCheck IsNot Nothing Then cmdCheck.Dispose()
             CloseConnection()
@@ -218,20 +214,22 @@ Public Class frmReorder
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         ' Undoes every swap made since the form loaded, unless a failed OK already rolled back.
-        If blnCancel = False Then
-            fbTrans.Rollback()
-            fbTrans.Dispose()
-            blnCancel = True
-        End If
+        RollbackSwaps()
         CloseConnection()
         OpenConnection()
     End Sub
 
     Private Sub frmReorder_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Reached on any close, including the title bar; Cancel and Esc set blnCancel first.
+        RollbackSwaps()
+    End Sub
+
+    ' Rolls the swaps back once; blnCancel then marks the transaction as ended.
+    Private Sub RollbackSwaps()
         If blnCancel = False Then
             fbTrans.Rollback()
             fbTrans.Dispose()
+            blnCancel = True
         End If
     End Sub
 

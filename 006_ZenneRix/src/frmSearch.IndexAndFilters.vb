@@ -206,8 +206,6 @@ Partial Public Class frmSearch
                     End If
                 End If
             End While
-            idxSearcher.Close()
-            idxSearcher = Nothing
             Return ""
         Catch ex As Exception
             blnSearchCont = False
@@ -356,7 +354,6 @@ Partial Public Class frmSearch
                 End If
             Else
                 dt.Cancel()
-                dt.Dispose()
             End If
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)
