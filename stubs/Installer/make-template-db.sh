@@ -1,13 +1,13 @@
 #!/bin/sh
 # Stand-in for the Windows installer's template database: builds Tab/DVPSDB.FDB, a Firebird 3
-# file made from 006_ZenneRix/src/NewDataScript.sql plus the drawer icons, through isql-fb on the
+# file made from src/ZenneRix/NewDataScript.sql plus the drawer icons, through isql-fb on the
 # local server (SYSDBA/masterkey, started by .ci/setup-firebird).
 # Usage: make-template-db.sh <path.fdb>
 set -e
 [ $# -eq 1 ] || { echo "usage: $0 <path.fdb>" >&2; exit 2; }
 here=$(cd "$(dirname "$0")" && pwd)
 script="$here/NewDataScript.sql"
-[ -f "$script" ] || script="$here/../../006_ZenneRix/src/NewDataScript.sql"
+[ -f "$script" ] || script="$here/../../src/ZenneRix/NewDataScript.sql"
 mkdir -p "$(dirname "$1")"
 db=$(cd "$(dirname "$1")" && pwd)/$(basename "$1")
 rm -f "$db"

@@ -1,5 +1,5 @@
 // Stand-in for the second burner control's device (the COM class MCDBURNERCONLib.MCDBurner, CLSID
-// 03F8C5EE-...), compiled into 003's interop assembly beside its [ComImport] class, which the
+// 03F8C5EE-...), compiled into MCDBURNERCONLib's interop assembly beside its [ComImport] class, which the
 // COM-hosting stand-in skips. It plays the control's dispatch interface on the burner device of
 // stubs/MCDBXLib (staged files burnt into BURNER_DISC_FOLDER, drive Z:) and raises the control's
 // write-done and erase-done events through its connection point.

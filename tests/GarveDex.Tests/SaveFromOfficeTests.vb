@@ -14,7 +14,7 @@ Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ''' <summary>
 ''' A vault as the add-in finds it: a data folder with Tab\DVPSDB.FDB made from
-''' 006_ZenneRix/src/NewDataScript.sql (as tests/ZenneRix.Tests' VaultDb makes it, then
+''' src/ZenneRix/NewDataScript.sql (as tests/ZenneRix.Tests' VaultDb makes it, then
 ''' DEFAULTCABINET as the program's first start runs it), DVP.xml in %APPDATA%\Melranex with its
 ''' docslocation and checkoutpath, and the installer's registry key.
 ''' </summary>
@@ -38,7 +38,7 @@ Public Class Vault
 
         Dim cs = "Local Server=" & Environment.MachineName & ";Database=" & Folder & "Tab\DVPSDB.FDB;User=SYSDBA;Password=masterkey"
         FbConnection.CreateDatabase(cs)
-        Dim script As New FbScript(Path.Combine(RepoRoot(), "006_ZenneRix", "src", "NewDataScript.sql"))
+        Dim script As New FbScript(Path.Combine(RepoRoot(), "src", "ZenneRix", "NewDataScript.sql"))
         script.Parse()
         Connection = New FbConnection(cs)
         Connection.Open()
@@ -54,7 +54,7 @@ Public Class Vault
 
     Private Shared Function RepoRoot(<CallerFilePath> Optional source As String = "") As String
         Dim d = Path.GetDirectoryName(source)
-        While Not Directory.Exists(Path.Combine(d, "006_ZenneRix"))
+        While Not Directory.Exists(Path.Combine(d, "src", "ZenneRix"))
             d = Path.GetDirectoryName(d)
         End While
         Return d

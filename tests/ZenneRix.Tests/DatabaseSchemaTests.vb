@@ -4,7 +4,7 @@ Imports FirebirdSql.Data.Firebird
 Imports FirebirdSql.Data.Firebird.Isql
 
 ''' <summary>
-''' A fresh vault database made from 006_ZenneRix/src/NewDataScript.sql the way
+''' A fresh vault database made from src/ZenneRix/NewDataScript.sql the way
 ''' frmAdd_EditRepository.NewRepository makes one (CreateDatabase, FbScript, FbBatchExecution),
 ''' then DEFAULTCABINET as MainModule.Default_Cabinet_Task runs it on first start.
 ''' </summary>
@@ -27,7 +27,7 @@ Public Class VaultDb
         End If
         Dim cs = "Local Server=" & Environment.MachineName & ";Database=" & Folder & "\Tab\DVPSDB.FDB;User=SYSDBA;Password=masterkey"
         FbConnection.CreateDatabase(cs)
-        Dim script As New FbScript(Path.Combine(RepoRoot, "006_ZenneRix", "src", "NewDataScript.sql"))
+        Dim script As New FbScript(Path.Combine(RepoRoot, "src", "ZenneRix", "NewDataScript.sql"))
         script.Parse()
         Connection = New FbConnection(cs)
         Connection.Open()
@@ -45,11 +45,11 @@ Public Class VaultDb
         For Each start In {Path.GetDirectoryName(source), AppDomain.CurrentDomain.BaseDirectory, Directory.GetCurrentDirectory()}
             Dim d = start
             While Not String.IsNullOrEmpty(d)
-                If Directory.Exists(Path.Combine(d, "006_ZenneRix", "src")) Then Return d
+                If Directory.Exists(Path.Combine(d, "src", "ZenneRix")) Then Return d
                 d = Path.GetDirectoryName(d)
             End While
         Next
-        Throw New DirectoryNotFoundException("repository root (with 006_ZenneRix/src) not found")
+        Throw New DirectoryNotFoundException("repository root (with src/ZenneRix) not found")
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -120,11 +120,11 @@ Public Class DatabaseSchemaTests
         Return String.Concat(parts.Select(Function(p) If(p, " ? ")))
     End Function
 
-    ''' <summary>Every SQL text of the .vb files of 004 and 006, with file:line. A string built up over
+    ''' <summary>Every SQL text of the .vb files of GarveDex and ZenneRix, with file:line. A string built up over
     ''' several lines (s = "select ..." then s = s &amp; "...") counts as one text.</summary>
     Private Iterator Function SqlTexts() As IEnumerable(Of KeyValuePair(Of String, String))
-        For Each part In {"004_GarveDex", "006_ZenneRix"}
-            For Each file In Directory.GetFiles(Path.Combine(db.RepoRoot, part, "src"), "*.vb").OrderBy(Function(f) f)
+        For Each part In {"GarveDex", "ZenneRix"}
+            For Each file In Directory.GetFiles(Path.Combine(db.RepoRoot, "src", part), "*.vb").OrderBy(Function(f) f)
                 If Path.GetFileName(file).ToLowerInvariant().Contains(".designer.") Then Continue For
                 Dim lines = IO.File.ReadAllLines(file)
                 Dim acc As New Dictionary(Of String, KeyValuePair(Of String, String))(StringComparer.OrdinalIgnoreCase)
@@ -242,8 +242,8 @@ Public Class DatabaseSchemaTests
             Next
         Next
         ' Stored procedure calls: CommandText = "NAME" or New FbCommand("NAME", ...) with no SQL in it.
-        For Each part In {"004_GarveDex", "006_ZenneRix"}
-            For Each file In Directory.GetFiles(Path.Combine(db.RepoRoot, part, "src"), "*.vb")
+        For Each part In {"GarveDex", "ZenneRix"}
+            For Each file In Directory.GetFiles(Path.Combine(db.RepoRoot, "src", part), "*.vb")
                 Dim n = 0
                 For Each line In IO.File.ReadAllLines(file)
                     n += 1

@@ -1,5 +1,5 @@
 // Stand-in for XtraGrid's GridView (DevExpress.XtraGrid.Views.Grid) — the rest of the class whose
-// other part is 002_DevExpressXtraGridViewsGrid/src/GridView.cs (compiled in as is): the fields and
+// other part is src/DevExpress.XtraGrid/Views/Grid/GridView.cs (compiled in as is): the fields and
 // helpers that part uses, the option sets, the look applied to the DataGridView, the custom-draw and
 // custom-editor events, CalcHitInfo, and the non-public ViewInfo/fViewInfo the program reads by reflection.
 using System;
@@ -123,7 +123,7 @@ namespace DevExpress.XtraGrid.Views.Grid {
     }
 
     public partial class GridView {
-        // fields of the other part (002), with their initial values
+        // fields of the other part (src/DevExpress.XtraGrid), with their initial values
         readonly GridOptionsHint _optionsHint = new GridOptionsHint();
         readonly GridOptionsDetail _optionsDetail = new GridOptionsDetail();
         readonly GridOptionsCustomization _optionsCustomization = new GridOptionsCustomization();

@@ -425,7 +425,7 @@ BEGIN
 END^
 
 /* SELECTDRFL with the user id of the multi-user edition in second place. A caller that passes
-   only INTID and FLID (004's frmOpenVault) lands its folder id in UID, so that is used then. */
+   only INTID and FLID (GarveDex's frmOpenVault) lands its folder id in UID, so that is used then. */
 CREATE PROCEDURE SELECTDRFL1 (INTID INTEGER, UID VARCHAR(20), FLID VARCHAR(10) = NULL)
 RETURNS (ID VARCHAR(10), NAME VARCHAR(255), ICONID SMALLINT, ITEMID VARCHAR(10),
   DESCRIPTION VARCHAR(1000), CREATEDDATE TIMESTAMP, ACCESSEDDATE TIMESTAMP, MODIFIEDDATE TIMESTAMP)
@@ -766,7 +766,7 @@ BEGIN
   INSERT INTO SSPROFILE (SSNO, PROFILEID, PROPERTYID, CONDITION, VAL) VALUES (:SSNO, :PROFID, :PROPID, :COND, :VAL);
 END^
 
-/* 004's unused Duplicate: the first name FNAME<n> (n = 1, 2, ...) with extension FEXT that is
+/* GarveDex's unused Duplicate: the first name FNAME<n> (n = 1, 2, ...) with extension FEXT that is
    free in folder FLID. */
 CREATE PROCEDURE RULE_FNAME_MAX (FNAME VARCHAR(255), FLID VARCHAR(10), FEXT VARCHAR(20))
 RETURNS (NEWNAME VARCHAR(255))
