@@ -319,9 +319,8 @@ namespace DevExpress.XtraBars
             ClearItems(dd.DropDownItems);
             var form = Manager?.Form as Form;
             if (form != null && form.IsMdiContainer)
-                foreach (var child in form.MdiChildren)
+                foreach (var f in form.MdiChildren)
                 {
-                    var f = child;
                     var mi = new ToolStripMenuItem(f.Text) { Checked = f == form.ActiveMdiChild };
                     mi.Click += (s, e) => f.Activate();
                     dd.DropDownItems.Add(mi);

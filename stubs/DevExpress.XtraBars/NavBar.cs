@@ -136,8 +136,7 @@ namespace DevExpress.XtraNavBar
                         Width = Math.Max(60, Width - 8), Height = large ? 56 : 24, Margin = new Padding(2, LinkInterval, 2, 0),
                     };
                     b.FlatAppearance.BorderSize = 0;
-                    var l = link;
-                    b.Click += (s, e) => l.Item.Raise(l);
+                    b.Click += (s, e) => link.Item.Raise(link);
                     list.Controls.Add(b);
                 }
             }

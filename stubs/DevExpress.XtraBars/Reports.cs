@@ -93,11 +93,11 @@ namespace DevExpress.XtraReports.UI
             if (!Visible) return;
             string text = TextFor(row);
             cells.Add(text);
-            var a = TextAlignment.ToString();
+            var alignment = TextAlignment.ToString();
             var brick = new TextBrick
             {
                 Text = text, Font = Font ?? defaultFont, ForeColor = ForeColor, BackColor = BackColor,
-                Alignment = a.EndsWith("Center") ? StringAlignment.Center : a.EndsWith("Right") ? StringAlignment.Far : StringAlignment.Near,
+                Alignment = alignment.EndsWith("Center") ? StringAlignment.Center : alignment.EndsWith("Right") ? StringAlignment.Far : StringAlignment.Near,
             };
             g.DrawBrick(brick, new RectangleF(LocationF.X, y + LocationF.Y, SizeF.Width, SizeF.Height));
         }
@@ -221,26 +221,26 @@ namespace DevExpress.XtraReports.UI
                 if (fields.Count > 0) view.Sort = string.Join(",", fields.Select(f => "[" + f.FieldName + "]" + (f.SortOrder == XRColumnSortOrder.Descending ? " DESC" : "")));
                 rows = view.Cast<DataRowView>().Select(r => r.Row).ToList();
             }
-            var text = PrintingSystem.TextRows;
+            var textRows = PrintingSystem.TextRows;
             float y = 0;
             DataRow first = rows.FirstOrDefault();
-            foreach (var b in Bands.OfType<ReportHeaderBand>()) y = b.Print(g, first, y, Font, text);
-            foreach (var b in Bands.OfType<PageHeaderBand>()) y = b.Print(g, first, y, Font, text);
+            foreach (var b in Bands.OfType<ReportHeaderBand>()) y = b.Print(g, first, y, Font, textRows);
+            foreach (var b in Bands.OfType<PageHeaderBand>()) y = b.Print(g, first, y, Font, textRows);
             object[] lastKey = null;
             foreach (var row in rows)
             {
                 var key = fields.Select(f => row[f.FieldName]).ToArray();
                 if (lastKey == null || !key.SequenceEqual(lastKey))
                 {
-                    if (lastKey != null) foreach (var b in Bands.OfType<GroupFooterBand>()) y = b.Print(g, row, y, Font, text);
-                    foreach (var h in headers) y = h.Print(g, row, y, Font, text);
+                    if (lastKey != null) foreach (var b in Bands.OfType<GroupFooterBand>()) y = b.Print(g, row, y, Font, textRows);
+                    foreach (var h in headers) y = h.Print(g, row, y, Font, textRows);
                     lastKey = key;
                 }
-                foreach (var b in Bands.OfType<DetailBand>()) y = b.Print(g, row, y, Font, text);
+                foreach (var b in Bands.OfType<DetailBand>()) y = b.Print(g, row, y, Font, textRows);
             }
-            if (lastKey != null) foreach (var b in Bands.OfType<GroupFooterBand>()) y = b.Print(g, rows.Last(), y, Font, text);
-            foreach (var b in Bands.OfType<ReportFooterBand>()) y = b.Print(g, rows.LastOrDefault(), y, Font, text);
-            foreach (var b in Bands.OfType<PageFooterBand>()) y = b.Print(g, rows.LastOrDefault(), y, Font, text);
+            if (lastKey != null) foreach (var b in Bands.OfType<GroupFooterBand>()) y = b.Print(g, rows.Last(), y, Font, textRows);
+            foreach (var b in Bands.OfType<ReportFooterBand>()) y = b.Print(g, rows.LastOrDefault(), y, Font, textRows);
+            foreach (var b in Bands.OfType<PageFooterBand>()) y = b.Print(g, rows.LastOrDefault(), y, Font, textRows);
         }
 
         public void ShowPreview() { CreateDocument(); PrintingSystem.ShowPreview(); }

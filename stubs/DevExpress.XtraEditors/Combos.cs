@@ -90,7 +90,7 @@ namespace DevExpress.XtraEditors
             if (c.SelectedIndex >= 0)
             {
                 updating++;
-                try { int ss = c.SelectionStart; c.SelectedIndex = -1; c.Text = text; c.SelectionStart = Math.Min(ss, text.Length); }
+                try { int selectionStart = c.SelectionStart; c.SelectedIndex = -1; c.Text = text; c.SelectionStart = Math.Min(selectionStart, text.Length); }
                 finally { updating--; }
             }
             OnTextChanged(EventArgs.Empty);

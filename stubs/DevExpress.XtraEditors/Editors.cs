@@ -124,15 +124,14 @@ namespace DevExpress.XtraEditors
             foreach (var b in Properties.Buttons)
             {
                 if (!b.Visible) continue;
-                var eb = b;
                 var btn = new Button
                 {
-                    Text = eb.Face(), Image = eb.Image, Enabled = eb.Enabled, Margin = Padding.Empty, // a read-only editor keeps its buttons
-                    Width = eb.Width > 0 ? eb.Width : (string.IsNullOrEmpty(eb.Caption) ? 20 : TextRenderer.MeasureText(eb.Caption, Font).Width + 10),
+                    Text = b.Face(), Image = b.Image, Enabled = b.Enabled, Margin = Padding.Empty, // a read-only editor keeps its buttons
+                    Width = b.Width > 0 ? b.Width : (string.IsNullOrEmpty(b.Caption) ? 20 : TextRenderer.MeasureText(b.Caption, Font).Width + 10),
                     Height = 20, TabStop = false, FlatStyle = FlatStyle.System
                 };
-                btn.MouseDown += (s, e) => { if (e.Button == MouseButtons.Left) Properties.RaiseButtonPressed(this, new ButtonPressedEventArgs(eb)); };
-                btn.Click += (s, e) => PerformClick(eb);
+                btn.MouseDown += (s, e) => { if (e.Button == MouseButtons.Left) Properties.RaiseButtonPressed(this, new ButtonPressedEventArgs(b)); };
+                btn.Click += (s, e) => PerformClick(b);
                 buttonPanel.Controls.Add(btn);
             }
             buttonPanel.Visible = buttonPanel.Controls.Count > 0;

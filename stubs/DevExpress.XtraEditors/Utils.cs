@@ -203,7 +203,7 @@ namespace DevExpress.Utils
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public string GetToolTip(Control c) => tip.GetToolTip(c);
         public void SetToolTip(Control c, string text) => tip.SetToolTip(c, text);
-        public void ShowHint(string text) { var p = Cursor.Position; ShowHint(text, p); }
+        public void ShowHint(string text) { ShowHint(text, Cursor.Position); }
         public void ShowHint(string text, Point screenPoint)
         {
             var f = Form.ActiveForm;

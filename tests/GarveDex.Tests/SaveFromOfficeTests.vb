@@ -212,7 +212,7 @@ Public Class SaveFromOfficeTests
         ClickAndAnswer(save,
             Sub(f)
                 Dim list = Find(Of ListView)(f, "lvdrfl")
-                Dim raise = Sub(c As Control, e As String) GetType(Control).GetMethod(e, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+                Dim raise = Sub(c As Control, handler As String) GetType(Control).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
                 For Each name In {"My Cabinet", "Clients", "Acme"}
                     list.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = name).Selected = True
                     raise(list, "OnDoubleClick")

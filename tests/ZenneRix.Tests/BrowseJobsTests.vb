@@ -191,13 +191,13 @@ Public Class BrowseJobsTests
         Dim main = Start()
         Dim id = Import(main, LocalFile("letter.txt", Sub(f) File.WriteAllText(f, "dear")))
         ' The desktop's xdg-open, first on PATH, records the file it is handed.
-        Dim desktop = Vault.DataFolder & "-bin", opened = Path.Combine(Vault.DataFolder, "opened"), path0 = Environment.GetEnvironmentVariable("PATH")
+        Dim desktop = Vault.DataFolder & "-bin", opened = Path.Combine(Vault.DataFolder, "opened"), savedPath = Environment.GetEnvironmentVariable("PATH")
         Directory.CreateDirectory(desktop)
         File.WriteAllText(Path.Combine(desktop, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & opened & """" & vbLf)
         Diagnostics.Process.Start("chmod", "+x """ & Path.Combine(desktop, "xdg-open") & """").WaitForExit()
-        Environment.SetEnvironmentVariable("PATH", desktop & ":" & path0)
+        Environment.SetEnvironmentVariable("PATH", desktop & ":" & savedPath)
         ' The program finds the rundll32.exe stand-in beside it, in the folder it is started from.
-        Dim folder0 = Environment.CurrentDirectory
+        Dim savedFolder = Environment.CurrentDirectory
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         Try
             Focus(main, Node(main, "DV", "My Cabinet"))
@@ -207,8 +207,8 @@ Public Class BrowseJobsTests
                 Threading.Thread.Sleep(50)
             Loop
         Finally
-            Environment.SetEnvironmentVariable("PATH", path0)
-            Environment.CurrentDirectory = folder0
+            Environment.SetEnvironmentVariable("PATH", savedPath)
+            Environment.CurrentDirectory = savedFolder
         End Try
         Dim stored = Path.Combine(strMainPath, "FD00000002", id & ".txt")
         Assert.Equal({stored}, File.ReadAllLines(opened))

@@ -50,8 +50,8 @@ Public Class FormsTests
         Vault.Watchers.Add(watch)
         AddHandler watch.Tick, Sub()
                                    For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
-                                       Dim text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                       If text IsNot Nothing Then failed.Add(current & " showed: " & CStr(text.GetValue(f)))
+                                       Dim textField = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                       If textField IsNot Nothing Then failed.Add(current & " showed: " & CStr(textField.GetValue(f)))
                                        f.Close()
                                    Next
                                End Sub
@@ -107,8 +107,8 @@ Public Class FormsTests
         Application.DoEvents()
         Assert.Equal("My Cabinet", CStr(main.trvExplorer.FocusedNode.GetValue(0)))
         Assert.Same(root, main.trvExplorer.FocusedNode.ParentNode)
-        Dim now = CType(main.tabcMain.SelectedTabPage.Controls.OfType(Of GridControl)().Single().MainView, GridView)
-        Assert.DoesNotContain("My Cabinet", Enumerable.Range(0, now.RowCount).Select(Function(h) CStr(now.GetRowCellValue(h, "Name"))))
+        Dim viewNow = CType(main.tabcMain.SelectedTabPage.Controls.OfType(Of GridControl)().Single().MainView, GridView)
+        Assert.DoesNotContain("My Cabinet", Enumerable.Range(0, viewNow.RowCount).Select(Function(h) CStr(viewNow.GetRowCellValue(h, "Name"))))
         Vault.Stop()
     End Sub
 End Class

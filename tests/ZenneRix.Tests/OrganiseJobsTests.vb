@@ -47,7 +47,7 @@ Public Class OrganiseJobsTests
     <Fact>
     Public Sub PropertyAndProfileAreCreatedAndAssignedToACabinet()
         Dim main = Vault.Start()
-        Dim boxes = AnswerBoxes("Yes")
+        Dim watch = AnswerBoxes("Yes")
         Dim prop As New frmAddProperties
         prop.Show()
         prop.txtProperty.Text = "Client"
@@ -75,7 +75,7 @@ Public Class OrganiseJobsTests
         ClickEditor(fol.chkreqfield)
         fol.btnOk.PerformClick()
         Application.DoEvents()
-        boxes.Stop()
+        watch.Stop()
         Assert.Equal(1, CInt(Scalar("select count(*) from folderprofile where folderid = 'FD00000002' and profileid = " & profId)))
         Vault.Stop()
     End Sub
@@ -141,7 +141,7 @@ Public Class OrganiseJobsTests
     <Fact>
     Public Sub SafevaultPasswordLoginSecuredFileAndSafeInfoExport()
         Dim main = Vault.Start()
-        Dim boxes = AnswerBoxes("No") ' no recovery disk: the user confirms unticking it with No
+        Dim watch = AnswerBoxes("No") ' no recovery disk: the user confirms unticking it with No
         WhenShown(Of frmPassword)(Sub(f)
                                       f.txtNPassword.Text = "secret1"
                                       f.txtCPassword.Text = "secret1"
@@ -194,7 +194,7 @@ Public Class OrganiseJobsTests
         Assert.Contains("Sample Bank", File.ReadAllText(Path.Combine(export, "Banks.xls")))
         Print_SafeInfo(1, "1")
         Assert.Contains(Application.OpenForms.Cast(Of Form)(), Function(f) f.Text.EndsWith(" - Banks"))
-        boxes.Stop()
+        watch.Stop()
         Vault.Stop()
     End Sub
 #End Region
@@ -205,7 +205,7 @@ Public Class OrganiseJobsTests
         Dim main = Vault.Start()
         Show_Error = True
         Dim texts As New List(Of String)
-        Dim boxes = AnswerBoxes("OK", texts)
+        Dim watch = AnswerBoxes("OK", texts)
         Dim before = getXml("ShowProfile")
         WhenShown(Of frmPref)(Sub(f)
                                   OpenPage(f, "General")
@@ -213,7 +213,7 @@ Public Class OrganiseJobsTests
                                   f.btnok.PerformClick()
                               End Sub)
         main.miPreferences.PerformClick()
-        boxes.Stop()
+        watch.Stop()
         Assert.Equal(If(before.ToLower = "false", "True", "False"), getXml("ShowProfile"))
         Assert.Empty(texts) ' OK sets the Office add-in's LoadBehavior under the keys the installer made
         Vault.Stop()
@@ -222,7 +222,7 @@ Public Class OrganiseJobsTests
     <Fact>
     Public Sub ChosenOptimizeIntervalIsReadBackAndKept()
         Dim main = Vault.Start()
-        Dim boxes = AnswerBoxes("OK")
+        Dim watch = AnswerBoxes("OK")
         Dim shown As String = Nothing
         WhenShown(Of frmPref)(Sub(f)
                                   OpenPage(f, "Repository")
@@ -237,7 +237,7 @@ Public Class OrganiseJobsTests
                                   f.btnok.PerformClick()
                               End Sub)
         main.miPreferences.PerformClick()
-        boxes.Stop()
+        watch.Stop()
         Assert.Equal("4 months", shown)
         Assert.Equal("4 months", getXml("Optmonth"))
         Vault.Stop()
@@ -247,7 +247,7 @@ Public Class OrganiseJobsTests
     Public Sub OptimizeRemovesStrayFilesAndKeepsTheDatabase()
         Dim main = Vault.Start()
         Dim texts As New List(Of String)
-        Dim boxes = AnswerBoxes("OK", texts)
+        Dim watch = AnswerBoxes("OK", texts)
         Dim stray = Path.Combine(strMainPath, "FD00000002", "FL99999999.txt")
         Directory.CreateDirectory(Path.GetDirectoryName(stray))
         File.WriteAllText(stray, "left over")
@@ -257,7 +257,7 @@ Public Class OrganiseJobsTests
                                   f.Close()
                               End Sub)
         main.miPreferences.PerformClick()
-        boxes.Stop()
+        watch.Stop()
         Assert.False(File.Exists(stray))
         Assert.Equal({Message("A223")}, texts)
         Assert.Equal("My Cabinet", CStr(Scalar("select drawername from drawer where drawerid = 'DR00000002'")))
@@ -268,7 +268,7 @@ Public Class OrganiseJobsTests
     Public Sub RepositoryManagerMakesANewRepository()
         Dim main = Vault.Start()
         Dim texts As New List(Of String)
-        Dim boxes = AnswerBoxes("OK", texts)
+        Dim watch = AnswerBoxes("OK", texts)
         Dim place = Vault.DataFolder & "-second"
         Directory.CreateDirectory(place)
         WhenShown(Of frmAdd_EditRepository)(Sub(f)
@@ -282,7 +282,7 @@ Public Class OrganiseJobsTests
                                         f.Close()
                                     End Sub)
         main.miRepMan.PerformClick()
-        boxes.Stop()
+        watch.Stop()
         Assert.Equal({Message("A239")}, texts)
         Assert.True(File.Exists(Path.Combine(place, "Melranex Data", "Tab", "DVPSDB.FDB")))
         Dim reps As New DataSet

@@ -176,8 +176,7 @@ Public MustInherit Class VaultTest
     Protected Shared Sub ClickAt(c As Control, x As Integer, y As Integer, Optional right As Boolean = False)
         Dim down = If(right, &H204, &H201)
         For Each msg In {&H200, down, down + 1}
-            Dim m = System.Windows.Forms.Message.Create(c.Handle, msg, New IntPtr(If(msg = down, If(right, 2, 1), 0)), New IntPtr(y << 16 Or x))
-            Deliver(c, m)
+            Deliver(c, System.Windows.Forms.Message.Create(c.Handle, msg, New IntPtr(If(msg = down, If(right, 2, 1), 0)), New IntPtr(y << 16 Or x)))
         Next
         Application.DoEvents()
     End Sub

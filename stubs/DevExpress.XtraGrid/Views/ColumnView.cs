@@ -121,11 +121,11 @@ namespace DevExpress.XtraGrid.Views.Base {
             BuildOrder();
             selected.Clear();
             foreach (var k in selectedKeys) { int h = HandleOfKey(k); if (h >= 0) selected.Add(h); }
-            int nf = HandleOfKey(focusedKey);
-            if (nf < 0 && RowCount > 0) nf = Math.Min(Math.Max(focused, 0), RowCount - 1);
-            if (nf < 0) nf = InvalidRowHandle;
+            int newFocused = HandleOfKey(focusedKey);
+            if (newFocused < 0 && RowCount > 0) newFocused = Math.Min(Math.Max(focused, 0), RowCount - 1);
+            if (newFocused < 0) newFocused = InvalidRowHandle;
             int prev = focused;
-            focused = nf;
+            focused = newFocused;
             if (!IsMultiSelect) { selected.Clear(); if (focused >= 0) selected.Add(focused); }
             LayoutChanged();
             if (prev != focused) FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs(prev, focused));

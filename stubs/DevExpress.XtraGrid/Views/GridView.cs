@@ -322,7 +322,7 @@ namespace DevExpress.XtraGrid.Views.Grid {
             app.BackColor = sel ? e.CellStyle.SelectionBackColor : e.CellStyle.BackColor;
             app.ForeColor = sel ? e.CellStyle.SelectionForeColor : e.CellStyle.ForeColor;
             app.Font = e.CellStyle.Font;
-            Color back0 = app.BackColor;
+            Color backBefore = app.BackColor;
             var grid = GridControl;
             grid.Cache = new GraphicsCache(e.Graphics);
             try {
@@ -332,7 +332,7 @@ namespace DevExpress.XtraGrid.Views.Grid {
                 e.Paint(e.ClipBounds, DataGridViewPaintParts.Background | DataGridViewPaintParts.Border | (sel ? DataGridViewPaintParts.SelectionBackground : DataGridViewPaintParts.None));
                 CustomDrawCell?.Invoke(this, args);
                 if (!args.Handled) {
-                    if (app.BackColor != back0) using (var b = new SolidBrush(app.BackColor)) e.Graphics.FillRectangle(b, e.CellBounds);
+                    if (app.BackColor != backBefore) using (var b = new SolidBrush(app.BackColor)) e.Graphics.FillRectangle(b, e.CellBounds);
                     if (e.Value is string || e.FormattedValue is string) {
                         var r = e.CellBounds; r.Inflate(-2, 0);
                         if (image != null) {
@@ -408,9 +408,9 @@ namespace DevExpress.XtraGrid.Views.Grid.ViewInfo {
             var r = g.GetCellDisplayRectangle(ci, rowHandle, false);
             if (r.IsEmpty) return null;
             r.Offset(g.Location);
-            var value = r; value.Inflate(-2, -1);
+            var valueRect = r; valueRect.Inflate(-2, -1);
             return new GridCellInfo {
-                Bounds = r, CellValueRect = value, RowHandle = rowHandle, Column = column,
+                Bounds = r, CellValueRect = valueRect, RowHandle = rowHandle, Column = column,
                 CellValue = View.GetRowCellValue(rowHandle, column), DisplayText = View.GetRowCellDisplayText(rowHandle, column),
                 Editor = View.GetRowCellRepositoryItem(rowHandle, column)
             };
