@@ -354,7 +354,7 @@ Imports Lucene.Net.Search
     End Try
   End Function
   Private Sub SaveToMelranexOffice(ByVal Fext As String, ByVal strFname As String)
-    Dim Folder_Path As String
+    Dim strFolId As String
     Dim myCmd As FbCommand = Nothing
     Dim myTrans As FbTransaction
     Dim newfile As String
@@ -406,9 +406,9 @@ Imports Lucene.Net.Search
         ' The database keys folders by the last segment of the folder id, so A\B\C gives C. Stored
         ' files still go under Docs\ followed by the full FolderId.
         If InStr(FolderId, "\") Then
-          Folder_Path = FolderId.Substring(FolderId.LastIndexOf("\") + 1)
+          strFolId = FolderId.Substring(FolderId.LastIndexOf("\") + 1)
         Else
-          Folder_Path = FolderId
+          strFolId = FolderId
         End If
         ' StrComp with compare mode 1 is a text comparison, so DOC and doc both match.
         If StrComp(Fext, "doc", 1) = 0 Then
@@ -424,7 +424,7 @@ Imports Lucene.Net.Search
           End If
           ' True only when a file of this name in this folder is flagged as checked out; that case
           ' aborts.
-          If FileCheckOut(Folder_Path) = False Then
+          If FileCheckOut(strFolId) = False Then
             applicationObject.ActiveDocument.SaveAs(newfile)
           Else
             DevExpress.XtraEditors.XtraMessageBox.Show("The file '" + strFileName + "' already exists and is checked out. Import will be aborted.", strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -437,7 +437,7 @@ Imports Lucene.Net.Search
             DevExpress.XtraEditors.XtraMessageBox.Show("File name along with its path should not be greater then 255 characters, Process aborted", strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
           End If
-          If FileCheckOut(Folder_Path) = False Then
+          If FileCheckOut(strFolId) = False Then
             ' Excel automation can reject calls made under a culture that differs from its
             ' installed language. en-US is set around SaveAs and the caller's culture is put back
             ' afterwards.
@@ -456,7 +456,7 @@ Imports Lucene.Net.Search
             DevExpress.XtraEditors.XtraMessageBox.Show("File name along with its path should not be greater then 255 characters, Process aborted", strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
           End If
-          If FileCheckOut(Folder_Path) = False Then
+          If FileCheckOut(strFolId) = False Then
             applicationObject.ActivePresentation.SaveAs(newfile)
           Else
             DevExpress.XtraEditors.XtraMessageBox.Show("The file '" + strFileName + "' already exists and is checked out. Import will be aborted.", strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -465,7 +465,7 @@ Imports Lucene.Net.Search
         End If
         myCmd = New FbCommand("Select COUNT(*) from container where upper(filename)=@fname and Folderid = @folderid", fbcon)
         myCmd.Parameters.Add("@fname", strFileName.ToUpper)
-        myCmd.Parameters.Add("@folderid", Folder_Path)
+        myCmd.Parameters.Add("@folderid", strFolId)
 
         ' A case-insensitive name match in this folder means an existing file. It is overwritten
         ' only after the frmCopy prompt; otherwise a new record is made below.
@@ -571,13 +571,13 @@ Imports Lucene.Net.Search
       oVault.Dispose()
     End Try
   End Sub
-  Function FileCheckOut(ByRef fId As String) As Boolean
+  Function FileCheckOut(ByRef strFolId As String) As Boolean
     Try
       Dim cmdCheckOut As New FbCommand
       With cmdCheckOut
         .CommandText = "select CheckOutFlg from container where fileid =(Select fileid from container where upper(filename)=@fname and Folderid = @folderid)"
         .Parameters.Add("@fname", strFileName.ToUpper)
-        .Parameters.Add("@folderid", fId)
+        .Parameters.Add("@folderid", strFolId)
         .Connection = fbcon
       End With
       ' ExecuteScalar is Nothing when no file of that name exists, which converts to False. A '1'
@@ -1053,14 +1053,14 @@ Imports Lucene.Net.Search
     Dim myCmdDupl As FbCommand
     Dim myDr As FbDataReader
     Try    ' code to check the file extention
-      Dim myFiles As String
-      Dim myFileName() As String
-      myFiles = strFname.Substring(strFname.LastIndexOf("\") + 1)
-      myFileName = myFiles.Split(".")
+      Dim myFileName As String
+      Dim myNameParts() As String
+      myFileName = strFname.Substring(strFname.LastIndexOf("\") + 1)
+      myNameParts = myFileName.Split(".")
       ' The last character of the base name is dropped before the call, so C:\x\Report1.doc sends
       ' Report and doc. With several dots, only the text before the first dot and after the last
       ' dot is used.
-      myFileName(0) = myFileName(0).Substring(0, myFileName(0).Length - 1)
+      myNameParts(0) = myNameParts(0).Substring(0, myNameParts(0).Length - 1)
       StrFolderPath = StrFolderPath.Substring(StrFolderPath.LastIndexOf("\") + 1)
 
       myCmdDupl = New FbCommand
@@ -1068,15 +1068,15 @@ Imports Lucene.Net.Search
         .Connection = fbcon
         .CommandType = CommandType.StoredProcedure
         .CommandText = "RULE_FNAME_MAX"
-        .Parameters.Add("@FNAME", myFileName(0))
+        .Parameters.Add("@FNAME", myNameParts(0))
         .Parameters.Add("@FLID", StrFolderPath)
-        .Parameters.Add("@FEXT", myFileName(myFileName.Length - 1))
+        .Parameters.Add("@FEXT", myNameParts(myNameParts.Length - 1))
 
       End With
       myDr = myCmdDupl.ExecuteReader
       If myDr.Read Then
         If Not myDr(0) Is DBNull.Value Then
-          strFname = strFname.Substring(0, strFname.LastIndexOf("\")) & "\" & myDr(0) & "." & myFileName(myFileName.Length - 1)
+          strFname = strFname.Substring(0, strFname.LastIndexOf("\")) & "\" & myDr(0) & "." & myNameParts(myNameParts.Length - 1)
         End If
         myDr.Close()
         Return strFname
@@ -1158,7 +1158,7 @@ Imports Lucene.Net.Search
     Dim lnLenFile As Long
     Dim MyCommand As FbCommand
     Dim cursor_state As System.Windows.Forms.Cursor
-    Dim VName As String
+    Dim strFolId As String
     Dim FolderId As String
 
     Dim mySafeAppointment As Redemption.SafeAppointmentItem
@@ -1168,7 +1168,7 @@ Imports Lucene.Net.Search
     Dim mySafePost As Redemption.SafePostItem
     Dim mySafeTaskItem As Redemption.SafeTaskItem
 
-    Dim frmFolder As DevExpress.Utils.WaitDialogForm
+    Dim frmWait As DevExpress.Utils.WaitDialogForm
     Try
       CloseConnection()
       ' The connection is opened again if it is broken, still connecting or closed.
@@ -1176,54 +1176,54 @@ Imports Lucene.Net.Search
       If fbcon.State = ConnectionState.Closed Then fbcon.Open()
       ' if mail is selected 
 
-      If DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Count = 1 Then
+      If outApp.ActiveExplorer().Selection.Count = 1 Then
         ' With one selected item, its subject becomes the proposed name and stays editable in the
         ' form.
-        frmFolder = New DevExpress.Utils.WaitDialogForm
-        frmFolder.Show()
-        If TypeOf (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1)) Is Outlook.MailItem Then
+        frmWait = New DevExpress.Utils.WaitDialogForm
+        frmWait.Show()
+        If TypeOf (outApp.ActiveExplorer().Selection.Item(1)) Is Outlook.MailItem Then
 
 
           myMailSafe = New Redemption.SafeMailItem
-          myMailSafe.Item = (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1))
+          myMailSafe.Item = (outApp.ActiveExplorer().Selection.Item(1))
           strFileName = myMailSafe.Subject
           myMailSafe = Nothing
 
-        ElseIf TypeOf (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1)) Is Outlook.NoteItem Then
+        ElseIf TypeOf (outApp.ActiveExplorer().Selection.Item(1)) Is Outlook.NoteItem Then
 
           mySafePost = New Redemption.SafePostItem
-          mySafePost.Item = (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1))
+          mySafePost.Item = (outApp.ActiveExplorer().Selection.Item(1))
           strFileName = mySafePost.Subject
           mySafePost = Nothing
-        ElseIf TypeOf (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1)) Is Outlook.TaskItem Then
+        ElseIf TypeOf (outApp.ActiveExplorer().Selection.Item(1)) Is Outlook.TaskItem Then
 
           mySafeTaskItem = New Redemption.SafeTaskItem
-          mySafeTaskItem.Item = (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1))
+          mySafeTaskItem.Item = (outApp.ActiveExplorer().Selection.Item(1))
           strFileName = mySafeTaskItem.Subject
           mySafeTaskItem = Nothing
-        ElseIf TypeOf (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1)) Is Outlook.JournalItem Then
+        ElseIf TypeOf (outApp.ActiveExplorer().Selection.Item(1)) Is Outlook.JournalItem Then
 
           mySafeJournal = New Redemption.SafeJournalItem
-          mySafeJournal.Item = (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1))
+          mySafeJournal.Item = (outApp.ActiveExplorer().Selection.Item(1))
           strFileName = mySafeJournal.Subject
           mySafeJournal = Nothing
-        ElseIf TypeOf (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1)) Is Outlook.ContactItem Then
+        ElseIf TypeOf (outApp.ActiveExplorer().Selection.Item(1)) Is Outlook.ContactItem Then
 
           mySafeContact = New Redemption.SafeContactItem
-          mySafeContact.Item = (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1))
+          mySafeContact.Item = (outApp.ActiveExplorer().Selection.Item(1))
           strFileName = mySafeContact.Subject
           mySafeContact = Nothing
-        ElseIf TypeOf (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1)) Is Outlook.AppointmentItem Then
+        ElseIf TypeOf (outApp.ActiveExplorer().Selection.Item(1)) Is Outlook.AppointmentItem Then
 
           mySafeAppointment = New Redemption.SafeAppointmentItem
-          mySafeAppointment.Item = (DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Item(1))
+          mySafeAppointment.Item = (outApp.ActiveExplorer().Selection.Item(1))
           strFileName = mySafeAppointment.Subject
 
           mySafeAppointment = Nothing
         End If
 
 
-      ElseIf DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection.Count > 1 Then
+      ElseIf outApp.ActiveExplorer().Selection.Count > 1 Then
         ' With several items, the name is left empty, and the form shows fixed read-only text
         ' instead.
         strFileName = String.Empty
@@ -1233,7 +1233,7 @@ Imports Lucene.Net.Search
       Dim oVault As frmOpenVault
       oVault = New frmOpenVault
       If Not strFileName Is String.Empty Then
-        frmFolder.Dispose()
+        frmWait.Dispose()
       End If
       oVault.ShowDialog()
 
@@ -1260,9 +1260,9 @@ Imports Lucene.Net.Search
         End If
 
         If InStr(FolderId, "\") Then
-          VName = FolderId.Substring(FolderId.LastIndexOf("\") + 1)
+          strFolId = FolderId.Substring(FolderId.LastIndexOf("\") + 1)
         Else
-          VName = FolderId
+          strFolId = FolderId
           
         End If
       End If
@@ -1277,7 +1277,7 @@ Imports Lucene.Net.Search
       cursor_state = System.Windows.Forms.Cursor.Current
       System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
       If Not FolderId Is Nothing Then
-        olSelect = DirectCast(outApp.ActiveExplorer(), Outlook.Explorer).Selection
+        olSelect = outApp.ActiveExplorer().Selection
         If olSelect.Count <> 0 Then
 
 
@@ -1305,7 +1305,7 @@ Imports Lucene.Net.Search
                 ' Names are matched upper-cased with the .MSG extension against the last segment
                 ' of the folder id.
                 MyCommand.Parameters.Add("@fname", strFileName.ToUpper + ".MSG")
-                MyCommand.Parameters.Add("@folderid", VName)
+                MyCommand.Parameters.Add("@folderid", strFolId)
                 If MyCommand.ExecuteScalar > 0 Then
                   MyCommand.CommandText = "Select fileid from container where upper(filename)=@fname and Folderid = @folderid"
                   FileId = MyCommand.ExecuteScalar
@@ -1365,7 +1365,7 @@ Imports Lucene.Net.Search
                 mySafePost.SaveAs(SavePath & strFileName & ".msg")
                 MyCommand = New FbCommand("Select COUNT(*) from container where upper(filename)=@fname and Folderid = @folderid", fbcon)
                 MyCommand.Parameters.Add("@fname", strFileName.ToUpper + ".MSG")
-                MyCommand.Parameters.Add("@folderid", VName)
+                MyCommand.Parameters.Add("@folderid", strFolId)
 
 
                 If MyCommand.ExecuteScalar > 0 Then
@@ -1418,7 +1418,7 @@ Imports Lucene.Net.Search
                 mySafeTaskItem.SaveAs(SavePath & strFileName & ".msg")
                 MyCommand = New FbCommand("Select COUNT(*) from container where upper(filename)=@fname and Folderid = @folderid", fbcon)
                 MyCommand.Parameters.Add("@fname", strFileName.ToUpper + ".MSG")
-                MyCommand.Parameters.Add("@folderid", VName)
+                MyCommand.Parameters.Add("@folderid", strFolId)
 
 
                 If MyCommand.ExecuteScalar > 0 Then
@@ -1471,7 +1471,7 @@ Imports Lucene.Net.Search
                 mySafeJournal.SaveAs(SavePath & strFileName & ".msg")
                 MyCommand = New FbCommand("Select COUNT(*) from container where upper(filename)=@fname and Folderid = @folderid", fbcon)
                 MyCommand.Parameters.Add("@fname", strFileName.ToUpper + ".MSG")
-                MyCommand.Parameters.Add("@folderid", VName)
+                MyCommand.Parameters.Add("@folderid", strFolId)
 
 
                 If MyCommand.ExecuteScalar > 0 Then
@@ -1524,7 +1524,7 @@ Imports Lucene.Net.Search
                 mySafeContact.SaveAs(SavePath & strFileName & ".msg")
                 MyCommand = New FbCommand("Select COUNT(*) from container where upper(filename)=@fname and Folderid = @folderid", fbcon)
                 MyCommand.Parameters.Add("@fname", strFileName.ToUpper + ".MSG")
-                MyCommand.Parameters.Add("@folderid", VName)
+                MyCommand.Parameters.Add("@folderid", strFolId)
 
 
                 If MyCommand.ExecuteScalar > 0 Then
@@ -1576,7 +1576,7 @@ Imports Lucene.Net.Search
                 mySafeAppointment.SaveAs(SavePath & strFileName & ".msg")
                 MyCommand = New FbCommand("Select COUNT(*) from container where upper(filename)=@fname and Folderid = @folderid", fbcon)
                 MyCommand.Parameters.Add("@fname", strFileName.ToUpper + ".MSG")
-                MyCommand.Parameters.Add("@folderid", VName)
+                MyCommand.Parameters.Add("@folderid", strFolId)
                 If MyCommand.ExecuteScalar > 0 Then
                   MyCommand.CommandText = "Select fileid from container where upper(filename)=@fname and Folderid = @folderid"
                   FileId = MyCommand.ExecuteScalar

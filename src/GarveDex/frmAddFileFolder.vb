@@ -522,10 +522,10 @@ Public Class frmAddFileFolder
                 'Get the lookupedit for the "PROPERTYNAME" column
                 If TypeOf GridViewProp.ActiveEditor Is LookUpEdit Then
                     Dim strPropId As String
-                    Dim vl, strfilter As String
+                    Dim strDisplayText, strfilter As String
                     strPropId = GridViewProp.GetFocusedRowCellValue("PROPERTYID") 'Get the selected value of the PRoperty name from the current row
 
-                    vl = GridViewProp.GetFocusedDisplayText 'Here DefaultValue contains
+                    strDisplayText = GridViewProp.GetFocusedDisplayText 'Here DefaultValue contains
                     Dim row As DataRow = GridViewProp.GetDataRow(view.FocusedRowHandle)
                     lkpEdit = CType(GridViewProp.ActiveEditor, LookUpEdit)
                     table = CType(lkpEdit.Properties.DataSource, DataTable)
@@ -537,8 +537,8 @@ Public Class frmAddFileFolder
                     clone.RowFilter = strfilter
                     ' The shown text is restored before the data source is swapped, so a typed
                     ' value that is not in the list still appears.
-                    If vl <> "" Then
-                        lkpEdit.Text = vl
+                    If strDisplayText <> "" Then
+                        lkpEdit.Text = strDisplayText
                     End If
                     lkpEdit.Properties.DataSource = clone
 

@@ -13,7 +13,7 @@ Public Class frmCopy
         Dim objIcon As clsGetIcon
         Dim cmd As FbCommand
         Dim dr As FbDataReader
-        Dim strBytes As Object
+        Dim objBytes As Object
         Try
             objIcon = New clsGetIcon
             cmd = New FbCommand("select FILENAME,FILESIZE,filemodifieddate,folderid from CONTAINER where fileid = @fileid", fbcon)
@@ -25,17 +25,17 @@ Public Class frmCopy
                 ' makes Substring throw, and the empty Catch then leaves the rest of the form
                 ' unfilled.
                 imlImage.Images.Add(objIcon.GetDefaultIcon(dr.Item("filename").Substring(dr.Item("filename").LastIndexOf(".")), 0, False))
-                strBytes = dr.Item("filesize")
+                objBytes = dr.Item("filesize")
 
                 ' 1048576 is 1024 * 1024. For example, 2621440 bytes shows "2.50 MB", and 5000
                 ' bytes shows "5 KB" because the Integer conversion rounds 4.88 to the nearest
                 ' whole number.
-                If strBytes >= 1048576 Then
-                    lblOldBytes.Text = FormatNumber(strBytes / 1048576, 2) & " MB"
-                ElseIf strBytes >= 1024 Then
-                    lblOldBytes.Text = CType((strBytes / 1024), Integer) & " KB"
+                If objBytes >= 1048576 Then
+                    lblOldBytes.Text = FormatNumber(objBytes / 1048576, 2) & " MB"
+                ElseIf objBytes >= 1024 Then
+                    lblOldBytes.Text = CType((objBytes / 1024), Integer) & " KB"
                 Else
-                    lblOldBytes.Text = CInt(strBytes) & " Bytes"
+                    lblOldBytes.Text = CInt(objBytes) & " Bytes"
                 End If
                 lblOldTime.Text = "modified: " & Format(dr.Item("filemodifieddate"), "dddd, MMMM dd, yyyy, hh:mm tt")
                 'show file information of coping file
@@ -61,7 +61,7 @@ Public Class frmCopy
         Finally
             cmd.Dispose()
             dr = Nothing
-            strBytes = Nothing
+            objBytes = Nothing
             objIcon = Nothing
         End Try
     End Sub

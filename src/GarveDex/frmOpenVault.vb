@@ -68,21 +68,21 @@ Public Class frmOpenVault
             ' and the icons below are added to imgFolder itself.
             folImagelist = imgFolder
             Dim myds1 As New DataSet()
-            Dim btdadper1 As New FbDataAdapter("select icon from drawericon", fbcon)
-            btdadper1.Fill(myds1)
+            Dim daIcons As New FbDataAdapter("select icon from drawericon", fbcon)
+            daIcons.Fill(myds1)
             Dim ib As Short
             For ib = 0 To myds1.Tables(0).Rows.Count - 1
                 ' A null icon adds no image, so every icon after it sits one index lower than its
                 ' row number.
                 If IsDBNull(myds1.Tables(0).Rows(ib).Item("icon")) = False Then
                     Dim mybyt1() As Byte = CType(myds1.Tables(0).Rows(ib).Item("icon"), Byte())
-                    Dim img1 As New MemoryStream(mybyt1)
-                    folImagelist.Images.Add(Image.FromStream(img1))
+                    Dim msIcon As New MemoryStream(mybyt1)
+                    folImagelist.Images.Add(Image.FromStream(msIcon))
                 End If
             Next ib
 
             myds1.Dispose()
-            btdadper1.Dispose()
+            daIcons.Dispose()
             trvFold.Visible = False
             imgCmbdrfl.Properties.SmallImages = folImagelist
             imgCmbdrfl.Properties.LargeImages = folImagelist
@@ -293,7 +293,7 @@ Public Class frmOpenVault
         Try
             Dim strDrawerId As String = trvFold.FocusedNode.GetValue(3)
             Dim strIdPath As String = trvFold.FocusedNode.GetValue(1)
-            Dim strft As String = trvFold.FocusedNode.GetValue(2)
+            Dim strNodeNamePath As String = trvFold.FocusedNode.GetValue(2)
             Dim flindx As Integer = trvFold.FocusedNode.StateImageIndex
 
             If trvFold.FocusedNode.Tag = "0" Then
@@ -340,16 +340,16 @@ Public Class frmOpenVault
                 strfolid = strIdPath.Substring(0, strIdPath.LastIndexOf("\"))
                 ' This takes the text after the last backslash. With no backslash, LastIndexOf
                 ' gives -1 and the whole string is taken; "\AAAAAAAAAA" gives "AAAAAAAAAA".
-                Dim folnm As String = strIdPath.Substring(strIdPath.LastIndexOf("\") + 1)
-                Dim ftnm As String = strft.Substring(strft.LastIndexOf("\") + 1)
+                Dim strFolderId As String = strIdPath.Substring(strIdPath.LastIndexOf("\") + 1)
+                Dim strFolderName As String = strNodeNamePath.Substring(strNodeNamePath.LastIndexOf("\") + 1)
                 ' An empty column 3 counts as Nothing too. Nodes with column 3 set come from
                 ' filldrawer and are reopened with that value; the others are reopened without it.
                 If strDrawerId = Nothing Then
                     blndra = False
-                    setdrawfold(folnm, ftnm)
+                    setdrawfold(strFolderId, strFolderName)
                     blndra = True
                     imgCmbdrfl.Properties.Items.RemoveAt(1)
-                    imgCmbdrfl.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(ftnm, ftnm, flindx)})
+                    imgCmbdrfl.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(strFolderName, strFolderName, flindx)})
                     imgCmbdrfl.SelectedIndex = 1
 
                     btnOk.Enabled = True
@@ -358,12 +358,12 @@ Public Class frmOpenVault
                     trvFold.SetFocusedNode(curNode)
                     ' Column 2 already holds the node's full name path, so it replaces the path
                     ' that setdrawfold just built.
-                    strnamepath = strft
+                    strnamepath = strNodeNamePath
                 Else
                     blndra = True
-                    setdrawfold(folnm, ftnm, strDrawerId)
+                    setdrawfold(strFolderId, strFolderName, strDrawerId)
                     imgCmbdrfl.Properties.Items.RemoveAt(1)
-                    imgCmbdrfl.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(ftnm, ftnm, flindx)})
+                    imgCmbdrfl.Properties.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(strFolderName, strFolderName, flindx)})
                     imgCmbdrfl.SelectedIndex = 1
                     If trvFold.FocusedNode.HasChildren = True Then
                         Dim j As Integer
@@ -419,8 +419,8 @@ Public Class frmOpenVault
                     ' folder. SubItems(4) holds result column 0 of the drawer row, which sits
                     ' under no header and is never shown.
                     If lvdrfl.SelectedItems(0).SubItems.Count = 5 Then
-                        Dim strmaxtg As String = lvdrfl.SelectedItems(0).SubItems(4).Text
-                        setdrawfold(strtag, strtxt, strmaxtg)
+                        Dim strDrawerId As String = lvdrfl.SelectedItems(0).SubItems(4).Text
+                        setdrawfold(strtag, strtxt, strDrawerId)
                         Dim i As Integer
                         For i = 0 To trvFold.FocusedNode.Nodes.Count - 1
                             If strtxt = trvFold.FocusedNode.Nodes(i).GetDisplayText(0) Then
