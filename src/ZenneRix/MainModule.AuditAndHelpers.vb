@@ -181,9 +181,8 @@ Partial Module MainModule
     Public Sub optimizeMemory()
 
         Try
-            Dim Pm As Process = Process.GetCurrentProcess()
             ' Passing -1 for both sizes asks Windows to trim the process working set.
-            SetProcessWorkingSetSize(Pm.Handle, -1, -1)
+            SetProcessWorkingSetSize(Process.GetCurrentProcess().Handle, -1, -1)
         Catch ex As Exception
             If Show_Error = True Then
                 MessageBox.Show(ex.ToString)
@@ -471,7 +470,7 @@ Partial Module MainModule
             Dim i As Integer
             Dim dsrecyclebin As New DataSet
             Dim strPath As String
-            Dim lid As String
+            Dim strIdPath As String
 
             Dim comcheck As FbCommand
             Dim adp As New FbDataAdapter
@@ -497,10 +496,10 @@ Partial Module MainModule
                         ' NamePath with no backslash throws here, and the catch skips the deletes
                         ' below.
                         strPath = strPath.Substring(0, strPath.LastIndexOf("\"))
-                        lid = dsrecyclebin.Tables(0).Rows(i)("idpath")
+                        strIdPath = dsrecyclebin.Tables(0).Rows(i)("idpath")
                         ' An idpath starting with FD00000001 is filed under Safevault and any
                         ' other under Melranex. An idpath shorter than 10 characters throws.
-                        If lid.Substring(0, 10) = "FD00000001" Then
+                        If strIdPath.Substring(0, 10) = "FD00000001" Then
                             .Parameters.Add("@FILEPATH", "Safevault\" & strPath)
                         Else
                             .Parameters.Add("@FILEPATH", "Melranex\" & strPath)
@@ -578,7 +577,6 @@ Partial Module MainModule
     Public Sub LoadImages(ByVal frm As Form)
         Dim i As Integer
         Dim myAssembly As System.Reflection.Assembly
-        Dim Tempimages As Bitmap
         Try
 
             Try
@@ -587,8 +585,7 @@ Partial Module MainModule
                 ' missing resource is ignored silently by the inner catch.
                 For i = 0 To 2
                     ' The resource name is resolved relative to the namespace of the form's type.
-                    Tempimages = New Bitmap(myAssembly.GetManifestResourceStream(frm.GetType, ImageFileName(i)))
-                    ImageCollection(i) = Tempimages
+                    ImageCollection(i) = New Bitmap(myAssembly.GetManifestResourceStream(frm.GetType, ImageFileName(i)))
                 Next
             Catch ex As Exception
             End Try

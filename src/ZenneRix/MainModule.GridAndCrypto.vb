@@ -56,8 +56,8 @@ Partial Module MainModule
 
                 Try
                     objMain.picPrev.Properties.SizeMode = PictureSizeMode.Clip
-                    Dim mystr As String
-                    mystr = strMainPath & "\" & path & ext
+                    Dim strFilePath As String
+                    strFilePath = strMainPath & "\" & path & ext
 
                     Dim blob() As Byte = Nothing
                     If IsDBNull(objMain.gvActiveView.GetRowCellValue(objMain.gvActiveView.FocusedRowHandle, "Thumbnail")) = False Then
@@ -180,14 +180,14 @@ Partial Module MainModule
 
     Public Function IsDuplicate(ByVal strName As String, ByVal fieldname As String, ByVal tbName As String, Optional ByVal catid As Short = 0) As Boolean
         Dim mysql As String
-        Dim srch As Short
+        Dim intCount As Short
         Dim duplicate As Boolean = False
         Dim cmd As FbCommand
         Try
             mysql = "select count(*) from " & tbName & " where upper(" & fieldname & ") ='" & Replace(strName.ToUpper, "'", "''") & "'"
             cmd = New FbCommand(mysql, fbcon)
-            srch = cmd.ExecuteScalar
-            If srch > 0 Then
+            intCount = cmd.ExecuteScalar
+            If intCount > 0 Then
                 duplicate = True
             Else
                 duplicate = False
@@ -207,14 +207,14 @@ Partial Module MainModule
 
     Public Function IsDuplicateItem(ByVal strName As String, ByVal catid As Short) As Boolean
         Dim mysql As String
-        Dim srch As Short
+        Dim intCount As Short
         Dim duplicate As Boolean = False
         Dim cmd As FbCommand
         Try
             mysql = "select count(*) from categorydetail where upper(itemname)='" & Replace(strName.ToUpper, "'", "''") & "' and catid=" & catid & ""
             cmd = New FbCommand(mysql, fbcon)
-            srch = cmd.ExecuteScalar
-            If srch > 0 Then
+            intCount = cmd.ExecuteScalar
+            If intCount > 0 Then
                 duplicate = True
             Else
                 duplicate = False
@@ -280,12 +280,12 @@ Partial Module MainModule
 
     Public Function GetMyInfoMaxNo(ByRef fld As String, ByRef tb As String, ByRef PFix As String, ByVal IntIdLength As Short) As String
         Dim mycm As New FbCommand("select max(" & fld & ") from " & tb, fbcon)
-        Dim strRecNo, lngZero As String
-        lngZero = "000000000000000"
+        Dim strRecNo, strZeros As String
+        strZeros = "000000000000000"
         Try
             strRecNo = IIf(IsDBNull(mycm.ExecuteScalar), "", mycm.ExecuteScalar)
             If strRecNo <> "" Then strRecNo = Val(Strings.Right(strRecNo, Len(strRecNo) - 3) + 1) Else strRecNo = "1"
-            strRecNo = Strings.Right(lngZero & strRecNo, IntIdLength - 3)
+            strRecNo = Strings.Right(strZeros & strRecNo, IntIdLength - 3)
             GetMyInfoMaxNo = PFix & strRecNo
         Catch oErr As Exception
             Select Case Err.Number
@@ -296,7 +296,7 @@ Partial Module MainModule
         End Try
     End Function
 
-    Public Function PassFile(ByVal plainText As String, ByVal EngryptFlag As Boolean, Optional ByVal NewPassword As String = "") As String
+    Public Function PassFile(ByVal plainText As String, ByVal blnEncrypt As Boolean, Optional ByVal NewPassword As String = "") As String
         Dim saltValue As String = "s@1tValue"
         Dim hashAlgorithm As String = "MD5"
         Dim passwordIterations As Integer = 2
@@ -305,7 +305,7 @@ Partial Module MainModule
 
         If plainText = "" Then
             PassFile = ""
-        ElseIf EngryptFlag = True Then
+        ElseIf blnEncrypt = True Then
             If NewPassword = "" Then
                 PassFile = Encrypt(plainText, passPhrase, saltValue, _
                                hashAlgorithm, passwordIterations, initVector, _

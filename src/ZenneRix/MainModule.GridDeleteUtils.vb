@@ -152,11 +152,11 @@ Partial Module MainModule
     ''' FreeFile supplies an unused file number, which is released right away.
     ''' </summary>
     Public Function CheckOpen(ByVal path As String) As Boolean
-        Dim No As Integer
+        Dim intFileNo As Integer
         Try
-            No = FreeFile()
-            FileOpen(No, path, OpenMode.Random, OpenAccess.Read, OpenShare.LockRead)
-            FileClose(No)
+            intFileNo = FreeFile()
+            FileOpen(intFileNo, path, OpenMode.Random, OpenAccess.Read, OpenShare.LockRead)
+            FileClose(intFileNo)
             CheckOpen = True
         Catch ex As Exception
             CheckOpen = False
@@ -523,9 +523,7 @@ Partial Module MainModule
             strdate = arr_temp(1)
             stryear = arr_temp(2)
             mydate = New Date(CInt(stryear), CInt(strmonth), CInt(strdate))
-            Dim dt As New Date
-            dt = mydate
-            formatdate = dt.Date
+            formatdate = mydate.Date
         Catch ex As Exception
             If Show_Error Then
                 MsgBox(ex.ToString)
@@ -540,7 +538,7 @@ Partial Module MainModule
         Dim intHr As Integer
         Dim intMin As Integer
         Dim intSec As Integer
-        Dim sttTime As String
+        Dim strTime As String
         Dim arr_temp As String()
         Try
             ' Reads fixed positions: two digits at index 0, two at index 3 and a four-digit year
@@ -551,8 +549,8 @@ Partial Module MainModule
             ' The time starts at the first space. CInt tolerates the leading space, and only the
             ' first two characters of the seconds field are used, so any suffix after them is
             ' ignored.
-            sttTime = strtemp.Substring(strtemp.IndexOf(" "))
-            arr_temp = sttTime.Split(":"c)
+            strTime = strtemp.Substring(strtemp.IndexOf(" "))
+            arr_temp = strTime.Split(":"c)
             intHr = CInt(arr_temp(0))
             intMin = CInt(arr_temp(1))
             intSec = CInt(arr_temp(2).Substring(0, 2))

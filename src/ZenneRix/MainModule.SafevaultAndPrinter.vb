@@ -296,7 +296,7 @@ Partial Module MainModule
                 ' so an older file of that name is deleted first.
                 Dim strFolder As String = strPdfFilepath.Substring(0, strPdfFilepath.LastIndexOf("\"))
                 strFileName = System.IO.Path.GetFileName(strPdfFilepath)
-                If pdffile.FileExists(strPdfFilepath) AndAlso String.Compare(strPdfFilepath, strFolder & "\Dv.pdf", True) <> 0 Then
+                If objFileSystem.FileExists(strPdfFilepath) AndAlso String.Compare(strPdfFilepath, strFolder & "\Dv.pdf", True) <> 0 Then
                     Kill(strPdfFilepath)
                 End If
                 System.IO.File.Move(strFolder & "\Dv.pdf", strPdfFilepath)
@@ -309,11 +309,11 @@ Partial Module MainModule
                 ' ShowDialog blocks until archiving is done; only after that can the file be
                 ' deleted.
                 fobjFile.ShowDialog()
-                If pdffile.FileExists(strPdfFilepath) Then
+                If objFileSystem.FileExists(strPdfFilepath) Then
                     Kill(strPdfFilepath)
                     Exit Sub
                 End If
-            ElseIf pdffile.FileExists(System.IO.Path.GetTempPath() & "\Dv.pdf") Then
+            ElseIf objFileSystem.FileExists(System.IO.Path.GetTempPath() & "\Dv.pdf") Then
                 Kill(System.IO.Path.GetTempPath() & "\Dv.pdf")
             End If
         Catch ex As Exception
@@ -324,10 +324,10 @@ Partial Module MainModule
                 MessageBox.Show(ex.ToString())
             End If
         Finally
-            If pdffile.FileExists(strPdfFilepath) Then
+            If objFileSystem.FileExists(strPdfFilepath) Then
                 Kill(strPdfFilepath)
             End If
-            If pdffile.FileExists(System.IO.Path.GetTempPath() & "\Dv.pdf") Then
+            If objFileSystem.FileExists(System.IO.Path.GetTempPath() & "\Dv.pdf") Then
                 Kill(System.IO.Path.GetTempPath() & "\Dv.pdf")
             End If
         End Try
@@ -390,10 +390,10 @@ Partial Module MainModule
                 stroptdate = getXml("Optdate")
                 ' Optdate is cut at fixed positions, characters 1–2, 4–5 and 7–10. It must be a
                 ' ten-character date with one-character separators.
-                day = Mid(stroptdate, 1, 2)
-                month = Mid(stroptdate, 4, 2)
+                month = Mid(stroptdate, 1, 2)
+                day = Mid(stroptdate, 4, 2)
                 year = Mid(stroptdate, 7, 4)
-                datenow = New DateTime(year, day, month)
+                datenow = New DateTime(year, month, day)
                 Dim objopt As frmoptimize
                 ' The dialog appears on or after the stored date; any Checkoptimize value other
                 ' than "True" skips the check.

@@ -26,31 +26,31 @@ Partial Module MainModule
                 EZTwain.DIB_SelectPageToLoad(0)
                 Dim handle As IntPtr = EZTwain.DIB_LoadFromFilename(fpath)
                 hDibSection = EZTwain.DIB_ToDibSection(handle)
-                Dim imgpath As Image = Image.FromHbitmap(hDibSection)
-                Dim iw As Double
+                Dim imgFirstPage As Image = Image.FromHbitmap(hDibSection)
+                Dim dblRatio As Double
                 ' This fits the image in the WT×HT box while keeping the aspect ratio. Width is
                 ' capped at 95 for portrait and height at 120 for landscape. Example: 1000×2000
-                ' with HT=120 gives iw=2 and WT=60. 2000×1000 with WT=95 gives HT=47.5, which CInt
-                ' rounds to 48.
-                If imgpath.Height >= imgpath.Width Then
-                    iw = imgpath.Height / imgpath.Width
-                    If imgpath.Height >= HT Then
+                ' with HT=120 gives dblRatio=2 and WT=60. 2000×1000 with WT=95 gives HT=47.5,
+                ' which CInt rounds to 48.
+                If imgFirstPage.Height >= imgFirstPage.Width Then
+                    dblRatio = imgFirstPage.Height / imgFirstPage.Width
+                    If imgFirstPage.Height >= HT Then
                         HT = HT
                     Else
-                        HT = imgpath.Height
+                        HT = imgFirstPage.Height
                     End If
-                    WT = HT / iw
+                    WT = HT / dblRatio
                     If WT >= 95 Then
                         WT = 95
                     End If
                 Else
-                    iw = imgpath.Width / imgpath.Height
-                    If imgpath.Width >= WT Then
+                    dblRatio = imgFirstPage.Width / imgFirstPage.Height
+                    If imgFirstPage.Width >= WT Then
                         WT = WT
                     Else
-                        WT = imgpath.Width
+                        WT = imgFirstPage.Width
                     End If
-                    HT = WT / iw
+                    HT = WT / dblRatio
                     If HT >= 120 Then
                         HT = 120
                     End If
@@ -90,36 +90,36 @@ Partial Module MainModule
                     img = Image.FromFile(IO.Path.GetFullPath(fpath))
                 End If
 
-                Dim iw As Double
+                Dim dblRatio As Double
                 If img.Height >= img.Width Then
-                    iw = img.Height / img.Width
+                    dblRatio = img.Height / img.Width
                     If img.Height >= HT Then
                         HT = HT
                     Else
                         HT = img.Height
                     End If
-                    WT = HT / iw
+                    WT = HT / dblRatio
                     If WT >= 95 Then
                         WT = 95
                     End If
                     ' Recomputes height after the width cap so the aspect ratio holds. Example:
                     ' 1000×2000 with HT=240 gives WT=120, which is capped to 95, so HT becomes
                     ' 190.
-                    HT = iw * WT
+                    HT = dblRatio * WT
                 Else
-                    iw = img.Width / img.Height
+                    dblRatio = img.Width / img.Height
                     If img.Width >= WT Then
                         WT = WT
                     Else
                         WT = img.Width
                     End If
-                    HT = WT / iw
+                    HT = WT / dblRatio
                     If HT >= 120 Then
                         HT = 120
                     End If
                     ' Recomputes width after the height cap. Example: 3000×1000 with WT=400 gives
                     ' HT≈133, which is capped to 120, so WT becomes 360.
-                    WT = iw * HT
+                    WT = dblRatio * HT
                 End If
                 Dim dummyThumbNailCallBack As New Image.GetThumbnailImageAbort(AddressOf ThumbnailAbort)
                 Dim thumb As Image = img.GetThumbnailImage(CInt(WT), CInt(HT), dummyThumbNailCallBack, _

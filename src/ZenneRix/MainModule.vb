@@ -54,7 +54,7 @@ Partial Module MainModule
     Dim strPdfFolderpath As String
     Dim strPdfFilepath As String
     Public blnSafeFirst As Boolean
-    Dim pdffile As Scripting.FileSystemObject = New Scripting.FileSystemObjectClass
+    Dim objFileSystem As Scripting.FileSystemObject = New Scripting.FileSystemObjectClass
     Public blnPrintPdf As Boolean
 
     <DllImport("kernel32.dll", CharSet:=CharSet.Auto, SetLastError:=True)> _

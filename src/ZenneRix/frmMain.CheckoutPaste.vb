@@ -228,7 +228,7 @@ Partial Public Class frmMain
     ''' <param name="intLoc">Task Pane or Tree Pane Gridview or Search Gridview</param>
     Public Sub Paste4all(ByVal intLoc As Integer)
 
-        Dim anyDataPresent As New DataObject()
+        Dim objClipData As New DataObject()
         ' Drag-move and Cut share one confirmation, and drag-copy and Copy share the other.
         ' Answering No leaves the vault and the clipboard untouched.
         If blnFlagDragDrop And Not blnFlagDragCopy Then
@@ -267,15 +267,15 @@ Partial Public Class frmMain
         Dim strPCFileTag As String
         Try
 
-            anyDataPresent = ClipboardData()
+            objClipData = ClipboardData()
             ' Files put on the clipboard outside the vault (FileDrop format) go through
             ' frmAddFileFolder. Items cut, copied or dragged inside the vault go through dsCutCopy
             ' or dsDragDrop instead.
-            If anyDataPresent.GetDataPresent(DataFormats.FileDrop) And Not blnFlagDragDrop Then
+            If objClipData.GetDataPresent(DataFormats.FileDrop) And Not blnFlagDragDrop Then
                 If intLoc = 0 Then
                     fobjFile = New frmAddFileFolder(trvExplorer.FocusedNode(1), True)
                     fobjFile.blnCancelProg = True
-                    fobjFile.fillList(anyDataPresent)
+                    fobjFile.fillList(objClipData)
                     ' Only the tree branch checks for an empty list; nothing is shown when there
                     ' is nothing to add.
                     If fobjFile.intFileCount = 0 And fobjFile.intFldCount = 0 And fobjFile.firstFileCount = 0 Then
@@ -289,7 +289,7 @@ Partial Public Class frmMain
                 ElseIf intLoc = 1 Then
                     fobjFile = New frmAddFileFolder(gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Path").Caption), True)
                     fobjFile.blnCancelProg = True
-                    fobjFile.fillList(anyDataPresent)
+                    fobjFile.fillList(objClipData)
                     If fobjFile.ShowDialog() = Windows.Forms.DialogResult.OK Then
                         blnPastDone = True
                     End If

@@ -178,20 +178,20 @@ Partial Public Class frmMain
             Dim objCheckout As New clsCheckinCheckout
             Dim frm As New frmCheckin
             Dim strCheckinVN As String
-            Dim strSfile As String
+            Dim strExt As String
             aryTemp = gvActiveView.GetSelectedRows()
             If aryTemp.Length > 0 Then
                 If frm.ShowDialog = DialogResult.OK Then
                     strCheckinVN = frm.strVN
                     Me.Cursor = Cursors.WaitCursor
                     For i = 0 To aryTemp.Length - 1
-                        strSfile = gvActiveView.GetRowCellValue(aryTemp(i), "Name")
-                        If InStr(strSfile, ".", CompareMethod.Binary) > 0 Then
-                            strSfile = strSfile.Substring(strSfile.LastIndexOf("."))
+                        strExt = gvActiveView.GetRowCellValue(aryTemp(i), "Name")
+                        If InStr(strExt, ".", CompareMethod.Binary) > 0 Then
+                            strExt = strExt.Substring(strExt.LastIndexOf("."))
                         Else
-                            strSfile = ""
+                            strExt = ""
                         End If
-                        objCheckout.Save_File(gvActiveView.GetRowCellValue(aryTemp(i), gvActiveView.Columns("Path")).ToString + strSfile, gvActiveView.GetRowCellValue(aryTemp(i), gvActiveView.Columns("Name")).ToString, strCheckinVN, frm.blnVersion, gvActiveView.GetDataRow(aryTemp(i)))
+                        objCheckout.Save_File(gvActiveView.GetRowCellValue(aryTemp(i), gvActiveView.Columns("Path")).ToString + strExt, gvActiveView.GetRowCellValue(aryTemp(i), gvActiveView.Columns("Name")).ToString, strCheckinVN, frm.blnVersion, gvActiveView.GetDataRow(aryTemp(i)))
                     Next
                     objCheckout = Nothing
                     FillTabPage()
@@ -357,7 +357,7 @@ Partial Public Class frmMain
             Dim yrClosedApp As Short
             Dim dtPendingTasks As New DataTable
             Dim intSelTemp As Integer
-            Dim dtTaskTableTemp As DateTime
+            Dim dtReminderTime As DateTime
             Dim strClosedTime As String
             Dim frmRemind As frmReminder
             Dim objReminderTemp As frmReminder
@@ -380,8 +380,8 @@ Partial Public Class frmMain
 
                     If Trim(.Rows(intSelTemp).Item("status")) = "C" Then
                         If (.Rows(intSelTemp).Item("reminderdate") IsNot DBNull.Value) Then
-                            dtTaskTableTemp = .Rows(intSelTemp).Item("reminderdate") & " " & .Rows(intSelTemp).Item("remindertime")
-                            If (dtTaskTableTemp >= ClosedDateTimeTemp And dtTaskTableTemp <= Now()) Then
+                            dtReminderTime = .Rows(intSelTemp).Item("reminderdate") & " " & .Rows(intSelTemp).Item("remindertime")
+                            If (dtReminderTime >= ClosedDateTimeTemp And dtReminderTime <= Now()) Then
                                 'show a frmReminder with the task name , task id and due date---------------
                                 If .Rows(intSelTemp).Item("duedate") Is DBNull.Value Then
                                     frmRemind = New frmReminder(.Rows(intSelTemp).Item("taskid"), .Rows(intSelTemp).Item("tasktitle"), Date.MinValue)

@@ -162,20 +162,20 @@ Partial Public Class frmMain
     End Sub
 
     Public Sub copy4mGrid(ByVal destPath As String)
-        Dim dsFile As DataTable = New DataTable()
+        Dim dtFile As DataTable = New DataTable()
         Dim drFile As DataRow
-        Dim cll As clsCheckinCheckout
+        Dim objCheckinCheckout As clsCheckinCheckout
         Dim selFileCount As Integer
         Dim ArSlctRows() As Integer
         Dim Pathname As String
-        Dim fb As frmProgress
+        Dim frmProgressDlg As frmProgress
         Try
-            dsFile.Columns.Add("Path")
-            dsFile.Columns.Add("Name")
-            dsFile.Columns.Add("Size")
+            dtFile.Columns.Add("Path")
+            dtFile.Columns.Add("Name")
+            dtFile.Columns.Add("Size")
             ArSlctRows = gvActiveView.GetSelectedRows()
 
-            fb = New frmProgress(True)
+            frmProgressDlg = New frmProgress(True)
 
             ' fileCount is not local, so it is reset before counting this selection.
             fileCount = 0
@@ -192,7 +192,7 @@ Partial Public Class frmMain
                     ElseIf Pathname.StartsWith("FL") Then
                         selFileCount += 1
                     End If
-                    drFile = dsFile.NewRow()
+                    drFile = dtFile.NewRow()
 
                     '    Build the row and add to the datatable
                     drFile("Path") = gvActiveView.GetRowCellValue(ArSlctRows(i), "Path")
@@ -200,28 +200,28 @@ Partial Public Class frmMain
                     drFile("Size") = gvActiveView.GetRowCellValue(ArSlctRows(i), "Size")
 
                     '   Add the row to the new datatable
-                    dsFile.Rows.Add(drFile)
+                    dtFile.Rows.Add(drFile)
                 End If
 
             Next
             ' The bar's maximum is one step per FL item plus whatever GetFileCount accumulated in
             ' fileCount.
-            fb.pbcFile.Properties.Maximum = selFileCount + fileCount
-            fb.lblMsg.Text = "Exporting..."
-            fb.Show()
+            frmProgressDlg.pbcFile.Properties.Maximum = selFileCount + fileCount
+            frmProgressDlg.lblMsg.Text = "Exporting..."
+            frmProgressDlg.Show()
 
-            cll = New clsCheckinCheckout()
+            objCheckinCheckout = New clsCheckinCheckout()
             ' Cleared first so a value left by an earlier run doesn't stop this export; once it
             ' becomes True, the remaining rows are skipped.
             blnChrLimit = False
-            For i As Short = 0 To dsFile.Rows.Count - 1
+            For i As Short = 0 To dtFile.Rows.Count - 1
                 If blnChrLimit Then Exit For
-                cll.PasteFolderFile(dsFile.Rows(i), destPath, False, fb, False, False)
+                objCheckinCheckout.PasteFolderFile(dtFile.Rows(i), destPath, False, frmProgressDlg, False, False)
             Next
 
-            fb.Close()
-            dsFile.Dispose()
-            cll = Nothing
+            frmProgressDlg.Close()
+            dtFile.Dispose()
+            objCheckinCheckout = Nothing
         Catch ex As Exception
             If ZenneRix.MainModule.Show_Error Then
                 MessageBox.Show(ex.ToString())
@@ -360,13 +360,13 @@ Partial Public Class frmMain
                     End If
                 Next
 
-                Dim Direct As String
+                Dim strFolderName As String
                 For Each dir As String In SlctDirs
                     If dirs.Contains(dir) = False Then
                         ' System Volume Information is never added, whatever its case.
                         If StrComp(dir.Substring(dir.LastIndexOf("\") + 1), "System Volume Information", CompareMethod.Text) <> 0 Then
-                            Direct = dir.Substring(dir.LastIndexOfAny("\") + 1)
-                            Dim subNode As TreeListNode = Me.trvExplorer.AppendNode(New Object() {Direct}, node.Id, -1, 1, 1)
+                            strFolderName = dir.Substring(dir.LastIndexOfAny("\") + 1)
+                            Dim subNode As TreeListNode = Me.trvExplorer.AppendNode(New Object() {strFolderName}, node.Id, -1, 1, 1)
                             subNode.Item(1) = dir
                             ' New children inherit the parent's Tag, so the LC and MN checks above
                             ' apply to the whole subtree.

@@ -349,20 +349,20 @@ Partial Public Class frmMain
         If miNewCabFolder.Caption = "New &Cabinet" Then
             Try
                 If trvExplorer.FocusedNode.RootNode.Tag = "DV" Then
-                    Dim strAdd As New frmCanbinet_Folder(True, trvExplorer.FocusedNode)
-                    strAdd.Tag = "Add New"
+                    Dim fobjAdd As New frmCanbinet_Folder(True, trvExplorer.FocusedNode)
+                    fobjAdd.Tag = "Add New"
                     ' On cancel, focus returns to the node stored in preNode and the tab page is
                     ' refilled.
-                    If strAdd.ShowDialog <> DialogResult.OK Then
-                        strAdd.Dispose()
+                    If fobjAdd.ShowDialog <> DialogResult.OK Then
+                        fobjAdd.Dispose()
                         trvExplorer.SetFocusedNode(preNode)
                         FillTabPage()
                         Exit Sub
                     Else
                         ' strmaxTag is read before Dispose, because the dialog's fields are not
                         ' used after disposal.
-                        strmaxTag = strAdd.strmaxTag
-                        strAdd.Dispose()
+                        strmaxTag = fobjAdd.strmaxTag
+                        fobjAdd.Dispose()
                         If blnRefreshFlag = True Then
                             RefreshTree(trvExplorer.FocusedNode)
                             ' After the refresh, the child whose tag equals the new strmaxTag gets
@@ -403,7 +403,7 @@ SafeVaultOther:
             End Try
         Else
             Dim strFoldId As String
-            Dim strAdd As frmCanbinet_Folder
+            Dim fobjAdd As frmCanbinet_Folder
             ' Tags beginning "DR" are mapped through getFolderId, and any other tag is used as is.
             ' This line runs outside the Try, so a tag shorter than two characters throws out of
             ' the handler.
@@ -412,17 +412,17 @@ SafeVaultOther:
             Else
                 strFoldId = trvExplorer.FocusedNode.Tag
             End If
-            strAdd = New frmCanbinet_Folder(False, trvExplorer.FocusedNode)
+            fobjAdd = New frmCanbinet_Folder(False, trvExplorer.FocusedNode)
             Try
-                strAdd.Tag = "Add New"
-                If strAdd.ShowDialog <> DialogResult.OK Then
-                    strAdd.Dispose()
+                fobjAdd.Tag = "Add New"
+                If fobjAdd.ShowDialog <> DialogResult.OK Then
+                    fobjAdd.Dispose()
                     trvExplorer.SetFocusedNode(preNode)
                     FillTabPage()
                     Exit Sub
                 Else
-                    strmaxTag = strAdd.strmaxTag
-                    strAdd.Dispose()
+                    strmaxTag = fobjAdd.strmaxTag
+                    fobjAdd.Dispose()
                     If blnRefreshFlag = True Then
                         RefreshTree(trvExplorer.FocusedNode)
                         For Each popNode As TreeListNode In trvExplorer.FocusedNode.Nodes

@@ -12,7 +12,7 @@ Partial Public Class frmMain
 #Region "Item Clicks"
 
     Private Sub mi_popEmailDlg_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles mi_popEmailDlg.ItemClick, miAttachment.ItemClick
-        Dim strCopiedFile As String = Nothing
+        Dim strEmailFolder As String = Nothing
         Dim frm As frmProgress = Nothing
         Try
             Dim objCheckinCheckout As clsCheckinCheckout
@@ -25,12 +25,12 @@ Partial Public Class frmMain
             Try
                 ' Each run reuses this temp folder. Its old files are deleted first so that only
                 ' this run's copies can end up attached.
-                strCopiedFile = System.IO.Path.GetTempPath & "Melranex\Email"
+                strEmailFolder = System.IO.Path.GetTempPath & "Melranex\Email"
 
-                If Not System.IO.Directory.Exists(strCopiedFile) Then
-                    System.IO.Directory.CreateDirectory(strCopiedFile)
+                If Not System.IO.Directory.Exists(strEmailFolder) Then
+                    System.IO.Directory.CreateDirectory(strEmailFolder)
                 Else
-                    di = New DirectoryInfo(strCopiedFile)
+                    di = New DirectoryInfo(strEmailFolder)
                     di.Attributes = FileAttributes.Normal
                     files = di.GetFiles()
                     For i = 0 To files.Length - 1
@@ -69,9 +69,9 @@ Partial Public Class frmMain
                         If blnChrLimit Then Exit For
                         ' Items under an LC root are copied with the extra True argument.
                         If trvExplorer.FocusedNode.RootNode.Tag <> "LC" Then
-                            Call objCheckinCheckout.PasteFolderFile(gvActiveView.GetDataRow(intRowIndex(z)), strCopiedFile)
+                            Call objCheckinCheckout.PasteFolderFile(gvActiveView.GetDataRow(intRowIndex(z)), strEmailFolder)
                         Else
-                            Call objCheckinCheckout.PasteFolderFile(gvActiveView.GetDataRow(intRowIndex(z)), strCopiedFile, , , True)
+                            Call objCheckinCheckout.PasteFolderFile(gvActiveView.GetDataRow(intRowIndex(z)), strEmailFolder, , , True)
                         End If
                         frm.pbcFile.Increment(1)
                         Call frm.pbcFile.Update()
@@ -85,7 +85,7 @@ Partial Public Class frmMain
                         AxMAPIMessages1.AttachmentType = 0
                         AxMAPIMessages1.AttachmentIndex = i
                         ' This path exists only if the copied file carries the row's Name value.
-                        AxMAPIMessages1.AttachmentPathName = strCopiedFile & "\" & gvActiveView.GetRowCellValue(intRowIndex(i), "Name")
+                        AxMAPIMessages1.AttachmentPathName = strEmailFolder & "\" & gvActiveView.GetRowCellValue(intRowIndex(i), "Name")
                     End If
                 Next
                 ' True shows the mail dialog, so the user can edit or cancel before sending.
@@ -100,7 +100,7 @@ Partial Public Class frmMain
                         Dim oApp As New Microsoft.Office.Interop.Outlook.ApplicationClass
                         Dim mail As Microsoft.Office.Interop.Outlook.MailItem
                         mail = oApp.CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olMailItem)
-                        Dim dirEmail As New DirectoryInfo(strCopiedFile)
+                        Dim dirEmail As New DirectoryInfo(strEmailFolder)
                         'Gets a FileInfo array containing the files in the directory.
                         Dim h As Integer
                         ' Every file in the email folder is attached, which is why the folder is

@@ -28,7 +28,7 @@ Partial Public Class frmMain
 
 #Region "Public Functions"
 
-    Public Sub GetFolderFiles(ByVal FolerPath As String, ByVal FolderId As String, ByRef indexTable As DataTable)
+    Public Sub GetFolderFiles(ByVal FolderPath As String, ByVal FolderId As String, ByRef indexTable As DataTable)
         Dim objCommand As FbCommand
         Dim dReader As FbDataReader = Nothing
         Dim dReaderChild As FbDataReader = Nothing
@@ -46,7 +46,7 @@ Partial Public Class frmMain
                 ' Each entry becomes the parent path plus the file id plus the stored name's
                 ' extension. For example, "C:\Out", id 42 and "a.pdf" give "C:\Out\42.pdf". Column
                 ' 1 keeps the stored name, so indexTable needs at least two columns.
-                strFileName = FolerPath & "\" & dReader(0) & Path.GetExtension(dReader(1).ToString())
+                strFileName = FolderPath & "\" & dReader(0) & Path.GetExtension(dReader(1).ToString())
                 objDataRow(0) = strFileName
                 objDataRow(1) = dReader(1)
                 indexTable.Rows.Add(objDataRow)
@@ -59,7 +59,7 @@ Partial Public Class frmMain
             While dReaderChild.Read
                 ' This recurses into each child folder and extends the path by the child's id, so
                 ' the table collects every file below the starting folder.
-                GetFolderFiles(FolerPath & "\" & dReaderChild(0), dReaderChild(0), indexTable)
+                GetFolderFiles(FolderPath & "\" & dReaderChild(0), dReaderChild(0), indexTable)
             End While
             dReaderChild.Close()
         Catch ex As Exception
@@ -266,8 +266,8 @@ Partial Public Class frmMain
         Dim folderDialog As FolderBrowserDialog
         Dim objFrmprogress As frmProgress
         Dim ValuesCount As Integer
-        Dim objPath As String
-        Dim fcouunt As Integer
+        Dim strFolderId As String
+        Dim intFileCount As Integer
         Try
             ' Entries on the local computer are handed to the burn dialog as they are, including
             ' Tag, with no staging copy. The True flag marks this case.
@@ -323,18 +323,18 @@ Partial Public Class frmMain
                             ' this pass must run first.
                             gvActiveView.GetDataRow(records(ValuesCount))("Path") = getFolderId(gvActiveView.GetDataRow(records(ValuesCount))("Path").ToString)
                         End If
-                        objPath = (gvActiveView.GetDataRow(records(ValuesCount))("Path")).ToString.Substring((gvActiveView.GetDataRow(records(ValuesCount))("Path")).ToString.LastIndexOf("\") + 1)
-                        GetFileCount(objPath)
+                        strFolderId = (gvActiveView.GetDataRow(records(ValuesCount))("Path")).ToString.Substring((gvActiveView.GetDataRow(records(ValuesCount))("Path")).ToString.LastIndexOf("\") + 1)
+                        GetFileCount(strFolderId)
 
                     ElseIf (gvActiveView.GetDataRow(records(ValuesCount))("Path")).ToString.Substring((gvActiveView.GetDataRow(records(ValuesCount))("Path")).ToString.LastIndexOf("\") + 1, 2) = "FL" Then
-                        fcouunt = fcouunt + 1
+                        intFileCount = intFileCount + 1
                     End If
                 End If
             Next
 
             ' The bar's maximum is the count of selected single files plus fileCount as left by
             ' the GetFileCount calls. For example, 3 files and a fileCount of 12 give 15.
-            objFrmprogress.pbcFile.Properties.Maximum = fcouunt + fileCount
+            objFrmprogress.pbcFile.Properties.Maximum = intFileCount + fileCount
             objFrmprogress.Show()
 
             blnChrLimit = False

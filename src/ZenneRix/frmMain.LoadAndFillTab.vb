@@ -437,7 +437,6 @@ Partial Public Class frmMain
             ' during RemoveAt.
             For intPg As Short = tabcMain.SelectedTabPage.Controls.Count - 1 To 0 Step -1
                 'Delete all contained controls in the tab
-                ' See this ticket:  http://www.devexpress.com/Support/Center/ShowResolution.aspx?wId=D0D0B
                 ' removing controls from from using "removecontrols.remove" will not 
                 ' dispose the components in control.  So they will still consume memory
                 tabcMain.SelectedTabPage.Controls.RemoveAt(intPg)

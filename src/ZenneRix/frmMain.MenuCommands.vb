@@ -301,7 +301,7 @@ Partial Public Class frmMain
     ''' <remarks></remarks>
     Public Sub CloseTab(ByVal Folderid As String)
         Try
-            Dim blnbreak As Byte
+            Dim bytFolderTabs As Byte
             Dim z As Int16
             Dim preStr As String
             Dim objXtraTabPage As XtraTabPage
@@ -327,13 +327,13 @@ Partial Public Class frmMain
             ' "<Task>", "Search" or "<New Tab>".
             For Each objXtraTabPage In tabcMain.TabPages
                 If Not objXtraTabPage.Tag.ToString = "<Task>" And Not objXtraTabPage.Tag.ToString = "Search" And Not objXtraTabPage.Tag.ToString = "<New Tab>" Then
-                    blnbreak += 1
+                    bytFolderTabs += 1
                 End If
             Next
             ' When no folder tab is left, the last tab is selected and explorer focus moves to a
             ' root node: Nodes(2) for "DV" and "SV" tags, Nodes(0) for "LC". Any other tag keeps
             ' the current focus.
-            If blnbreak = 0 Then
+            If bytFolderTabs = 0 Then
                 objMain.tabcMain.SelectedTabPage = objMain.tabcMain.TabPages(objMain.tabcMain.TabPages.Count - 1)
                 setModuleContext("Explorer")
                 Select Case trvExplorer.FocusedNode.Tag.ToString
@@ -575,8 +575,8 @@ Partial Public Class frmMain
             Dim dr As DataRow = dt.NewRow
             dr("Path") = trvExplorer.FocusedNode(1)
             dr("Name") = trvExplorer.FocusedNode(0)
-            Dim w As Int32 = Me.Handle.ToInt32
-            Dim path As String = BrowseForFolder(w, strDPETitle, True, False)
+            Dim hwndOwner As Int32 = Me.Handle.ToInt32
+            Dim path As String = BrowseForFolder(hwndOwner, strDPETitle, True, False)
             ' A result of Nothing means no folder was chosen. Focus is restored and nothing is
             ' exported.
             If path Is Nothing Then

@@ -16,7 +16,7 @@ Partial Public Class frmMain
             Select Case trnLoop.RootNode.Tag.ToString
                 Case "DV", "SV"
                     Dim strFileId As String = gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns(0)).ToString()
-                    Dim strCheckoutPath As String = gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns(6)).ToString
+                    Dim strRowPath As String = gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns(6)).ToString
                     ' On a root-level node, the row's id is passed to FolderGV to browse into it
                     ' rather than open a file.
                     If trnLoop.Level = 0 Then
@@ -38,36 +38,36 @@ Partial Public Class frmMain
                             ' Only a last path segment starting with "FL" is opened; other rows do
                             ' nothing. The segment itself is the file id used for the checkout
                             ' check, the audit entry and the update.
-                            If strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1, 2) = "FL" Then
-                                If objExplorer.CheckoutFileCheck(strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1)) = False Then
-                                    Dim s(), i As String
+                            If strRowPath.Substring(strRowPath.LastIndexOf("\") + 1, 2) = "FL" Then
+                                If objExplorer.CheckoutFileCheck(strRowPath.Substring(strRowPath.LastIndexOf("\") + 1)) = False Then
+                                    Dim s(), strName As String
                                     ' The stored file is named by the first ">"-separated part of
                                     ' GetPath plus the display name's extension, under strMainPath
                                     ' for DV or the temp folder for SV.
-                                    s = GetPath(strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1), CStr(gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle)("Name")), 0, Nothing).Split(">"c)
-                                    i = CStr(gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle)("Name"))
-                                    Dim j As String = ""
+                                    s = GetPath(strRowPath.Substring(strRowPath.LastIndexOf("\") + 1), CStr(gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle)("Name")), 0, Nothing).Split(">"c)
+                                    strName = CStr(gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle)("Name"))
+                                    Dim strExt As String = ""
                                     ' The extension comes from the display name after the last
                                     ' dot, so "archive.tar.gz" gives ".gz". A name with no dot
                                     ' gives an empty extension.
-                                    If InStr(i, ".") > 0 Then
-                                        j = i.Substring(i.LastIndexOf("."))
+                                    If InStr(strName, ".") > 0 Then
+                                        strExt = strName.Substring(strName.LastIndexOf("."))
                                     Else
-                                        j = ""
+                                        strExt = ""
                                     End If
-                                    If System.IO.File.Exists(strMainPath & "\" & s(0) & j) = False Then
+                                    If System.IO.File.Exists(strMainPath & "\" & s(0) & strExt) = False Then
                                         XtraMessageBox.Show(Message("A93"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                                         Exit Sub
                                     End If
                                     If trnLoop.RootNode.Tag = "DV" Then
                                         ' The read-only attribute is set before the chosen program
                                         ' gets the file, so ordinary saves into the store fail.
-                                        System.IO.File.SetAttributes(strMainPath & "\" & s(0) & j, IO.FileAttributes.ReadOnly)
+                                        System.IO.File.SetAttributes(strMainPath & "\" & s(0) & strExt, IO.FileAttributes.ReadOnly)
                                         ' Wait is True, so the audit event and access date are
                                         ' written only after rundll32 returns from the Open With
                                         ' step.
-                                        Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strMainPath & "\" & s(0) & j, AppWinStyle.NormalFocus, True)
-                                        AddEvent(strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1), AuditEvent.ViewFile, Nothing, False)
+                                        Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strMainPath & "\" & s(0) & strExt, AppWinStyle.NormalFocus, True)
+                                        AddEvent(strRowPath.Substring(strRowPath.LastIndexOf("\") + 1), AuditEvent.ViewFile, Nothing, False)
                                         Using fbcom As New FbCommand
                                             fbcom.Connection = fbcon
                                             ' The access time is taken from GetServerDateTime rather
@@ -75,7 +75,7 @@ Partial Public Class frmMain
                                             ' H:mm:ss text. The file is matched on both name and id.
                                             fbcom.CommandText = "update container set FILEACCESSEDDATE = '" & Format(GetServerDateTime(Nothing), "MM/dd/yyyy H:mm:ss") & "' where FILENAME = @FileName AND FILEID = @FileId"
                                             fbcom.Parameters.Add("@FileName", CStr(gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle)("Name")))
-                                            fbcom.Parameters.Add("@FileId", strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1))
+                                            fbcom.Parameters.Add("@FileId", strRowPath.Substring(strRowPath.LastIndexOf("\") + 1))
                                             fbcom.ExecuteNonQuery()
                                         End Using
                                     ElseIf trnLoop.RootNode.Tag = "SV" Then
@@ -84,19 +84,19 @@ Partial Public Class frmMain
                                         ' Safe vault files are first downloaded to the Melranex
                                         ' folder under the user's temp path. A failed download
                                         ' exits without a message.
-                                        If clsFS.DoAction(clsFileServer.Action.Download, s(0) & j, System.IO.Path.GetTempPath & "Melranex\" & s(0) & j, Nothing) = False Then
+                                        If clsFS.DoAction(clsFileServer.Action.Download, s(0) & strExt, System.IO.Path.GetTempPath & "Melranex\" & s(0) & strExt, Nothing) = False Then
                                             Exit Sub
                                         Else
                                             ' The download can report success and still leave no
                                             ' file, so existence is checked again before opening.
-                                            If System.IO.File.Exists(System.IO.Path.GetTempPath & "Melranex\" & s(0) & j) Then
-                                                Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & System.IO.Path.GetTempPath & "Melranex\" & s(0) & j, AppWinStyle.NormalFocus, True)
-                                                AddEvent(strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1), AuditEvent.ViewFile, Nothing, False)
+                                            If System.IO.File.Exists(System.IO.Path.GetTempPath & "Melranex\" & s(0) & strExt) Then
+                                                Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & System.IO.Path.GetTempPath & "Melranex\" & s(0) & strExt, AppWinStyle.NormalFocus, True)
+                                                AddEvent(strRowPath.Substring(strRowPath.LastIndexOf("\") + 1), AuditEvent.ViewFile, Nothing, False)
                                                 Using fbcom As New FbCommand
                                                     fbcom.Connection = fbcon
                                                     fbcom.CommandText = "update container set FILEACCESSEDDATE = '" & Format(GetServerDateTime(Nothing), "MM/dd/yyyy H:mm:ss") & "' where FILENAME = @FileName AND " & "FILEID = @FileId"
                                                     fbcom.Parameters.Add("@FileName", CStr(gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle)("Name")))
-                                                    fbcom.Parameters.Add("@FileId", strCheckoutPath.Substring(strCheckoutPath.LastIndexOf("\") + 1))
+                                                    fbcom.Parameters.Add("@FileId", strRowPath.Substring(strRowPath.LastIndexOf("\") + 1))
                                                     fbcom.ExecuteNonQuery()
                                                 End Using
                                             Else
@@ -130,18 +130,18 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub CloseSafevault()
-        Dim BytC As Byte
+        Dim bytDocTabs As Byte
         Dim tmpInt As Short
-        Dim StrU As String
+        Dim strTag As String
         Try
             ' This starts at Count - 2, so the last tab is never removed. The loop walks backwards
             ' so removals do not shift tabs not yet visited.
             For tmpInt = tabcMain.TabPages.Count - 2 To 0 Step -1
-                StrU = tabcMain.TabPages(tmpInt).Tag
+                strTag = tabcMain.TabPages(tmpInt).Tag
                 ' Only tabs tagged with a numeric node id can belong to a tree node. Those whose
                 ' root is SV are closed.
-                If (IsNumeric(StrU)) Then
-                    If (trvExplorer.FindNodeByID(CInt(StrU)).RootNode.Tag = "SV") Then
+                If (IsNumeric(strTag)) Then
+                    If (trvExplorer.FindNodeByID(CInt(strTag)).RootNode.Tag = "SV") Then
                         tabcMain.TabPages.Remove(tabcMain.TabPages(tmpInt))
                         ' TabPageCol is indexed one higher than the tab position, so both stay
                         ' aligned.
@@ -153,10 +153,10 @@ Partial Public Class frmMain
             ' left open.
             For Each xtp As DevExpress.XtraTab.XtraTabPage In tabcMain.TabPages
                 If xtp.Tag.ToString <> "<Task>" And xtp.Tag.ToString <> "Search" And xtp.Tag.ToString <> "<New Tab>" Then
-                    BytC = BytC + 1
+                    bytDocTabs = bytDocTabs + 1
                 End If
             Next
-            If BytC = 0 Then
+            If bytDocTabs = 0 Then
                 objMain.tabcMain.SelectedTabPage = objMain.tabcMain.TabPages(objMain.tabcMain.TabPages.Count - 1)
                 Select Case trvExplorer.FocusedNode.RootNode.Tag.ToString
                     Case "DV", "SV"

@@ -142,18 +142,18 @@ Partial Public Class frmMain
     Private Sub ExpGrid_Profile(ByVal gdActiveView As DevExpress.XtraGrid.Views.Grid.GridView, ByVal inttab As Int16, Optional ByVal SNode As DevExpress.XtraTreeList.Nodes.TreeListNode = Nothing)
         Dim objFolProp As clsfolproperties
         Dim objPTag As Object
-        Dim objPath As String
+        Dim strDisplayPath As String
         Dim lchkoutby As String
         ' These reads are outside the Try, so a missing focused row or column throws to the
         ' caller.
         Dim strRowTaskId As String = gdActiveView.GetRowCellValue(gdActiveView.FocusedRowHandle, gdActiveView.Columns(6)).ToString
-        objPath = GetDisplayTextPath(Me.trvExplorer.FocusedNode)
+        strDisplayPath = GetDisplayTextPath(Me.trvExplorer.FocusedNode)
         ' Concatenating with the unset objPTag turns the column 0 value into a string. An empty
         ' cell gives an empty tag.
         objPTag = objPTag & gdActiveView.GetRowCellValue(gdActiveView.FocusedRowHandle, gdActiveView.Columns(0))
         lchkoutby = gdActiveView.GetRowCellValue(gdActiveView.FocusedRowHandle, gdActiveView.Columns("Check out"))
         Try
-            objFolProp = New clsfolproperties(strRowTaskId, objPath, objPTag, Nothing, SNode)
+            objFolProp = New clsfolproperties(strRowTaskId, strDisplayPath, objPTag, Nothing, SNode)
             objFolProp.folderexists(inttab)
             objFolProp = Nothing
         Catch ex As Exception
@@ -327,25 +327,25 @@ Partial Public Class frmMain
         Dim listChk As New System.Collections.ArrayList
         Dim objcontrol As Control
         Dim objitemlink As DevExpress.XtraBars.BarItemLink
-        Dim strTag As Object
-        Dim intFlag As Boolean
-        Dim intTabcount As Boolean
+        Dim objTag As Object
+        Dim blnCurrentTasks As Boolean
+        Dim blnNoTabPages As Boolean
         Dim objitem As DevExpress.XtraBars.BarItemLink
         Try
             ' With no tab pages there is no SelectedTabPage to scan, so the scan is skipped.
-            If Me.tabcMain.TabPages.Count = 0 Then intTabcount = True
-            If intTabcount <> True Then
+            If Me.tabcMain.TabPages.Count = 0 Then blnNoTabPages = True
+            If blnNoTabPages <> True Then
                 For Each objcontrol In Me.tabcMain.SelectedTabPage.Controls
                     If TypeOf objcontrol Is DevExpress.XtraEditors.SimpleButton Then
                         If objcontrol.Text = "Current Tasks" Then
-                            intFlag = True
+                            blnCurrentTasks = True
                         End If
                     End If
                 Next
             End If
             For Each objitemlink In Me.tlbMain.ItemLinks
-                strTag = objitemlink.Item.Tag
-                If strTag = "Task" OrElse strTag = "TaskSearch" Then
+                objTag = objitemlink.Item.Tag
+                If objTag = "Task" OrElse objTag = "TaskSearch" Then
                     objitemlink.Item.Visibility = DevExpress.XtraBars.BarItemVisibility.Always
                     If Not Me.gvActiveView Is Nothing Then
                         ' Only the first task node gets "File". Any other task node gets "Unfile",
@@ -469,7 +469,7 @@ Partial Public Class frmMain
 
                 Next
             End If
-            'Added For Focused Issue
+            ' Focuses the grid row of the task in strTaskId.
             Me.setFocus()
 
         Catch ex As Exception

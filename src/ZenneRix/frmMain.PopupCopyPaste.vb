@@ -153,27 +153,27 @@ Partial Public Class frmMain
     Private Sub miPopup_Property_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles miPopup_Property.ItemClick
         Try
             Dim fp As clsfolproperties
-            Dim tempNode As String
+            Dim strNodePath As String
             Dim DisplayPath As String
 
             ' For tags starting with "DR", the Tag itself is the path; for other nodes, the path
             ' is in column 1.
             If trvExplorer.FocusedNode.Tag.ToString.StartsWith("DR") Then 'to chk whether drive folder selected or not 
-                tempNode = trvExplorer.FocusedNode.Tag.ToString
+                strNodePath = trvExplorer.FocusedNode.Tag.ToString
             Else
-                tempNode = trvExplorer.FocusedNode.Item(1)
+                strNodePath = trvExplorer.FocusedNode.Item(1)
             End If
 
             DisplayPath = GetDisplayTextPath(trvExplorer.FocusedNode)
 
-            If tempNode.LastIndexOf("\") = -1 Then
+            If strNodePath.LastIndexOf("\") = -1 Then
                 ' DisplayPath must contain a backslash, or LastIndexOf returns -1 and Substring
                 ' throws into the Catch.
-                fp = New clsfolproperties(tempNode, DisplayPath.Substring(0, DisplayPath.LastIndexOf("\")), trvExplorer.FocusedNode)
+                fp = New clsfolproperties(strNodePath, DisplayPath.Substring(0, DisplayPath.LastIndexOf("\")), trvExplorer.FocusedNode)
                 fp.folderexists(1)
                 fp = Nothing
             Else
-                fp = New clsfolproperties(tempNode, DisplayPath.Substring(0, DisplayPath.LastIndexOf("\")), trvExplorer.FocusedNode)
+                fp = New clsfolproperties(strNodePath, DisplayPath.Substring(0, DisplayPath.LastIndexOf("\")), trvExplorer.FocusedNode)
                 If blnclprof = True Then
                     fp.folderexists(1)
                 Else
@@ -344,14 +344,14 @@ Partial Public Class frmMain
 
             ' The first two characters of the root node's Tag decide the source: "LC" goes through
             ' the Windows clipboard, while "DV" and "SV" go through copyTable and dsCutCopy.
-            Dim tablename As String = Mid(trvExplorer.FocusedNode.RootNode.Tag, 1, 2)
-            If tablename = "LC" Then
+            Dim strRootTag As String = Mid(trvExplorer.FocusedNode.RootNode.Tag, 1, 2)
+            If strRootTag = "LC" Then
 
                 copyStr(0) = trvExplorer.FocusedNode.Item(1)
                 ' The second argument True keeps the file list on the clipboard after the
                 ' application exits.
                 System.Windows.Forms.Clipboard.SetDataObject(New System.Windows.Forms.DataObject(System.Windows.Forms.DataFormats.FileDrop, copyStr), True)
-            ElseIf tablename = "DV" Or tablename = "SV" Then
+            ElseIf strRootTag = "DV" Or strRootTag = "SV" Then
                 dsCutCopy.Clear()
                 mi_btnPaste.Enabled = True
                 copyTable.Clear()
@@ -453,11 +453,11 @@ Partial Public Class frmMain
             Dim data As New System.Windows.Forms.DataObject
             System.Windows.Forms.Clipboard.SetDataObject(data)
             cutCopyFlag = "Cut"
-            Dim tablename As String = Mid(trvExplorer.FocusedNode.RootNode.Tag, 1, 2)
-            If tablename = "LC" Then
+            Dim strRootTag As String = Mid(trvExplorer.FocusedNode.RootNode.Tag, 1, 2)
+            If strRootTag = "LC" Then
                 copyStr(0) = trvExplorer.FocusedNode.Item(1)
                 System.Windows.Forms.Clipboard.SetDataObject(New System.Windows.Forms.DataObject(System.Windows.Forms.DataFormats.FileDrop, copyStr), True)
-            ElseIf tablename = "DV" Or tablename = "SV" Then
+            ElseIf strRootTag = "DV" Or strRootTag = "SV" Then
                 copyTable.Clear()
                 Dim cRow As DataRow
                 cRow = copyTable.NewRow
@@ -500,18 +500,18 @@ Partial Public Class frmMain
                 Exit Function
             End If
 
-            Dim strDirInfo As New DirectoryInfo(dirName)
+            Dim objDirInfo As New DirectoryInfo(dirName)
             Dim intCount As Short
             ' Subfolders are emptied and removed first, then the files, then the folder itself,
             ' because Directory.Delete without the recursive flag throws on a folder that still
             ' has content. The return values of the recursive calls are not checked; a failed
             ' child shows up through blnException and the throw from the parent's
             ' Directory.Delete.
-            Dim arrDir() As DirectoryInfo = strDirInfo.GetDirectories
+            Dim arrDir() As DirectoryInfo = objDirInfo.GetDirectories
             For intCount = 0 To arrDir.Length - 1
                 DeleteSafeDocFile(arrDir(intCount).FullName)
             Next
-            Dim arrFile() As FileInfo = strDirInfo.GetFiles
+            Dim arrFile() As FileInfo = objDirInfo.GetFiles
             For intCount = 0 To arrFile.Length - 1
                 'Setting Attribute of the specified path as File Attributes standard method as Comman IO does not have
                 ' any method to delete Hidden or System file i.e. files with attributes other than FileAttributes.Normal
@@ -520,7 +520,7 @@ Partial Public Class frmMain
             Next
             'Setting Attribute of the specified path as File Attributes standard method as Comman IO does not have
             ' any method to delete Hidden or System folder i.e. Folder with attributes other than FileAttributes.Normal
-            strDirInfo.Attributes = FileAttributes.Normal
+            objDirInfo.Attributes = FileAttributes.Normal
             Directory.Delete(dirName)
             DeleteSafeDocFile = True
         Catch ex As Exception

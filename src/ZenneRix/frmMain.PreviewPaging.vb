@@ -32,9 +32,9 @@ Partial Public Class frmMain
             Dim extension As String
             Dim hBitmap As IntPtr
             Dim hDIB As IntPtr
-            Dim hDibGray As IntPtr
+            Dim hThumbnail As IntPtr
             Dim noofpages As Integer
-            Dim ovr As FbCommand
+            Dim fbcomAccessDate As FbCommand
 
             If Not gvActiveView Is Nothing Then
 
@@ -115,10 +115,10 @@ Partial Public Class frmMain
                     ' Every page step on a non-"LC" document stamps FILEACCESSEDDATE with server
                     ' time, formatted as MM/dd/yyyy H:mm:ss.
                     If Not ((trvExplorer.FocusedNode.RootNode.Tag = "LC")) Then
-                        ovr = New FbCommand("Update container set FILEACCESSEDDATE ='" & Format(GetServerDateTime(Nothing), "MM/dd/yyyy H:mm:ss") & "' where FILEID = @FILEID", fbcon)
-                        ovr.Parameters.Add("@FILEID", FileID.Substring(FileID.LastIndexOf("\") + 1))
-                        ovr.ExecuteNonQuery()
-                        ovr.Dispose()
+                        fbcomAccessDate = New FbCommand("Update container set FILEACCESSEDDATE ='" & Format(GetServerDateTime(Nothing), "MM/dd/yyyy H:mm:ss") & "' where FILEID = @FILEID", fbcon)
+                        fbcomAccessDate.Parameters.Add("@FILEID", FileID.Substring(FileID.LastIndexOf("\") + 1))
+                        fbcomAccessDate.ExecuteNonQuery()
+                        fbcomAccessDate.Dispose()
                     End If
 
                     ' An index outside 0 to noofpages-1 loads nothing and leaves the buttons as
@@ -152,15 +152,15 @@ Partial Public Class frmMain
                         End If
 
                         ' The page is scaled to WT by HT before display.
-                        hDibGray = EZTwain.DIB_Thumbnail(hBitmap, CInt(WT), CInt(HT))
-                        hDIB = EZTwain.DIB_ToDibSection(hDibGray)
+                        hThumbnail = EZTwain.DIB_Thumbnail(hBitmap, CInt(WT), CInt(HT))
+                        hDIB = EZTwain.DIB_ToDibSection(hThumbnail)
                         ' FromHbitmap gives an independent GDI+ image, so the native handles can
                         ' be freed right after.
                         picPrev.Image = System.Drawing.Image.FromHbitmap(hDIB)
                         EZTwain.DIB_Free(hDIB)
 
                         EZTwain.DIB_Free(hBitmap)
-                        EZTwain.DIB_Free(hDibGray)
+                        EZTwain.DIB_Free(hThumbnail)
 
 
                         ' Next is disabled on the last page and Prev on page 0. For 3 pages, index
@@ -202,9 +202,9 @@ Partial Public Class frmMain
             Dim extension As String
             Dim hBitmap As IntPtr
             Dim hDIB As IntPtr
-            Dim hDibGray As IntPtr
+            Dim hThumbnail As IntPtr
             Dim noofpages As Integer
-            Dim ovr As FbCommand
+            Dim fbcomAccessDate As FbCommand
 
             If Not gvActiveView Is Nothing Then
 
@@ -278,10 +278,10 @@ Partial Public Class frmMain
 
                     ' Stamps the server-time access date for non-"LC" documents on each step.
                     If Not ((trvExplorer.FocusedNode.RootNode.Tag = "LC")) Then
-                        ovr = New FbCommand("Update container set FILEACCESSEDDATE ='" & Format(GetServerDateTime(Nothing), "MM/dd/yyyy H:mm:ss") & "' where FILEID = @FILEID", fbcon)
-                        ovr.Parameters.Add("@FILEID", FileID.Substring(FileID.LastIndexOf("\") + 1))
-                        ovr.ExecuteNonQuery()
-                        ovr.Dispose()
+                        fbcomAccessDate = New FbCommand("Update container set FILEACCESSEDDATE ='" & Format(GetServerDateTime(Nothing), "MM/dd/yyyy H:mm:ss") & "' where FILEID = @FILEID", fbcon)
+                        fbcomAccessDate.Parameters.Add("@FILEID", FileID.Substring(FileID.LastIndexOf("\") + 1))
+                        fbcomAccessDate.ExecuteNonQuery()
+                        fbcomAccessDate.Dispose()
                     End If
 
                     If intNoOfPages < noofpages And intNoOfPages >= 0 Then
@@ -308,13 +308,13 @@ Partial Public Class frmMain
                             Exit Sub
                         End If
 
-                        hDibGray = EZTwain.DIB_Thumbnail(hBitmap, CInt(WT), CInt(HT))
-                        hDIB = EZTwain.DIB_ToDibSection(hDibGray)
+                        hThumbnail = EZTwain.DIB_Thumbnail(hBitmap, CInt(WT), CInt(HT))
+                        hDIB = EZTwain.DIB_ToDibSection(hThumbnail)
                         picPrev.Image = System.Drawing.Image.FromHbitmap(hDIB)
                         EZTwain.DIB_Free(hDIB)
 
                         EZTwain.DIB_Free(hBitmap)
-                        EZTwain.DIB_Free(hDibGray)
+                        EZTwain.DIB_Free(hThumbnail)
 
 
                         ' Next is disabled on the last page and Prev on page 0.

@@ -147,13 +147,13 @@ Partial Public Class frmMain
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
             DocFolderPath = getXml("docslocation") & "\Docs"
-            Dim ow As New DevExpress.Utils.WaitDialogForm("", "Archive in progress..." & vbCrLf & "Please wait...", New System.Drawing.Size(250, 75), Me)
+            Dim dlgWaiting As New DevExpress.Utils.WaitDialogForm("", "Archive in progress..." & vbCrLf & "Please wait...", New System.Drawing.Size(250, 75), Me)
             Application.DoEvents()
             Dim objoptimize As New clsOptimize(DocFolderPath)
             objoptimize.Optimize(True)
 
             'To load folders datatable
-            Dim db As New FbDataAdapter
+            Dim da As New FbDataAdapter
             Dim cmd As New FbCommand
             dtFolder = New DataTable
 
@@ -161,15 +161,15 @@ Partial Public Class frmMain
 
             cmd.CommandText = "select folderid,foldername from folderstructure"
             cmd.Connection = fbcon
-            db.SelectCommand = cmd
-            db.Fill(dtFolder)
+            da.SelectCommand = cmd
+            da.Fill(dtFolder)
 
             tmpArr(0) = dtFolder.Columns("folderid")
             dtFolder.PrimaryKey = tmpArr
 
             'To load files related data
             cmd.CommandText = "select fileid,filename,filepath from container"
-            db.Fill(dtContainer)
+            da.Fill(dtContainer)
 
             ' A primary key is required for the Rows.Find lookups in ExportDocs.
             tmpPkeyArr(0) = dtContainer.Columns("fileid")
@@ -179,10 +179,10 @@ Partial Public Class frmMain
             ' blnExport is set to True by ExportDocs when an exception is caught at any depth of
             ' the recursion.
             If blnExport = False Then
-                ow.Dispose()
+                dlgWaiting.Dispose()
                 XtraMessageBox.Show(Message("A225"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
-                ow.Dispose()
+                dlgWaiting.Dispose()
                 XtraMessageBox.Show(Message("A226"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
             Me.Cursor = System.Windows.Forms.Cursors.Arrow
@@ -191,7 +191,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub ExportDocs(ByVal dirName As String, ByVal blnSafeInfo As Boolean, ByVal blnSafeInfo1 As Boolean, ByVal blnSafeInfo2 As Boolean, Optional ByVal spath As String = "")
+    Private Sub ExportDocs(ByVal dirName As String, ByVal blnSafeInfo As Boolean, ByVal blnWriteSafeInfo As Boolean, ByVal blnExportSafeFolder As Boolean, Optional ByVal spath As String = "")
         ' Static: the value is kept across calls and through the recursion, and the initializer
         ' runs only once, so the root call sets it again below from spath.
         Static strDocPath As String = spath & "\Docs"
@@ -217,14 +217,14 @@ Partial Public Class frmMain
             If Not drDoc Is Nothing Then
                 ' The FD00000001 folder is created only when secure records are included. The root
                 ' call has no row here, so it creates nothing at this point.
-                If InStr(dirName, "FD00000001") <> 0 And blnSafeInfo2 = True Then
+                If InStr(dirName, "FD00000001") <> 0 And blnExportSafeFolder = True Then
                     Directory.CreateDirectory(strDocPath)
                 ElseIf InStr(dirName, "FD00000001") = 0 Then
                     Directory.CreateDirectory(strDocPath)
                 End If
 
             End If
-            If blnSafeInfo1 = True Then
+            If blnWriteSafeInfo = True Then
                 Directory.CreateDirectory(strDocPath & "\SafeInfo")
                 Dim objCmd As New FbCommand
                 objCmd = New FbCommand("select * from category", fbcon)
@@ -234,7 +234,7 @@ Partial Public Class frmMain
                 End While
                 objDr.Close()
                 objCmd.Dispose()
-                blnSafeInfo1 = False
+                blnWriteSafeInfo = False
             End If
 
             subDirs = conDir.GetDirectories()
@@ -261,7 +261,7 @@ Partial Public Class frmMain
                     If Not GetPath(drDoc("fileid"), drDoc("filename"), 0, Nothing).StartsWith("FD00000001") Then
                         File.Copy(Files(i).FullName, ((strDocPath & "\") & drDoc("filename")), True)
                     Else
-                        If blnSafeInfo2 = True Then
+                        If blnExportSafeFolder = True Then
                             File.Copy(Files(i).FullName, ((strDocPath & "\") & drDoc("filename")), True)
                             SecureFile((strDocPath & "\") & drDoc("filename"), False, "")
                         End If
@@ -270,13 +270,13 @@ Partial Public Class frmMain
             Next
             For i = 0 To subDirs.Length - 1
                 ' The FD00000001 subtree is skipped entirely unless secure records are included.
-                If (subDirs(i).Name = "FD00000001") And (blnSafeInfo2 = False) Then
+                If (subDirs(i).Name = "FD00000001") And (blnExportSafeFolder = False) Then
                     GoTo NextLoop
                 End If
-                ' Recursive calls pass False for blnSafeInfo1, so the SafeInfo export runs only at
+                ' Recursive calls pass False for blnWriteSafeInfo, so the SafeInfo export runs only at
                 ' the top level. spath is omitted because strDocPath already holds the current
                 ' target.
-                ExportDocs(subDirs(i).FullName, blnSafeInfo, False, blnSafeInfo2)
+                ExportDocs(subDirs(i).FullName, blnSafeInfo, False, blnExportSafeFolder)
 NextLoop:
             Next
             ' Removes the segment this call appended, so the shared path points at the parent
@@ -385,7 +385,7 @@ NextLoop:
             Dim hBitmap As IntPtr
             Dim objPreview As frmPreviewPdf
             Dim strPath As String
-            Dim strStartupPath As String
+            Dim strPreviewPath As String
             Dim strFileNamenExt As String
             Dim i As Int32 = 1
 
@@ -404,7 +404,7 @@ NextLoop:
                     strFileNamenExt = GetPath(strPath.Substring(strPath.LastIndexOf("\") + 1), gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle).Item("Name"), 0, Nothing)
                     ' Only the part of the GetPath result before the first '>' is used, as the
                     ' file path relative to strMainPath.
-                    strFIleNameArr = strFileNamenExt.Split(CType(">", Char))
+                    strFIleNameArr = strFileNamenExt.Split(">"c)
                     strFileNamenExt = gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle).Item("Name")
                     If InStr(strFileNamenExt, ".") > 0 Then
                         strFileNamenExt = strFileNamenExt.Substring(strFileNamenExt.LastIndexOf("."))
@@ -422,15 +422,15 @@ NextLoop:
                         ' SecureFile is applied to that copy. The copy's name uses the lowercased
                         ' extension.
                         File.Copy(strMainPath & "\" & strFIleNameArr(0) & strFileNamenExt.ToLower, Path.GetTempPath & "Melranex\" & strFIleNameArr(0).Substring(strFIleNameArr(0).LastIndexOf("\") + 1) & strFileNamenExt.ToLower, True)
-                        strStartupPath = Path.GetTempPath & "Melranex\" & strFIleNameArr(0).Substring(strFIleNameArr(0).LastIndexOf("\") + 1) & strFileNamenExt.ToLower
-                        SecureFile(strStartupPath, False, "")
+                        strPreviewPath = Path.GetTempPath & "Melranex\" & strFIleNameArr(0).Substring(strFIleNameArr(0).LastIndexOf("\") + 1) & strFileNamenExt.ToLower
+                        SecureFile(strPreviewPath, False, "")
                     Else
-                        strStartupPath = strMainPath & "\" & strFIleNameArr(0) & strFileNamenExt
+                        strPreviewPath = strMainPath & "\" & strFIleNameArr(0) & strFileNamenExt
                     End If
                     If strFileNamenExt.ToLower = ".pdf" Or strFileNamenExt.ToLower = ".tif" Or strFileNamenExt.ToLower = ".tiff" Then
                         ' A page count is read only for PDF and TIFF files. All other files count
                         ' as one page, and -1 means the file could not be read.
-                        i = EZTwain.DIB_GetFilePageCount(strStartupPath)
+                        i = EZTwain.DIB_GetFilePageCount(strPreviewPath)
                     Else
                         i = 1
                     End If
@@ -440,7 +440,7 @@ NextLoop:
                     End If
                     ' Page 0 is selected so the load below reads the first page.
                     EZTwain.DIB_SelectPageToLoad(0)
-                    hBitmap = EZTwain.DIB_LoadFromFilename(strStartupPath)
+                    hBitmap = EZTwain.DIB_LoadFromFilename(strPreviewPath)
                     If hBitmap.Equals(IntPtr.Zero) And (strFileNamenExt.ToLower = ".pdf" Or strFileNamenExt.ToLower = ".tif" Or strFileNamenExt.ToLower = ".tiff") Then
                         XtraMessageBox.Show(Me, Message("A263"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         hBitmap = IntPtr.Zero
@@ -460,11 +460,11 @@ NextLoop:
                     cmd.ExecuteNonQuery()
                     cmd.Dispose()
                     If trvExplorer.FocusedNode.RootNode.Tag = "SV" Then
-                        objPreview = New frmPreviewPdf(strStartupPath, intNoOfPages, False, True, False)
+                        objPreview = New frmPreviewPdf(strPreviewPath, intNoOfPages, False, True, False)
                     ElseIf tabcMain.SelectedTabPage.Tag.ToString() = "Search" Then
-                        objPreview = New frmPreviewPdf(strStartupPath, intNoOfPages, True, False, False)
+                        objPreview = New frmPreviewPdf(strPreviewPath, intNoOfPages, True, False, False)
                     Else
-                        objPreview = New frmPreviewPdf(strStartupPath, intNoOfPages, False, False, False)
+                        objPreview = New frmPreviewPdf(strPreviewPath, intNoOfPages, False, False, False)
                     End If
                     objPreview.ShowDialog()
                     objPreview.Dispose()

@@ -131,11 +131,11 @@ Partial Public Class frmMain
     Private Sub misvgdOpen_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles misvgdOpen.ItemClick
         Try
             Dim PresentNode As Nodes.TreeListNode
-            Dim strProcess As Cursor
+            Dim curPrevious As Cursor
             PresentNode = trvExplorer.FocusedNode
             ' The previous cursor is saved so it can be restored once the wait cursor is no longer
             ' needed.
-            strProcess = Cursor.Current
+            curPrevious = Cursor.Current
             Cursor.Current = Cursors.WaitCursor
             If PresentNode.Level = 0 Then
 
@@ -201,11 +201,11 @@ Partial Public Class frmMain
 
                     ElseIf trvExplorer.FocusedNode.Level = 2 Then
 
-                        Dim CategoryName As String
-                        CategoryName = gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Name"))
+                        Dim strItemId As String
+                        strItemId = gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Name"))
                         Dim objClsmyinfoEdit As New clsMyInfo(tabcMain.SelectedTabPage, trvExplorer, 1, objMain.svPopupGrid, objMain.popupPrint)
                         objClsmyinfoEdit.FolderGV(trvExplorer.FocusedNode, gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Name")))
-                        objClsmyinfoEdit.FillMyInformationDetails(CategoryName, ItemValue)
+                        objClsmyinfoEdit.FillMyInformationDetails(strItemId, ItemValue)
                         objClsmyinfoEdit.btnAdd.Text = "&New Item"
                         objClsmyinfoEdit.btnAdd.ToolTip = "New Item"
                         tabcMain.SelectedTabPage.Text = Replace(ItemValue, "&", "&&")
@@ -216,7 +216,7 @@ Partial Public Class frmMain
                     tabcMain.SelectedTabPage.Tag = trvExplorer.FocusedNode.Id
                 End If
             End If
-            Cursor.Current = strProcess
+            Cursor.Current = curPrevious
             optimizeMemory()
         Catch ex As Exception
             If Show_Error Then MessageBox.Show(ex.ToString)
@@ -421,7 +421,7 @@ Partial Public Class frmMain
     Public Sub SetRecyclebinIcon(Optional ByVal myTran As FbTransaction = Nothing)
         Try
             Dim Appname As String = System.Reflection.Assembly.GetExecutingAssembly.GetName.Name.ToString
-            Dim strImage As IO.Stream
+            Dim strmImage As IO.Stream
             Dim ObjCmd As FbCommand
             If Not myTran Is Nothing Then
                 ObjCmd = New FbCommand("select count(*) from recyclebin", fbcon, myTran)
@@ -435,11 +435,11 @@ Partial Public Class frmMain
             If itemcount > 0 Then
                 ' Resource names are resolved relative to the namespace of Me.GetType, so both PNG
                 ' files must be embedded under this form's namespace.
-                strImage = System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(Me.GetType, "FullRecyclebin.png")
+                strmImage = System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(Me.GetType, "FullRecyclebin.png")
             Else
-                strImage = System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(Me.GetType, "EmptyRecyclebin.png")
+                strmImage = System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(Me.GetType, "EmptyRecyclebin.png")
             End If
-            btnRecyclebin.Glyph = System.Drawing.Image.FromStream(strImage)
+            btnRecyclebin.Glyph = System.Drawing.Image.FromStream(strmImage)
             ' Refreshing the icon also resets the preview picture.
             objMain.picPrev.Image = SetNoPreviewImage()
             optimizeMemory()

@@ -489,13 +489,13 @@ Partial Public Class frmMain
 
     Private Sub misvNew_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles misvNew.ItemClick
         Try
-            Dim objMangeci As frmAddCategory
+            Dim objAddCategory As frmAddCategory
             Dim objsVault As clsMyInfo
             Select Case trvExplorer.FocusedNode.Level
                 Case 1
                     If SafeLogin() = True Then
-                        objMangeci = New frmAddCategory("N", 0)
-                        objMangeci.ShowDialog()
+                        objAddCategory = New frmAddCategory("N", 0)
+                        objAddCategory.ShowDialog()
                         ' The list node is refreshed after the modal dialog closes so a new
                         ' category appears.
                         objMain.RefreshSafevault(trvExplorer.FocusedNode)
@@ -547,15 +547,15 @@ Partial Public Class frmMain
     Private Sub misvEdit_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles misvEdit.ItemClick
 
         Try
-            Dim objMangeci As frmAddCategory
+            Dim objAddCategory As frmAddCategory
             Dim objsVault As clsMyInfo
             Select Case trvExplorer.FocusedNode.Level
                 Case 1
                 Case 2
                     If SafeLogin() = True Then
-                        objMangeci = New frmAddCategory("E", trvExplorer.FocusedNode.Item(1))
-                        objMangeci.ShowDialog()
-                        objMangeci.Dispose()
+                        objAddCategory = New frmAddCategory("E", trvExplorer.FocusedNode.Item(1))
+                        objAddCategory.ShowDialog()
+                        objAddCategory.Dispose()
                         ' The parent list is refreshed because categories are matched by name and
                         ' an edit may rename one.
                         objMain.RefreshSafevault(trvExplorer.FocusedNode.ParentNode)

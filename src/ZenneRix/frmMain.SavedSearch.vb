@@ -212,16 +212,16 @@ Partial Public Class frmMain
         Dim fcommand As FbCommand
         fcommand = New FbCommand("select max(SSNO) from SAVESEARCH", fbcon)
         Try
-            Dim iSOIdx As Integer
+            Dim intSSNo As Integer
             ' A DBNull maximum means the table is empty, so numbering starts at 1. Otherwise
             ' the result is max+1; for example, a maximum of 7 gives 8.
-            iSOIdx = IIf(IsDBNull(fcommand.ExecuteScalar), 0, fcommand.ExecuteScalar)
-            If iSOIdx <> 0 Then
-                iSOIdx = iSOIdx + 1
-                Return iSOIdx
+            intSSNo = IIf(IsDBNull(fcommand.ExecuteScalar), 0, fcommand.ExecuteScalar)
+            If intSSNo <> 0 Then
+                intSSNo = intSSNo + 1
+                Return intSSNo
             Else
-                iSOIdx = 1
-                Return iSOIdx
+                intSSNo = 1
+                Return intSSNo
             End If
         Catch ex As Exception
         Finally

@@ -204,7 +204,7 @@ Partial Public Class frmMain
             Dim i As Int16
             Dim intFolFileCount As Integer
             Dim strFilePath As String
-            Dim objSelectFolder As String
+            Dim strDestFolder As String
             objSelrows = gvActiveView.GetSelectedRows()
             blnFileExpError = False
 
@@ -219,10 +219,10 @@ Partial Public Class frmMain
             End If
 
             Dim windowId As Integer = Me.Handle.ToInt32()
-            objSelectFolder = BrowseForFolder(windowId, strDPETitle, True, False)
+            strDestFolder = BrowseForFolder(windowId, strDPETitle, True, False)
             ' Nothing means the dialog was cancelled, so we leave before the cursor or progress
             ' form change.
-            If objSelectFolder Is Nothing Then
+            If strDestFolder Is Nothing Then
                 Exit Sub
             End If
 
@@ -274,19 +274,19 @@ Partial Public Class frmMain
                     strFilePath = strFilePath.Substring(gvActiveView.GetDataRow(objSelrows(i))("Path").ToString.LastIndexOf("\") + 1)
                     If blnChrLimit Then Exit For
                     If strFilePath.StartsWith("FD") Then
-                        If Directory.Exists(objSelectFolder & "\" & gvActiveView.GetDataRow(objSelrows(i))("Name").ToString) Then
+                        If Directory.Exists(strDestFolder & "\" & gvActiveView.GetDataRow(objSelrows(i))("Name").ToString) Then
                             ' When a folder of the same name already exists, the user must
                             ' confirm. Only a confirmed copy passes True as the last argument, and
                             ' No skips that folder.
                             If XtraMessageBox.Show("Destination path already contains folder """ & gvActiveView.GetDataRow(objSelrows(i))("Name").ToString & """. " & Message("A177"), strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-                                obj.PasteFolderFile(gvActiveView.GetDataRow(objSelrows(i)), objSelectFolder.ToString, False, objfilestat, False, True)
+                                obj.PasteFolderFile(gvActiveView.GetDataRow(objSelrows(i)), strDestFolder.ToString, False, objfilestat, False, True)
                             End If
                         Else
-                            obj.PasteFolderFile(gvActiveView.GetDataRow(objSelrows(i)), objSelectFolder.ToString, False, objfilestat, False, False)
+                            obj.PasteFolderFile(gvActiveView.GetDataRow(objSelrows(i)), strDestFolder.ToString, False, objfilestat, False, False)
                         End If
                     Else
                         ' Rows that are not folders are copied without an existence prompt here.
-                        obj.PasteFolderFile(gvActiveView.GetDataRow(objSelrows(i)), objSelectFolder.ToString, False, objfilestat, False, False)
+                        obj.PasteFolderFile(gvActiveView.GetDataRow(objSelrows(i)), strDestFolder.ToString, False, objfilestat, False, False)
                     End If
 
                 End If

@@ -85,7 +85,7 @@ Partial Public Class frmMain
     Private Sub tabcMain_SelectedPageChanged(ByVal sender As Object, ByVal e As DevExpress.XtraTab.TabPageChangedEventArgs) Handles tabcMain.SelectedPageChanged
         Try
             Dim ctl As Control
-            Dim RowTag, strpath, strUseStatus As String
+            Dim RowTag, strpath, strRowPath As String
             Dim selectedRows(), i As Integer
             Dim focusedNode As TreeListNode
             If tabcMain.TabPages.Count = 0 Then Exit Sub
@@ -364,7 +364,7 @@ Partial Public Class frmMain
                         MenuEnableDisable("SV", "0")
                     ElseIf gvActiveView.FocusedRowHandle > 0 Then
                         If gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns(0)).ToString() <> ".." Then
-                            strUseStatus = gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns(6))
+                            strRowPath = gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns(6))
 
                             ' The column 6 value is tested in this order: a "DR" prefix, then a
                             ' last path segment starting with "FL", then an exact length of 10,
@@ -372,14 +372,14 @@ Partial Public Class frmMain
                             ' first 10 characters after the last backslash give "FL12345678". A
                             ' value shorter than 2 characters throws here and is reported by the
                             ' outer Catch, leaving the menus as they were.
-                            If strUseStatus.Substring(0, 2) = "DR" Then
+                            If strRowPath.Substring(0, 2) = "DR" Then
                                 MenuEnableDisable("DV", "0")
-                            ElseIf strUseStatus.Substring(strUseStatus.LastIndexOf("\") + 1).Substring(0, 2) = "FL" Then
-                                MenuEnableDisable(strUseStatus.Substring(strUseStatus.LastIndexOf("\") + 1).Substring(0, 10), gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, "Check Out"))
-                            ElseIf strUseStatus.Length() = 10 Then
-                                MenuEnableDisable(strUseStatus, "0")
-                            ElseIf strUseStatus.Substring(strUseStatus.LastIndexOf("\") + 1).Substring(0, 2) = "FD" Then
-                                MenuEnableDisable(strUseStatus.Substring(strUseStatus.LastIndexOf("\") + 1).Substring(0, 10), "0")
+                            ElseIf strRowPath.Substring(strRowPath.LastIndexOf("\") + 1).Substring(0, 2) = "FL" Then
+                                MenuEnableDisable(strRowPath.Substring(strRowPath.LastIndexOf("\") + 1).Substring(0, 10), gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, "Check Out"))
+                            ElseIf strRowPath.Length() = 10 Then
+                                MenuEnableDisable(strRowPath, "0")
+                            ElseIf strRowPath.Substring(strRowPath.LastIndexOf("\") + 1).Substring(0, 2) = "FD" Then
+                                MenuEnableDisable(strRowPath.Substring(strRowPath.LastIndexOf("\") + 1).Substring(0, 10), "0")
                             End If
                         Else
                             LCMenuEnableDisable(2, "")
@@ -407,28 +407,28 @@ Partial Public Class frmMain
     ''' </summary>
     Public Function CheckChild(ByVal Drid As String) As Boolean
         'To cehk whether olfer or file is there inside the folder
-        Dim mycon As FbCommand
-        Dim drcontid As Short
-        Dim drstrid As Short
+        Dim mycmd As FbCommand
+        Dim intFileCount As Short
+        Dim intFolderCount As Short
         Try
             ' An ID starting with "DR" is a folderheader value. It is replaced by the matching
             ' folderid, so both counts below query by folderid.
             If Drid.Substring(0, 2) = "DR" Then
-                mycon = New FbCommand("select folderid from folderstructure where folderheader=@Drid", fbcon)
-                mycon.Parameters.Add("@Drid", Drid)
-                Drid = CStr(mycon.ExecuteScalar())
-                mycon.Dispose()
+                mycmd = New FbCommand("select folderid from folderstructure where folderheader=@Drid", fbcon)
+                mycmd.Parameters.Add("@Drid", Drid)
+                Drid = CStr(mycmd.ExecuteScalar())
+                mycmd.Dispose()
             End If
-            mycon = New FbCommand("select count(*) from container where folderid=@Drid", fbcon)
-            mycon.Parameters.Add("@Drid", Drid)
-            drcontid = mycon.ExecuteScalar()
-            mycon.Dispose()
-            mycon = New FbCommand("select count(*) from folderstructure where folderheader=@Drid", fbcon)
-            mycon.Parameters.Add("@Drid", Drid)
-            drstrid = mycon.ExecuteScalar()
+            mycmd = New FbCommand("select count(*) from container where folderid=@Drid", fbcon)
+            mycmd.Parameters.Add("@Drid", Drid)
+            intFileCount = mycmd.ExecuteScalar()
+            mycmd.Dispose()
+            mycmd = New FbCommand("select count(*) from folderstructure where folderheader=@Drid", fbcon)
+            mycmd.Parameters.Add("@Drid", Drid)
+            intFolderCount = mycmd.ExecuteScalar()
             ' Either kind of child is enough; a folder with files but no subfolders still counts
             ' as non-empty.
-            If drcontid > 0 Or drstrid > 0 Then
+            If intFileCount > 0 Or intFolderCount > 0 Then
                 CheckChild = True
                 Exit Function
             End If
@@ -436,7 +436,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             If Show_Error Then MessageBox.Show(ex.ToString)
         Finally
-            If mycon IsNot Nothing Then mycon.Dispose()
+            If mycmd IsNot Nothing Then mycmd.Dispose()
         End Try
 
     End Function

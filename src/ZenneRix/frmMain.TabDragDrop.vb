@@ -365,11 +365,11 @@ Partial Public Class frmMain
                             ' prefixes show nothing but still cancel the drop.
                             If nodeTabPage Is nodeget Then
                                 arrSelectedRows = (gvActiveView.GetSelectedRows())
-                                Dim Val As String
-                                Val = UCase(Mid(Path.GetFileName(CType(gvActiveView.GetRowCellValue(arrSelectedRows(0), gvActiveView.Columns("Path")), String)), 1, 2))
-                                If Val = "FL" Then
+                                Dim strType As String
+                                strType = UCase(Mid(Path.GetFileName(CType(gvActiveView.GetRowCellValue(arrSelectedRows(0), gvActiveView.Columns("Path")), String)), 1, 2))
+                                If strType = "FL" Then
                                     XtraMessageBox.Show(Message("A68") & gvActiveView.GetRowCellValue(arrSelectedRows(0), gvActiveView.Columns("Name")) & Message("A70"), strDPETitle, MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information)
-                                ElseIf Val = "FD" Then
+                                ElseIf strType = "FD" Then
                                     XtraMessageBox.Show(Message("A68") & gvActiveView.GetRowCellValue(arrSelectedRows(0), gvActiveView.Columns("Name")) & Message("A69"), strDPETitle, MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information)
                                 End If
                                 blnFlagDragDrop = False

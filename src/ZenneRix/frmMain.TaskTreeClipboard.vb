@@ -231,21 +231,21 @@ Partial Public Class frmMain
 
     Private Sub addChildNode(ByVal node As TreeListNode)
 
-        Dim rudarDr As FbDataReader
+        Dim drChildren As FbDataReader
         Dim folderid As String
         Dim rs As FbDataReader
         Dim blnDV As Boolean
         Try
             If node.Tag.ToString.Substring(0, 2) = "FD" Then
-                rudarDr = objTrvFill.ChildFolderDocs(node.Tag)
+                drChildren = objTrvFill.ChildFolderDocs(node.Tag)
             ElseIf node.Tag.ToString.Substring(0, 2) = "DR" Then
                 ' Drawer nodes load their children by the value in Item(1), while folder nodes use
                 ' their tag.
-                rudarDr = objTrvFill.ChildFolderDocs(node.Item(1))
+                drChildren = objTrvFill.ChildFolderDocs(node.Item(1))
             ElseIf node.Tag = "SV" Then
-                rudarDr = objTrvFill.ChildFolderDocs("Safevault")
+                drChildren = objTrvFill.ChildFolderDocs("Safevault")
             ElseIf node.Tag = "DV" Then
-                rudarDr = objTrvFill.ChildFolderDocs("Melranex")
+                drChildren = objTrvFill.ChildFolderDocs("Melranex")
                 blnDV = True
             End If
 
@@ -263,39 +263,39 @@ Partial Public Class frmMain
 
             Next
 
-            While rudarDr.Read()
+            While drChildren.Read()
                 ' Under the "DV" root the id comes from column 3 of the reader; elsewhere it comes
                 ' from column 0.
                 If blnDV = True Then
-                    folderid = rudarDr.Item(3)
+                    folderid = drChildren.Item(3)
                 Else
-                    folderid = rudarDr.Item(0)
+                    folderid = drChildren.Item(0)
                 End If
 
 
                 ' Rows whose id is already a kept child are skipped, so a refresh adds only new
                 ' entries and never duplicates a node.
-                If ar.Contains(rudarDr.Item(0)) = False Then
+                If ar.Contains(drChildren.Item(0)) = False Then
                     Dim childnodes As TreeListNode
-                    If rudarDr.Item(0).ToString.Substring(0, 2) = "DR" Then
+                    If drChildren.Item(0).ToString.Substring(0, 2) = "DR" Then
                         Dim Command1 As New FbCommand
                         With Command1
                             .CommandText = "SELECTDRFL"
                             .CommandType = CommandType.StoredProcedure
                             .Connection = fbcon
                             .Parameters.Add("@INTID", 2)
-                            .Parameters.Add("@FLID", rudarDr.Item(0))
+                            .Parameters.Add("@FLID", drChildren.Item(0))
                         End With
                         rs = Command1.ExecuteReader
                         ' A drawer is appended only when SELECTDRFL returns a row. Its image and
                         ' selected image both come from the drawer's iconid.
                         If rs.Read() Then
                             Dim com As New FbCommand("Select iconid from drawer where drawerid=@DRAWERID", fbcon)
-                            com.Parameters.Add("@DRAWERID", rudarDr.Item(0))
-                            Dim i As Short = com.ExecuteScalar
-                            childnodes = trvExplorer.AppendNode(New Object() {rudarDr.Item(1)}, node.Id, -1, i, i)
-                            childnodes.Tag = rudarDr.Item(0)
-                            childnodes.HasChildren = objTrvFill.HasCabinet(rudarDr.Item(0))
+                            com.Parameters.Add("@DRAWERID", drChildren.Item(0))
+                            Dim intIconId As Short = com.ExecuteScalar
+                            childnodes = trvExplorer.AppendNode(New Object() {drChildren.Item(1)}, node.Id, -1, intIconId, intIconId)
+                            childnodes.Tag = drChildren.Item(0)
+                            childnodes.HasChildren = objTrvFill.HasCabinet(drChildren.Item(0))
                             ' Item(1) of a drawer node holds the first column from SELECTDRFL.
                             ' Loading that drawer's children later queries by this value, not by
                             ' its tag.
@@ -308,15 +308,15 @@ Partial Public Class frmMain
                     Else
                         ' Entries under the "SV" root get image 14, and all others get image 0.
                         If node.RootNode.Tag = "SV" Then
-                            childnodes = trvExplorer.AppendNode(New Object() {rudarDr.Item(1)}, node.Id, -1, 14, 14)
+                            childnodes = trvExplorer.AppendNode(New Object() {drChildren.Item(1)}, node.Id, -1, 14, 14)
                         Else
-                            childnodes = trvExplorer.AppendNode(New Object() {rudarDr.Item(1)}, node.Id, -1, 0, 0)
+                            childnodes = trvExplorer.AppendNode(New Object() {drChildren.Item(1)}, node.Id, -1, 0, 0)
                         End If
-                        childnodes.Tag = rudarDr.Item(0)
-                        childnodes.HasChildren = objTrvFill.HasFolderDocs(rudarDr.Item(0))
+                        childnodes.Tag = drChildren.Item(0)
+                        childnodes.HasChildren = objTrvFill.HasFolderDocs(drChildren.Item(0))
                         ' A folder child's path is the parent's Item(1) plus a backslash and the
                         ' child id. For example, a parent "X" and a child "Y" give "X\Y".
-                        childnodes.Item(1) = node.Item(1) & "\" & rudarDr.Item(0)
+                        childnodes.Item(1) = node.Item(1) & "\" & drChildren.Item(0)
 
                     End If
 
@@ -327,7 +327,7 @@ Partial Public Class frmMain
             If Show_Error Then MessageBox.Show(ex.ToString)
         Finally
 
-            rudarDr.Close()
+            drChildren.Close()
         End Try
     End Sub
 

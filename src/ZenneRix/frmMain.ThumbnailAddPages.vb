@@ -257,12 +257,12 @@ Partial Public Class frmMain
                 Exit Sub
             Else
                 strContainer = strContainer.Substring(strContainer.LastIndexOf("\") + 1, 10)
-                Dim type1 As String
-                type1 = gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, "Name")
-                If InStr(type1, ".") > 0 Then
-                    type1 = type1.Substring(type1.LastIndexOf("."))
+                Dim strExt As String
+                strExt = gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, "Name")
+                If InStr(strExt, ".") > 0 Then
+                    strExt = strExt.Substring(strExt.LastIndexOf("."))
                 Else
-                    type1 = ""
+                    strExt = ""
                 End If
                 If strContainer.Substring(0, 2) = "FL" Then
                     Dim strDVTitle As String
@@ -282,7 +282,7 @@ Partial Public Class frmMain
                             End If
                         End If
                         cinout.Checkout(gvActiveView.GetDataRow(gvActiveView.FocusedRowHandle), True, False, "")
-                        cinout.EditFile(gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Path")).ToString + type1, gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Name")).ToString, True)
+                        cinout.EditFile(gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Path")).ToString + strExt, gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Name")).ToString, True)
                         strCheckout = getXml("CheckoutPath")
                         strCheckout = strCheckout + "\" + strSplitPath(1)
                         Dim pageCount As Integer = EZTwain.DIB_GetFilePageCount(strCheckout)

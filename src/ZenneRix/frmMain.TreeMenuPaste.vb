@@ -30,15 +30,15 @@ Partial Public Class frmMain
     ''' handler or the grid folder dialog instead, depending on where the last click was.
     ''' </summary>
     Private Sub miSenttoFolder_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles miSenttoFolder.ItemClick
-        Dim Path As Array
+        Dim arrSelectedRows As Array
         Dim blnFolder As Boolean
         Dim dataClass1 As clsSearch
         Dim row As DataRow
         Dim stbFile1 As DataTable
         Dim FB1 As FolderBrowserDialog
         Dim frmPB As frmProgress
-        ' k is still 0 when the single-selection branch below reads Path(k), so that branch reads
-        ' the first selected row.
+        ' k is still 0 when the single-selection branch below reads arrSelectedRows(k), so that
+        ' branch reads the first selected row.
         Dim k As Int16
         Dim strFPath As String
 
@@ -62,22 +62,22 @@ Partial Public Class frmMain
                 ' fields before handing it to PasteFolderFile.
                 row = stbFile1.NewRow
                 dataClass1.gvSearch = gvActiveView
-                Path = dataClass1.gvSearch.GetSelectedRows()
-                If Path Is Nothing Then Exit Sub
+                arrSelectedRows = dataClass1.gvSearch.GetSelectedRows()
+                If arrSelectedRows Is Nothing Then Exit Sub
 
-                If Path.Length = 1 Then
-                    Dim strPath As String = dataClass1.gvSearch.GetDataRow(Path(k))("Path").ToString()
+                If arrSelectedRows.Length = 1 Then
+                    Dim strPath As String = dataClass1.gvSearch.GetDataRow(arrSelectedRows(k))("Path").ToString()
                     ' Keeps the text after the last backslash, e.g. "A\B\C" gives "C". FileExists
                     ' is checked against this last segment.
-                    strFPath = strPath.Substring(dataClass1.gvSearch.GetDataRow(Path(k))("Path").ToString().LastIndexOf("\") + 1)
+                    strFPath = strPath.Substring(dataClass1.gvSearch.GetDataRow(arrSelectedRows(k))("Path").ToString().LastIndexOf("\") + 1)
                 End If
 
                 If Not blnFolder Then
-                    Dim comarea2 As Integer
-                    Dim returnstr2 As String
-                    comarea2 = objMain.Handle.ToInt32
-                    returnstr2 = modBrowseFolder.BrowseForFolder(comarea2, strDPETitle, True, False)
-                    If returnstr2 Is Nothing Then Exit Sub
+                    Dim hwndOwner As Integer
+                    Dim strDestFolder As String
+                    hwndOwner = objMain.Handle.ToInt32
+                    strDestFolder = modBrowseFolder.BrowseForFolder(hwndOwner, strDPETitle, True, False)
+                    If strDestFolder Is Nothing Then Exit Sub
 
                     Dim clsCheck As New clsCheckinCheckout
                     frmPB = New frmProgress(True)
@@ -85,38 +85,38 @@ Partial Public Class frmMain
                     ' With a single item the bar gets two steps of 5, one before the paste and one
                     ' after, so a maximum of 10 fills it. With several items it gets one step per
                     ' item.
-                    If Path.Length = 1 Then
+                    If arrSelectedRows.Length = 1 Then
                         frmPB.pbcFile.Properties.Maximum = 10
                     Else
-                        frmPB.pbcFile.Properties.Maximum = Path.Length
+                        frmPB.pbcFile.Properties.Maximum = arrSelectedRows.Length
                     End If
-                    If Not Path Is Nothing Then
+                    If Not arrSelectedRows Is Nothing Then
                         frmPB.Show()
                         ' Reset before the loop. Once it turns True, the next pass stops the
                         ' export.
                         blnChrLimit = False
 
-                        For k = 0 To Path.Length - 1
-                            If dataClass1.gvSearch.GetDataRow(Path(k))("Path") <> Nothing Then
-                                If Path.Length = 1 Then
+                        For k = 0 To arrSelectedRows.Length - 1
+                            If dataClass1.gvSearch.GetDataRow(arrSelectedRows(k))("Path") <> Nothing Then
+                                If arrSelectedRows.Length = 1 Then
                                     frmPB.pbcFile.Increment(5)
                                     frmPB.pbcFile.Update()
                                 End If
 
-                                row("Path") = dataClass1.gvSearch.GetDataRow(Path(k))("Path").ToString()
-                                row("Name") = dataClass1.gvSearch.GetDataRow(Path(k))("Name").ToString()
-                                row("Size") = dataClass1.gvSearch.GetDataRow(Path(k))("Size").ToString()
-                                Dim strPath As String = dataClass1.gvSearch.GetDataRow(Path(k))("Path").ToString()
-                                strFPath = strPath.Substring(dataClass1.gvSearch.GetDataRow(Path(k))("Path").ToString().LastIndexOf("\") + 1)
+                                row("Path") = dataClass1.gvSearch.GetDataRow(arrSelectedRows(k))("Path").ToString()
+                                row("Name") = dataClass1.gvSearch.GetDataRow(arrSelectedRows(k))("Name").ToString()
+                                row("Size") = dataClass1.gvSearch.GetDataRow(arrSelectedRows(k))("Size").ToString()
+                                Dim strPath As String = dataClass1.gvSearch.GetDataRow(arrSelectedRows(k))("Path").ToString()
+                                strFPath = strPath.Substring(dataClass1.gvSearch.GetDataRow(arrSelectedRows(k))("Path").ToString().LastIndexOf("\") + 1)
 
                                 ' The first missing file shows A202 and ends the loop. Items
                                 ' already exported stay in the target folder.
                                 If dataClass1.FileExists(strFPath) = True Then
                                     If blnChrLimit = True Then Exit For
 
-                                    clsCheck.PasteFolderFile(row, returnstr2.ToString, False, Nothing, False, False)
+                                    clsCheck.PasteFolderFile(row, strDestFolder.ToString, False, Nothing, False, False)
 
-                                    If Path.Length = 1 Then
+                                    If arrSelectedRows.Length = 1 Then
                                         frmPB.pbcFile.Increment(5)
                                         frmPB.pbcFile.Update()
                                     Else
@@ -455,26 +455,26 @@ Partial Public Class frmMain
                             ' files after everything has been pasted.
                             If cutCopyFlag = "Cut" AndAlso blnChrLimit = False Then
                                 Dim dt As New DataTable
-                                Dim strParentPath As String
+                                Dim strItemPath As String
                                 Dim strFDID As String
                                 Dim row As DataRow
                                 Try
                                     dt.Columns.Add("Path")
                                     dt.Columns.Add("Name")
                                     For i As Integer = 0 To copyTable.Rows.Count - 1
-                                        strParentPath = copyTable.Rows(i)(0)
+                                        strItemPath = copyTable.Rows(i)(0)
                                         ' The last path segment is the item ID. Its "FD" or "FL"
                                         ' prefix picks folder or file handling, and any other
                                         ' prefix is skipped.
-                                        strFDID = strParentPath.Substring(strParentPath.LastIndexOf("\") + 1)
+                                        strFDID = strItemPath.Substring(strItemPath.LastIndexOf("\") + 1)
                                         Select Case strFDID.Substring(0, 2)
                                             Case "FD"
                                                 ' The folder's files are gathered into dt before
                                                 ' DeletePermanent runs for the folder.
-                                                GetFolderFiles(strParentPath, strFDID, dt)
+                                                GetFolderFiles(strItemPath, strFDID, dt)
                                                 DeletePermanent(strFDID)
-                                                If IO.Directory.Exists(strMainPath & "\" & strParentPath) Then
-                                                    DeleteFolder(strMainPath & "\" & strParentPath)
+                                                If IO.Directory.Exists(strMainPath & "\" & strItemPath) Then
+                                                    DeleteFolder(strMainPath & "\" & strItemPath)
                                                 End If
                                             Case "FL"
                                                 row = dt.NewRow
@@ -482,7 +482,7 @@ Partial Public Class frmMain
                                                 ' extension of the display name. For example, path
                                                 ' "X\FL12" with name "a.pdf" gives "X\FL12.pdf"
                                                 ' under strMainPath.
-                                                row(0) = strParentPath & Path.GetExtension(copyTable.Rows(i)(1).ToString)
+                                                row(0) = strItemPath & Path.GetExtension(copyTable.Rows(i)(1).ToString)
                                                 row(1) = copyTable.Rows(i)(1)
                                                 dt.Rows.Add(row)
                                                 DeletePermanent(strFDID)

@@ -60,7 +60,7 @@ Partial Public Class frmMain
                     ' siblings. Focus goes back to tempnode at the end.
                     trvExplorer.SetFocusedNode(trvExplorer.FocusedNode.ParentNode)
 
-                    Dim ParentNode As TreeListNode = trvExplorer.FocusedNode
+                    Dim nodeParent As TreeListNode = trvExplorer.FocusedNode
                     Dim CNT As Int16
                     CNT = 0
                     ' The edited node already carries the new name and is one of these children,
@@ -123,7 +123,7 @@ Partial Public Class frmMain
 
                         End If
 
-                        If Trim(objMain.tabcMain.SelectedTabPage.Tag.ToString) = ParentNode.Id.ToString Then
+                        If Trim(objMain.tabcMain.SelectedTabPage.Tag.ToString) = nodeParent.Id.ToString Then
 
                             FillTabPage()
                         End If

@@ -95,14 +95,14 @@ Inherits DevExpress.XtraEditors.XtraForm
                             miPaste.Enabled = True
 
                         Else
-                            Dim ActiveDoc1 As New System.Windows.Forms.DataObject()
+                            Dim objClipData As New System.Windows.Forms.DataObject()
 
                             ' Reading the clipboard needs an STA thread and can fail while another
                             ' process holds it. Either failure lands in the handler below.
-                            ActiveDoc1 = ClipboardData()
+                            objClipData = ClipboardData()
                             ' Only file-drop data, such as files copied in Explorer, enables
                             ' paste. Text or image clipboard content leaves it disabled.
-                            If ActiveDoc1.GetDataPresent(DataFormats.FileDrop) = True Then
+                            If objClipData.GetDataPresent(DataFormats.FileDrop) = True Then
                                 btnPaste.Enabled = True
                                 miPaste.Enabled = True
                             Else
@@ -250,10 +250,10 @@ Inherits DevExpress.XtraEditors.XtraForm
                             miPaste.Enabled = True
 
                         Else
-                            Dim ActiveDoc1 As New System.Windows.Forms.DataObject()
+                            Dim objClipData As New System.Windows.Forms.DataObject()
 
-                            ActiveDoc1 = ClipboardData()
-                            If ActiveDoc1.GetDataPresent(DataFormats.FileDrop) = True Then
+                            objClipData = ClipboardData()
+                            If objClipData.GetDataPresent(DataFormats.FileDrop) = True Then
                                 btnPaste.Enabled = True
                                 miPaste.Enabled = True
                             Else
@@ -300,10 +300,10 @@ Inherits DevExpress.XtraEditors.XtraForm
                         miPaste.Enabled = True
 
                     Else
-                        Dim ActiveDoc1 As New System.Windows.Forms.DataObject()
+                        Dim objClipData As New System.Windows.Forms.DataObject()
 
-                        ActiveDoc1 = ClipboardData()
-                        If ActiveDoc1.GetDataPresent(DataFormats.FileDrop) = True Then
+                        objClipData = ClipboardData()
+                        If objClipData.GetDataPresent(DataFormats.FileDrop) = True Then
                             btnPaste.Enabled = True
                             miPaste.Enabled = True
                         Else
@@ -374,10 +374,10 @@ Inherits DevExpress.XtraEditors.XtraForm
                         miPaste.Enabled = True
 
                     Else
-                        Dim ActiveDoc1 As New System.Windows.Forms.DataObject()
+                        Dim objClipData As New System.Windows.Forms.DataObject()
 
-                        ActiveDoc1 = ClipboardData()
-                        If ActiveDoc1.GetDataPresent(DataFormats.FileDrop) = True Then
+                        objClipData = ClipboardData()
+                        If objClipData.GetDataPresent(DataFormats.FileDrop) = True Then
                             btnPaste.Enabled = True
                             miPaste.Enabled = True
                         Else
@@ -422,10 +422,10 @@ Inherits DevExpress.XtraEditors.XtraForm
                         miPaste.Enabled = True
 
                     Else
-                        Dim ActiveDoc1 As New System.Windows.Forms.DataObject()
+                        Dim objClipData As New System.Windows.Forms.DataObject()
 
-                        ActiveDoc1 = ClipboardData()
-                        If ActiveDoc1.GetDataPresent(DataFormats.FileDrop) = True Then
+                        objClipData = ClipboardData()
+                        If objClipData.GetDataPresent(DataFormats.FileDrop) = True Then
                             btnPaste.Enabled = True
                             miPaste.Enabled = True
                         Else
@@ -481,10 +481,10 @@ Inherits DevExpress.XtraEditors.XtraForm
 
                     Else
 
-                        Dim ActiveDoc1 As New System.Windows.Forms.DataObject()
+                        Dim objClipData As New System.Windows.Forms.DataObject()
 
-                        ActiveDoc1 = ClipboardData()
-                        If ActiveDoc1.GetDataPresent(DataFormats.FileDrop) = True Then
+                        objClipData = ClipboardData()
+                        If objClipData.GetDataPresent(DataFormats.FileDrop) = True Then
                             btnPaste.Enabled = True
                             miPaste.Enabled = True
                         Else
@@ -545,10 +545,10 @@ Inherits DevExpress.XtraEditors.XtraForm
                         miPaste.Enabled = True
 
                     Else
-                        Dim ActiveDoc1 As New System.Windows.Forms.DataObject()
+                        Dim objClipData As New System.Windows.Forms.DataObject()
 
-                        ActiveDoc1 = ClipboardData()
-                        If ActiveDoc1.GetDataPresent(DataFormats.FileDrop) = True Then
+                        objClipData = ClipboardData()
+                        If objClipData.GetDataPresent(DataFormats.FileDrop) = True Then
                             btnPaste.Enabled = True
                             miPaste.Enabled = True
                         Else
