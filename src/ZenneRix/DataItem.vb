@@ -2,16 +2,16 @@ Public Class DataItem
 
     Dim ItemData As String
     Dim Name As String
-    Dim Name1 As String
+    Dim Desc As String
 #Region "Methods"
     ''' <summary>
-    ''' When Name1Argument is omitted, GetDesc returns Nothing.
+    ''' When DescArgument is omitted, GetDesc returns Nothing.
     ''' </summary>
-    Public Sub New(ByVal NameArgument As String, ByVal Value As String, Optional ByVal Name1Argument As String = Nothing)
+    Public Sub New(ByVal NameArgument As String, ByVal Value As String, Optional ByVal DescArgument As String = Nothing)
         Try
             Name = NameArgument
             ItemData = Value
-            Name1 = Name1Argument
+            Desc = DescArgument
         Catch ex As Exception
             ' Errors reach the user only when Show_Error is set.
             If Show_Error Then MessageBox.Show(ex.ToString)
@@ -41,7 +41,7 @@ Public Class DataItem
 
     Public Function GetDesc() As String
         Try
-            Return Name1
+            Return Desc
         Catch ex As Exception
             If Show_Error Then MessageBox.Show(ex.ToString)
         End Try

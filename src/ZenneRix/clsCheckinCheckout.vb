@@ -20,7 +20,7 @@ Public Class clsCheckinCheckout
         Dim strCheckout As String
         Dim Comm As FbCommand
         Dim inp(2) As String
-        Dim Checkout As String
+        Dim strChkPath As String
         ' The last path segment starts with a two-letter type, "FL" for a file and "FD" for a
         ' folder. The first 10 characters of that segment are used as the ID. For example,
         ' "...\FL00000042.docx" gives "FL00000042".
@@ -39,11 +39,11 @@ Public Class clsCheckinCheckout
                     blnFlOpen = True
                 End If
                 Dim strFolName As String
-                Checkout = GetPath(FilePath.Substring(FilePath.LastIndexOf("\") + 1, 10), Filename, 0, Nothing)
+                strChkPath = GetPath(FilePath.Substring(FilePath.LastIndexOf("\") + 1, 10), Filename, 0, Nothing)
                 ' inp(0) names the file under strMainPath and inp(1) is its path relative to the
                 ' checkout folder. When inp(1) is "False", the method shows A96 and stops before
                 ' any download.
-                inp = Checkout.Split(">")
+                inp = strChkPath.Split(">")
                 strCheckout = getXml("CheckoutPath")
                 If inp(1) = "False" Then
                     XtraMessageBox.Show(Message("A96"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -114,7 +114,7 @@ Public Class clsCheckinCheckout
             Dim strThumbNail() As Byte
             Dim Comm As FbCommand
             Dim inp() As String
-            Dim dr As DataSet
+            Dim ds As DataSet
             Dim drcont As DataRow
             Dim strExtn As String
             Dim newver, FilNm, ChkPath As String
@@ -194,16 +194,16 @@ Public Class clsCheckinCheckout
                     Trans = fbcon.BeginTransaction
                     objVersionUpg.addVersion(FilePath.Trim.Substring(FilePath.Trim.LastIndexOf("\") + 1, 10), FilePath, filesize, vdate, strVerNote, Trans, False)
                     newver = objVersionUpg.MaxVerNo
-                    dr = myDataset()
-                    drcont = dr.Tables("Container").NewRow
-                    drcont(dr.Tables("Container").Columns("fileid")) = FilePath.Substring(FilePath.LastIndexOf("\") + 1, 10)
-                    drcont(dr.Tables("Container").Columns("filename")) = rd("Filename")
-                    drcont(dr.Tables("Container").Columns("fileDesc")) = rd("filedesc")
-                    drcont(dr.Tables("Container").Columns("fileSize")) = rd("Filesize")
-                    drcont(dr.Tables("Container").Columns("versionNotes")) = strVerNote
-                    drcont(dr.Tables("Container").Columns("CREATEDDATE")) = Format(GetServerDateTime(Trans), "MM/dd/yyyy H:mm:ss")
-                    drcont(dr.Tables("Container").Columns("MODIFIEDDATE")) = Format(GetServerDateTime(Trans), "MM/dd/yyyy H:mm:ss")
-                    drcont(dr.Tables("Container").Columns("ACCESSEDDATE")) = Format(GetServerDateTime(Trans), "MM/dd/yyyy H:mm:ss")
+                    ds = myDataset()
+                    drcont = ds.Tables("Container").NewRow
+                    drcont(ds.Tables("Container").Columns("fileid")) = FilePath.Substring(FilePath.LastIndexOf("\") + 1, 10)
+                    drcont(ds.Tables("Container").Columns("filename")) = rd("Filename")
+                    drcont(ds.Tables("Container").Columns("fileDesc")) = rd("filedesc")
+                    drcont(ds.Tables("Container").Columns("fileSize")) = rd("Filesize")
+                    drcont(ds.Tables("Container").Columns("versionNotes")) = strVerNote
+                    drcont(ds.Tables("Container").Columns("CREATEDDATE")) = Format(GetServerDateTime(Trans), "MM/dd/yyyy H:mm:ss")
+                    drcont(ds.Tables("Container").Columns("MODIFIEDDATE")) = Format(GetServerDateTime(Trans), "MM/dd/yyyy H:mm:ss")
+                    drcont(ds.Tables("Container").Columns("ACCESSEDDATE")) = Format(GetServerDateTime(Trans), "MM/dd/yyyy H:mm:ss")
 
                     ' The current server file is renamed to the new version number in the same
                     ' folder, keeping its extension. For example, "...\FL00000042.docx" becomes
@@ -245,17 +245,17 @@ Public Class clsCheckinCheckout
                 Comm = New FbCommand("Select * from container where fileid = @FileID", fbcon)
                 Comm.Parameters.Add("@FileID", FilePath.Substring(FilePath.LastIndexOf("\") + 1, 10))
                 Dim rd As FbDataReader = Comm.ExecuteReader
-                dr = myDataset()
-                drcont = dr.Tables("Container").NewRow
+                ds = myDataset()
+                drcont = ds.Tables("Container").NewRow
                 If rd.Read Then
-                    drcont(dr.Tables("Container").Columns("fileid")) = FilePath.Substring(FilePath.LastIndexOf("\") + 1, 10)
-                    drcont(dr.Tables("Container").Columns("filename")) = rd("Filename")
-                    drcont(dr.Tables("Container").Columns("fileDesc")) = rd("filedesc")
-                    drcont(dr.Tables("Container").Columns("fileSize")) = rd("Filesize")
-                    drcont(dr.Tables("Container").Columns("versionNotes")) = strVerNote
-                    drcont(dr.Tables("Container").Columns("CREATEDDATE")) = Format((rd("FILECREATEDDATE")), "MM/dd/yyyy H:mm:ss")
-                    drcont(dr.Tables("Container").Columns("MODIFIEDDATE")) = Format(GetServerDateTime(Trans), "MM/dd/yyyy H:mm:ss")
-                    drcont(dr.Tables("Container").Columns("ACCESSEDDATE")) = Format(GetServerDateTime(Trans), "MM/dd/yyyy H:mm:ss")
+                    drcont(ds.Tables("Container").Columns("fileid")) = FilePath.Substring(FilePath.LastIndexOf("\") + 1, 10)
+                    drcont(ds.Tables("Container").Columns("filename")) = rd("Filename")
+                    drcont(ds.Tables("Container").Columns("fileDesc")) = rd("filedesc")
+                    drcont(ds.Tables("Container").Columns("fileSize")) = rd("Filesize")
+                    drcont(ds.Tables("Container").Columns("versionNotes")) = strVerNote
+                    drcont(ds.Tables("Container").Columns("CREATEDDATE")) = Format((rd("FILECREATEDDATE")), "MM/dd/yyyy H:mm:ss")
+                    drcont(ds.Tables("Container").Columns("MODIFIEDDATE")) = Format(GetServerDateTime(Trans), "MM/dd/yyyy H:mm:ss")
+                    drcont(ds.Tables("Container").Columns("ACCESSEDDATE")) = Format(GetServerDateTime(Trans), "MM/dd/yyyy H:mm:ss")
                 End If
                 objFileServer.strVersionNote = strVNote
                 If Not objFileServer.DoAction(clsFileServer.Action.Xcopy, strCheckinPath & "\" & inp(1), strMainPath & "\" & inp(0) & strExtn, drcont) Then
@@ -284,7 +284,7 @@ Public Class clsCheckinCheckout
         Dim strChkout As String
         Dim Comm As FbCommand
         Dim inp(2) As String
-        Dim strFoldName As String
+        Dim strParentID As String
         Try
             Dim strPath As String = dtRow("Path")
             blnSubFolder = blnsubFld
@@ -299,10 +299,10 @@ Public Class clsCheckinCheckout
                 ' For a single file only the flag is set. No file is downloaded here.
                 strChkout = GetPath(strPath.Substring(strPath.LastIndexOf("\") + 1, 10), dtRow("Name"), 0, Nothing)
                 inp = strChkout.Split(">")
-                strFoldName = GetParentFolder(strPath.Substring(strPath.LastIndexOf("\") + 1, 10), 0, Nothing)
+                strParentID = GetParentFolder(strPath.Substring(strPath.LastIndexOf("\") + 1, 10), 0, Nothing)
                 Comm = New FbCommand("select FOLDERNAME from FOLDERSTRUCTURE where FOLDERID = @FolderID", fbcon)
-                Comm.Parameters.Add("@FolderID", strFoldName)
-                Dim folid As String = Comm.ExecuteScalar
+                Comm.Parameters.Add("@FolderID", strParentID)
+                Dim strFolderName As String = Comm.ExecuteScalar
                 Comm.CommandText = "Update container set CHECKOUTFLG='1' where fileid = @FileID"
                 Comm.Parameters.Clear()
                 Comm.Parameters.Add("@FileID", strPath.Substring(strPath.LastIndexOf("\") + 1, 10))
@@ -448,7 +448,7 @@ Public Class clsCheckinCheckout
 #Region "Undo Checkout"
     Public Sub UndoCheckout(ByVal dtRow As DataRow)
         Dim UndoComm As New FbCommand
-        Dim Checkout, FilePath As String
+        Dim strChkPath, FilePath As String
         Dim inp(2) As String
         Try
             ' A folder undo descends into subfolders only when strCheck is non-empty.
@@ -463,8 +463,8 @@ Public Class clsCheckinCheckout
                 ' still yields the ID, because it is taken after the last "\".
                 GetFolderFile(FilePath.Substring(FilePath.LastIndexOf("\") + 1), enmChekinOut.Undocheckout, "", blnSubFolder)
             ElseIf FilePath.Substring(FilePath.LastIndexOf("\") + 1, 2) = "FL" Then
-                Checkout = GetPath(FilePath.Substring(FilePath.LastIndexOf("\") + 1, 10), dtRow("Name"), 0, Nothing)
-                inp = Checkout.Split(">")
+                strChkPath = GetPath(FilePath.Substring(FilePath.LastIndexOf("\") + 1, 10), dtRow("Name"), 0, Nothing)
+                inp = strChkPath.Split(">")
                 Dim strLocalBase As String = getXml("CheckoutPath")
                 Dim strLocalPath As String = strLocalBase & "\" & inp(1)
                 Try

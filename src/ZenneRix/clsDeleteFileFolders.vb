@@ -412,9 +412,9 @@ Public Class clsDeleteFileFolders
         Try
             Dim Cm As FbCommand = New FbCommand("select count(*) from folderstructure where folderheader=(select folderid from folderstructure where folderheader=@FOLDERID)", fbcon, fbTrans)
             Cm.Parameters.Add("@FOLDERID", FolderID)
-            Dim Fcoun As Short = Cm.ExecuteScalar
+            Dim shtCount As Short = Cm.ExecuteScalar
             Cm.Dispose()
-            If Fcoun > 0 Then
+            If shtCount > 0 Then
                 Return True
             Else
                 Return False
@@ -435,8 +435,8 @@ Public Class clsDeleteFileFolders
         Try
             Dim fbcmd As FbCommand = New FbCommand("select checkoutflg from container where fileid=@FILEID", fbcon, fbTrans)
             fbcmd.Parameters.Add("@FILEID", FileID)
-            Dim shtcnt As Short = fbcmd.ExecuteScalar
-            If shtcnt = 1 Then
+            Dim shtCheckoutFlg As Short = fbcmd.ExecuteScalar
+            If shtCheckoutFlg = 1 Then
                 IsRoute_Checkout = True
             Else
                 IsRoute_Checkout = False
@@ -1444,18 +1444,18 @@ Public Class clsDeleteFileFolders
     ''' the first matching file (flag 0) or the header of the first matching folder. Nothing when
     ''' none matches.
     ''' </summary>
-    Public Function GetDestID(ByVal childFolderid As String, ByVal FileFolderFlag As Short) As String
+    Public Function GetDestID(ByVal FileFolderName As String, ByVal FileFolderFlag As Short) As String
         Try
             Dim fbcmd As New FbCommand
             fbcmd.Connection = fbcon
             If FileFolderFlag = 0 Then
                 fbcmd.CommandText = "select folderid from container where filename=@NAME"
-                fbcmd.Parameters.Add("@NAME", childFolderid)
+                fbcmd.Parameters.Add("@NAME", FileFolderName)
                 GetDestID = fbcmd.ExecuteScalar
                 fbcmd.Dispose()
             Else
                 fbcmd.CommandText = "select folderheader from folderstructure where foldername=@NAME"
-                fbcmd.Parameters.Add("@NAME", childFolderid)
+                fbcmd.Parameters.Add("@NAME", FileFolderName)
                 GetDestID = fbcmd.ExecuteScalar
                 fbcmd.Dispose()
             End If
@@ -1731,15 +1731,15 @@ Public Class clsDeleteFileFolders
     End Sub
 
     ''' <summary>
-    ''' Moves every file that FILLFOLDERFILES lists for FileID (INTID 3, or 4 with blnParentNode)
+    ''' Moves every file that FILLFOLDERFILES lists for FolderID (INTID 3, or 4 with blnParentNode)
     ''' into the recycle bin with FILEFLAG "1" and FOLDERFLAG "0". It then logs a Delete audit event
     ''' and deletes the container row. Column 0 is the file ID, and FFNAME and FSIZE give name and
     ''' size. A file no longer in container only sets ExistMessage.
     ''' </summary>
-    Private Sub FindFile(ByVal FileID As String, ByVal DrID As String, Optional ByVal blnParentNode As Boolean = False)
+    Private Sub FindFile(ByVal FolderID As String, ByVal DrID As String, Optional ByVal blnParentNode As Boolean = False)
         Dim fbqry As FbCommand
         Dim drdr As FbDataReader
-        Dim dblfolderflag As Boolean = False
+        Dim blnRowRead As Boolean = False
         Try
 
             fbqry = New FbCommand
@@ -1753,13 +1753,13 @@ Public Class clsDeleteFileFolders
                 Else
                     .Parameters.Add("@INTID", 3)
                 End If
-                .Parameters.Add("@FFID", FileID)
+                .Parameters.Add("@FFID", FolderID)
             End With
             drdr = fbqry.ExecuteReader
             Dim fbcmd As FbCommand
             While drdr.Read
-                dblfolderflag = True
-                If dblfolderflag Then
+                blnRowRead = True
+                If blnRowRead Then
                     If IsDulplicateID(drdr.Item(0), "FileID", "container") Then
                         Dim strPath() As String
                         fbcmd = New FbCommand
@@ -1781,10 +1781,10 @@ Public Class clsDeleteFileFolders
                             .Parameters.Add("@FILESIZE", drdr.Item("FSIZE"))
                         End With
                         Dim strNamePath As String
-                        Dim fbdrdr As FbCommand
-                        fbdrdr = New FbCommand("select FILENAME,AUDITFLAG,FILEDESC,FILECREATEDDATE,FILEMODIFIEDDATE,FILEACCESSEDDATE,VERSIONFLAG,VERSIONNOTE,THUMBNAIL from container where fileid=@FILEID", fbcon, fbTrans)
-                        fbdrdr.Parameters.Add("@FILEID", drdr.Item(0))
-                        Dim drd As FbDataReader = fbdrdr.ExecuteReader
+                        Dim fbcmdFile As FbCommand
+                        fbcmdFile = New FbCommand("select FILENAME,AUDITFLAG,FILEDESC,FILECREATEDDATE,FILEMODIFIEDDATE,FILEACCESSEDDATE,VERSIONFLAG,VERSIONNOTE,THUMBNAIL from container where fileid=@FILEID", fbcon, fbTrans)
+                        fbcmdFile.Parameters.Add("@FILEID", drdr.Item(0))
+                        Dim drd As FbDataReader = fbcmdFile.ExecuteReader
                         While drd.Read
                             ' strNamePath holds the file name only; it supplies the extension for
                             ' the index name below.
@@ -1800,7 +1800,7 @@ Public Class clsDeleteFileFolders
                             fbcmd.Parameters.Add("@THUMBNAIL", drd.Item("THUMBNAIL"))
                         End While
                         drd.Close()
-                        fbdrdr.Dispose()
+                        fbcmdFile.Dispose()
                         fbcmd.ExecuteNonQuery()
 
                         Dim obj As New clsAudit_Trail

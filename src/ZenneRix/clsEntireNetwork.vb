@@ -161,7 +161,7 @@ Public Class clsEntireNetwork
                     Else
                         objMain.trvExplorer.BeginUpdate()
                         Try
-                        Dim nodes As DevExpress.XtraTreeList.Nodes.TreeListNode
+                        Dim ndServer As DevExpress.XtraTreeList.Nodes.TreeListNode
                         For Each aListvariant In aList
                             ' Names without a leading "\\" are domains, and "\\" names are servers
                             ' attached under the last domain appended. This relies on the
@@ -177,10 +177,10 @@ Public Class clsEntireNetwork
                             Else
                                 ' Shown without the "\\", e.g. "\\SERVER1" becomes "SERVER1".
                                 ' Column 1 keeps the full UNC name for the next expansion.
-                                nodes = objMain.trvExplorer.AppendNode(New Object() {aListvariant.Substring(2)}, nd.Id, -1, 5, 5)
-                                nodes.Tag = "MN"
-                                nodes.HasChildren = True
-                                nodes(1) = aListvariant
+                                ndServer = objMain.trvExplorer.AppendNode(New Object() {aListvariant.Substring(2)}, nd.Id, -1, 5, 5)
+                                ndServer.Tag = "MN"
+                                ndServer.HasChildren = True
+                                ndServer(1) = aListvariant
                             End If
                         Next aListvariant
                         aList.Clear()
@@ -198,13 +198,13 @@ Public Class clsEntireNetwork
                         NtRs.lpRemoteName = node(1)
                         EnumerateServers(ResourceScope.RESOURCE_GLOBALNET, ResourceType.RESOURCETYPE_DISK, ResourceDisplayType.RESOURCEDISPLAYTYPE_SERVER, ResourceUsage.RESOURCEUSAGE_ALL, NtRs)
                         For Each aListvariant In aList
-                            Dim FindLastBackslash As String
-                            Dim strreplaced As String
-                            FindLastBackslash = aListvariant
+                            Dim strFullPath As String
+                            Dim strDisplayName As String
+                            strFullPath = aListvariant
                             ' Keeps the last path segment for display, e.g. "\\SERVER1\Docs" shows
                             ' as "Docs".
-                            strreplaced = FindLastBackslash.Substring(FindLastBackslash.LastIndexOf("\") + 1)
-                            nd = objMain.trvExplorer.AppendNode(New Object() {strreplaced}, node.Id, -1, 0, 0)
+                            strDisplayName = strFullPath.Substring(strFullPath.LastIndexOf("\") + 1)
+                            nd = objMain.trvExplorer.AppendNode(New Object() {strDisplayName}, node.Id, -1, 0, 0)
                             nd.Tag = "MWN"
                             nd.HasChildren = True
                             nd(1) = aListvariant
@@ -213,16 +213,16 @@ Public Class clsEntireNetwork
                     Else
 
                         Dim DirectoryList() As String
-                        Dim FindLastBackslash As String
-                        Dim strreplaced As String
+                        Dim strFullPath As String
+                        Dim strDisplayName As String
                         ' An unreachable or denied path throws here and the outer handler swallows
                         ' it, so the node gets no children.
                         DirectoryList = System.IO.Directory.GetDirectories(node(1))
 
                         For Each CurrDir As String In DirectoryList
-                            FindLastBackslash = CurrDir
-                            strreplaced = FindLastBackslash.Substring(FindLastBackslash.LastIndexOf("\") + 1)
-                            nd = objMain.trvExplorer.AppendNode(New Object() {strreplaced}, node.Id, -1, 11, 11)
+                            strFullPath = CurrDir
+                            strDisplayName = strFullPath.Substring(strFullPath.LastIndexOf("\") + 1)
+                            nd = objMain.trvExplorer.AppendNode(New Object() {strDisplayName}, node.Id, -1, 11, 11)
                             nd.Tag = "MWN"
                             nd.HasChildren = True
                             nd(1) = CurrDir
@@ -284,8 +284,8 @@ Public Class clsEntireNetwork
                         Next aListvariant
                     Else
                         For Each CurrDir As String In DirectoryList
-                            Dim FindLastBackslash As String = CurrDir
-                            Dim strreplaced As String = FindLastBackslash.Substring(FindLastBackslash.LastIndexOf("\") + 1)
+                            Dim strFullPath As String = CurrDir
+                            Dim strDisplayName As String = strFullPath.Substring(strFullPath.LastIndexOf("\") + 1)
                         Next CurrDir
                     End If
             End Select

@@ -44,14 +44,14 @@ Partial Public Class clsExplorer
                 focNode = Me.trvExplorer.FocusedNode
                 Select Case focNode.RootNode.Tag.ToString
                     Case "LC"
-                        ' Column 6 holds the path. val is later cut to its last segment, so
+                        ' Column 6 holds the path. strLocalPath is later cut to its last segment, so
                         ' "C:\A\B" becomes "B".
-                        Dim val As String = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns(6)).ToString
+                        Dim strLocalPath As String = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns(6)).ToString
                         ' After a file opens here, execution still continues into the folder
                         ' handling below.
-                        If System.IO.File.Exists(val) Then
+                        If System.IO.File.Exists(strLocalPath) Then
                             Try
-                                System.Diagnostics.Process.Start(val)
+                                System.Diagnostics.Process.Start(strLocalPath)
                             Catch exc As Exception
                                 ' The Open With fallback runs only when the message text matches
                                 ' exactly (Windows' no association, or Mono's refusal of a file it
@@ -59,7 +59,7 @@ Partial Public Class clsExplorer
                                 If exc.Message = "No application is associated with the specified file for this operation" OrElse exc.Message = "Access denied" Then
                                     ' OpenAs_RunDLL shows the Windows Open With dialog. Shell with
                                     ' Wait set to True blocks the UI thread until rundll32 exits.
-                                    Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & val, AppWinStyle.NormalFocus, True)
+                                    Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strLocalPath, AppWinStyle.NormalFocus, True)
                                 End If
                             End Try
 
@@ -70,8 +70,8 @@ Partial Public Class clsExplorer
                         Else
                             Select Case focNode.Tag.ToString
                                 Case "DT"
-                                    Dim myWaitCursor As Cursor
-                                    myWaitCursor = Cursor.Current
+                                    Dim myOldCursor As Cursor
+                                    myOldCursor = Cursor.Current
                                     Cursor.Current = Cursors.WaitCursor
                                     ' Row handle 0 is the link back to the parent. focNode is read
                                     ' again after the parent is focused, so the later steps work
@@ -83,18 +83,18 @@ Partial Public Class clsExplorer
                                         focNode = Me.trvExplorer.FocusedNode
                                         objFillExplorer.treeClickEvent()
                                     Else
-                                        val = Path.GetFileName(val)
-                                        FolderGV(focNode, val)
+                                        strLocalPath = Path.GetFileName(strLocalPath)
+                                        FolderGV(focNode, strLocalPath)
                                         setObject()
                                         objFillExplorer.treeClickEvent()
                                     End If
                                     objMain.FillTabPageCollection()
                                     ' This restores the cursor saved before the wait cursor was
                                     ' shown.
-                                    Cursor.Current = myWaitCursor
+                                    Cursor.Current = myOldCursor
                                 Case "MD"
-                                    Dim myWaitCursor As Cursor
-                                    myWaitCursor = Cursor.Current
+                                    Dim myOldCursor As Cursor
+                                    myOldCursor = Cursor.Current
                                     Cursor.Current = Cursors.WaitCursor
                                     If gvExplorer.FocusedRowHandle = 0 Then
                                         Me.trvExplorer.SetFocusedNode(focNode.ParentNode)
@@ -102,28 +102,28 @@ Partial Public Class clsExplorer
                                         focNode = Me.trvExplorer.FocusedNode
                                         objFillExplorer.treeClickEvent()
                                     Else
-                                        val = Path.GetFileName(val)
-                                        FolderGV(focNode, val)
+                                        strLocalPath = Path.GetFileName(strLocalPath)
+                                        FolderGV(focNode, strLocalPath)
                                         setObject()
                                         objFillExplorer.treeClickEvent()
                                     End If
                                     objMain.FillTabPageCollection()
-                                    Cursor.Current = myWaitCursor
+                                    Cursor.Current = myOldCursor
                                 Case "MC"
                                     ' At level 1 the full column-6 value is passed unchanged, and
                                     ' row 0 is not treated as a parent link. FillTabPageCollection
                                     ' is not called here.
                                     If focNode.Level = 1 Then
-                                        Dim myWaitCursor As Cursor
-                                        myWaitCursor = Cursor.Current
+                                        Dim myOldCursor As Cursor
+                                        myOldCursor = Cursor.Current
                                         Cursor.Current = Cursors.WaitCursor
-                                        FolderGV(focNode, val)
+                                        FolderGV(focNode, strLocalPath)
                                         setObject()
                                         objFillExplorer.treeClickEvent()
-                                        Cursor.Current = myWaitCursor
+                                        Cursor.Current = myOldCursor
                                     Else
-                                        Dim myWaitCursor As Cursor
-                                        myWaitCursor = Cursor.Current
+                                        Dim myOldCursor As Cursor
+                                        myOldCursor = Cursor.Current
                                         Cursor.Current = Cursors.WaitCursor
 
                                         If gvExplorer.FocusedRowHandle = 0 Then
@@ -133,13 +133,13 @@ Partial Public Class clsExplorer
                                             focNode = Me.trvExplorer.FocusedNode
                                             objFillExplorer.treeClickEvent()
                                         Else
-                                            val = Path.GetFileName(val)
-                                            FolderGV(focNode, val)
+                                            strLocalPath = Path.GetFileName(strLocalPath)
+                                            FolderGV(focNode, strLocalPath)
                                             setObject()
                                             objFillExplorer.treeClickEvent()
                                         End If
                                         objMain.FillTabPageCollection()
-                                        Cursor.Current = myWaitCursor
+                                        Cursor.Current = myOldCursor
                                     End If
                                 Case "MN"
                                     ' Here the parent link is found by the Name "..", compared
@@ -150,16 +150,16 @@ Partial Public Class clsExplorer
                                         objMain.FillTabPage()
 
                                     Else
-                                        Dim myWaitCursor As Cursor
-                                        myWaitCursor = Cursor.Current
+                                        Dim myOldCursor As Cursor
+                                        myOldCursor = Cursor.Current
                                         Cursor.Current = Cursors.WaitCursor
 
-                                        val = Path.GetFileName(val)
-                                        FolderGV(focNode, val)
+                                        strLocalPath = Path.GetFileName(strLocalPath)
+                                        FolderGV(focNode, strLocalPath)
                                         setObject()
                                         objFillExplorer.treeClickEvent()
                                         objMain.FillTabPageCollection()
-                                        Cursor.Current = myWaitCursor
+                                        Cursor.Current = myOldCursor
                                     End If
                                 Case "MWN"
                                     If StrComp(Me.gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Name")).ToString, "..", vbTextCompare) = 0 Then
@@ -167,16 +167,16 @@ Partial Public Class clsExplorer
                                         objMain.FillTabPage()
 
                                     Else
-                                        Dim myWaitCursor As Cursor
-                                        myWaitCursor = Cursor.Current
+                                        Dim myOldCursor As Cursor
+                                        myOldCursor = Cursor.Current
                                         Cursor.Current = Cursors.WaitCursor
 
-                                        val = Path.GetFileName(val)
-                                        FolderGV(focNode, val)
+                                        strLocalPath = Path.GetFileName(strLocalPath)
+                                        FolderGV(focNode, strLocalPath)
                                         setObject()
                                         objFillExplorer.treeClickEvent()
                                         objMain.FillTabPageCollection()
-                                        Cursor.Current = myWaitCursor
+                                        Cursor.Current = myOldCursor
                                     End If
 
                             End Select
@@ -187,14 +187,14 @@ Partial Public Class clsExplorer
                         Dim strFlID As String = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns(0)).ToString
                         Dim strFlPath As String = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns(6)).ToString
                         If focNode.Level = 0 Then
-                            Dim myWaitCursor As Cursor
-                            myWaitCursor = Cursor.Current
+                            Dim myOldCursor As Cursor
+                            myOldCursor = Cursor.Current
                             Cursor.Current = Cursors.WaitCursor
                             FolderGV(focNode, strFlID)
                             setObject()
                             objFillExplorer.treeClickEvent()
                             objMain.FillTabPageCollection()
-                            Cursor.Current = myWaitCursor
+                            Cursor.Current = myOldCursor
                         Else
                             ' Row 0 goes up one level. In this branch treeClickEvent runs before
                             ' focNode is refreshed, and the wait cursor is not shown.
@@ -205,8 +205,8 @@ Partial Public Class clsExplorer
                                 focNode = Me.trvExplorer.FocusedNode
                                 objMain.FillTabPageCollection()
                             Else
-                                Dim myWaitCursor As Cursor
-                                myWaitCursor = Cursor.Current
+                                Dim myOldCursor As Cursor
+                                myOldCursor = Cursor.Current
                                 Cursor.Current = Cursors.WaitCursor
                                 ' The last path segment must start with "FL" to be treated as a
                                 ' document; anything else is opened as a folder below. A segment
@@ -217,12 +217,12 @@ Partial Public Class clsExplorer
                                     ' a file takes the normal open path rather than the
                                     ' checked-out one.
                                     If CheckoutFileCheck(strFlPath.Substring(strFlPath.LastIndexOf("\") + 1)) = False Then
-                                        Dim strvar() As String
+                                        Dim strPathParts() As String
                                         ' GetPath's result is split on ">". Element 0 is the
                                         ' stored file name under strMainPath and in the temp
                                         ' download folder; element 1 is the name used inside the
                                         ' checkout folder.
-                                        strvar = GetPath(strFlPath.Substring(strFlPath.LastIndexOf("\") + 1), Me.gvExplorer.GetDataRow(gvExplorer.FocusedRowHandle)("Name"), 0, Nothing).Split(">")
+                                        strPathParts = GetPath(strFlPath.Substring(strFlPath.LastIndexOf("\") + 1), Me.gvExplorer.GetDataRow(gvExplorer.FocusedRowHandle)("Name"), 0, Nothing).Split(">")
                                         Dim strFileType As String = Me.gvExplorer.GetDataRow(gvExplorer.FocusedRowHandle)("Name")
                                         ' The extension is taken from the last dot and keeps the
                                         ' dot, so "report.v2.pdf" gives ".pdf". A name with no dot
@@ -237,7 +237,7 @@ Partial Public Class clsExplorer
                                         ' Both the DV and SV roots require the stored copy to
                                         ' exist under strMainPath before going on, even though SV
                                         ' then downloads its own copy.
-                                        If System.IO.File.Exists(strMainPath & "\" & strvar(0) & strFileType) = False Then
+                                        If System.IO.File.Exists(strMainPath & "\" & strPathParts(0) & strFileType) = False Then
                                             XtraMessageBox.Show(Message("A93"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                             Return
                                         End If
@@ -263,7 +263,7 @@ Partial Public Class clsExplorer
                                                     If Not Me.gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, "Thumbnail") Is DBNull.Value AndAlso useDVPDFView = True Then
                                                         Dim obj As frmPreviewPdf
                                                         Try
-                                                            obj = New frmPreviewPdf(strMainPath & "\" & strvar(0) & strFileType, 0, False, False, False)
+                                                            obj = New frmPreviewPdf(strMainPath & "\" & strPathParts(0) & strFileType, 0, False, False, False)
                                                             obj.ShowDialog()
                                                         Catch ex As Exception
                                                             optimizeMemory()
@@ -273,20 +273,20 @@ Partial Public Class clsExplorer
                                                         ' The stored copy is marked read-only before it is
                                                         ' handed to another program, so that program cannot
                                                         ' write back into the stored file.
-                                                        File.SetAttributes(strMainPath & "\" & strvar(0) & strFileType, FileAttributes.ReadOnly)
+                                                        File.SetAttributes(strMainPath & "\" & strPathParts(0) & strFileType, FileAttributes.ReadOnly)
                                                         Try
-                                                            System.Diagnostics.Process.Start(strMainPath & "\" & strvar(0) & strFileType)
+                                                            System.Diagnostics.Process.Start(strMainPath & "\" & strPathParts(0) & strFileType)
                                                         Catch exc As Exception
                                                             If exc.Message = "No application is associated with the specified file for this operation" OrElse exc.Message = "Access denied" Then
-                                                                Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strMainPath & "\" & strvar(0) & strFileType, AppWinStyle.NormalFocus, True)
+                                                                Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strMainPath & "\" & strPathParts(0) & strFileType, AppWinStyle.NormalFocus, True)
                                                             End If
                                                         End Try
                                                     End If
                                                 Else
                                                     ' With no extension there is no associated program,
                                                     ' so the Open With dialog is always shown.
-                                                    File.SetAttributes(strMainPath & "\" & strvar(0), FileAttributes.ReadOnly)
-                                                    Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strMainPath & "\" & strvar(0), AppWinStyle.NormalFocus, True)
+                                                    File.SetAttributes(strMainPath & "\" & strPathParts(0), FileAttributes.ReadOnly)
+                                                    Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strMainPath & "\" & strPathParts(0), AppWinStyle.NormalFocus, True)
                                                 End If
                                                 ' Every non-checkout open is logged as FileExport.
                                                 ' Because Shell waits, the entry for the Open With
@@ -321,33 +321,33 @@ Partial Public Class clsExplorer
                                                 clsFS.blnAskOWMsg = False
                                                 ' If the download fails, the user sees A93 and
                                                 ' nothing is logged or opened.
-                                                If clsFS.DoAction(clsFileServer.Action.Download, strvar(0) & strFileType, Path.GetTempPath & "Melranex\" & strvar(0) & strFileType, Nothing) = False Then
+                                                If clsFS.DoAction(clsFileServer.Action.Download, strPathParts(0) & strFileType, Path.GetTempPath & "Melranex\" & strPathParts(0) & strFileType, Nothing) = False Then
                                                     XtraMessageBox.Show(Message("A93"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                                     Return
                                                 End If
                                                 ' The open, audit event and access-date update
                                                 ' happen only if the downloaded file is actually
                                                 ' present in the temp folder.
-                                                If System.IO.File.Exists(Path.GetTempPath & "Melranex\" & strvar(0) & strFileType) Then
+                                                If System.IO.File.Exists(Path.GetTempPath & "Melranex\" & strPathParts(0) & strFileType) Then
                                                     If InStr(strFileType, ".") Then
                                                         Try
                                                             If Not Me.gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, "Thumbnail") Is DBNull.Value AndAlso useDVPDFView = True Then
                                                                 Dim obj As frmPreviewPdf
                                                                 Try
-                                                                    obj = New frmPreviewPdf(Path.GetTempPath & "Melranex\" & strvar(0) & strFileType, 0, False, True, False)
+                                                                    obj = New frmPreviewPdf(Path.GetTempPath & "Melranex\" & strPathParts(0) & strFileType, 0, False, True, False)
                                                                     obj.ShowDialog()
                                                                 Catch ex As Exception
                                                                     optimizeMemory()
                                                                 End Try
                                                                 obj.Dispose()
                                                             Else
-                                                                System.Diagnostics.Process.Start(Path.GetTempPath & "Melranex\" & strvar(0) & strFileType)
+                                                                System.Diagnostics.Process.Start(Path.GetTempPath & "Melranex\" & strPathParts(0) & strFileType)
                                                             End If
                                                         Catch exc As Exception
-                                                            Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & Path.GetTempPath() & "Melranex\" & strvar(0) & strFileType, AppWinStyle.NormalFocus, True)
+                                                            Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & Path.GetTempPath() & "Melranex\" & strPathParts(0) & strFileType, AppWinStyle.NormalFocus, True)
                                                         End Try
                                                     Else
-                                                        Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & Path.GetTempPath() & "Melranex\" & strvar(0) & strFileType, AppWinStyle.NormalFocus, True)
+                                                        Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & Path.GetTempPath() & "Melranex\" & strPathParts(0) & strFileType, AppWinStyle.NormalFocus, True)
                                                     End If
                                                     AddEvent(strFlPath.Substring(strFlPath.LastIndexOf("\") + 1), AuditEvent.FileExport, Nothing, False)
                                                     Dim cmdAudittr As New FbCommand
@@ -368,8 +368,8 @@ Partial Public Class clsExplorer
                                         ' Melranex under the user's Documents folder.
                                         Dim strCheckOutPath As String = getXml("CheckoutPath")
                                         'File is checked out to the user.
-                                        Dim strvar() As String
-                                        strvar = GetPath(strFlPath.Substring(strFlPath.LastIndexOf("\") + 1), Me.gvExplorer.GetDataRow(gvExplorer.FocusedRowHandle)("Name"), 0, Nothing).Split(">")
+                                        Dim strPathParts() As String
+                                        strPathParts = GetPath(strFlPath.Substring(strFlPath.LastIndexOf("\") + 1), Me.gvExplorer.GetDataRow(gvExplorer.FocusedRowHandle)("Name"), 0, Nothing).Split(">")
                                         If InStr(Me.gvExplorer.GetDataRow(gvExplorer.FocusedRowHandle)("Name"), ".") Then
                                             ' In VB a Nothing string equals "", so the first test
                                             ' alone covers both cases. Or still evaluates both
@@ -378,14 +378,14 @@ Partial Public Class clsExplorer
                                                 ' There is no existence check for the default
                                                 ' folder. If Process.Start fails, the outer Catch
                                                 ' handles it.
-                                                Process.Start(System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\Melranex\" & strvar(1))
+                                                Process.Start(System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\Melranex\" & strPathParts(1))
                                             Else
-                                                If File.Exists(strCheckOutPath & "\" & strvar(1)) Then
+                                                If File.Exists(strCheckOutPath & "\" & strPathParts(1)) Then
                                                     Try
-                                                        Process.Start(strCheckOutPath & "\" & strvar(1))
+                                                        Process.Start(strCheckOutPath & "\" & strPathParts(1))
                                                     Catch exc As Exception
                                                         If exc.Message = "No application is associated with the specified file for this operation" OrElse exc.Message = "Access denied" Then
-                                                            Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strCheckOutPath & "\" & strvar(1), AppWinStyle.NormalFocus, True)
+                                                            Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strCheckOutPath & "\" & strPathParts(1), AppWinStyle.NormalFocus, True)
                                                         End If
                                                     End Try
                                                 Else
@@ -397,9 +397,9 @@ Partial Public Class clsExplorer
                                             End If
                                         Else
                                             If strCheckOutPath = "" Or strCheckOutPath Is Nothing Then
-                                                Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\Melranex\" & strvar(1), AppWinStyle.NormalFocus, True)
+                                                Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\Melranex\" & strPathParts(1), AppWinStyle.NormalFocus, True)
                                             Else
-                                                Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strCheckOutPath & "\" & strvar(1), AppWinStyle.NormalFocus, True)
+                                                Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strCheckOutPath & "\" & strPathParts(1), AppWinStyle.NormalFocus, True)
                                             End If
                                         End If
                                     End If
@@ -409,7 +409,7 @@ Partial Public Class clsExplorer
                                     objFillExplorer.treeClickEvent()
                                     objMain.FillTabPageCollection()
                                 End If
-                                Cursor.Current = myWaitCursor
+                                Cursor.Current = myOldCursor
                             End If
                         End If
                 End Select

@@ -80,7 +80,7 @@ Partial Public Class clsExplorer
             End If
 
             If Not e.Data.GetDataPresent(DataFormats.FileDrop) Then
-                Dim st1, st As String
+                Dim strTargetRoot, strSourceRoot As String
                 Dim i, n As Short
                 Dim range() As Integer
                 ' Without a dragged node the drag came from grid rows, so the source node is the
@@ -92,16 +92,16 @@ Partial Public Class clsExplorer
                 End If
                 ' The source's root tag decides how the copy is done, and only its first two
                 ' characters, uppercased, are compared.
-                st = UCase(Mid(ptn.RootNode.Tag, 1, 2))
+                strSourceRoot = UCase(Mid(ptn.RootNode.Tag, 1, 2))
 
-                If st = "DV" OrElse st = "SV" Then
+                If strSourceRoot = "DV" OrElse strSourceRoot = "SV" Then
                     If MainModule.objMain.blnFlagGridDrag = False Then
                         ptnSourceParent = ptn.ParentNode
                         ptnSource = ptn
                         ' Cleared first so it holds nothing from an earlier drag.
                         MainModule.dsDragDrop.Clear()
-                        st1 = UCase(Mid(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).RootNode.Tag, 1, 2))
-                        If st1 = "DV" OrElse st1 = "SV" Then
+                        strTargetRoot = UCase(Mid(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).RootNode.Tag, 1, 2))
+                        If strTargetRoot = "DV" OrElse strTargetRoot = "SV" Then
                             If MainModule.objMain.blnFlagDragCopy Then
                                 ' The same call is made for both copy and move.
                                 MainModule.objMain.GetFolderFile(ptn.Tag, ptn.GetDisplayText(0), ptn.Item(1))
@@ -125,7 +125,7 @@ Partial Public Class clsExplorer
                     ' drops leave it False, and every paste branch below picks vault calls or
                     ' file-system copies on this flag alone.
                     blnFlagFolder = True
-                ElseIf st = "LC" Then
+                ElseIf strSourceRoot = "LC" Then
                     If MainModule.objMain.blnFlagGridDrag = False Then
                         ptnSourceParent = ptn.ParentNode
                         ptnSource = ptn
@@ -153,12 +153,12 @@ Partial Public Class clsExplorer
                 Me.gvExplorer.FocusedRowHandle = hi.RowHandle
                 If e.Data.GetDataPresent(DataFormats.FileDrop) Then
                     Dim filePaths() As String
-                    Dim i, st As String
+                    Dim i, strTargetRoot As String
                     Dim j, n As Short
                     filePaths = CType(e.Data.GetData(DataFormats.FileDrop), String())
-                    st = UCase(Mid(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).RootNode.Tag, 1, 2))
+                    strTargetRoot = UCase(Mid(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).RootNode.Tag, 1, 2))
 
-                    If st = "DV" OrElse st = "SV" Then
+                    If strTargetRoot = "DV" OrElse strTargetRoot = "SV" Then
                         ' Files dropped from the shell into the vault are always copied, whatever
                         ' effect the drag ended with.
                         MainModule.objMain.blnFlagDragCopy = True
@@ -176,7 +176,7 @@ Partial Public Class clsExplorer
                         MainModule.objMain.blnFlagDragDrop = False
                         MainModule.objMain.blnFlagGridDrag = False
                         Exit Sub
-                    ElseIf st = "LC" Then
+                    ElseIf strTargetRoot = "LC" Then
                         j = 0
                         ' Every dropped path is checked before anything is copied, so one rejected
                         ' path aborts the whole drop and nothing is written.
@@ -244,11 +244,11 @@ Partial Public Class clsExplorer
 
 
                     If MainModule.objMain.blnFlagGridDrag = False Then
-                        Dim st As String
+                        Dim strTargetRoot As String
                         Me.gvExplorer.FocusedRowHandle = hi.RowHandle
-                        st = UCase(Mid(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).RootNode.Tag, 1, 2))
+                        strTargetRoot = UCase(Mid(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).RootNode.Tag, 1, 2))
 
-                        If st = "DV" OrElse st = "SV" Then
+                        If strTargetRoot = "DV" OrElse strTargetRoot = "SV" Then
                             ' Later reads of FocusedNode must see the displayed folder, so it is
                             ' focused before pasting.
                             Me.trvExplorer.FocusedNode = Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag)
@@ -278,21 +278,21 @@ Partial Public Class clsExplorer
 
                             MainModule.objMain.RefreshTree(Me.trvExplorer.FocusedNode)
                             MainModule.objMain.FillTabPage()
-                        ElseIf st = "LC" Then
+                        ElseIf strTargetRoot = "LC" Then
                             If blnFlagFolder Then
-                                Dim strPath As DataTable
-                                Dim row1 As DataRow
+                                Dim dtSource As DataTable
+                                Dim drSource As DataRow
                                 Dim frmprog As frmProgress
                                 Dim objchk As clsCheckinCheckout
-                                ' The table only supplies the Path and Name columns; row1 is never
+                                ' The table only supplies the Path and Name columns; drSource is never
                                 ' added to it.
-                                strPath = New DataTable
+                                dtSource = New DataTable
                                 Try
-                                    strPath.Columns.Add("Path")
-                                    strPath.Columns.Add("Name")
-                                    row1 = strPath.NewRow
-                                    row1.Item("Path") = ptn.Item(1)
-                                    row1.Item("Name") = ptn.Item(0)
+                                    dtSource.Columns.Add("Path")
+                                    dtSource.Columns.Add("Name")
+                                    drSource = dtSource.NewRow
+                                    drSource.Item("Path") = ptn.Item(1)
+                                    drSource.Item("Name") = ptn.Item(0)
                                     frmprog = New frmProgress(True)
                                     frmprog.lblMsg.Text = "Exporting..."
                                     ' fileCount is zeroed before GetFileCount and then used as the
@@ -305,17 +305,17 @@ Partial Public Class clsExplorer
                                     Me.trvExplorer.FocusedNode = Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag)
 
                                     If (Me.gvExplorer.GetRowCellValue(Me.gvExplorer.FocusedRowHandle, "Tag") = "b") Then
-                                        objchk.PasteFolderFile(row1, CStr(Me.gvExplorer.GetRowCellValue(hi.RowHandle, Me.gvExplorer.Columns.Item("Path"))), False, frmprog, False, False)
+                                        objchk.PasteFolderFile(drSource, CStr(Me.gvExplorer.GetRowCellValue(hi.RowHandle, Me.gvExplorer.Columns.Item("Path"))), False, frmprog, False, False)
                                     ElseIf (Me.gvExplorer.GetRowCellValue(Me.gvExplorer.FocusedRowHandle, "Tag") = "c") Then
-                                        objchk.PasteFolderFile(row1, CStr(Me.trvExplorer.FocusedNode.Item(1)), False, frmprog, False, False)
+                                        objchk.PasteFolderFile(drSource, CStr(Me.trvExplorer.FocusedNode.Item(1)), False, frmprog, False, False)
                                     ElseIf (Me.gvExplorer.GetRowCellValue(Me.gvExplorer.FocusedRowHandle, "Tag") = "z") Then
-                                        objchk.PasteFolderFile(row1, CStr(Me.gvExplorer.GetRowCellValue(Me.gvExplorer.FocusedRowHandle, "Path")), False, frmprog, False, False)
+                                        objchk.PasteFolderFile(drSource, CStr(Me.gvExplorer.GetRowCellValue(Me.gvExplorer.FocusedRowHandle, "Path")), False, frmprog, False, False)
                                     End If
                                     frmprog.Dispose()
                                     objchk = Nothing
                                     MainModule.objMain.RefreshLocalComputer(Me.trvExplorer.FocusedNode)
                                     MainModule.objMain.FillTabPage()
-                                    strPath.Dispose()
+                                    dtSource.Dispose()
                                 Catch ex As Exception
                                     If frmprog IsNot Nothing Then frmprog.Dispose()
                                     If Show_Error Then MessageBox.Show(ex.ToString)
@@ -349,7 +349,7 @@ Partial Public Class clsExplorer
                         End If
                     Else
                         Dim i As Short
-                        Dim st1 As String
+                        Dim strSourcePath As String
                         Me.gvExplorer.FocusedRowHandle = hi.RowHandle
                         If blnFlagFolder Then
                             ' Rows dragged from a vault folder are always pasted with argument 1;
@@ -361,23 +361,23 @@ Partial Public Class clsExplorer
                             If Me.gvExplorer.GetRowCellValue(hi.RowHandle, "Tag") = "c" Then strDest = CStr(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).Item(1))
 
                             For i = 0 To arr4mLtCopy.Length - 1
-                                st1 = arr4mLtCopy(i)
-                                If File.Exists(st1) Then
+                                strSourcePath = arr4mLtCopy(i)
+                                If File.Exists(strSourcePath) Then
                                     ' Grid-row copies go into the drop row's Path, or into the
                                     ' displayed folder for a "c" row.
-                                    File.Copy(st1, CStr(strDest & Path.DirectorySeparatorChar & Path.GetFileName(st1)), True)
-                                ElseIf Directory.Exists(st1) Then
-                                    MainModule.objMain.copyDirectory(st1, CStr(strDest & Path.DirectorySeparatorChar & Path.GetFileName(st1)))
+                                    File.Copy(strSourcePath, strDest & Path.DirectorySeparatorChar & Path.GetFileName(strSourcePath), True)
+                                ElseIf Directory.Exists(strSourcePath) Then
+                                    MainModule.objMain.copyDirectory(strSourcePath, strDest & Path.DirectorySeparatorChar & Path.GetFileName(strSourcePath))
                                 End If
                             Next
                             ' If it is a move then i am deleting the sources.
                             If MainModule.objMain.blnFlagDragCopy = False Then
                                 For i = 0 To arr4mLtCopy.Length - 1
-                                    st1 = arr4mLtCopy(i)
-                                    If File.Exists(st1) Then
-                                        File.Delete(st1)
-                                    ElseIf Directory.Exists(st1) Then
-                                        Directory.Delete(st1, True)
+                                    strSourcePath = arr4mLtCopy(i)
+                                    If File.Exists(strSourcePath) Then
+                                        File.Delete(strSourcePath)
+                                    ElseIf Directory.Exists(strSourcePath) Then
+                                        Directory.Delete(strSourcePath, True)
                                     End If
                                 Next
                             End If
@@ -392,14 +392,14 @@ Partial Public Class clsExplorer
                 ' whose id is in tpExplorer.Tag.
                 If e.Data.GetDataPresent(DataFormats.FileDrop) Then 'for drag and drop in toocontrol with treelist
                     Dim filePaths() As String
-                    Dim i, st As String
+                    Dim i, strTargetRoot As String
                     Dim j As Short
                     Dim n As Short
                     filePaths = CType(e.Data.GetData(DataFormats.FileDrop), String())
 
-                    st = UCase(Mid(Me.trvExplorer.FocusedNode.RootNode.Tag, 1, 2))
+                    strTargetRoot = UCase(Mid(Me.trvExplorer.FocusedNode.RootNode.Tag, 1, 2))
 
-                    If st = "DV" OrElse st = "SV" Then
+                    If strTargetRoot = "DV" OrElse strTargetRoot = "SV" Then
                         MainModule.objMain.blnFlagDragCopy = True
                         MainModule.fobjFile = New frmAddFileFolder(CStr(Me.trvExplorer.FocusedNode.Item(1)), True)
                         MainModule.fobjFile.fillList(filePaths)
@@ -410,7 +410,7 @@ Partial Public Class clsExplorer
                         MainModule.objMain.blnFlagGridDrag = False
                         Exit Sub
                     End If
-                    If st = "LC" Then
+                    If strTargetRoot = "LC" Then
                         n = 0
                         ' The same all-or-nothing check as for row drops, made against the focused
                         ' node's path.
@@ -442,9 +442,9 @@ Partial Public Class clsExplorer
                         Next
                     End If
                 ElseIf MainModule.objMain.blnFlagGridDrag = False Then
-                    Dim st As String
-                    st = UCase(Mid(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).RootNode.Tag, 1, 2))
-                    If st = "DV" OrElse st = "SV" Then
+                    Dim strTargetRoot As String
+                    strTargetRoot = UCase(Mid(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).RootNode.Tag, 1, 2))
+                    If strTargetRoot = "DV" OrElse strTargetRoot = "SV" Then
                         Me.trvExplorer.FocusedNode = Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag)
                         If blnFlagFolder Then
                             MainModule.objMain.Paste4all(0)
@@ -460,19 +460,19 @@ Partial Public Class clsExplorer
 
                         MainModule.objMain.RefreshTree(Me.trvExplorer.FocusedNode)
                         MainModule.objMain.FillTabPage()
-                    ElseIf st = "LC" Then
+                    ElseIf strTargetRoot = "LC" Then
                         If blnFlagFolder Then
-                            Dim strPath As DataTable
-                            Dim row1 As DataRow
+                            Dim dtSource As DataTable
+                            Dim drSource As DataRow
                             Dim frmprog As frmProgress
                             Dim objchk As clsCheckinCheckout
-                            strPath = New DataTable
+                            dtSource = New DataTable
                             Try
-                                strPath.Columns.Add("Path")
-                                strPath.Columns.Add("Name")
-                                row1 = strPath.NewRow
-                                row1.Item("Path") = ptn.Item(1)
-                                row1.Item("Name") = ptn.Item(0)
+                                dtSource.Columns.Add("Path")
+                                dtSource.Columns.Add("Name")
+                                drSource = dtSource.NewRow
+                                drSource.Item("Path") = ptn.Item(1)
+                                drSource.Item("Name") = ptn.Item(0)
                                 frmprog = New frmProgress(True)
                                 frmprog.lblMsg.Text = "Exporting..."
                                 MainModule.fileCount = 0
@@ -481,7 +481,7 @@ Partial Public Class clsExplorer
                                 frmprog.Show()
                                 objchk = New clsCheckinCheckout
 
-                                objchk.PasteFolderFile(row1, CStr(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).Item(1)), False, frmprog, False, False)
+                                objchk.PasteFolderFile(drSource, CStr(Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag).Item(1)), False, frmprog, False, False)
 
                                 objchk = Nothing
                                 frmprog.Dispose()
@@ -489,7 +489,7 @@ Partial Public Class clsExplorer
                                 Me.trvExplorer.FocusedNode = Me.trvExplorer.FindNodeByID(Me.tpExplorer.Tag)
                                 MainModule.objMain.RefreshLocalComputer(Me.trvExplorer.FocusedNode)
                                 MainModule.objMain.FillTabPage()
-                                strPath.Dispose()
+                                dtSource.Dispose()
                             Catch ex As Exception
                                 If frmprog IsNot Nothing Then frmprog.Dispose()
                                 If Show_Error Then MessageBox.Show(ex.ToString)

@@ -15,14 +15,14 @@ Partial Public Class clsExplorer
             ' This runs on key-up, so FocusedRowHandle already refers to the row the arrow moved
             ' to.
             If e.KeyCode = Keys.Up Or e.KeyCode = Keys.Down Then
-                Dim strExtension, strMessage As String
-                strExtension = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Tag"))
+                Dim strCellValue, strRowName As String
+                strCellValue = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Tag"))
 
                 ' A root tag of "LC" uses the LCMenuEnableDisable scheme. Every other tree uses
                 ' MenuEnableDisable, keyed by tree tags and row values.
                 If trvExplorer.FocusedNode.RootNode.Tag = "LC" Then
                     If objMain.gvActiveView.SelectedRowsCount > 0 Then
-                        strMessage = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Name"))
+                        strRowName = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Name"))
                         Select Case trvExplorer.FocusedNode.Tag.ToString
                             Case "LC", "MWN"
                                 objMain.LCMenuEnableDisable(2)
@@ -31,7 +31,7 @@ Partial Public Class clsExplorer
                                     objMain.LCMenuEnableDisable(2)
                                 Else
                                     ' The "b" and "z" values both get the same menu set.
-                                    Select Case strExtension
+                                    Select Case strCellValue
                                         Case "a"
                                             objMain.LCMenuEnableDisable(2)
                                         Case "b"
@@ -51,7 +51,7 @@ Partial Public Class clsExplorer
                                     If trvExplorer.FocusedNode.Item(0) = "Computers Near Me" Then
                                         objMain.LCMenuEnableDisable(2)
                                     Else
-                                        Select Case strExtension
+                                        Select Case strCellValue
                                             Case "a"
                                                 objMain.LCMenuEnableDisable(2)
                                             Case "b"
@@ -63,7 +63,7 @@ Partial Public Class clsExplorer
                                         End Select
                                     End If
                                 Else
-                                    Select Case strExtension
+                                    Select Case strCellValue
                                         Case "a"
                                             objMain.LCMenuEnableDisable(2)
                                         Case "b"
@@ -75,7 +75,7 @@ Partial Public Class clsExplorer
                                     End Select
                                 End If
                             Case "DT", "MD"
-                                Select Case strExtension
+                                Select Case strCellValue
                                     Case "a"
                                         objMain.LCMenuEnableDisable(2)
                                     Case "b"
@@ -108,21 +108,21 @@ Partial Public Class clsExplorer
                                     objMain.MenuEnableDisable("FM", "0")
                                 End If
                             Else
-                                strExtension = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns(6))
+                                strCellValue = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns(6))
                                 ' Column 6 holds a backslash path. The first ten characters after
                                 ' the last backslash form the menu key, e.g. "x\FL12345678a" gives
                                 ' "FL12345678".
-                                If strExtension.Substring(strExtension.LastIndexOf("\") + 1).Substring(0, 2) = "FL" Then
+                                If strCellValue.Substring(strCellValue.LastIndexOf("\") + 1).Substring(0, 2) = "FL" Then
                                     ' Only "FL" keys pass the row's "Check Out" value. Every other
                                     ' key passes "0".
-                                    objMain.MenuEnableDisable(strExtension.Substring(strExtension.LastIndexOf("\") + 1).Substring(0, 10), gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, "Check Out"))
+                                    objMain.MenuEnableDisable(strCellValue.Substring(strCellValue.LastIndexOf("\") + 1).Substring(0, 10), gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, "Check Out"))
                                 Else
                                     ' A value exactly ten characters long is used whole as the
                                     ' key.
-                                    If strExtension.Length = 10 Then
-                                        objMain.MenuEnableDisable(strExtension, "0")
-                                    ElseIf strExtension.Substring(strExtension.LastIndexOf("\") + 1).Substring(0, 2) = "FD" Then
-                                        objMain.MenuEnableDisable(strExtension.Substring(strExtension.LastIndexOf("\") + 1).Substring(0, 10), "0")
+                                    If strCellValue.Length = 10 Then
+                                        objMain.MenuEnableDisable(strCellValue, "0")
+                                    ElseIf strCellValue.Substring(strCellValue.LastIndexOf("\") + 1).Substring(0, 2) = "FD" Then
+                                        objMain.MenuEnableDisable(strCellValue.Substring(strCellValue.LastIndexOf("\") + 1).Substring(0, 10), "0")
                                     End If
                                 End If
                             End If
@@ -148,33 +148,33 @@ Partial Public Class clsExplorer
 
     Private Sub gvExplorer_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles gvExplorer.KeyPress
         Try
-            Dim intPrevCell, intNextCell As Integer
-            intPrevCell = gvExplorer.FocusedRowHandle
+            Dim intPrevRow, intNextRow As Integer
+            intPrevRow = gvExplorer.FocusedRowHandle
 
             ' Only when the typed letter matches the first letter of both this row's Name and the
             ' next row's does focus step one row down. Repeated presses then walk through a run of
             ' names with the same initial.
             If gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Name")).ToString.Substring(0, 1).ToLower = e.KeyChar.ToString.ToLower Then
                 If gvExplorer.IsValidRowHandle(gvExplorer.FocusedRowHandle + 1) AndAlso gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle + 1, gvExplorer.Columns("Name")).ToString.Substring(0, 1).ToLower = e.KeyChar.ToString.ToLower Then
-                    gvExplorer.UnselectRow(intPrevCell)
-                    intNextCell = gvExplorer.FocusedRowHandle + 1
-                    gvExplorer.SelectRow(intNextCell)
-                    gvExplorer.FocusedRowHandle = intNextCell
+                    gvExplorer.UnselectRow(intPrevRow)
+                    intNextRow = gvExplorer.FocusedRowHandle + 1
+                    gvExplorer.SelectRow(intNextRow)
+                    gvExplorer.FocusedRowHandle = intNextRow
                     Exit Sub
                 End If
             End If
             ' The current row is unselected before the search so that only one row stays selected
             ' afterwards.
-            gvExplorer.UnselectRow(intPrevCell)
-            intNextCell = FindRowHandleByKey(gvExplorer, e.KeyChar)
+            gvExplorer.UnselectRow(intPrevRow)
+            intNextRow = FindRowHandleByKey(gvExplorer, e.KeyChar)
             ' A result of -999999 is treated as no match. The previous row is selected and focused
             ' again, because it was unselected just above.
-            If intNextCell = -999999 Then
-                gvExplorer.SelectRow(intPrevCell)
-                gvExplorer.FocusedRowHandle = intPrevCell
+            If intNextRow = -999999 Then
+                gvExplorer.SelectRow(intPrevRow)
+                gvExplorer.FocusedRowHandle = intPrevRow
             Else
-                gvExplorer.SelectRow(intNextCell)
-                gvExplorer.FocusedRowHandle = intNextCell
+                gvExplorer.SelectRow(intNextRow)
+                gvExplorer.FocusedRowHandle = intNextRow
             End If
 
         Catch eX As Exception

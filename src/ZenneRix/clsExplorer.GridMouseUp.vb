@@ -41,7 +41,7 @@ Partial Public Class clsExplorer
             Dim iData As DataObject
             Dim stExplorerChk() As String
             Dim intExplorerChkCnt As Integer
-            Dim blTrue, blnBit As Boolean
+            Dim blnSVRoot, blnBit As Boolean
             Dim blnAutomate As Boolean
             Dim x As Integer
             Dim blMainPath As Boolean
@@ -251,9 +251,9 @@ EmptyAreaShow:
                     End Try
 
                 Else
-                    ' blTrue marks an SV root and is passed on to the menu layout.
+                    ' blnSVRoot marks an SV root and is passed on to the menu layout.
                     If trvExplorer.FocusedNode.RootNode.Tag = "SV" Then
-                        blTrue = True
+                        blnSVRoot = True
                     End If
                     'Fix for DD issue of thumbimage Menu item 
                     'Case: RowCell
@@ -339,17 +339,17 @@ EmptyAreaShow:
                             If fpath.Substring(fpath.LastIndexOf("\") + 1).Substring(0, 2) = "FL" Then
 
                                 If IsCheckOut1(fpath.Substring(fpath.LastIndexOf("\") + 1), gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Check Out"))) = False Then
-                                    SetGridMenuOnFileFolder(0, blnAutomate, blTrue)
+                                    SetGridMenuOnFileFolder(0, blnAutomate, blnSVRoot)
                                 Else
-                                    SetGridMenuOnFileFolder(1, blnAutomate, blTrue)
+                                    SetGridMenuOnFileFolder(1, blnAutomate, blnSVRoot)
                                 End If
                             ElseIf fpath.Length = 10 Then
-                                SetGridMenuOnFileFolder(3, blnAutomate, blTrue)
+                                SetGridMenuOnFileFolder(3, blnAutomate, blnSVRoot)
                             Else
-                                SetGridMenuOnFileFolder(2, False, blTrue)
+                                SetGridMenuOnFileFolder(2, False, blnSVRoot)
                             End If
                         Else
-                            SetGridMenuOnFileFolder(selection, blnAutomate, blTrue)
+                            SetGridMenuOnFileFolder(selection, blnAutomate, blnSVRoot)
                         End If
                         PopupGridFileFolder.ShowPopup(Control.MousePosition)
                     End If
@@ -458,14 +458,14 @@ EmptyAreaShow:
                                 'Check if the File has a thumbimage
                                 If gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Thumbnail")) IsNot DBNull.Value Then
                                     'Fetch the File Name 
-                                    Dim filename1 As String
-                                    filename1 = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Name"))
+                                    Dim strFileName As String
+                                    strFileName = gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Name"))
                                     'Show Next and Prev Buttons in Preview Panel
                                     objMain.PanelControl4.Visible = True
                                     objMain.cmdOPenFile.Visible = True
                                     ' Only PDF and TIFF names show page navigation. These panels
                                     ' are hidden again by a blank-area click.
-                                    If filename1.ToLower.EndsWith("pdf") Or filename1.ToLower.EndsWith("tiff") Or filename1.ToLower.EndsWith("tif") Then
+                                    If strFileName.ToLower.EndsWith("pdf") Or strFileName.ToLower.EndsWith("tiff") Or strFileName.ToLower.EndsWith("tif") Then
                                         objMain.pnlPrevNext.Visible = True
                                         objMain.cmdNextPg.Visible = True
                                         objMain.cmdPrevPg.Visible = True

@@ -82,36 +82,36 @@ Partial Public Class clsExplorerGridFill
             Dim myselcmd As FbCommand = New FbCommand("Select fileid,filename,filedesc,filecreateddate,filemodifieddate,fileaccesseddate,versionnote from container where fileid = @fileid", fbcon)
             myselcmd.Parameters.Add("@fileid", strfid)
 
-            Dim myTable As DataRow
+            Dim myRow As DataRow
             Dim myDs As DataSet = myDataset()
             Using myreader As FbDataReader = myselcmd.ExecuteReader()
             While myreader.Read
                 ' NewRow only builds a detached row with the table's columns; it is never added to
                 ' the table.
-                myTable = myDs.Tables("Container").NewRow
-                myTable(myDs.Tables("Container").Columns("fileid")) = myreader("fileid")
-                myTable(myDs.Tables("Container").Columns("filename")) = myreader("filename")
-                myTable(myDs.Tables("Container").Columns("fileDesc")) = myreader("filedesc")
-                myTable(myDs.Tables("Container").Columns("versionNotes")) = myreader("versionnote")
-                myTable(myDs.Tables("Container").Columns("CREATEDDATE")) = myreader("filecreateddate")
-                myTable(myDs.Tables("Container").Columns("MODIFIEDDATE")) = myreader("filemodifieddate")
-                myTable(myDs.Tables("Container").Columns("ACCESSEDDATE")) = myreader("fileaccesseddate")
+                myRow = myDs.Tables("Container").NewRow
+                myRow(myDs.Tables("Container").Columns("fileid")) = myreader("fileid")
+                myRow(myDs.Tables("Container").Columns("filename")) = myreader("filename")
+                myRow(myDs.Tables("Container").Columns("fileDesc")) = myreader("filedesc")
+                myRow(myDs.Tables("Container").Columns("versionNotes")) = myreader("versionnote")
+                myRow(myDs.Tables("Container").Columns("CREATEDDATE")) = myreader("filecreateddate")
+                myRow(myDs.Tables("Container").Columns("MODIFIEDDATE")) = myreader("filemodifieddate")
+                myRow(myDs.Tables("Container").Columns("ACCESSEDDATE")) = myreader("fileaccesseddate")
 
-                Dim NewProfiles As clsFileServer = New clsFileServer
-                NewProfiles.dtFileRow = myTable
+                Dim objFileServer As clsFileServer = New clsFileServer
+                objFileServer.dtFileRow = myRow
 
                 If InStr(stroldname, ".") > 0 Then
                     ' The stored copy is named by file id plus the old name's extension from its
                     ' last dot, so id 57 and "plan.v2.doc" give "57.doc". The folder is
                     ' strMainPath plus strfilpath up to its last backslash, so a path with no
                     ' backslash throws and the call ends in the Catch.
-                    NewProfiles.CreateIndexing(strMainPath & "\" & strfilpath.Substring(0, strfilpath.LastIndexOf("\")), CStr(myreader("fileid") & stroldname.Substring(stroldname.LastIndexOf("."))), False)
+                    objFileServer.CreateIndexing(strMainPath & "\" & strfilpath.Substring(0, strfilpath.LastIndexOf("\")), CStr(myreader("fileid") & stroldname.Substring(stroldname.LastIndexOf("."))), False)
                 Else
-                    NewProfiles.CreateIndexing(strMainPath & "\" & strfilpath.Substring(0, strfilpath.LastIndexOf("\")), CStr(myreader("fileid")), False)
+                    objFileServer.CreateIndexing(strMainPath & "\" & strfilpath.Substring(0, strfilpath.LastIndexOf("\")), CStr(myreader("fileid")), False)
                 End If
                 Dim fname As String = CStr(myreader("filename"))
-                myTable(myDs.Tables("Container").Columns("filename")) = fname
-                NewProfiles.dtFileRow = myTable
+                myRow(myDs.Tables("Container").Columns("filename")) = fname
+                objFileServer.dtFileRow = myRow
 
                 ' The extension keeps its dot ("a.pdf" gives ".pdf"), or is empty when the name
                 ' has no dot.
@@ -122,13 +122,13 @@ Partial Public Class clsExplorerGridFill
                 End If
                 ' This second pass takes the extension from the current stored file name, while
                 ' the first pass used the old name's extension.
-                NewProfiles.intAction = 4
+                objFileServer.intAction = clsFileServer.Action.Download
                 If InStr(myreader("filename").ToString, ".") > 0 Then
-                    NewProfiles.CreateIndexing(strMainPath & "\" & strfilpath.Substring(0, strfilpath.LastIndexOf("\")), CStr(myreader("fileid") & fname), True)
+                    objFileServer.CreateIndexing(strMainPath & "\" & strfilpath.Substring(0, strfilpath.LastIndexOf("\")), CStr(myreader("fileid") & fname), True)
                 Else
-                    NewProfiles.CreateIndexing(strMainPath & "\" & strfilpath.Substring(0, strfilpath.LastIndexOf("\")), CStr(myreader("fileid")), True)
+                    objFileServer.CreateIndexing(strMainPath & "\" & strfilpath.Substring(0, strfilpath.LastIndexOf("\")), CStr(myreader("fileid")), True)
                 End If
-                NewProfiles = Nothing
+                objFileServer = Nothing
             End While
 
             myreader.Close()

@@ -145,11 +145,11 @@ Partial Public Class clsExplorerGridFill
                             For i = 0 To trvExplorer.FocusedNode.Nodes.Count - 1
                                 If (trvExplorer.FocusedNode.Nodes(i).GetValue(0) = Trim(objMain.strcolname)) Then
                                     trvExplorer.FocusedNode.Nodes(i).SetValue(0, Trim(strNewName))
-                                    Dim chefnode As DevExpress.XtraTreeList.Nodes.TreeListNode
-                                    chefnode = trvExplorer.FocusedNode.Nodes(i)
+                                    Dim childNode As DevExpress.XtraTreeList.Nodes.TreeListNode
+                                    childNode = trvExplorer.FocusedNode.Nodes(i)
                                     ' Stops at Count - 2, so the last tab page is never renamed.
                                     For tbi = 0 To objMain.tabcMain.TabPages.Count - 2
-                                        If (Trim(objMain.tabcMain.TabPages(tbi).Tag).ToString = chefnode.Id.ToString) Then
+                                        If (Trim(objMain.tabcMain.TabPages(tbi).Tag).ToString = childNode.Id.ToString) Then
                                             objMain.tabcMain.TabPages(tbi).Text = Trim(strNewName)
                                         End If
                                     Next
@@ -176,10 +176,10 @@ Partial Public Class clsExplorerGridFill
                             ' folder branch.
                             If (trvExplorer.FocusedNode.Nodes(i).GetValue(0) = objMain.strcolname) Then
                                 trvExplorer.FocusedNode.Nodes(i).SetValue(0, Trim(strNewName))
-                                Dim chefnode As DevExpress.XtraTreeList.Nodes.TreeListNode
-                                chefnode = trvExplorer.FocusedNode.Nodes(i)
+                                Dim childNode As DevExpress.XtraTreeList.Nodes.TreeListNode
+                                childNode = trvExplorer.FocusedNode.Nodes(i)
                                 For tbi = 0 To objMain.tabcMain.TabPages.Count - 2
-                                    If (Trim(objMain.tabcMain.TabPages(tbi).Tag).ToString = chefnode.Id.ToString) Then
+                                    If (Trim(objMain.tabcMain.TabPages(tbi).Tag).ToString = childNode.Id.ToString) Then
                                         objMain.tabcMain.TabPages(tbi).Text = Trim(strNewName)
                                     End If
                                 Next

@@ -15,7 +15,7 @@ Partial Public Class clsExplorerGridFill
     ''' parent node.
     ''' </summary>
     Private Sub gdfillMycomputerFolder(ByVal node As DevExpress.XtraTreeList.Nodes.TreeListNode)
-        Dim foldername As String
+        Dim strEntryPath As String
         ' Declare an instance of DataSet 
         Dim drnew As DataRow
         Dim objDs As New DataSet
@@ -26,7 +26,7 @@ Partial Public Class clsExplorerGridFill
 
 
             Dim strDirectoryName As String
-            Dim strfilename As String
+            Dim strExtension As String
             Dim dtGrid As DataTable
 
             Dim strSize As String
@@ -46,8 +46,8 @@ Partial Public Class clsExplorerGridFill
 
             dtGrid.Rows.Add(drnew)
 
-            For Each foldername In entriesArray
-                dir = New DirectoryInfo(foldername)
+            For Each strEntryPath In entriesArray
+                dir = New DirectoryInfo(strEntryPath)
                 ' Compared case-insensitively; only this fill skips that folder.
                 If StrComp(dir.Name, "System Volume Information", CompareMethod.Text) <> 0 Then
                     If (ShowHiddenFolder = 2) Then
@@ -59,7 +59,7 @@ Partial Public Class clsExplorerGridFill
                             drnew.Item(3) = dir.CreationTime
                             drnew.Item(4) = dir.LastWriteTime
                             drnew.Item(5) = dir.LastAccessTime
-                            drnew.Item(6) = foldername
+                            drnew.Item(6) = strEntryPath
                             objMain.iconCombo.SmallImages = iconList
                             drnew(9) = 0
                             drnew(11) = "b"
@@ -73,7 +73,7 @@ Partial Public Class clsExplorerGridFill
                         drnew.Item(3) = dir.CreationTime
                         drnew.Item(4) = dir.LastWriteTime
                         drnew.Item(5) = dir.LastAccessTime
-                        drnew.Item(6) = foldername
+                        drnew.Item(6) = strEntryPath
                         objMain.iconCombo.SmallImages = iconList
                         drnew(9) = 0
                         drnew(11) = "b"
@@ -85,8 +85,8 @@ Partial Public Class clsExplorerGridFill
                 End If
             Next
             entriesArray = Directory.GetFiles(strDirectoryName)
-            For Each foldername In entriesArray
-                objfiles = New FileInfo(foldername)
+            For Each strEntryPath In entriesArray
+                objfiles = New FileInfo(strEntryPath)
                 ' And binds tighter than Or, so this reads (setting is 2 and the file lacks the
                 ' Hidden flag) Or (setting is 1). Any setting other than 1 or 2
                 ' lists no files at all.
@@ -110,14 +110,14 @@ Partial Public Class clsExplorerGridFill
                     drnew.Item(3) = objfiles.CreationTime
                     drnew.Item(4) = objfiles.LastWriteTime
                     drnew.Item(5) = objfiles.LastAccessTime
-                    drnew.Item(6) = foldername
+                    drnew.Item(6) = strEntryPath
                     drnew(11) = "c"
                     If idx = -1 Then
-                        strfilename = objfiles.Extension
-                        If strfilename = "" Then
+                        strExtension = objfiles.Extension
+                        If strExtension = "" Then
                             ' Extensionless files share the "Dirgh" key, both for the icon cache
                             ' and for the icon lookup.
-                            strfilename = "Dirgh"
+                            strExtension = "Dirgh"
                             drnew.Item(13) = "File"
                         ElseIf GetExtensionInfo(objfiles.Extension) = "" Then
                             drnew.Item(13) = "File"
@@ -127,16 +127,16 @@ Partial Public Class clsExplorerGridFill
                         ' The position in IconArray is written to column 9 as an image index.
                         ' IconArray and iconList therefore have to grow together, one entry per
                         ' extension; adding to one without the other shifts every later icon.
-                        nidx = IconArray.IndexOf(strfilename)
+                        nidx = IconArray.IndexOf(strExtension)
                         If nidx = -1 Then
-                            iconList.Images.Add(objmyimg.GetDefaultIcon(strfilename, IconType.select_file, True))
+                            iconList.Images.Add(objmyimg.GetDefaultIcon(strExtension, IconType.select_file, True))
                             iconList.ColorDepth = ColorDepth.Depth32Bit
                             objMain.iconCombo.SmallImages = iconList
-                            IconArray.Add(strfilename)
+                            IconArray.Add(strExtension)
                             ' The combo item maps value N to image N, where N is the index of the
                             ' image just added.
                             objMain.iconCombo.Items.AddRange(New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", iconList.Images.Count - 1, iconList.Images.Count - 1)})
-                            nidx = IconArray.IndexOf(strfilename)
+                            nidx = IconArray.IndexOf(strExtension)
                         End If
                     End If
                     drnew(9) = nidx
@@ -391,10 +391,10 @@ Partial Public Class clsExplorerGridFill
         Dim dtGrid As DataTable
         Dim entriesArray As String()
         Dim objfiles As FileInfo
-        Dim foldername As String
+        Dim strEntryPath As String
         Dim strSize As String
         Dim dir As DirectoryInfo
-        Dim strtmp As String
+        Dim strExtension As String
         Try
 
             dtGrid = GridTable()
@@ -406,8 +406,8 @@ Partial Public Class clsExplorerGridFill
             drnew("Picture") = drnew.Item(9)
             drnew("Thumbnail") = System.DBNull.Value
             dtGrid.Rows.Add(drnew)
-            For Each foldername In entriesArray
-                dir = New DirectoryInfo(foldername)
+            For Each strEntryPath In entriesArray
+                dir = New DirectoryInfo(strEntryPath)
                 If (ShowHiddenFolder = 2) Then
                     ' Same Hidden-bit rule as in gdfillMycomputerFolder.
                     If (dir.Attributes And FileAttributes.Hidden) = 0 Then
@@ -416,7 +416,7 @@ Partial Public Class clsExplorerGridFill
                         drnew.Item(3) = dir.CreationTime
                         drnew.Item(4) = dir.LastWriteTime
                         drnew.Item(5) = dir.LastAccessTime
-                        drnew.Item(6) = foldername
+                        drnew.Item(6) = strEntryPath
                         objMain.iconCombo.SmallImages = iconList
                         drnew(9) = 0
                         drnew(11) = "b"
@@ -431,7 +431,7 @@ Partial Public Class clsExplorerGridFill
                         drnew.Item(3) = dir.CreationTime
                         drnew.Item(4) = dir.LastWriteTime
                         drnew.Item(5) = dir.LastAccessTime
-                        drnew.Item(6) = foldername
+                        drnew.Item(6) = strEntryPath
                         objMain.iconCombo.SmallImages = iconList
                         drnew(9) = 0
                         drnew(11) = "b"
@@ -442,8 +442,8 @@ Partial Public Class clsExplorerGridFill
                 End If
             Next
             entriesArray = Directory.GetFiles(node.Item(1))
-            For Each foldername In entriesArray
-                objfiles = New FileInfo(foldername)
+            For Each strEntryPath In entriesArray
+                objfiles = New FileInfo(strEntryPath)
                 ' Same test as in gdfillMycomputerFolder: And is applied before Or, and settings
                 ' other than 1 or 2 list no files.
                 If (ShowHiddenFolder = 2) And ((objfiles.Attributes And FileAttributes.Hidden) = 0) Or (ShowHiddenFolder = 1) Then
@@ -464,32 +464,32 @@ Partial Public Class clsExplorerGridFill
                     drnew.Item(3) = objfiles.CreationTime
                     drnew.Item(4) = objfiles.LastWriteTime
                     drnew.Item(5) = objfiles.LastAccessTime
-                    drnew.Item(6) = foldername
+                    drnew.Item(6) = strEntryPath
                     ' The icon cache key is the extension, or "Dirgh" when there is none. The Type
                     ' text falls back to "File" when GetExtensionInfo returns nothing.
                     If idx = -1 Then
                         If objfiles.Extension <> "" Then
                             nidx = IconArray.IndexOf(objfiles.Extension)
-                            strtmp = objfiles.Extension
+                            strExtension = objfiles.Extension
                             If GetExtensionInfo(objfiles.Extension) = "" Then
                                 drnew.Item(13) = "File"
                             Else
                                 drnew.Item(13) = GetExtensionInfo(objfiles.Extension)
                             End If
                         Else
-                            strtmp = "Dirgh"
-                            nidx = IconArray.IndexOf(strtmp)
+                            strExtension = "Dirgh"
+                            nidx = IconArray.IndexOf(strExtension)
                             drnew.Item(13) = "File"
                         End If
                         If nidx = -1 Then
-                            iconList.Images.Add(objmyimg.GetDefaultIcon(strtmp, IconType.select_file, True))
+                            iconList.Images.Add(objmyimg.GetDefaultIcon(strExtension, IconType.select_file, True))
                             objMain.iconCombo.SmallImages = iconList
                             iconList.ColorDepth = ColorDepth.Depth32Bit
-                            IconArray.Add(strtmp)
+                            IconArray.Add(strExtension)
 
 
                             objMain.iconCombo.Items.AddRange(New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", iconList.Images.Count - 1, iconList.Images.Count - 1)})
-                            nidx = IconArray.IndexOf(strtmp)
+                            nidx = IconArray.IndexOf(strExtension)
                         End If
                     End If
                     drnew(11) = "c"

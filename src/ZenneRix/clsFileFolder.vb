@@ -32,7 +32,7 @@ Public Class clsFileFolder
     Dim strDelFldArry As String()
     Dim intFldCount As Integer = 0
     Dim strArrayFDID() As String
-    Dim StrCurrentSize As Double
+    Dim dblCurrentSize As Double
     Public maxVersion As String
     Dim dtCreation As Date
     Dim clsVer As New clsFileVersion
@@ -303,8 +303,8 @@ Public Class clsFileFolder
         Dim strFolderID As String
         Dim i As Integer
         Dim splEmpFld() As String
-        Dim strpath1() As String
-        Dim strPath2() As String
+        Dim strEntryParts() As String
+        Dim strPathParts() As String
         Dim strPath As String
 
         Try
@@ -340,18 +340,18 @@ Public Class clsFileFolder
                             End If
                             If strEmpFld(j) Is Nothing Then
                             Else
-                                strpath1 = strEmpFld(j).Trim.Split(">")
+                                strEntryParts = strEmpFld(j).Trim.Split(">")
                                 ' The path is split on "\", and empty segments are skipped, so
                                 ' leading or doubled separators do no harm.
-                                splEmpFld = strpath1(0).Split("\")
-                                strPath = GetPath(strpath1(1), strpath1(0).ToString.Substring(strpath1(0).LastIndexOf("\") + 1), 1, myTran)
-                                strPath2 = strPath.Split(">")
+                                splEmpFld = strEntryParts(0).Split("\")
+                                strPath = GetPath(strEntryParts(1), strEntryParts(0).ToString.Substring(strEntryParts(0).LastIndexOf("\") + 1), 1, myTran)
+                                strPathParts = strPath.Split(">")
                                 If ImportCopy = False Then
-                                    If strPath2(0).ToString.Trim <> "False" Then
+                                    If strPathParts(0).ToString.Trim <> "False" Then
                                         ' For copy and cut only, the folder is refused (A59) when
                                         ' the target tag contains the source folder id or equals
                                         ' the path the source sits in.
-                                        If InStr(objMain.strEmpFldParentTag, strpath1(1)) Or objMain.strEmpFldParentTag = strPath2(0).Substring(0, strPath2(0).LastIndexOf("\")) Then
+                                        If InStr(objMain.strEmpFldParentTag, strEntryParts(1)) Or objMain.strEmpFldParentTag = strPathParts(0).Substring(0, strPathParts(0).LastIndexOf("\")) Then
                                             XtraMessageBox.Show(Message("A59"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                                             objMain.Activate()
                                             Exit Sub
@@ -427,13 +427,13 @@ Public Class clsFileFolder
                                             ' segment walk, and any other answer leaves
                                             ' strParentTag unchanged.
                                             If strMsg = "" And myTran Is Nothing And i = splEmpFld.Length - 1 Then
-                                                Dim ff As Short
-                                                Dim fc As Short
-                                                Dim dp As Double
-                                                ff = 1
-                                                fc = 1
-                                                dp = 0
-                                                Dim frmCopy As New frmCopy(strFolderID, ff, fc, dp, myTrans, dtmodify.ToString)
+                                                Dim flgFileFolder As Short
+                                                Dim flgProcess As Short
+                                                Dim dblFsize As Double
+                                                flgFileFolder = 1
+                                                flgProcess = 1
+                                                dblFsize = 0
+                                                Dim frmCopy As New frmCopy(strFolderID, flgFileFolder, flgProcess, dblFsize, myTrans, dtmodify.ToString)
                                                 frmCopy.ShowDialog(objMain)
                                                 strVersion = frmCopy.strVN
                                                 frmCopy.Dispose()
@@ -466,11 +466,11 @@ Public Class clsFileFolder
                                 ' cleared.
                                 For j As Integer = strEmpFld.Length - 1 To 0 Step -1
                                     If strEmpFld(j).ToString.Trim <> "" Then
-                                        strpath1 = strEmpFld(j).Trim.Split(">")
-                                        splEmpFld = strpath1(0).Split("\")
+                                        strEntryParts = strEmpFld(j).Trim.Split(">")
+                                        splEmpFld = strEntryParts(0).Split("\")
 
                                         cmd.Parameters.Clear()
-                                        cmd.Parameters.Add("@ID", strpath1(1).Trim)
+                                        cmd.Parameters.Add("@ID", strEntryParts(1).Trim)
                                         cmd.CommandText = "Delete from folderstructure where folderid =@ID"
                                         Try
                                             cmd.ExecuteNonQuery()
@@ -495,11 +495,11 @@ Public Class clsFileFolder
 
                                 For j As Integer = strEmpFld.Length - 1 To 0 Step -1
                                     If strEmpFld(j).ToString.Trim <> "" Then
-                                        strpath1 = strEmpFld(j).Trim.Split(">")
-                                        splEmpFld = strpath1(0).Split("\")
+                                        strEntryParts = strEmpFld(j).Trim.Split(">")
+                                        splEmpFld = strEntryParts(0).Split("\")
 
                                         cmd.Parameters.Clear()
-                                        cmd.Parameters.Add("@ID", strpath1(1).Trim)
+                                        cmd.Parameters.Add("@ID", strEntryParts(1).Trim)
                                         cmd.CommandText = "Delete from folderstructure where folderid =@ID"
                                         Try
                                             cmd.ExecuteNonQuery()
@@ -554,7 +554,7 @@ Public Class clsFileFolder
     Private Sub DuplicateUpdate(ByVal i As Integer, ByVal mytrans As FirebirdSql.Data.Firebird.FbTransaction)
         Dim strFileID As String
         Dim strSQL As String
-        Dim Fileen As Byte()
+        Dim bytThumbnail As Byte()
         Try
             ' The old version note is read first. Without versioning it is written back unchanged,
             ' and insertVersion uses it as the note of the saved older version.
@@ -590,22 +590,22 @@ Public Class clsFileFolder
             ' InsertContainer applies the same rule, and the two must stay in step.
             If (dsFileFolder.Tables("Container").Rows(i).Item("DFilePath").ToString.StartsWith("FD00000001")) Then
                 If dsFileFolder.Tables("Container").Rows(i).Item("THUMBNAIL") Is DBNull.Value Then
-                    Fileen = Nothing
+                    bytThumbnail = Nothing
                 Else
-                    Fileen = CType(dsFileFolder.Tables("Container").Rows(i).Item("THUMBNAIL"), Byte())
-                    Fileen = EncryptFile(Fileen, passPhrase, "s@1tValue", "MD5", 2, "@1B2c3D4e5F6g7H8", 128)
+                    bytThumbnail = CType(dsFileFolder.Tables("Container").Rows(i).Item("THUMBNAIL"), Byte())
+                    bytThumbnail = EncryptFile(bytThumbnail, passPhrase, "s@1tValue", "MD5", 2, "@1B2c3D4e5F6g7H8", 128)
                 End If
             Else
                 If dsFileFolder.Tables("Container").Rows(i).Item("THUMBNAIL") Is DBNull.Value Then
-                    Fileen = Nothing
+                    bytThumbnail = Nothing
                 Else
-                    Fileen = CType(dsFileFolder.Tables("Container").Rows(i).Item("THUMBNAIL"), Byte())
+                    bytThumbnail = CType(dsFileFolder.Tables("Container").Rows(i).Item("THUMBNAIL"), Byte())
                 End If
             End If
 
             fbcmd = New FirebirdSql.Data.Firebird.FbCommand(strSQL, fbcon, mytrans)
             fbcmd.Parameters.Add("@FileDesc", dsFileFolder.Tables("Container").Rows(i).Item("fileDesc"))
-            fbcmd.Parameters.Add("@ThumbnailByte", Fileen)
+            fbcmd.Parameters.Add("@ThumbnailByte", bytThumbnail)
             fbcmd.Parameters.Add("@FileSize", dsFileFolder.Tables("Container").Rows(i).Item("filesize"))
             fbcmd.Parameters.Add("@FileID", strFileID)
             fbcmd.ExecuteNonQuery()
@@ -676,7 +676,7 @@ Public Class clsFileFolder
     Private Function DuplicateCheck(ByVal i As Integer, ByVal parentflag As Boolean) As Boolean
         Dim strSQL As String
         Dim fbRead As FirebirdSql.Data.Firebird.FbDataReader
-        Dim strFirebirdCmd As FirebirdSql.Data.Firebird.FbCommand
+        Dim fbDupCmd As FirebirdSql.Data.Firebird.FbCommand
         Dim fbintCmd As FirebirdSql.Data.Firebird.FbCommand
         Dim strCurrentFileName, strCurrentFolderId As String
         Dim intCurrentsize As Long
@@ -689,12 +689,12 @@ Public Class clsFileFolder
                 strCurrentFileName = dsFileFolder.Tables("Container").Rows(i).Item("filename")
                 strCurrentFolderId = strParentTag
                 strSQL = ("select FILEID,FILENAME,FILESIZE,FILECREATEDDATE,CHECKOUTFLG from CONTAINER where FOLDERID =@FOLDERID AND UPPER(FILENAME) = @FILENAME")
-                strFirebirdCmd = New FirebirdSql.Data.Firebird.FbCommand(strSQL, fbcon, myTrans)
-                strFirebirdCmd.Parameters.Add("@FOLDERID", strCurrentFolderId)
-                strFirebirdCmd.Parameters.Add("@FILENAME", UCase(strCurrentFileName))
-                fbRead = strFirebirdCmd.ExecuteReader
+                fbDupCmd = New FirebirdSql.Data.Firebird.FbCommand(strSQL, fbcon, myTrans)
+                fbDupCmd.Parameters.Add("@FOLDERID", strCurrentFolderId)
+                fbDupCmd.Parameters.Add("@FILENAME", UCase(strCurrentFileName))
+                fbRead = fbDupCmd.ExecuteReader
                 fbRead.Read()
-                ' The existing size and creation date are kept in StrCurrentSize and dtCreation.
+                ' The existing size and creation date are kept in dblCurrentSize and dtCreation.
                 ' insertVersion records them for the version that is being replaced.
                 intCurrentsize = fbRead.Item("FILESIZE")
                 dtCreation = fbRead.Item("FILECREATEDDATE")
@@ -719,17 +719,17 @@ Public Class clsFileFolder
                     frmCopy.TopMost = True
                     frmCopy.ShowDialog(objMain)
                     strVersion = frmCopy.strVN
-                    StrCurrentSize = frmCopy.intExistFileSize
+                    dblCurrentSize = frmCopy.intExistFileSize
                     frmCopy.Dispose()
                 Else
-                    StrCurrentSize = intCurrentsize
+                    dblCurrentSize = intCurrentsize
                 End If
 
                 ' An overwrite reuses the existing file id, so profiles, versions and uploads all
                 ' target the current record.
                 strMaxID = fbRead.Item("FILEID")
                 DuplicateCheck = True
-                strFirebirdCmd.Dispose()
+                fbDupCmd.Dispose()
                 fbRead.Close()
                 Exit Function
             Else
@@ -738,14 +738,14 @@ Public Class clsFileFolder
                     strCurrentFileName = dsFileFolder.Tables("Container").Rows(i).Item("filename")
                     strCurrentFolderId = strParentTag
                     strSQL = ("select FILEID,FILENAME,FILESIZE,FILECREATEDDATE,CHECKOUTFLG from CONTAINER where FOLDERID =@FOLDERID AND UPPER(FILENAME) =@FILENAME")
-                    strFirebirdCmd = New FirebirdSql.Data.Firebird.FbCommand(strSQL, fbcon, myTrans)
-                    strFirebirdCmd.Parameters.Add("@FOLDERID", strCurrentFolderId)
-                    strFirebirdCmd.Parameters.Add("@FILENAME", UCase(strCurrentFileName))
-                    fbRead = strFirebirdCmd.ExecuteReader
+                    fbDupCmd = New FirebirdSql.Data.Firebird.FbCommand(strSQL, fbcon, myTrans)
+                    fbDupCmd.Parameters.Add("@FOLDERID", strCurrentFolderId)
+                    fbDupCmd.Parameters.Add("@FILENAME", UCase(strCurrentFileName))
+                    fbRead = fbDupCmd.ExecuteReader
                     fbRead.Read()
                     intyesCurrentsize = fbRead.Item("FILESIZE")
                     dtCreation = fbRead.Item("FILECREATEDDATE")
-                    StrCurrentSize = intyesCurrentsize
+                    dblCurrentSize = intyesCurrentsize
                     strMaxID = fbRead.Item("FILEID")
                     If fbRead.Item("CHECKOUTFLG") = "1" Then
                         'add message
@@ -1124,7 +1124,7 @@ Public Class clsFileFolder
                     blnNewFileVersion = False
                     FirebirdCmd.Connection = fbcon
                     FirebirdCmd.Transaction = myTrans
-                    Dim Fileen As Byte()
+                    Dim bytThumbnail As Byte()
                     Do While True
                         ' The loop retries NEWFILE with a fresh id while the id is already taken.
                         ' blnAuditAdd is set only on success, and CopyIn relies on it to decide
@@ -1153,12 +1153,12 @@ Public Class clsFileFolder
                             .Parameters.Add("@vernote", dsFileFolder.Tables("Container").Rows(i).Item("versionnotes"))
                             If (strDestPath.StartsWith("FD00000001")) Then
                                 If dsFileFolder.Tables("Container").Rows(i).Item("THUMBNAIL") Is DBNull.Value Then
-                                    Fileen = Nothing
+                                    bytThumbnail = Nothing
                                 Else
-                                    Fileen = CType(dsFileFolder.Tables("Container").Rows(i).Item("THUMBNAIL"), Byte())
-                                    Fileen = EncryptFile(Fileen, passPhrase, "s@1tValue", "MD5", 2, "@1B2c3D4e5F6g7H8", 128)
+                                    bytThumbnail = CType(dsFileFolder.Tables("Container").Rows(i).Item("THUMBNAIL"), Byte())
+                                    bytThumbnail = EncryptFile(bytThumbnail, passPhrase, "s@1tValue", "MD5", 2, "@1B2c3D4e5F6g7H8", 128)
                                 End If
-                                .Parameters.Add("@THUMBNAIL", Fileen)
+                                .Parameters.Add("@THUMBNAIL", bytThumbnail)
                             Else
                                 .Parameters.Add("@THUMBNAIL", dsFileFolder.Tables("Container").Rows(i).Item("THUMBNAIL"))
                             End If
@@ -1223,7 +1223,7 @@ Public Class clsFileFolder
                 strFileName = strFileName.Substring(strFileName.LastIndexOf("."))
             End If
             Dim vers As New clsFileVersion
-            vers.addVersion(strMaxID, strPath + "\" + strMaxID + strFileName, CInt(StrCurrentSize), dtCreation, strExtVN, myTrans, False)
+            vers.addVersion(strMaxID, strPath + "\" + strMaxID + strFileName, CInt(dblCurrentSize), dtCreation, strExtVN, myTrans, False)
 
             maxVersion = vers.MaxVerNo
 
@@ -1250,10 +1250,10 @@ Public Class clsFileFolder
             FirebirdCmd.Transaction = myTrans
 
             Dim k As Integer
-            Dim DFilePath As String = dsFileFolder.Tables("Container").Rows(i).Item("SFilePath")
+            Dim strSrcPath As String = dsFileFolder.Tables("Container").Rows(i).Item("SFilePath")
             ' The file id is the ten characters after the last backslash of SFilePath. For
             ' "X\ABCDEFGHIJ.doc" that is "ABCDEFGHIJ". filldsprof and CopyIn use the same rule.
-            FirebirdCmd.Parameters.Add("@FILEID", DFilePath.Substring(DFilePath.LastIndexOf("\") + 1, 10))
+            FirebirdCmd.Parameters.Add("@FILEID", strSrcPath.Substring(strSrcPath.LastIndexOf("\") + 1, 10))
             FirebirdCmd.CommandText = "Delete from container where FILEID =@FILEID"
             FirebirdCmd.ExecuteNonQuery()
 
@@ -1264,7 +1264,7 @@ Public Class clsFileFolder
             FirebirdCmd.ExecuteNonQuery()
 
             If dsFileFolder.Tables("Container").Rows(i).Item("ParentPath") <> "\File" Then
-                spltFile = DFilePath.Split("\")
+                spltFile = strSrcPath.Split("\")
                 ' The second-to-last segment of SFilePath is the source folder id. For "A\B\F.doc"
                 ' that is "B". It is stored in the field strId, which CopyIn later passes to
                 ' CloseTab.
@@ -1650,10 +1650,10 @@ Public Class clsFileFolder
                                 .Transaction = mytrans
                             End If
                         End With
-                        Dim fno1 As String
-                        fno1 = Fbcmd.ExecuteScalar
+                        Dim strVerNote As String
+                        strVerNote = Fbcmd.ExecuteScalar
                         Fbcmd.Dispose()
-                        Fbcmd = New FirebirdSql.Data.Firebird.FbCommand("update container  set versionnote='" + Replace(fno1, "'", "''") + "'  where fileid =@FILEID")
+                        Fbcmd = New FirebirdSql.Data.Firebird.FbCommand("update container  set versionnote='" + Replace(strVerNote, "'", "''") + "'  where fileid =@FILEID")
                         Fbcmd.Parameters.Add("@FILEID", strMaxID)
                         With Fbcmd
                             .Connection = fbcon
@@ -1753,10 +1753,10 @@ Exitpath:
                         .Transaction = mytrans
                     End If
                 End With
-                Dim fn As String
-                fn = Fbcmd.ExecuteScalar
+                Dim strVerNote As String
+                strVerNote = Fbcmd.ExecuteScalar
                 Fbcmd.Dispose()
-                Fbcmd = New FirebirdSql.Data.Firebird.FbCommand("update container  set versionnote='" + Replace(fn, "'", "''") + "'  where fileid =@FILEID")
+                Fbcmd = New FirebirdSql.Data.Firebird.FbCommand("update container  set versionnote='" + Replace(strVerNote, "'", "''") + "'  where fileid =@FILEID")
                 Fbcmd.Parameters.Add("@FILEID", strMaxID)
                 With Fbcmd
                     .Connection = fbcon
@@ -1912,15 +1912,15 @@ Exitpath:
                     ' first. The new source is then uploaded over the existing file id name.
                     If blnVersion = True Then
                         Dim strVerPathArr(2) As String
-                        Dim strVerPath, strDsfp As String
+                        Dim strVerPath, strExistFileID As String
                         FirebirdCmdFil = New FirebirdSql.Data.Firebird.FbCommand("select fileid from container where filename=@FILENAME and folderid =@FOLDERID", fbcon, myTrans)
                         FirebirdCmdFil.Parameters.Add("@FILENAME", strFileName)
                         FirebirdCmdFil.Parameters.Add("@FOLDERID", dsFileFolder.Tables("Container").Rows(i).Item(8).ToString.Substring(dsFileFolder.Tables("Container").Rows(i).Item(8).ToString.LastIndexOf("\") + 1))
-                        strDsfp = FirebirdCmdFil.ExecuteScalar()
-                        strVerPath = GetPath(strDsfp, strFileName, 0, myTrans)
+                        strExistFileID = FirebirdCmdFil.ExecuteScalar()
+                        strVerPath = GetPath(strExistFileID, strFileName, 0, myTrans)
                         strVerPathArr = strVerPath.Split(">")
                         objServer.DoAction(clsFileServer.Action.Rename, strVerPathArr(0) + strFileName.Substring(strFileName.LastIndexOf(".")), strDestPath + "\" + maxVersion + strFileName.Substring(strFileName.LastIndexOf(".")), dtRow)
-                        objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strDsfp + strFileName.Substring(strFileName.LastIndexOf(".")), dtRow)
+                        objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strExistFileID + strFileName.Substring(strFileName.LastIndexOf(".")), dtRow)
                     End If
 
                     ' Cut moves the source file, and so does a drag that is not a copy. Everything
@@ -1952,19 +1952,19 @@ Exitpath:
                 End If
                 If blnVersion = True Then
                     Dim strVerPathArr(2) As String
-                    Dim strVerPath, strDsfp As String
+                    Dim strVerPath, strExistFileID As String
                     FirebirdCmdFil = New FirebirdSql.Data.Firebird.FbCommand("select fileid from container where filename=@FILENAME and folderid =@FOLDERID", fbcon, myTrans)
                     FirebirdCmdFil.Parameters.Add("@FILENAME", strFileName)
                     FirebirdCmdFil.Parameters.Add("@FOLDERID", dsFileFolder.Tables("Container").Rows(i).Item(8).ToString.Substring(dsFileFolder.Tables("Container").Rows(i).Item(8).ToString.LastIndexOf("\") + 1))
-                    strDsfp = FirebirdCmdFil.ExecuteScalar()
-                    strVerPath = GetPath(strDsfp, strFileName, 0, myTrans)
+                    strExistFileID = FirebirdCmdFil.ExecuteScalar()
+                    strVerPath = GetPath(strExistFileID, strFileName, 0, myTrans)
                     strVerPathArr = strVerPath.Split(">")
                     If InStr(strFileName, ".") > 0 Then
                         objServer.DoAction(clsFileServer.Action.Rename, strVerPathArr(0) + strFileName.Substring(strFileName.LastIndexOf(".")), strDestPath + "\" + maxVersion + strFileName.Substring(strFileName.LastIndexOf(".")), dtRow)
-                        objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strDsfp + strFileName.Substring(strFileName.LastIndexOf(".")), dtRow)
+                        objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strExistFileID + strFileName.Substring(strFileName.LastIndexOf(".")), dtRow)
                     Else
                         objServer.DoAction(clsFileServer.Action.Rename, strVerPathArr(0), strDestPath + "\" + maxVersion, dtRow)
-                        objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strDsfp, dtRow)
+                        objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strExistFileID, dtRow)
                     End If
                 End If
 
@@ -2057,15 +2057,15 @@ Exitpath:
                     End If
                     If blnversion = True Then
                         Dim strVerPathArr(2) As String
-                        Dim strVerPath, strDsfp As String
+                        Dim strVerPath, strExistFileID As String
                         FirebirdCmdFil = New FirebirdSql.Data.Firebird.FbCommand("select fileid from container where filename=@FILENAME and folderid =@FOLDERID", fbcon, myTrans)
                         FirebirdCmdFil.Parameters.Add("@FILENAME", strFileName)
                         FirebirdCmdFil.Parameters.Add("@FOLDERID", dsFileFolder.Tables("Container").Rows(i).Item(8).ToString.Substring(dsFileFolder.Tables("Container").Rows(i).Item(8).ToString.LastIndexOf("\") + 1))
-                        strDsfp = FirebirdCmdFil.ExecuteScalar()
-                        strVerPath = GetPath(strDsfp, strFileName, 0, myTrans)
+                        strExistFileID = FirebirdCmdFil.ExecuteScalar()
+                        strVerPath = GetPath(strExistFileID, strFileName, 0, myTrans)
                         strVerPathArr = strVerPath.Split(">")
                         objServer.DoAction(clsFileServer.Action.Rename, strVerPathArr(0) + strFileName.Substring(strFileName.LastIndexOf(".")), strDestPath + "\" + maxVersion + strFileName.Substring(strFileName.LastIndexOf(".")), dtRow)
-                        objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strDsfp + strFileName.Substring(strFileName.LastIndexOf(".")), dtRow)
+                        objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strExistFileID + strFileName.Substring(strFileName.LastIndexOf(".")), dtRow)
                     Else
                         blnFileServerSucess = objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strMaxID + strFileName.Substring(strFileName.LastIndexOf(".")), dtRow)
                     End If
@@ -2079,16 +2079,16 @@ Exitpath:
 
                 If blnversion = True Then
                     Dim strVerPathArr(2) As String
-                    Dim strVerPath, strDsfp As String
+                    Dim strVerPath, strExistFileID As String
                     FirebirdCmdFil = New FirebirdSql.Data.Firebird.FbCommand("select fileid from container where filename=@FILENAME and folderid =@FOLDERID", fbcon, myTrans)
                     FirebirdCmdFil.Parameters.Add("@FILENAME", strFileName)
                     FirebirdCmdFil.Parameters.Add("@FOLDERID", dsFileFolder.Tables("Container").Rows(i).Item(8).ToString.Substring(dsFileFolder.Tables("Container").Rows(i).Item(8).ToString.LastIndexOf("\") + 1))
-                    strDsfp = FirebirdCmdFil.ExecuteScalar()
-                    strVerPath = GetPath(strDsfp, strFileName, 0, myTrans)
+                    strExistFileID = FirebirdCmdFil.ExecuteScalar()
+                    strVerPath = GetPath(strExistFileID, strFileName, 0, myTrans)
                     strVerPathArr = strVerPath.Split(">")
 
                     objServer.DoAction(clsFileServer.Action.Rename, strVerPathArr(0), strDestPath + "\" + maxVersion, dtRow)
-                    objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strDsfp, dtRow)
+                    objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strExistFileID, dtRow)
                 Else
                     blnFileServerSucess = objServer.DoAction(clsFileServer.Action.Upload, dsFileFolder.Tables("Container").Rows(i).Item("sfilepath"), strDestPath + "\" + strMaxID, dtRow)
                 End If

@@ -23,7 +23,7 @@ Public Class clsFileServer
     End Sub
 
     Public Function DoAction(ByVal Action As Action, Optional ByVal srcPath As String = "", Optional ByVal dstPath As String = "", Optional ByVal dtRow As DataRow = Nothing) As Boolean
-        Dim strDummy As String
+        Dim strDstFileName As String
         Dim NumFile As Integer
         Dim r As Integer
 
@@ -176,13 +176,13 @@ Public Class clsFileServer
                         ' is exactly 10 characters. For example, "FL00000123.doc" gives
                         ' "FL00000123".
                         If InStr(dstPath.ToString, "FD00000001") = 0 Then
-                            strDummy = dstPath.ToString.Substring(dstPath.ToString.LastIndexOf("\") + 1).ToString
+                            strDstFileName = dstPath.ToString.Substring(dstPath.ToString.LastIndexOf("\") + 1).ToString
                             If InStr(dstPath.ToString.Substring(dstPath.ToString.LastIndexOf("\") + 1).ToString, ".") Then
-                                If strDummy.ToString.Substring(0, strDummy.LastIndexOf(".")).Length = 10 Then
+                                If strDstFileName.ToString.Substring(0, strDstFileName.LastIndexOf(".")).Length = 10 Then
                                     CreateIndexing(strMainPath & "\" & System.IO.Path.GetDirectoryName(dstPath), dstPath.ToString.Substring(dstPath.ToString.LastIndexOf("\") + 1), True)
                                 End If
 
-                            ElseIf strDummy.Length = 10 Then
+                            ElseIf strDstFileName.Length = 10 Then
                                 CreateIndexing(strMainPath & "\" & System.IO.Path.GetDirectoryName(dstPath), dstPath.ToString.Substring(dstPath.ToString.LastIndexOf("\") + 1), True)
                             End If
                         End If
@@ -498,7 +498,7 @@ Public Class clsFileServer
 
                 strsize = CStr(fileInfo.Length)
                 'Purpose: Padding the file size by '0' at 1000th digit to solve the problem in range search
-                strsize = strsize.PadLeft(10, CChar("0"))
+                strsize = strsize.PadLeft(10, "0"c)
                 doc.Add(Lucene.Net.Documents.Field.Text("size", strsize))
                 ' The stored path is relative to strMainPath and has no extension, matching the id
                 ' form used in CreateIndexing.

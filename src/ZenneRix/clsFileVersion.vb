@@ -111,15 +111,15 @@ Public Class clsFileVersion
             Dim strsql As String = "select version,filesize from fileversion where fileid= @fileid"
             fbCmd = New FbCommand(strsql, fbcon)
             fbCmd.Parameters.Add("@fileid", OldFileid)
-            Dim s As FbDataReader = fbCmd.ExecuteReader
+            Dim dr As FbDataReader = fbCmd.ExecuteReader
             Dim versionno As Int16
             Dim filesize As Integer
             ' If several rows match, the last row read wins. With no rows, both values stay 0.
-            While s.Read
-                versionno = s("version")
-                filesize = s("filesize")
+            While dr.Read
+                versionno = dr("version")
+                filesize = dr("filesize")
             End While
-            s.Close()
+            dr.Close()
             ' Copy adds a new record under NewFileId with the same version number. No creation
             ' date or note is passed.
             If flag = CutCopy.Copy Then

@@ -47,7 +47,7 @@ Public Class clsGetIcon
             DestroyIcon(shfi.hIcon)
             ' flgMode 0 means no overlay. 1 means checked out, 2 means checked out by another
             ' user, and 3 means routed.
-            If flgMode <> 0 Then GetDefaultIcon = CustomizeImage(GetDefaultIcon, flgMode)
+            If flgMode <> IconType.select_file Then GetDefaultIcon = CustomizeImage(GetDefaultIcon, flgMode)
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)
         End Try
@@ -55,15 +55,15 @@ Public Class clsGetIcon
 
 
     Public Function CustomizeImage(ByVal ExistingIcon As Icon, ByVal flgMode As Int16) As Icon
-        Dim mstype As String
-        ' Any other value leaves mstype unset, so loading the resource fails and Nothing is
+        Dim strOverlayName As String
+        ' Any other value leaves strOverlayName unset, so loading the resource fails and Nothing is
         ' returned.
-        If flgMode = 1 Then
-            mstype = "Checkout.ico"
-        ElseIf flgMode = 2 Then
-            mstype = "CheckbyOther.ico"
+        If flgMode = IconType.Selectedcheck Then
+            strOverlayName = "Checkout.ico"
+        ElseIf flgMode = IconType.CheckoutOthers Then
+            strOverlayName = "CheckbyOther.ico"
         ElseIf flgMode = 3 Then
-            mstype = "Route.ico"
+            strOverlayName = "Route.ico"
         End If
         Try
 
@@ -71,21 +71,21 @@ Public Class clsGetIcon
             Dim mainAsm As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name.ToString()
             ' The resource name is looked up under this class's namespace, so the .ico files must
             ' be embedded there.
-            Dim resStream As System.IO.Stream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(Me.GetType(), mstype)
-            Dim CheckOutImage As Icon = New Icon(resStream)
+            Dim resStream As System.IO.Stream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(Me.GetType(), strOverlayName)
+            Dim OverlayIcon As Icon = New Icon(resStream)
             Dim curBitDepth As Integer = Image.GetPixelFormatSize(Imaging.PixelFormat.Format32bppArgb)
             Dim myImage As Bitmap = ExistingIcon.ToBitmap()
 
             Dim g As Graphics = Graphics.FromImage(myImage)
 
             ' The overlay is drawn unscaled into the top-left 16×16 area of the base icon.
-            g.DrawIconUnstretched(CheckOutImage, New Rectangle(0, 0, 16, 16))
+            g.DrawIconUnstretched(OverlayIcon, New Rectangle(0, 0, 16, 16))
             Dim hNewIcon As IntPtr = myImage.GetHicon
             CustomizeImage = CType(Icon.FromHandle(hNewIcon).Clone(), Icon)
             DestroyIcon(hNewIcon)
             g.Dispose()
             myImage.Dispose()
-            CheckOutImage.Dispose()
+            OverlayIcon.Dispose()
             resStream.Dispose()
 
         Catch ex As Exception
@@ -119,9 +119,9 @@ Public Class clsGetIcon
         Try
             Dim fbcmd As New FbCommand("select count(*) from container where   fileid=@fileid", fbcon)
             fbcmd.Parameters.Add("@fileid", FileID)
-            Dim checkout As Int16 = fbcmd.ExecuteScalar
+            Dim matchCount As Int16 = fbcmd.ExecuteScalar
             fbcmd.Dispose()
-            If checkout = 1 Then
+            If matchCount = 1 Then
                 Return True
             Else
                 Return False

@@ -45,7 +45,7 @@ Public Class clsMyInfo
     Friend WithEvents btnReport As New SimpleButton
     Public blnLock As Boolean = True
     Dim lblTitle As New System.Windows.Forms.Label
-    Dim j As Int16
+    Dim intLastRow As Int16
 
     ''' <summary>
     ''' Builds no grid. Members that use gvExplorer need the other constructor.
@@ -526,11 +526,11 @@ Public Class clsMyInfo
     End Sub
 
     ''' <summary>
-    ''' Builds a blank form for a new item of category strTag, with one row per categorydetail field
+    ''' Builds a blank form for a new item of category shtCatID, with one row per categorydetail field
     ''' in srno order, and leaves it unlocked. The row layout matches FillMyInformationDetails, so
     ''' btnedit_Click saves either one the same way.
     ''' </summary>
-    Public Sub NewMyInfo(ByVal strTag As Int16)
+    Public Sub NewMyInfo(ByVal shtCatID As Int16)
         Dim row As DataRow
         Dim dtblFolder As New DataTable
         Dim ds As New DataSet
@@ -545,7 +545,7 @@ Public Class clsMyInfo
             ds.Tables.Clear()
             setGrid(0)
             dtblFolder = GridTable(1)
-            Dim cmdec As New FbCommand("select * from categorydetail where catid=" & strTag & " order by srno", fbcon)
+            Dim cmdec As New FbCommand("select * from categorydetail where catid=" & shtCatID & " order by srno", fbcon)
             Dim DR As FbDataReader = cmdec.ExecuteReader()
             While DR.Read
                 row = dtblFolder.NewRow
@@ -836,7 +836,7 @@ Public Class clsMyInfo
 
         Dim cmdec As FbCommand
         Dim deleteRec As String
-        Dim delfolder As String
+        Dim strDelID As String
 
         Try
             If trvExplorer.FocusedNode.Item(1).ToString = "MI" Then
@@ -857,7 +857,7 @@ Public Class clsMyInfo
                     End While
                     drecTab.Close()
                     cmdecTab.Dispose()
-                    delfolder = CStr(gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Name")))
+                    strDelID = CStr(gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Name")))
                 Else
                     Exit Sub
                 End If
@@ -867,14 +867,14 @@ Public Class clsMyInfo
                 End If
                 If XtraMessageBox.Show(Message("A37") & " Item?", strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                     deleteRec = "delete from categoryitemvalue where catitemid = @id"
-                    delfolder = CStr(gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Name")))
+                    strDelID = CStr(gvExplorer.GetRowCellValue(gvExplorer.FocusedRowHandle, gvExplorer.Columns("Name")))
                 Else
                     Exit Sub
                 End If
             ElseIf (trvExplorer.FocusedNode.Item(1).ToString).Substring(0, 2) = "CI" Then
                 If XtraMessageBox.Show(Message("A37") & " Item?", strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                     deleteRec = "delete from categoryitemvalue where catitemid = @id"
-                    delfolder = CStr(trvExplorer.FocusedNode.Item(1))
+                    strDelID = CStr(trvExplorer.FocusedNode.Item(1))
                     ' Focus moves to the parent category before the refresh, so the refreshed node
                     ' is one that is not being deleted.
                     trvExplorer.FocusedNode = trvExplorer.FocusedNode.ParentNode
@@ -883,12 +883,12 @@ Public Class clsMyInfo
                 End If
             End If
             cmdec = New FbCommand(deleteRec, fbcon)
-            cmdec.Parameters.Add("@id", delfolder)
+            cmdec.Parameters.Add("@id", strDelID)
             cmdec.ExecuteNonQuery()
             cmdec.Dispose()
             objMain.RefreshSafevault(trvExplorer.FocusedNode)
             ' Also closes the deleted object's own tab, matched by its id.
-            objMain.CloseTab(delfolder)
+            objMain.CloseTab(strDelID)
         Catch ex As Exception
             If Show_Error Then MessageBox.Show(ex.ToString)
         End Try
@@ -1071,13 +1071,13 @@ Public Class clsMyInfo
     End Sub
 
     Private Sub gdExplorer_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles gdExplorer.MouseDown
-        j = Int16.MinValue
+        intLastRow = Int16.MinValue
         HitPoint.X = e.X
         HitPoint.Y = e.Y
     End Sub
 
     ''' <summary>
-    ''' Dragging with the left button toggles the selection of each row the pointer enters. j keeps
+    ''' Dragging with the left button toggles the selection of each row the pointer enters. intLastRow keeps
     ''' the last toggled handle, so moving within one row toggles it only once.
     ''' </summary>
     Private Sub gdExplorer_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles gdExplorer.MouseMove
@@ -1086,13 +1086,13 @@ Public Class clsMyInfo
             Dim dragInfo As GridHitInfo = New DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo
             dragInfo = gvExplorer.CalcHitInfo(New Point(e.X, e.Y))
             If dragInfo.HitTest.ToString = "RowCell" Then
-                If j = dragInfo.RowHandle Then Exit Sub
+                If intLastRow = dragInfo.RowHandle Then Exit Sub
                 If Not gvExplorer.IsRowSelected(dragInfo.RowHandle) Then
                     gvExplorer.SelectRow(dragInfo.RowHandle)
-                    j = dragInfo.RowHandle
+                    intLastRow = dragInfo.RowHandle
                 Else
                     gvExplorer.UnselectRow(dragInfo.RowHandle)
-                    j = dragInfo.RowHandle
+                    intLastRow = dragInfo.RowHandle
                 End If
             End If
 
@@ -1323,19 +1323,19 @@ Public Class clsMyInfo
     Private Sub gvExplorer_CustomColumnSort(ByVal sender As Object, ByVal e As CustomColumnSortEventArgs) Handles gvExplorer.CustomColumnSort
         Try
             e.Handled = True
-            Dim int16Bit As Int16
+            Dim intResult As Int16
             Dim sTag1 As String = gvExplorer.GetRowCellValue(e.RowHandle1, gvExplorer.Columns("Tag"))
             Dim sTag2 As String = gvExplorer.GetRowCellValue(e.RowHandle2, gvExplorer.Columns("Tag"))
 
-            int16Bit = FolderComparer(sTag1, sTag2)
-            If int16Bit = 0 Then
-                int16Bit = Comparer.Default.Compare(e.Value1, e.Value2)
-            ElseIf int16Bit <> 0 AndAlso e.SortOrder = ColumnSortOrder.Descending Then
-                int16Bit = IIf(int16Bit > 0, -1, 1)
-            ElseIf int16Bit <> 0 AndAlso e.SortOrder = ColumnSortOrder.Ascending Then
-                int16Bit = IIf(int16Bit > 0, 1, -1)
+            intResult = FolderComparer(sTag1, sTag2)
+            If intResult = 0 Then
+                intResult = Comparer.Default.Compare(e.Value1, e.Value2)
+            ElseIf intResult <> 0 AndAlso e.SortOrder = ColumnSortOrder.Descending Then
+                intResult = IIf(intResult > 0, -1, 1)
+            ElseIf intResult <> 0 AndAlso e.SortOrder = ColumnSortOrder.Ascending Then
+                intResult = IIf(intResult > 0, 1, -1)
             End If
-            e.Result = int16Bit
+            e.Result = intResult
             e.Handled = True
         Catch ex As Exception
             If Show_Error Then MessageBox.Show(ex.ToString)

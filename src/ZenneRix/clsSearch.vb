@@ -316,15 +316,15 @@ Public Class clsSearch
                                     Try
                                         Dim temp_FILEID As String = gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, "Path")
                                         temp_FILEID = temp_FILEID.Substring(temp_FILEID.LastIndexOf("\") + 1)
-                                        Dim Thubtcmd As New FbCommand("select thumbnail from container where fileid= @FILEID", fbcon)
+                                        Dim cmdThumbnail As New FbCommand("select thumbnail from container where fileid= @FILEID", fbcon)
                                         ' An ID longer than 10 characters is cut to its first 10
                                         ' before the lookup.
-                                        Thubtcmd.Parameters.Add("@FILEID", temp_FILEID.Substring(0, 10))
-                                        Dim thublist As Object = Thubtcmd.ExecuteScalar
+                                        cmdThumbnail.Parameters.Add("@FILEID", temp_FILEID.Substring(0, 10))
+                                        Dim objThumbnail As Object = cmdThumbnail.ExecuteScalar
                                         ' A stored thumbnail together with useDVPDFView opens the
                                         ' built-in preview dialog. Otherwise the file goes to its
                                         ' associated application.
-                                        If thublist IsNot System.DBNull.Value AndAlso useDVPDFView Then
+                                        If objThumbnail IsNot System.DBNull.Value AndAlso useDVPDFView Then
                                             Try
                                                 frmpdfView = New frmPreviewPdf(strMainPath & "\" & gvSearch.GetDataRow(gvSearch.FocusedRowHandle)("Path").ToString & (filename.Substring(filename.LastIndexOf("."))), 0, True, False, False)
                                                 frmpdfView.ShowDialog()
@@ -677,12 +677,12 @@ Public Class clsSearch
                                 Try
                                     Dim temp_FILEID As String = gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, "Path")
                                     temp_FILEID = temp_FILEID.Substring(temp_FILEID.LastIndexOf("\") + 1, 10)
-                                    Dim Thubtcmd As New FbCommand("select thumbnail from container where fileid= @FILEID", fbcon)
-                                    Thubtcmd.Parameters.Add("@FILEID", temp_FILEID)
-                                    Dim thublist As Object = Thubtcmd.ExecuteScalar
+                                    Dim cmdThumbnail As New FbCommand("select thumbnail from container where fileid= @FILEID", fbcon)
+                                    cmdThumbnail.Parameters.Add("@FILEID", temp_FILEID)
+                                    Dim objThumbnail As Object = cmdThumbnail.ExecuteScalar
                                     ' A missing thumbnail opens the file in its associated
                                     ' application.
-                                    If thublist IsNot System.DBNull.Value Then
+                                    If objThumbnail IsNot System.DBNull.Value Then
                                         If useDVPDFView Then
                                             Try
                                                 frmpdfView = New frmPreviewPdf(strMainPath & "\" & gvSearch.GetDataRow(gvSearch.FocusedRowHandle)("Path").ToString & (filename.Substring(filename.LastIndexOf("."))), 0, True, False, False)
@@ -1198,48 +1198,48 @@ Public Class clsSearch
     ''' anywhere in its FileID; rows with neither keep their icon.
     ''' </summary>
     Private Sub Change_Icon()
-        Dim drCaption As String
-        Dim drPath As String
-        Dim drIN As String
+        Dim strIconKey As String
+        Dim strExtension As String
+        Dim strFileID As String
         Dim f As Boolean
         Dim indx As Integer
         Dim f_chkout As Boolean
         Dim idx_NEWLIST As Integer
         indx = 0
         For v As Integer = indx To objMain.dtSearch.Tables(0).Rows.Count - 1
-            drIN = objMain.dtSearch.Tables(0).Rows(v)("FileID")
+            strFileID = objMain.dtSearch.Tables(0).Rows(v)("FileID")
             ' Folder rows get fixed icon values: 18 when IsCheckOut returns True, 14 when it
             ' returns False with f set, and 0 otherwise.
-            If InStr(drIN, "FD") > 0 Then
-                If IsCheckOut(drIN, f) Then
+            If InStr(strFileID, "FD") > 0 Then
+                If IsCheckOut(strFileID, f) Then
                     objMain.dtSearch.Tables(0).Rows(v).Item(10) = 18
                 ElseIf f Then
                     objMain.dtSearch.Tables(0).Rows(v).Item(10) = 14
                 Else
                     objMain.dtSearch.Tables(0).Rows(v).Item(10) = 0
                 End If
-            ElseIf InStr(drIN, "FL") > 0 Then
-                f_chkout = objmyimg.IsCheckOut(drIN)
-                drCaption = objMain.dtSearch.Tables(0).Rows(v)("Name")
-                If InStr(drCaption, ".") > 0 Then
-                    drPath = drCaption.Substring(drCaption.LastIndexOf("."))
-                    drCaption = drCaption.Substring(drCaption.LastIndexOf("."))
+            ElseIf InStr(strFileID, "FL") > 0 Then
+                f_chkout = objmyimg.IsCheckOut(strFileID)
+                strIconKey = objMain.dtSearch.Tables(0).Rows(v)("Name")
+                If InStr(strIconKey, ".") > 0 Then
+                    strExtension = strIconKey.Substring(strIconKey.LastIndexOf("."))
+                    strIconKey = strIconKey.Substring(strIconKey.LastIndexOf("."))
                 Else
-                    drPath = "Dirgh"
-                    drCaption = "Dirgh"
+                    strExtension = "Dirgh"
+                    strIconKey = "Dirgh"
                 End If
-                Dim CheckoutByMe As Boolean = objmyimg.IsCheckOutbyMe(drIN)
+                Dim CheckoutByMe As Boolean = objmyimg.IsCheckOutbyMe(strFileID)
                 If f_chkout Then
                     If CheckoutByMe Then
-                        drCaption = drCaption & "me"
+                        strIconKey = strIconKey & "me"
                     Else
-                        drCaption = drCaption & "OutOthers"
+                        strIconKey = strIconKey & "OutOthers"
                     End If
                 End If
                 ' The cache key is the extension with its dot, or "Dirgh" for names without one,
                 ' with "me" or "OutOthers" appended when the file is checked out. For
                 ' "report.docx" checked out by another user the key is ".docxOutOthers".
-                idx_NEWLIST = IconArray.IndexOf(drCaption)
+                idx_NEWLIST = IconArray.IndexOf(strIconKey)
                 If idx_NEWLIST <> -1 Then
                     nidx = idx_NEWLIST
                 End If
@@ -1250,18 +1250,18 @@ Public Class clsSearch
                     If f_chkout Then
                         iconList.ColorDepth = ColorDepth.Depth32Bit
                         If CheckoutByMe Then
-                            iconList.Images.Add(objmyimg.GetDefaultIcon(drPath, 2, True))
-                            IconArray.Add(drPath & "me")
+                            iconList.Images.Add(objmyimg.GetDefaultIcon(strExtension, 2, True))
+                            IconArray.Add(strExtension & "me")
                         Else
-                            iconList.Images.Add(objmyimg.GetDefaultIcon(drPath, 1, True))
-                            fileListcoll.Add(drPath & "OutOthers")
-                            IconArray.Add(drPath & "OutOthers")
+                            iconList.Images.Add(objmyimg.GetDefaultIcon(strExtension, 1, True))
+                            fileListcoll.Add(strExtension & "OutOthers")
+                            IconArray.Add(strExtension & "OutOthers")
                         End If
                         iconList.ColorDepth = ColorDepth.Depth32Bit
                     Else
-                        iconList.Images.Add(objmyimg.GetDefaultIcon(drPath, IconType.select_file, True))
+                        iconList.Images.Add(objmyimg.GetDefaultIcon(strExtension, IconType.select_file, True))
                         iconList.ColorDepth = ColorDepth.Depth32Bit
-                        IconArray.Add(drPath)
+                        IconArray.Add(strExtension)
                     End If
                     objMain.iconCombo.Items.AddRange(New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", iconList.Images.Count - 1, (iconList.Images.Count - 1))})
                     nidx = IconArray.Count - 1
@@ -1311,7 +1311,7 @@ Public Class clsSearch
     Private Sub miFolder_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles miFolder.ItemClick
         Try
             Dim i As Short
-            Dim folderName As String
+            Dim strItemID As String
             Dim fbd As New FolderBrowserDialog
             Dim pst As Boolean
             Dim dt As New DataTable()
@@ -1330,8 +1330,8 @@ Public Class clsSearch
                     Path = gvSearch.GetDataRow(aRowsSelected(i))("Path").ToString.Substring(gvSearch.GetDataRow(aRowsSelected(i))("Path").ToString.LastIndexOf("\") + 1)
                 End If
                 If Not pst Then
-                    Dim str As String = modBrowseFolder.BrowseForFolder(objMain.Handle.ToInt32, strDPETitle, True, False)
-                    If str Is Nothing Then Exit Sub
+                    Dim strDestFolder As String = modBrowseFolder.BrowseForFolder(objMain.Handle.ToInt32, strDPETitle, True, False)
+                    If strDestFolder Is Nothing Then Exit Sub
                     Dim obPaste As New clsCheckinCheckout
                     Dim ObjProgress As New frmProgress(True)
                     ObjProgress.lblMsg.Text = "Exporting..."
@@ -1363,14 +1363,14 @@ Public Class clsSearch
                                 dr("Path") = gvSearch.GetDataRow(aRowsSelected(i))("Path").ToString
                                 dr("Name") = gvSearch.GetDataRow(aRowsSelected(i))("Name").ToString
                                 dr("Size") = gvSearch.GetDataRow(aRowsSelected(i))("Size").ToString
-                                Dim Path1 As String = gvSearch.GetDataRow(aRowsSelected(i))("Path").ToString
-                                folderName = Path1.Substring(Path1.LastIndexOf("\") + 1)
+                                Dim strItemPath As String = gvSearch.GetDataRow(aRowsSelected(i))("Path").ToString
+                                strItemID = strItemPath.Substring(strItemPath.LastIndexOf("\") + 1)
 
-                                If FileExists(folderName) Then
+                                If FileExists(strItemID) Then
                                     If blnChrLimit Then
                                         Exit For
                                     End If
-                                    obPaste.PasteFolderFile(dr, str.ToString, False, Nothing, False, False)
+                                    obPaste.PasteFolderFile(dr, strDestFolder.ToString, False, Nothing, False, False)
                                     If aRowsSelected.Length = 1 Then
                                         ObjProgress.pbcFile.Increment(5)
                                         ObjProgress.pbcFile.Update()
@@ -1660,7 +1660,7 @@ Public Class clsSearch
     ''' </summary>
     Private Sub gvSearch_SelectionChanged(ByVal sender As Object, ByVal e As DevExpress.Data.SelectionChangedEventArgs) Handles gvSearch.SelectionChanged
         Dim aRowsSelected As Array
-        Dim str As String
+        Dim strFileID As String
         Dim vals() As String
         Try
             If Me.intSelTagPage = objMain.tabcMain.SelectedTabPageIndex Then
@@ -1668,9 +1668,9 @@ Public Class clsSearch
                 If Not aRowsSelected Is Nothing Then
                     ' PathID is filled lazily from getPath, only when a single row is selected.
                     If aRowsSelected.Length = 1 Then
-                        str = gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, "Path").ToString
-                        str = str.Substring(str.LastIndexOf("\") + 1, 10)
-                        vals = getPath(str, CStr(gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, "Name")), 0, Nothing).Split(">")
+                        strFileID = gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, "Path").ToString
+                        strFileID = strFileID.Substring(strFileID.LastIndexOf("\") + 1, 10)
+                        vals = getPath(strFileID, CStr(gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, "Name")), 0, Nothing).Split(">")
                         gvSearch.SetRowCellValue(gvSearch.FocusedRowHandle, "PathID", vals(1))
                         lblSearchCond.Text = Replace("          Melranex\" & gvSearch.GetRowCellValue(aRowsSelected(0), "PathID"), "&", "&&")
                     Else
@@ -1705,13 +1705,13 @@ Public Class clsSearch
         Try
             If gvSearch.SelectedRowsCount > 0 Then
                 objMain.intNoOfPages = 0 'variable used in pervious and next page in View
-                Dim str As String
-                str = (gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, "Path")).ToString
-                str = str.Substring(str.LastIndexOf("\") + 1, 10)
+                Dim strFileID As String
+                strFileID = (gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, "Path")).ToString
+                strFileID = strFileID.Substring(strFileID.LastIndexOf("\") + 1, 10)
                 If Not IsDBNull(gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, "Path")) Then
                     If gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, "Path") IsNot Nothing Then
-                        If str.StartsWith("FL") Then
-                            stoprofile_search(str, gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, gvSearch.Columns("Path")), gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, gvSearch.Columns("Name")))
+                        If strFileID.StartsWith("FL") Then
+                            stoprofile_search(strFileID, gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, gvSearch.Columns("Path")), gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, gvSearch.Columns("Name")))
                         Else
                             objMain.picPrev.Image = SetNoPreviewImage()
                             objMain.gdProf.DataSource = Nothing
@@ -1811,10 +1811,10 @@ Public Class clsSearch
                     strFlID = strFlID.Substring(strFlID.LastIndexOf("\") + 1)
                     Dim c As New FbCommand("select thumbnail from container where fileid= @FILEID", fbcon)
                     c.Parameters.Add("@FILEID", strFlID)
-                    Dim Lst As Object = c.ExecuteScalar
+                    Dim objThumbnail As Object = c.ExecuteScalar
                     ' With no thumbnail, the open and page-navigation controls are hidden along
                     ' with the preview.
-                    If Lst Is System.DBNull.Value Then
+                    If objThumbnail Is System.DBNull.Value Then
                         objMain.picPrev.Image = SetNoPreviewImage()
                         objMain.cmdOPenFile.Visible = False
                         objMain.PanelControl4.Visible = False
@@ -1823,7 +1823,7 @@ Public Class clsSearch
                         objMain.pnlPrevNext.Visible = False
                     Else
                         Dim blob() As Byte
-                        blob = Lst
+                        blob = objThumbnail
                         objMain.picPrev.Image = ShowThumbnails(blob)
                         objMain.cmdOPenFile.Visible = True
                         objMain.PanelControl4.Visible = True
@@ -2007,13 +2007,13 @@ Public Class clsSearch
                 If gvSearch.FocusedRowHandle.ToString = "-999999" Then
                     Exit Sub
                 End If
-                Dim str As String
-                str = (gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, "Path")).ToString
-                str = str.Substring(str.LastIndexOf("\") + 1, 10)
+                Dim strFileID As String
+                strFileID = (gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, "Path")).ToString
+                strFileID = strFileID.Substring(strFileID.LastIndexOf("\") + 1, 10)
                 If Not IsDBNull(gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, "Path")) Then
                     If gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, "Path") IsNot Nothing Then
-                        If str.StartsWith("FL") Then
-                            stoprofile_search(str, gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, gvSearch.Columns("Path")), gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, gvSearch.Columns("Name")))
+                        If strFileID.StartsWith("FL") Then
+                            stoprofile_search(strFileID, gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, gvSearch.Columns("Path")), gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, gvSearch.Columns("Name")))
                         Else
                             objMain.picPrev.Image = SetNoPreviewImage()
                             objMain.gdProf.DataSource = Nothing

@@ -38,11 +38,11 @@ Public Class clsTreeviewMain
             imgad.Fill(imgds)
             For ik As Short = 0 To imgds.Tables(0).Rows.Count - 1
                 If Not IsDBNull(imgds.Tables(0).Rows(ik).Item("icon")) Then
-                    Dim ims() As Byte = imgds.Tables(0).Rows(ik).Item("icon")
+                    Dim bytIcon() As Byte = imgds.Tables(0).Rows(ik).Item("icon")
                     ' The stream is left open because Image.FromStream needs its stream for as
                     ' long as the image is used.
-                    Dim img As New System.IO.MemoryStream(ims)
-                    folImagelist.Images.Add(Image.FromStream(img))
+                    Dim msIcon As New System.IO.MemoryStream(bytIcon)
+                    folImagelist.Images.Add(Image.FromStream(msIcon))
                 End If
             Next
         End If
@@ -170,8 +170,8 @@ Public Class clsTreeviewMain
     Public Function HasFolderDocs(ByVal strId As String) As Boolean
         Dim cmd As FbCommand
         Dim dr As FbDataReader
-        Dim intbool As Integer
-        Dim blnbool As Boolean
+        Dim intCount As Integer
+        Dim blnResult As Boolean
         Try
             cmd = New FbCommand
 
@@ -187,14 +187,14 @@ Public Class clsTreeviewMain
             dr = cmd.ExecuteReader()
 
             If dr.Read() Then
-                intbool = dr.Item(0)
+                intCount = dr.Item(0)
             End If
             dr.Close()
             ' Only a result of exactly 1 counts as true. Any other count, no row, or a failed
             ' query makes the function return False.
-            blnbool = IIf(intbool = 1, True, False)
+            blnResult = IIf(intCount = 1, True, False)
 
-            Return blnbool
+            Return blnResult
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString())
         End Try
@@ -367,7 +367,7 @@ Public Class clsTreeviewMain
     ':...in treeview
     Public Sub IntiDesktopFolder(ByVal dtfnode As TreeListNode)
         Dim dir As String()
-        Dim strd As TreeListNode
+        Dim subnode As TreeListNode
         Dim dinf As DirectoryInfo
         Dim eachdir As String
 
@@ -386,17 +386,17 @@ Public Class clsTreeviewMain
                 dinf = New DirectoryInfo(eachdir)
                 If ShowHiddenFolder = 2 Then
                     If (dinf.Attributes And FileAttributes.Hidden) = 0 Then
-                        strd = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, dtfnode.Id, -1, 0, 0)
-                        strd.Tag = "DT"
-                        strd.HasChildren = HasFolder(eachdir)
-                        strd.Item(1) = eachdir
+                        subnode = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, dtfnode.Id, -1, 0, 0)
+                        subnode.Tag = "DT"
+                        subnode.HasChildren = HasFolder(eachdir)
+                        subnode.Item(1) = eachdir
                     End If
 
                 Else
-                    strd = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, dtfnode.Id, -1, 0, 0)
-                    strd.Tag = "DT"
-                    strd.HasChildren = HasFolder(eachdir)
-                    strd.Item(1) = eachdir
+                    subnode = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, dtfnode.Id, -1, 0, 0)
+                    subnode.Tag = "DT"
+                    subnode.HasChildren = HasFolder(eachdir)
+                    subnode.Item(1) = eachdir
                 End If
 
 
@@ -414,7 +414,7 @@ Public Class clsTreeviewMain
     ':...in treeview
     Public Sub IntiMydocumentfolder(ByVal mdfnode As TreeListNode)
         Dim dir As String()
-        Dim strd As TreeListNode
+        Dim subnode As TreeListNode
         Dim dinf As DirectoryInfo
         Dim eachdir, strDocuments As String
 
@@ -440,17 +440,17 @@ Public Class clsTreeviewMain
                     ' A folder with the Hidden flag is skipped here (this covers &H2416); the
                     ' other branch skips only attributes equal to &H2416 exactly.
                     If (dinf.Attributes And FileAttributes.Hidden) = 0 Then
-                        strd = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, mdfnode.Id, 0, -1, 0)
-                        strd.Tag = "MD"
-                        strd.HasChildren = HasFolder(eachdir)
-                        strd.Item(1) = eachdir
+                        subnode = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, mdfnode.Id, 0, -1, 0)
+                        subnode.Tag = "MD"
+                        subnode.HasChildren = HasFolder(eachdir)
+                        subnode.Item(1) = eachdir
                     End If
                 Else
                     If dinf.Attributes <> &H2416 Then
-                        strd = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, mdfnode.Id, 0, -1, 0)
-                        strd.Tag = "MD"
-                        strd.HasChildren = HasFolder(eachdir)
-                        strd.Item(1) = eachdir
+                        subnode = trvexplorer.AppendNode(New Object() {Path.GetFileName(eachdir)}, mdfnode.Id, 0, -1, 0)
+                        subnode.Tag = "MD"
+                        subnode.HasChildren = HasFolder(eachdir)
+                        subnode.Item(1) = eachdir
                     End If
                 End If
             Next
@@ -470,8 +470,8 @@ Public Class clsTreeviewMain
     Public Function HasCabinet(ByVal strId As String) As Boolean
         Dim cmd As FbCommand
         Dim dr As FbDataReader
-        Dim intbool As Integer
-        Dim blnbool As Boolean
+        Dim intCount As Integer
+        Dim blnResult As Boolean
 
         Try
             cmd = New FbCommand
@@ -490,12 +490,12 @@ Public Class clsTreeviewMain
             dr = cmd.ExecuteReader()
 
             If dr.Read() Then
-                intbool = dr.Item(0)
+                intCount = dr.Item(0)
             End If
             dr.Close()
-            blnbool = IIf(intbool = 1, True, False)
+            blnResult = IIf(intCount = 1, True, False)
 
-            Return blnbool
+            Return blnResult
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString())
         End Try
@@ -561,8 +561,8 @@ Public Class clsTreeviewMain
     Public Function nodeExists(ByVal strId As String) As Boolean
         Dim cmd As FbCommand
         Dim dr As FbDataReader
-        Dim intbool As Integer
-        Dim blnbool As Boolean
+        Dim intCount As Integer
+        Dim blnResult As Boolean
 
         Try
             cmd = New FbCommand
@@ -585,12 +585,12 @@ Public Class clsTreeviewMain
             dr = cmd.ExecuteReader()
 
             If dr.Read() Then
-                intbool = dr.Item(0)
+                intCount = dr.Item(0)
             End If
             dr.Close()
-            blnbool = IIf(intbool = 1, True, False)
+            blnResult = IIf(intCount = 1, True, False)
 
-            Return blnbool
+            Return blnResult
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString())
         End Try

@@ -96,7 +96,7 @@ Public Class clsAudit_Trail
         End Try
     End Sub
 
-    Public Sub FindFile(ByVal FileID As String, ByVal auditrail As String)
+    Public Sub FindFile(ByVal FolderID As String, ByVal auditrail As String)
         Dim cmdComm As FirebirdSql.Data.Firebird.FbCommand
 
         Dim myReader As FirebirdSql.Data.Firebird.FbDataReader
@@ -108,7 +108,7 @@ Public Class clsAudit_Trail
                 .Connection = fbcon
 
                 .Parameters.Add("@INTID", 3)
-                .Parameters.Add("@FFID", FileID)
+                .Parameters.Add("@FFID", FolderID)
             End With
             myReader = cmdComm.ExecuteReader
             While myReader.Read

@@ -5,20 +5,20 @@ Imports System.Runtime.InteropServices
 ''' Opens the property window for a folder or a file.
 ''' </summary>
 Public Class clsfolproperties
-    Dim strpath1, strname1, strname2 As String
+    Dim strItemPath, strItemNamePath, strItemName As String
     Dim dtRow As DataRow
     Dim setNode As DevExpress.XtraTreeList.Nodes.TreeListNode
     Public Declare Function ShowWindow Lib "user32" (ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Integer
     Public Sub New(ByVal strpath As String, ByVal strnamepath As String, Optional ByVal SNode As DevExpress.XtraTreeList.Nodes.TreeListNode = Nothing)
-        strpath1 = strpath
-        strname1 = strnamepath
+        strItemPath = strpath
+        strItemNamePath = strnamepath
         setNode = SNode
 
     End Sub
     Public Sub New(ByVal strpath As String, ByVal strnamepath As String, ByVal strname As String, Optional ByVal myDataRow As DataRow = Nothing, Optional ByVal SNode As DevExpress.XtraTreeList.Nodes.TreeListNode = Nothing)
-        strpath1 = strpath
-        strname1 = strnamepath
-        strname2 = strname
+        strItemPath = strpath
+        strItemNamePath = strnamepath
+        strItemName = strname
         setNode = SNode
         '-- pass dataRow
         If Not myDataRow Is Nothing Then
@@ -32,20 +32,20 @@ Public Class clsfolproperties
             Dim fbcmd As FbCommand
             ' The last path segment decides the kind of item. A path without "\" uses the whole
             ' string.
-            Dim strfoldername As String = strpath1.Substring(strpath1.LastIndexOf("\") + 1)
+            Dim strfoldername As String = strItemPath.Substring(strItemPath.LastIndexOf("\") + 1)
             ' For "DR" items, the folder id is found by the full path and the tree node is passed
             ' on.
             If strfoldername.StartsWith("DR") Then
                 fbcmd = New FbCommand("select folderid from folderstructure where folderheader=@folderheader", fbcon)
-                fbcmd.Parameters.Add("@folderheader", strpath1)
+                fbcmd.Parameters.Add("@folderheader", strItemPath)
                 folderid = fbcmd.ExecuteScalar
-                Dim frm As New frmFolProfile(strpath1, strname1, index, Nothing, setNode)
+                Dim frm As New frmFolProfile(strItemPath, strItemNamePath, index, Nothing, setNode)
                 frm.strTag = folderid
                 frm.Show()
             ElseIf strfoldername.StartsWith("FL") Then
-                Dim frm As New frmFolProfile(strpath1, strname1, index, dtRow, Nothing)
+                Dim frm As New frmFolProfile(strItemPath, strItemNamePath, index, dtRow, Nothing)
                 frm.strTag = strfoldername
-                frm.strflname = strname2
+                frm.strflname = strItemName
                 '-- In case of File, if File is checkoutby other user then dont ablle to take changes
                 If objMain.gvActiveView.GetRowCellValue(objMain.gvActiveView.FocusedRowHandle, objMain.gvActiveView.Columns("Check Out")) = "1" Then
                     frm.txtName.Properties.ReadOnly = True
@@ -53,7 +53,7 @@ Public Class clsfolproperties
 
                 frm.Show()
             Else
-                Dim frm As New frmFolProfile(strpath1, strname1, index, dtRow, setNode)
+                Dim frm As New frmFolProfile(strItemPath, strItemNamePath, index, dtRow, setNode)
                 frm.strTag = strfoldername
                 frm.Show()
             End If

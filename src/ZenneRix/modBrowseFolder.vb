@@ -39,7 +39,7 @@ Module modBrowseFolder
             Dim lResult As Integer
             Dim sPath As String
             Dim udtBI As BrowseInfo
-            Dim wt As Cursor
+            Dim curPrevious As Cursor
 
             With udtBI
                 .hwndOwner = hwndOwner
@@ -55,7 +55,7 @@ Module modBrowseFolder
             Do
                 lpIDList = SHBrowseForFolder(udtBI)
                 System.Windows.Forms.Application.DoEvents()
-                wt = Cursor.Current
+                curPrevious = Cursor.Current
                 Cursor.Current = Cursors.WaitCursor
 
                 If (lpIDList <> 0) Then
@@ -85,7 +85,7 @@ Module modBrowseFolder
                                                       MessageBoxButtons.OK, MessageBoxIcon.Information)
                         End If
                         sPath = ""
-                        Cursor.Current = wt
+                        Cursor.Current = curPrevious
                     ElseIf InStr(sPath, "NetHood", CompareMethod.Text) <> 0 AndAlso InStr(sPath, "Documents and Settings", CompareMethod.Text) <> 0 Then
                         If blnDevExpress = False Then
                             MessageBox.Show("Melranex repository cannot reside on a network location. Select a location on a drive that is physically connected to this computer.", strDPETitle, _
@@ -95,12 +95,10 @@ Module modBrowseFolder
                                         MessageBoxButtons.OK, MessageBoxIcon.Information)
                         End If
                         sPath = ""
-                        Cursor.Current = wt
+                        Cursor.Current = curPrevious
                     Else
                         ' Passes the drive part only, e.g. "C:" from "C:\Data".
-                        Dim CheckDriveType As Boolean = GetDriveType(sPath.Substring(0, 2))
-
-                        If CheckDriveType = True Then
+                        If GetDriveType(sPath.Substring(0, 2)) = True Then
                             Exit Do
                         Else
                             If blnDevExpress = False Then
@@ -111,16 +109,16 @@ Module modBrowseFolder
                                             MessageBoxButtons.OK, MessageBoxIcon.Information)
                             End If
                             sPath = ""
-                            Cursor.Current = wt
+                            Cursor.Current = curPrevious
                         End If
                     End If
                 Else
-                    Cursor.Current = wt
+                    Cursor.Current = curPrevious
                     Return sPath
                 End If
             Loop
 
-            Cursor.Current = wt
+            Cursor.Current = curPrevious
             System.Windows.Forms.Application.DoEvents()
             ' Drops a trailing backslash, e.g. a drive root "D:\" becomes "D:". This happens only
             ' when neither flag is set.
