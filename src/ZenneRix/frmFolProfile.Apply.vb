@@ -168,7 +168,7 @@ Partial Public Class frmFolProfile
                         myDataRow(odt.Tables("Container").Columns("filename")) = txtName.Text & GetFileExt(strFName)
                         cls.dtFileRow = myDataRow
                         cls.strVersionNote = txtVer.Text.Trim
-                        cls.intAction = 4
+                        cls.intAction = clsFileServer.Action.Download
                         cls.CreateIndexing(strMainPath & "\" & strpath.Substring(0, strpath.LastIndexOf("\")), strpath.Substring(strpath.LastIndexOf("\") + 1, 10) & GetFileExt(strFName), True)
                         cls = Nothing
                     Else

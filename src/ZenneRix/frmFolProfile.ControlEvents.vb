@@ -19,7 +19,7 @@ Partial Public Class frmFolProfile
     ''' </summary>
     Private Sub SETSIZE()
         Try
-            Dim thdFolSize As FbCommand
+            Dim cmdFolSize As FbCommand
             Dim drFolSize As FbDataReader
             Dim intFileCount As Integer
             Dim strFolderId As String
@@ -44,16 +44,16 @@ Partial Public Class frmFolProfile
                         ' value goes to FOLDERSIZE as a folder id, so a "DR" segment is not
                         ' resolved through Drawer here.
                         If str.StartsWith("FL") Then
-                            thdFolSize = New FbCommand("Select FILESIZE FROM CONTAINER WHERE FILEID = @FILEID", fbcon)
-                            thdFolSize.Parameters.Add("@FILEID", str.Trim)
-                            intFileSize = thdFolSize.ExecuteScalar
+                            cmdFolSize = New FbCommand("Select FILESIZE FROM CONTAINER WHERE FILEID = @FILEID", fbcon)
+                            cmdFolSize.Parameters.Add("@FILEID", str.Trim)
+                            intFileSize = cmdFolSize.ExecuteScalar
                             fileSize = fileSize + intFileSize
                             intFileCount += 1
-                            thdFolSize.Dispose()
+                            cmdFolSize.Dispose()
                         Else
-                            thdFolSize = New FbCommand("FOLDERSIZE", fbcon)
-                            thdFolSize.CommandType = CommandType.StoredProcedure
-                            With thdFolSize
+                            cmdFolSize = New FbCommand("FOLDERSIZE", fbcon)
+                            cmdFolSize.CommandType = CommandType.StoredProcedure
+                            With cmdFolSize
                                 .Parameters.Clear()
                                 .Parameters.Add("@FLID", str.Trim)
                                 ' All three FOLDERSIZE calls send the same four parameters, so
@@ -62,7 +62,7 @@ Partial Public Class frmFolProfile
                                 .Parameters.Add("@FDNT", 1)
                                 .Parameters.Add("@FLNT", 1)
                             End With
-                            drFolSize = thdFolSize.ExecuteReader
+                            drFolSize = cmdFolSize.ExecuteReader
                             While drFolSize.Read
                                 fileSize = fileSize + drFolSize(0)
                                 ' Each row FOLDERSIZE returns adds column 0 to the bytes, column 2
@@ -73,59 +73,59 @@ Partial Public Class frmFolProfile
                                 intFolderCount = intFolderCount + drFolSize(1) - 2 + 1
                             End While
                             drFolSize.Close()
-                            thdFolSize.Dispose()
+                            cmdFolSize.Dispose()
                         End If
                     ElseIf (str.StartsWith("FL")) Then
-                        thdFolSize = New FbCommand("Select FILESIZE FROM CONTAINER WHERE FILEID = @FILEID", fbcon)
-                        thdFolSize.Parameters.Add("@FILEID", str.Trim)
-                        intFileSize = thdFolSize.ExecuteScalar
+                        cmdFolSize = New FbCommand("Select FILESIZE FROM CONTAINER WHERE FILEID = @FILEID", fbcon)
+                        cmdFolSize.Parameters.Add("@FILEID", str.Trim)
+                        intFileSize = cmdFolSize.ExecuteScalar
                         fileSize = fileSize + intFileSize
                         intFileCount += 1
-                        thdFolSize.Dispose()
+                        cmdFolSize.Dispose()
                     ElseIf (str.StartsWith("DR")) Then
-                        Dim thdDR As FbCommand
-                        thdDR = New FbCommand("Select FOLDERID from Drawer where DRAWERID = @DRAWERID", fbcon)
+                        Dim cmdDrawer As FbCommand
+                        cmdDrawer = New FbCommand("Select FOLDERID from Drawer where DRAWERID = @DRAWERID", fbcon)
                         ' The drawer id is sent untrimmed, unlike the other ids. If no Drawer row
                         ' matches, strFolderId is Nothing and Trim throws, which ends the tally.
-                        thdDR.Parameters.Add("@DRAWERID", str)
-                        strFolderId = thdDR.ExecuteScalar
+                        cmdDrawer.Parameters.Add("@DRAWERID", str)
+                        strFolderId = cmdDrawer.ExecuteScalar
 
-                        thdFolSize = New FbCommand("FOLDERSIZE", fbcon)
-                        thdFolSize.CommandType = CommandType.StoredProcedure
-                        With thdFolSize
+                        cmdFolSize = New FbCommand("FOLDERSIZE", fbcon)
+                        cmdFolSize.CommandType = CommandType.StoredProcedure
+                        With cmdFolSize
                             .Parameters.Clear()
                             .Parameters.Add("@FLID", strFolderId.Trim)
                             .Parameters.Add("@SIZE4", 0.0)
                             .Parameters.Add("@FDNT", 1)
                             .Parameters.Add("@FLNT", 1)
                         End With
-                        drFolSize = thdFolSize.ExecuteReader
+                        drFolSize = cmdFolSize.ExecuteReader
                         While drFolSize.Read
                             fileSize = fileSize + drFolSize(0)
                             intFileCount = intFileCount + drFolSize(2) - 1
                             intFolderCount = intFolderCount + drFolSize(1) - 2 + 1
                         End While
                         drFolSize.Close()
-                        thdFolSize.Dispose()
+                        cmdFolSize.Dispose()
 
                     Else
-                        thdFolSize = New FbCommand("FOLDERSIZE", fbcon)
-                        thdFolSize.CommandType = CommandType.StoredProcedure
-                        With thdFolSize
+                        cmdFolSize = New FbCommand("FOLDERSIZE", fbcon)
+                        cmdFolSize.CommandType = CommandType.StoredProcedure
+                        With cmdFolSize
                             .Parameters.Clear()
                             .Parameters.Add("@FLID", str.Trim)
                             .Parameters.Add("@SIZE4", 0.0)
                             .Parameters.Add("@FDNT", 1)
                             .Parameters.Add("@FLNT", 1)
                         End With
-                        drFolSize = thdFolSize.ExecuteReader
+                        drFolSize = cmdFolSize.ExecuteReader
                         While drFolSize.Read
                             fileSize = fileSize + drFolSize(0)
                             intFileCount = intFileCount + drFolSize(2) - 1
                             intFolderCount = intFolderCount + drFolSize(1) - 2 + 1
                         End While
                         drFolSize.Close()
-                        thdFolSize.Dispose()
+                        cmdFolSize.Dispose()
                     End If
 
                 End If
@@ -467,22 +467,22 @@ Partial Public Class frmFolProfile
                         e.RepositoryItem = spnNum
 
                     Case "Static"
-                        Dim thdStatic As FbCommand
+                        Dim cmdStatic As FbCommand
                         Dim drStatic As FbDataReader
                         cmbTemp = New RepositoryItemComboBox
                         ' HideTextEditor allows only the listed values and no typed text.
                         cmbTemp.TextEditStyle = TextEditStyles.HideTextEditor
                         ' Each Static cell queries PROPERTYVALUE every time its editor is
                         ' requested.
-                        thdStatic = New FbCommand("Select PROPERTYVALUE from PROPERTYVALUE where PROPERTYID = @PROPERTYID", fbcon)
-                        thdStatic.Parameters.Add("@PROPERTYID", GridViewProp.GetRowCellValue(e.RowHandle, GridViewProp.Columns(0)))
-                        drStatic = thdStatic.ExecuteReader()
+                        cmdStatic = New FbCommand("Select PROPERTYVALUE from PROPERTYVALUE where PROPERTYID = @PROPERTYID", fbcon)
+                        cmdStatic.Parameters.Add("@PROPERTYID", GridViewProp.GetRowCellValue(e.RowHandle, GridViewProp.Columns(0)))
+                        drStatic = cmdStatic.ExecuteReader()
                         While drStatic.Read()
                             cmbTemp.Items.Add(drStatic("PROPERTYVALUE"))
                         End While
                         e.RepositoryItem = cmbTemp
                         drStatic.Close()
-                        thdStatic.Dispose()
+                        cmdStatic.Dispose()
 
                 End Select
             End If

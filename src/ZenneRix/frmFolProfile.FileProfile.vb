@@ -168,9 +168,7 @@ Partial Public Class frmFolProfile
     ''' </summary>
     Private Sub chkreqfield_QueryCheckStateByValue(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.QueryCheckStateByValueEventArgs) Handles chkreqfield.QueryCheckStateByValue
         Try
-            Dim val As String
-            val = e.Value.ToString()
-            Select Case val
+            Select Case e.Value.ToString()
                 Case "1"
                     e.CheckState = CheckState.Checked
                 Case "0"
@@ -243,10 +241,7 @@ Partial Public Class frmFolProfile
     ''' Same mapping as chkreqfield, but without a Try. A null value throws out of this handler.
     ''' </summary>
     Private Sub deffield_QueryCheckStateByValue(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.QueryCheckStateByValueEventArgs) Handles deffield.QueryCheckStateByValue
-        Dim val As String
-        val = e.Value.ToString()
-
-        Select Case val
+        Select Case e.Value.ToString()
             Case "1"
                 e.CheckState = CheckState.Checked
             Case "0"

@@ -225,13 +225,11 @@ Partial Public Class frmFolProfile
                     strext = strflname.Substring(strflname.LastIndexOf("."))
                     txtName.Text = strflname.Substring(0, strflname.LastIndexOf("."))
                     lblFile.Text = GetExtensionInfo(strflname.Substring(strflname.LastIndexOf(".")))
-                    Dim icn As System.Drawing.Icon = objDolphinIcon.GetDefaultIcon(strflname.Substring(strflname.LastIndexOf(".")), IconType.select_file, False)
-                    pictFolfil.Image = icn.ToBitmap()
+                    pictFolfil.Image = objDolphinIcon.GetDefaultIcon(strflname.Substring(strflname.LastIndexOf(".")), IconType.select_file, False).ToBitmap()
                 Else
                     txtName.Text = strflname
                     lblFile.Text = "File"
-                    Dim icn As System.Drawing.Icon = objDolphinIcon.GetDefaultIcon("Dirgh", IconType.select_file, False)
-                    pictFolfil.Image = icn.ToBitmap()
+                    pictFolfil.Image = objDolphinIcon.GetDefaultIcon("Dirgh", IconType.select_file, False).ToBitmap()
                 End If
                 Me.Text = " Properties"
 

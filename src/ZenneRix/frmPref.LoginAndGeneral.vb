@@ -303,31 +303,27 @@ Partial Public Class frmPref
             ' A changed checkout folder is copied to the new location before the old one is
             ' deleted with everything in it. The new path is only saved after the move.
             If strCheckoutPath.Trim <> txtCheckOutLoc.Text.Trim Then
-                Dim blnchk As Boolean = System.IO.Directory.Exists(txtCheckOutLoc.Text.Trim)
                 'if path not exist then create path and copy data in those directory
-                If blnchk = False Then
+                If System.IO.Directory.Exists(txtCheckOutLoc.Text.Trim) = False Then
                     System.IO.Directory.CreateDirectory(txtCheckOutLoc.Text.Trim)
-                    Dim chkBydefault As String = strCheckoutPath.Trim
-                    Dim chk As Boolean = System.IO.Directory.Exists(chkBydefault)
-                    If chk = True Then
-                        copyDirectory(chkBydefault, txtCheckOutLoc.Text.Trim)
-                        System.IO.Directory.Delete(chkBydefault, True)
+                    Dim strOldCheckoutPath As String = strCheckoutPath.Trim
+                    If System.IO.Directory.Exists(strOldCheckoutPath) = True Then
+                        copyDirectory(strOldCheckoutPath, txtCheckOutLoc.Text.Trim)
+                        System.IO.Directory.Delete(strOldCheckoutPath, True)
                     End If
                 Else
-                    Dim chkBydefault As String = strCheckoutPath.Trim
-                    Dim chk As Boolean = System.IO.Directory.Exists(chkBydefault)
-                    If chk = True Then
-                        copyDirectory(chkBydefault, txtCheckOutLoc.Text.Trim)
-                        System.IO.Directory.Delete(chkBydefault, True)
+                    Dim strOldCheckoutPath As String = strCheckoutPath.Trim
+                    If System.IO.Directory.Exists(strOldCheckoutPath) = True Then
+                        copyDirectory(strOldCheckoutPath, txtCheckOutLoc.Text.Trim)
+                        System.IO.Directory.Delete(strOldCheckoutPath, True)
                     End If
                 End If
                 editXml("CheckoutPath", txtCheckOutLoc.Text.Trim)
             Else
                 ' With the path unchanged, a folder that has been removed is created again.
                 If txtCheckOutLoc.Text.Trim <> "" Then
-                    Dim blnchk As Boolean = System.IO.Directory.Exists(txtCheckOutLoc.Text.Trim)
                     'if path not exist then create path
-                    If Not blnchk And Not txtCheckOutLoc.Text = "" Then
+                    If Not System.IO.Directory.Exists(txtCheckOutLoc.Text.Trim) And Not txtCheckOutLoc.Text = "" Then
                         System.IO.Directory.CreateDirectory(txtCheckOutLoc.Text.Trim)
                     End If
                 End If
@@ -466,11 +462,9 @@ Partial Public Class frmPref
     ''' </summary>
     Private Sub SetSkin()
         Try
-            Dim skinName As String = (cmbSkin.Text)
-
             ' A skin name missing from this list writes nothing, so the previous number stays
             ' stored.
-            Select Case skinName
+            Select Case cmbSkin.Text
                 Case "Caramel"
                     editXml("Skin", "0")
                 Case "Money Twins"

@@ -334,7 +334,7 @@ Partial Public Class frmPref
             If Show_Error Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
-    Private Sub ExportDocs(ByVal dirName As String, ByVal blnSafeInfo As Boolean, ByVal blnSafeInfo1 As Boolean, ByVal blnSafeInfo2 As Boolean, Optional ByVal spath As String = "")
+    Private Sub ExportDocs(ByVal dirName As String, ByVal blnSafeInfo As Boolean, ByVal blnWriteSafeInfo As Boolean, ByVal blnExportSafeFolder As Boolean, Optional ByVal spath As String = "")
         ' The initializer runs only once in the program's life, so this value carries over between
         ' calls and between exports. Every export starts at the root call, which resets it to
         ' spath\Melranex before anything is built on it.
@@ -365,9 +365,9 @@ Partial Public Class frmPref
 
             ' foldRow is Nothing at the root, so this block only creates subfolders. InStr returns
             ' 0 when "FD00000001" is absent. A folder whose path contains it anywhere, including
-            ' nested folders, is created only when blnSafeInfo2 is set.
+            ' nested folders, is created only when blnExportSafeFolder is set.
             If foldRow IsNot Nothing Then ' check the docs folder is present or not
-                If Not InStr(dirName, "FD00000001") = 0 And blnSafeInfo2 Then
+                If Not InStr(dirName, "FD00000001") = 0 And blnExportSafeFolder Then
                     Directory.CreateDirectory(stExport)
                 Else
                     If InStr(dirName, "FD00000001") = 0 Then
@@ -377,7 +377,7 @@ Partial Public Class frmPref
             End If
             ' Only the first call can get True here, because the recursion passes False. That way
             ' SafeInfo is written once, at the export root.
-            If blnSafeInfo1 = True Then
+            If blnWriteSafeInfo = True Then
                 Directory.CreateDirectory(stExport & "\SafeInfo")
                 Dim fbOption As New FbCommand
                 fbOption = New FbCommand("select * from category", fbcon)
@@ -390,7 +390,7 @@ Partial Public Class frmPref
                     dr.Close()
                     fbOption.Dispose()
                 End Try
-                blnSafeInfo1 = False
+                blnWriteSafeInfo = False
             End If
 
             dirs = d.GetDirectories
@@ -417,7 +417,7 @@ Partial Public Class frmPref
                     ' overwriting, two files with the same display name in one folder leave only
                     ' the later one.
                     If GetPath(filerow("fileid"), filerow("filename"), 0, Nothing).StartsWith("FD00000001") Then
-                        If blnSafeInfo2 Then
+                        If blnExportSafeFolder Then
                             File.Copy(files(i).FullName, stExport & "\" & filerow("filename"), True)
                             SecureFile(stExport & "\" & filerow("filename"), False, "")
                         End If
@@ -428,10 +428,10 @@ Partial Public Class frmPref
             Next
             For i = 0 To dirs.Length - 1
                 ' Without a login the secure folder is not descended into at all.
-                If dirs(i).Name = "FD00000001" And (Not blnSafeInfo2) Then
+                If dirs(i).Name = "FD00000001" And (Not blnExportSafeFolder) Then
                     Continue For
                 End If
-                ExportDocs(dirs(i).FullName, blnSafeInfo, False, blnSafeInfo2, "")
+                ExportDocs(dirs(i).FullName, blnSafeInfo, False, blnExportSafeFolder, "")
             Next
             ' This drops the last segment, undoing the append made on entry. For example,
             ' "E:\Out\Melranex\Invoices" becomes "E:\Out\Melranex".

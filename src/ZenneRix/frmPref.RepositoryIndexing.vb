@@ -289,8 +289,8 @@ Partial Public Class frmPref
     End Sub
 
     Private Sub txtpasswd_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtpasswd.KeyPress
-        ' Rejects the space character (code 32), so the password never contains spaces.
-        If Asc(e.KeyChar) = 32 Then e.Handled = True
+        ' Rejects the space character, so the password never contains spaces.
+        If Asc(e.KeyChar) = Keys.Space Then e.Handled = True
     End Sub
 
     ''' <summary>
@@ -312,10 +312,10 @@ Partial Public Class frmPref
                     Else
                         dialog.Close()
                         XtraMessageBox.Show(Me, Message("A226"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                        Dim appSetting As String = Path.GetDirectoryName(strMainPath)
+                        Dim strParentFolder As String = Path.GetDirectoryName(strMainPath)
 
-                        If Directory.Exists(appSetting & "\Idx Data_Backup") = True Then
-                            Directory.Move(appSetting & "\Idx Data_Backup", appSetting & "\Idx Data")
+                        If Directory.Exists(strParentFolder & "\Idx Data_Backup") = True Then
+                            Directory.Move(strParentFolder & "\Idx Data_Backup", strParentFolder & "\Idx Data")
                         End If
                     End If
                 End If

@@ -34,8 +34,7 @@ Partial Public Class frmPref
                     Dim result As Integer
                     ' A property that any profile still lists in Profileproperties is refused.
                     ' Only unused properties reach the delete.
-                    Dim wherestring As String = "select count(PROPERTYID) from  Profileproperties where propertyid= " & intpropid
-                    Dim command As New FbCommand(wherestring, fbcon)
+                    Dim command As New FbCommand("select count(PROPERTYID) from  Profileproperties where propertyid= " & intpropid, fbcon)
                     Try
                         ' IIf evaluates both branches, so ExecuteScalar runs in each. A DBNull
                         ' count is taken as 0.
@@ -86,7 +85,7 @@ Partial Public Class frmPref
             If aHitInfo.HitTest.ToString = "RowCell" Then
                 If Me.dgridPfgr.Tag = 1 Then
                     If dgridViewPfgr.SelectedRowsCount > 0 Then
-                        Dim ofrmProfile As New frmAddProfile(CShort(2), dgridViewPfgr.GetRowCellValue(dgridViewPfgr.FocusedRowHandle, dgridViewPfgr.Columns(0)))
+                        Dim ofrmProfile As New frmAddProfile(2, dgridViewPfgr.GetRowCellValue(dgridViewPfgr.FocusedRowHandle, dgridViewPfgr.Columns(0)))
                         ofrmProfile.Text = strDPETitle & " - Edit Profile"
                         ' The dialog result is not used. The grid is reloaded whether the edit was
                         ' saved or cancelled.
@@ -122,7 +121,7 @@ Partial Public Class frmPref
                         ' re-enabled after the reload.
                         btnEditPrur.Enabled = False
                         btnDelPrur.Enabled = False
-                        Dim ofrmProp As New frmAddProperties(CShort(2), dgridViewPrur.GetRowCellValue(dgridViewPrur.FocusedRowHandle, dgridViewPrur.Columns(0)))
+                        Dim ofrmProp As New frmAddProperties(2, dgridViewPrur.GetRowCellValue(dgridViewPrur.FocusedRowHandle, dgridViewPrur.Columns(0)))
                         ofrmProp.Text = strDPETitle & " - Edit Property"
                         If ofrmProp.ShowDialog = Windows.Forms.DialogResult.OK Then
                         End If

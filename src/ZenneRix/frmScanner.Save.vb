@@ -151,7 +151,7 @@ Partial Public Class frmScanner
                     Me.grpOptions.Enabled = True
                     cmdScan.Text = "&Scan"
                     Me.cmdScan.Enabled = True
-                    Me.barbtnpagecount.Caption = "Total Page(s) " + CStr(0)
+                    Me.barbtnpagecount.Caption = "Total Page(s) 0"
                     blnApndflg = False
 
                     Exit Sub
@@ -341,15 +341,15 @@ Partial Public Class frmScanner
                     ' entry's extension applies to all of them.
                     Dim Filext As String = arlfname(0).ToString.Substring(arlfname(0).ToString.ToLower.LastIndexOf(".") + 1)
 
-                    Dim iIin As Integer = 0
+                    Dim intIndex As Integer = 0
                     Dim tempstr As String
 
                     ' The restored names follow list position, not the original page number. For
                     ' example, ["a1.tif", "a2.tif"] become "_tmpScan0.tif" and "_tmpScan1.tif".
-                    For iIin = 0 To arlfname.Count - 1
-                        tempstr = String.Format("_tmpScan{0}", iIin)
+                    For intIndex = 0 To arlfname.Count - 1
+                        tempstr = String.Format("_tmpScan{0}", intIndex)
                         tempstr = tempstr & "." & Filext
-                        Rename(IO.Path.GetTempPath() & "Melranex\" & arlfname(iIin).ToString, IO.Path.GetTempPath() & "Melranex\" & tempstr)
+                        Rename(IO.Path.GetTempPath() & "Melranex\" & arlfname(intIndex).ToString, IO.Path.GetTempPath() & "Melranex\" & tempstr)
                     Next
                 Else
                     If IO.File.Exists(IO.Path.GetTempPath() & "Melranex\" & strFiletosave) Then
@@ -483,7 +483,7 @@ Partial Public Class frmScanner
             grpOptions.Enabled = True
             cmdScan.Text = "&Scan"
             Me.cmdScan.Enabled = True
-            Me.barbtnpagecount.Caption = "Total Page(s) " + CStr(0)
+            Me.barbtnpagecount.Caption = "Total Page(s) 0"
             EnableDisableItems(0)
             blnSavedSuccess = True
             ' Profile rows are cleared after each save so the next file does not carry them over.

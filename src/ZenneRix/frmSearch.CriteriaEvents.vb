@@ -172,8 +172,8 @@ Partial Public Class frmSearch
     Private Sub btnEditPath_ButtonClick1(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles btnEditPath.ButtonClick
         Try
             Dim fm As New frmOpenVault(False)
-            Dim tstr As String
-            tstr = Me.btnEditPath.Text
+            Dim strPrevPathText As String
+            strPrevPathText = Me.btnEditPath.Text
             fm.blnfile = False
             fm.blnopsafe = True
             fm.Text = "Search in"
@@ -194,7 +194,7 @@ Partial Public Class frmSearch
                 ' An empty selection restores the path text shown before the dialog opened.
                 If strPath = "" Then
                     strFolPath = ""
-                    Me.btnEditPath.Text = tstr.ToString.Trim
+                    Me.btnEditPath.Text = strPrevPathText.ToString.Trim
                 End If
             End If
         Catch ex As Exception

@@ -33,8 +33,8 @@ Partial Public Class frmSearch
             Dim Value1, j As Integer
             Dim doc As Document
             Dim Userview, blnCheckedOut As Boolean
-            Dim crestr, modistr, accestr As DateTime
-            Dim cdt, mdt, adt, lumodifiedatetimeVal, lacessdatetimeVal, lacessdate As DateTime
+            Dim dtCreated, dtModified, dtAccessed As DateTime
+            Dim cdt, mdt, adt, dtModifiedDay, dtCreatedDay, dtAccessedDay As DateTime
             Dim ic As DisplayIcon
 
             ' An index folder without a segments file holds no committed index, so the searcher is
@@ -111,19 +111,19 @@ Partial Public Class frmSearch
                                 dtRow(8) = Dir_array(0)
                                 dtRow(3) = doc.Get("size")
                                 If doc.Get("modifydate").Length > 8 Then
-                                    crestr = New DateTime(doc.Get("createddate").Substring(0, 4), doc.Get("createddate").Substring(4, 2), doc.Get("createddate").Substring(6, 2), doc.Get("createddate").Substring(8, 2), doc.Get("createddate").Substring(10, 2), doc.Get("createddate").Substring(12, 2))
-                                    dtRow(4) = crestr
-                                    modistr = New DateTime(doc.Get("modifydate").Substring(0, 4), doc.Get("modifydate").Substring(4, 2), doc.Get("modifydate").Substring(6, 2), doc.Get("modifydate").Substring(8, 2), doc.Get("modifydate").Substring(10, 2), doc.Get("modifydate").Substring(12, 2))
-                                    dtRow(5) = modistr
-                                    accestr = New DateTime(doc.Get("accessdate").Substring(0, 4), doc.Get("accessdate").Substring(4, 2), doc.Get("accessdate").Substring(6, 2), doc.Get("accessdate").Substring(8, 2), doc.Get("accessdate").Substring(10, 2), doc.Get("accessdate").Substring(12, 2))
-                                    dtRow(6) = accestr
+                                    dtCreated = New DateTime(doc.Get("createddate").Substring(0, 4), doc.Get("createddate").Substring(4, 2), doc.Get("createddate").Substring(6, 2), doc.Get("createddate").Substring(8, 2), doc.Get("createddate").Substring(10, 2), doc.Get("createddate").Substring(12, 2))
+                                    dtRow(4) = dtCreated
+                                    dtModified = New DateTime(doc.Get("modifydate").Substring(0, 4), doc.Get("modifydate").Substring(4, 2), doc.Get("modifydate").Substring(6, 2), doc.Get("modifydate").Substring(8, 2), doc.Get("modifydate").Substring(10, 2), doc.Get("modifydate").Substring(12, 2))
+                                    dtRow(5) = dtModified
+                                    dtAccessed = New DateTime(doc.Get("accessdate").Substring(0, 4), doc.Get("accessdate").Substring(4, 2), doc.Get("accessdate").Substring(6, 2), doc.Get("accessdate").Substring(8, 2), doc.Get("accessdate").Substring(10, 2), doc.Get("accessdate").Substring(12, 2))
+                                    dtRow(6) = dtAccessed
                                 Else
-                                    lacessdatetimeVal = New DateTime(doc.Get("createddate").Substring(0, 4), doc.Get("createddate").Substring(4, 2), doc.Get("createddate").Substring(6, 2))
-                                    dtRow(4) = lacessdatetimeVal
-                                    lumodifiedatetimeVal = New DateTime(doc.Get("modifydate").Substring(0, 4), doc.Get("modifydate").Substring(4, 2), doc.Get("modifydate").Substring(6, 2))
-                                    dtRow(5) = lumodifiedatetimeVal
-                                    lacessdate = New DateTime(doc.Get("accessdate").Substring(0, 4), doc.Get("accessdate").Substring(4, 2), doc.Get("accessdate").Substring(6, 2))
-                                    dtRow(6) = lacessdate
+                                    dtCreatedDay = New DateTime(doc.Get("createddate").Substring(0, 4), doc.Get("createddate").Substring(4, 2), doc.Get("createddate").Substring(6, 2))
+                                    dtRow(4) = dtCreatedDay
+                                    dtModifiedDay = New DateTime(doc.Get("modifydate").Substring(0, 4), doc.Get("modifydate").Substring(4, 2), doc.Get("modifydate").Substring(6, 2))
+                                    dtRow(5) = dtModifiedDay
+                                    dtAccessedDay = New DateTime(doc.Get("accessdate").Substring(0, 4), doc.Get("accessdate").Substring(4, 2), doc.Get("accessdate").Substring(6, 2))
+                                    dtRow(6) = dtAccessedDay
                                 End If
                                 dtRow(12) = "b"
                                 dtRow(9) = doc.Get("fileid")
@@ -138,16 +138,16 @@ Partial Public Class frmSearch
                             End If
                             blnCheckedOut = objmyimg.IsCheckOut(dtRow(9))
                             ext = doc.Get("filename")
-                            Dim sExe As String
+                            Dim strExt As String
 
                             ' The icon key is the text from the last dot on, dot included, so
                             ' "a.b.pdf" gives ".pdf". Names without a dot share the key "Dirgh".
                             If InStr(ext, ".") > 0 Then
-                                sExe = ext.Substring(ext.LastIndexOf("."))
+                                strExt = ext.Substring(ext.LastIndexOf("."))
                                 ext = ext.Substring(ext.LastIndexOf("."))
                             Else
                                 ext = "Dirgh"
-                                sExe = "Dirgh"
+                                strExt = "Dirgh"
                             End If
                             Userview = True
                             ' A checked-out file gets its own key suffix, so its icon is cached
@@ -165,17 +165,17 @@ Partial Public Class frmSearch
                             If nidx = -1 Then
                                 If (blnCheckedOut) Then
                                     If (Userview) Then
-                                        iconList.Images.Add(objmyimg.GetDefaultIcon(sExe, 2, True))
-                                        IconArray.Add(sExe + "me")
+                                        iconList.Images.Add(objmyimg.GetDefaultIcon(strExt, 2, True))
+                                        IconArray.Add(strExt + "me")
                                     Else
-                                        iconList.Images.Add(objmyimg.GetDefaultIcon(sExe, 1, True))
-                                        IconArray.Add(sExe + "OutOthers")
+                                        iconList.Images.Add(objmyimg.GetDefaultIcon(strExt, 1, True))
+                                        IconArray.Add(strExt + "OutOthers")
                                     End If
                                     iconList.ColorDepth = ColorDepth.Depth32Bit
                                 Else
-                                    iconList.Images.Add(objmyimg.GetDefaultIcon(sExe, IconType.select_file, True))
+                                    iconList.Images.Add(objmyimg.GetDefaultIcon(strExt, IconType.select_file, True))
                                     iconList.ColorDepth = ColorDepth.Depth32Bit
-                                    IconArray.Add(sExe)
+                                    IconArray.Add(strExt)
                                 End If
 
                                 ' Invoke runs AddIcon on the thread that owns objMain, which adds
