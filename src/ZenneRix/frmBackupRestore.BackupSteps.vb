@@ -8,41 +8,41 @@ Partial Public Class frmBackupRestore
     Inherits DevExpress.XtraEditors.XtraForm
 
     Private Sub SetBurnSpeed()
-        Dim sng As Short, tmode As Short, tmp1 As Short
+        Dim writeSpeed As Short, discType As Short, speedDivisor As Short
         Dim blnMSR As Boolean
         Dim i As Short, j As Short
-        Dim tmp As Double, tmp2 As Short, str1 As String, cmpvar As String
+        Dim probeCount As Double, savedSpeed As Short, speedLabel As String, prevLabel As String
         Dim prevSpeed As Short, curSpeed As Short
         Try
             If cmbBackupDevice.Properties.Items.Count < 1 Then Exit Sub
             ' The list is built only once, and later calls leave it and its selection unchanged.
             If cmbSpeed.Properties.Items.Count > 0 Then Exit Sub
 
-            tmode = MCDBurner.DiscIs
-            If tmode > 4 Then
-                tmp1 = 8
+            discType = MCDBurner.DiscIs
+            If discType > 4 Then
+                speedDivisor = 8
             Else
-                tmp1 = 1
+                speedDivisor = 1
             End If
 
             cmbSpeed.Properties.Items.Clear()
-            ' For example, MaxWriteSpeed 8470 gives tmp = Round(8470 / 176.46) = 48 probe steps.
-            tmp = Math.Round(MCDBurner.MaxWriteSpeed / 176.46)
+            ' For example, MaxWriteSpeed 8470 gives probeCount = Round(8470 / 176.46) = 48 probe steps.
+            probeCount = Math.Round(MCDBurner.MaxWriteSpeed / 176.46)
 
-            For i = 1 To tmp
+            For i = 1 To probeCount
 
                 ' Each probe changes the drive's speed, and after the loop the drive stays at the
                 ' last probed speed.
                 MCDBurner.SetDeviceSpeed(i * 176.46, i * 176.46)
-                sng = MCDBurner.WriteSpeed
-                ' For example, sng 1411.68 with tmp1 1 gives "8x (1200 KB/s)". With tmp1 8, sng
-                ' 11293.44 gives the same label.
-                str1 = Math.Round(Math.Round(sng / 176.46) / tmp1) & "x (" & (Math.Round(Math.Round(sng / 176.46) / tmp1) * 150) & " KB/s)"
+                writeSpeed = MCDBurner.WriteSpeed
+                ' For example, writeSpeed 1411.68 with speedDivisor 1 gives "8x (1200 KB/s)". With
+                ' speedDivisor 8, writeSpeed 11293.44 gives the same label.
+                speedLabel = Math.Round(Math.Round(writeSpeed / 176.46) / speedDivisor) & "x (" & (Math.Round(Math.Round(writeSpeed / 176.46) / speedDivisor) * 150) & " KB/s)"
                 ' Several probes can round to the same label, and only a change from the previous
                 ' label adds an entry.
-                If cmpvar <> str1 Then
-                    cmbSpeed.Properties.Items.Add(str1)
-                    cmpvar = str1
+                If prevLabel <> speedLabel Then
+                    cmbSpeed.Properties.Items.Add(speedLabel)
+                    prevLabel = speedLabel
                 End If
             Next
             If (MCDBurner.DiscIs < 5 And getXml("CDWriteSpeed") = "") Or (MCDBurner.DiscIs > 4 And getXml("DVDWriteSpeed") = "") Then
@@ -50,21 +50,21 @@ Partial Public Class frmBackupRestore
                 Exit Sub
             End If
             If MCDBurner.DiscIs < 5 Then
-                tmp2 = Val(getXml("CDWriteSpeed"))
+                savedSpeed = Val(getXml("CDWriteSpeed"))
             Else
-                tmp2 = Val(getXml("DVDWriteSpeed"))
+                savedSpeed = Val(getXml("DVDWriteSpeed"))
             End If
             blnMSR = True
             ' Val reads the leading number of a label such as "8x (1200 KB/s)". A saved speed
             ' below the first entry selects the first, and the nearest entry wins, with ties going
             ' to the lower one. For example, entries 8 and 16 with a saved 10 select 8x.
-            If Val(cmbSpeed.Properties.Items.Item(0)) <= tmp2 Then
+            If Val(cmbSpeed.Properties.Items.Item(0)) <= savedSpeed Then
                 For j = 0 To cmbSpeed.Properties.Items.Count - 1
                     If j <> 0 Then
                         prevSpeed = Val(cmbSpeed.Properties.Items.Item(j - 1))
                         curSpeed = Val(cmbSpeed.Properties.Items.Item(j))
-                        If curSpeed >= tmp2 And prevSpeed <= tmp2 Then
-                            If (curSpeed - tmp2) >= (tmp2 - prevSpeed) Then
+                        If curSpeed >= savedSpeed And prevSpeed <= savedSpeed Then
+                            If (curSpeed - savedSpeed) >= (savedSpeed - prevSpeed) Then
                                 cmbSpeed.SelectedIndex = j - 1
                                 Exit Sub
                             Else

@@ -44,16 +44,16 @@ Partial Public Class frmBackupRestore
             Dim fileReader As StreamReader
             fileReader = File.OpenText(strRestoreSubDirectory + "\DVbackconf.dvf")
 
-            Dim ntemp_splits As Short, ij As Byte
-            Dim strDesc, strFilename As String
-            Dim ntmp_ts As Long
+            Dim intLastSplit As Short, ij As Byte
+            Dim strBackupDate, strFilename As String
+            Dim lngBackupSize As Long
 
-            ' The file's line order is fixed: split count, file name, description, timestamp. The
+            ' The file's line order is fixed: split count, file name, date, total size. The
             ' count minus one is the last loop index, so "3" gives indexes 0 to 2.
-            ntemp_splits = CInt(fileReader.ReadLine) - 1
+            intLastSplit = CInt(fileReader.ReadLine) - 1
             strFilename = fileReader.ReadLine
-            strDesc = fileReader.ReadLine
-            ntmp_ts = fileReader.ReadLine
+            strBackupDate = fileReader.ReadLine
+            lngBackupSize = fileReader.ReadLine
 
             fileReader.Close()
 
@@ -70,7 +70,7 @@ Partial Public Class frmBackupRestore
             ' Documents may span several discs. Disc 0 is read from strRestoreSubDirectory, and
             ' disc n from the same path with n appended (base, base1, base2, ...). The suffix is
             ' stripped after each pass so the next index is appended to the bare base path.
-            For ij = 0 To ntemp_splits
+            For ij = 0 To intLastSplit
                 If ij > 0 Then
                     strRestoreSubDirectory = strRestoreSubDirectory + ij.ToString
                 End If
@@ -273,12 +273,12 @@ Partial Public Class frmBackupRestore
 #Region "Load the focused device in combo box on selection of media type between CD and DVD"
     Private Sub rbtnMediaType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbtnDiskType.SelectedIndexChanged
         Try
-            Dim indx As Short, lastIndx As Short = -1
+            Dim indx As Short, firstDvdIndx As Short = -1
             blnMediaChanged = True
             cmbBackupDevice.Properties.Items.Clear()
             cmbSpeed.Properties.Items.Clear()
             ' Index 0 lists every device. Otherwise only names containing "DVD" (ignoring case)
-            ' are listed, so combo item 0 can be a different device index. lastIndx keeps the
+            ' are listed, so combo item 0 can be a different device index. firstDvdIndx keeps the
             ' first matching device index for SelectDevice.
             If rbtnDiskType.SelectedIndex = 0 Then
                 For indx = 0 To MCDBurner.DeviceCount - 1
@@ -293,16 +293,16 @@ Partial Public Class frmBackupRestore
                 For indx = 0 To MCDBurner.DeviceCount - 1
                     If InStr(MCDBurner.DeviceName(indx), "DVD", CompareMethod.Text) > 0 Then
                         cmbBackupDevice.Properties.Items.Add(MCDBurner.DeviceName(indx).Substring(MCDBurner.DeviceName(indx).IndexOf(",") + 1))
-                        If lastIndx = -1 Then
-                            lastIndx = indx
+                        If firstDvdIndx = -1 Then
+                            firstDvdIndx = indx
                         End If
                     End If
                 Next
-                If lastIndx <> -1 Then
-                    MCDBurner.SelectDevice(lastIndx)
+                If firstDvdIndx <> -1 Then
+                    MCDBurner.SelectDevice(firstDvdIndx)
                     cmbBackupDevice.SelectedIndex = 0
                 Else
-                    MCDBurner.SelectDevice(lastIndx)
+                    MCDBurner.SelectDevice(firstDvdIndx)
                 End If
             End If
             blnMediaChanged = False

@@ -70,9 +70,9 @@ Partial Public Class frmBackupRestore
     End Sub
 
 
-    Private Sub EnableNavigation(ByVal stat As Boolean)
-        Me.cmdNext.Enabled = stat
-        Me.cmdBack.Enabled = stat
+    Private Sub EnableNavigation(ByVal blnEnabled As Boolean)
+        Me.cmdNext.Enabled = blnEnabled
+        Me.cmdBack.Enabled = blnEnabled
     End Sub
 
     ''' <summary>
@@ -430,11 +430,11 @@ Partial Public Class frmBackupRestore
                 End If
 
             End If
-            Dim l As Long
-            l = GetFolderSize(strBackupSubDirectory & "\" & strFileName)
+            Dim lngPartSize As Long
+            lngPartSize = GetFolderSize(strBackupSubDirectory & "\" & strFileName)
             ' The whole part folder must fit in the disc's free space. Otherwise the medium is
             ' swapped.
-            If lngFreeSpace >= l Then
+            If lngFreeSpace >= lngPartSize Then
                 MCDBurner.CreateDir("\", strFileName)
                 MCDBurner.InsertDir("\" & strFileName, strBackupSubDirectory & "\" & strFileName, "*.*", True, False)
 

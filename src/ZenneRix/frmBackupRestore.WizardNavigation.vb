@@ -75,21 +75,21 @@ Partial Public Class frmBackupRestore
                                 txtRestorePath.Text = RestoreLocation
 
                                 Dim SR As System.IO.StreamReader = System.IO.File.OpenText(txtRestorePath.Text & "\DVbackconf.dvf")
-                                Dim str(4) As String, b As String
+                                Dim str(4) As String, strDate As String
 
                                 str(0) = SR.ReadLine()
                                 str(1) = SR.ReadLine()
-                                b = SR.ReadLine()
+                                strDate = SR.ReadLine()
 
-                                If InStr(b, "M", CompareMethod.Text) = 0 Then
-                                    Dim dat As DateTime = New Date(CInt(b.Substring(6, 4)), CInt(b.Substring(0, 2)), CInt(b.Substring(3, 2)), CInt(b.Substring(11, 2)), CInt(b.Substring(14, 2)), 0)
-                                    b = dat.ToString
+                                If InStr(strDate, "M", CompareMethod.Text) = 0 Then
+                                    Dim dat As DateTime = New Date(CInt(strDate.Substring(6, 4)), CInt(strDate.Substring(0, 2)), CInt(strDate.Substring(3, 2)), CInt(strDate.Substring(11, 2)), CInt(strDate.Substring(14, 2)), 0)
+                                    strDate = dat.ToString
                                     ' Drops the last three characters of the culture-formatted
                                     ' date text.
-                                    b = b.Substring(0, b.Length - 3)
-                                    str(2) = b
+                                    strDate = strDate.Substring(0, strDate.Length - 3)
+                                    str(2) = strDate
                                 Else
-                                    str(2) = b
+                                    str(2) = strDate
                                 End If
 
                                 str(3) = SR.ReadLine()
@@ -235,15 +235,13 @@ Partial Public Class frmBackupRestore
 
                         'checking the dvbackupconf.dvf file and version
                         If strBackupVersion Is Nothing Then
-                            Dim sMessage As String = Message("A256")
-                            DevExpress.XtraEditors.XtraMessageBox.Show(sMessage, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                            DevExpress.XtraEditors.XtraMessageBox.Show(Message("A256"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                             Exit Sub
                         Else
                             ' Any version other than exactly "2.0" needs the user's Yes to
                             ' continue.
                             If strBackupVersion <> "2.0" Then
-                             Dim sMessage As String = Message("A269")
-                            If DevExpress.XtraEditors.XtraMessageBox.Show(sMessage, strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then
+                            If DevExpress.XtraEditors.XtraMessageBox.Show(Message("A269"), strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then
                                         Exit Sub
                             End If
                             End If
@@ -284,13 +282,11 @@ Partial Public Class frmBackupRestore
 
                         'checking the dvbackupconf.dvf file and version
                         If strBackupVersion Is Nothing Then
-                            Dim sMessage As String = Message("A256")
-                            DevExpress.XtraEditors.XtraMessageBox.Show(sMessage, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                            DevExpress.XtraEditors.XtraMessageBox.Show(Message("A256"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                             Exit Sub
                         Else
                             If strBackupVersion <> "2.0" Then
-                               Dim sMessage As String = Message("A269")
-                            If DevExpress.XtraEditors.XtraMessageBox.Show(sMessage, strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then
+                            If DevExpress.XtraEditors.XtraMessageBox.Show(Message("A269"), strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then
                                         Exit Sub
                             End If
                             End If
@@ -566,15 +562,15 @@ Partial Public Class frmBackupRestore
 
         'checks the free space required to go ahead with the restore operation
 
-        Dim str(4) As String, sPath As String, Reader As System.IO.StreamReader
+        Dim str(4) As String, sDriveName As String, Reader As System.IO.StreamReader
 
-        sPath = strMainPath.Substring(0, 2)
+        sDriveName = strMainPath.Substring(0, 2)
         If LocalRestore = True Then
             Reader = System.IO.File.OpenText(txtRestorePath.Text & "\DVbackconf.dvf")
         Else
-            Dim txtString As String = Me.cmbRestoreDevice.Text.Substring(0, 3).Trim & cmbBackupFolder.Text & "\"
+            Dim sBackupFolder As String = Me.cmbRestoreDevice.Text.Substring(0, 3).Trim & cmbBackupFolder.Text & "\"
 
-            Reader = System.IO.File.OpenText(txtString & "\DVbackconf.dvf")
+            Reader = System.IO.File.OpenText(sBackupFolder & "\DVbackconf.dvf")
         End If
 
         str(0) = Reader.ReadLine()
@@ -583,7 +579,7 @@ Partial Public Class frmBackupRestore
         str(3) = Reader.ReadLine()
         Reader.Close()
 
-        Dim driveinfo As New ManagementObject("win32_logicaldisk.deviceid='" & sPath & "'")
+        Dim driveinfo As New ManagementObject("win32_logicaldisk.deviceid='" & sDriveName & "'")
         driveinfo.Get()
 
         'checking if the driver has enough free space to run the restore

@@ -300,9 +300,9 @@ Public Class frmBurnToCD
                 Exit Sub
             End If
             Dim CurrentSpeed As Int16
-            Dim CDWriteSpeed As Int16
+            Dim SavedSpeed As Int16
             Dim Divider As Int16
-            Dim temp As String
+            Dim SpeedLabel As String
             Dim StrPrevSpeed As String
             Dim DiskType As Int16 = MCDBurner.DiscIs()
             If DiskType > 4 Then
@@ -318,12 +318,12 @@ Public Class frmBurnToCD
             For i As Int16 = 1 To MCDBurner.MaxWriteSpeed / 176.46
                 MCDBurner.SetDeviceSpeed(i * 176.46, i * 176.46)
                 CurrentSpeed = MCDBurner.WriteSpeed
-                temp = Math.Round(Math.Round(CurrentSpeed / 176.46) / Divider) & "x" & " (" & Math.Round(Math.Round(CurrentSpeed / 176.46) / Divider) * 150 & " KB/s)"
+                SpeedLabel = Math.Round(Math.Round(CurrentSpeed / 176.46) / Divider) & "x" & " (" & Math.Round(Math.Round(CurrentSpeed / 176.46) / Divider) * 150 & " KB/s)"
                 ' The drive can settle several requests on the same speed, so a label is added
                 ' only when it differs from the one just before it.
-                If StrPrevSpeed <> temp Then
-                    cmbSpeed.Properties.Items.Add(temp)
-                    StrPrevSpeed = temp
+                If StrPrevSpeed <> SpeedLabel Then
+                    cmbSpeed.Properties.Items.Add(SpeedLabel)
+                    StrPrevSpeed = SpeedLabel
                 End If
             Next
             If (MCDBurner.DiscIs() < 5 And getXml("CDWriteSpeed") = "") Or (MCDBurner.DiscIs() > 4 And getXml("DVDWriteSpeed") = "") Then
@@ -331,9 +331,9 @@ Public Class frmBurnToCD
                 Exit Sub
             End If
             If MCDBurner.DiscIs() < 5 Then
-                CDWriteSpeed = Val(getXml("CDWriteSpeed"))
+                SavedSpeed = Val(getXml("CDWriteSpeed"))
             Else
-                CDWriteSpeed = Val(getXml("DVDWriteSpeed"))
+                SavedSpeed = Val(getXml("DVDWriteSpeed"))
             End If
             Dim BigFlag As Boolean = True
             Dim Previous As Int16
@@ -341,13 +341,13 @@ Public Class frmBurnToCD
             ' Val reads the leading number of a label, so "40x (6000 KB/s)" gives 40. The saved
             ' speed picks the closest item, and a tie goes to the lower one. A saved value below
             ' the first item picks index 0, and one above the last item picks the last.
-            If Val(cmbSpeed.Properties.Items(0)) <= CDWriteSpeed Then
+            If Val(cmbSpeed.Properties.Items(0)) <= SavedSpeed Then
                 For i As Int16 = 0 To cmbSpeed.Properties.Items.Count - 1
                     If i <> 0 Then
                         Previous = Val(cmbSpeed.Properties.Items(i - 1))
                         Present = Val(cmbSpeed.Properties.Items(i))
-                        If Present >= CDWriteSpeed And Previous <= CDWriteSpeed Then
-                            If Present - CDWriteSpeed >= CDWriteSpeed - Previous Then
+                        If Present >= SavedSpeed And Previous <= SavedSpeed Then
+                            If Present - SavedSpeed >= SavedSpeed - Previous Then
                                 cmbSpeed.SelectedIndex = i - 1
                             Else
                                 cmbSpeed.SelectedIndex = i
@@ -603,8 +603,8 @@ Public Class frmBurnToCD
         End Try
     End Sub
     ''' <summary>
-    ''' Change(-1, 500) stops the progress timer, because a due time of -1 means it never fires
-    ''' again.
+    ''' Change(Timeout.Infinite, 500) stops the progress timer, because a due time of
+    ''' Timeout.Infinite means it never fires again.
     ''' </summary>
     Private Sub MCDBurner_OnVerifyDone(ByVal sender As Object, ByVal e As AxMCDBXLib._IMCDBControlEvents_OnVerifyDoneEvent) Handles MCDBurner.OnVerifyDone
         Try
@@ -615,11 +615,11 @@ Public Class frmBurnToCD
                 Else
                     lblVerifyMessage.Text = "Verification failed."
                 End If
-                tmrProgress.Change(-1, 500)
+                tmrProgress.Change(Timeout.Infinite, 500)
             Else
                 lblVerifyMessage.Text = "Verification completed successfully."
             End If
-            tmrProgress.Change(-1, 500)
+            tmrProgress.Change(Timeout.Infinite, 500)
             MCDBurner.EjectMedium()
             lblMedia.Text = ""
             cmdCancel.Text = "Close"
@@ -639,7 +639,7 @@ Public Class frmBurnToCD
                 Else
                     lblMessage.Text = "Burning failed. "
                 End If
-                tmrProgress.Change(-1, 500)
+                tmrProgress.Change(Timeout.Infinite, 500)
             Else
                 pbarProgress.EditValue = pbarProgress.Properties.Maximum
                 lblMessage.Text = "Burning completed successfully."
@@ -652,7 +652,7 @@ Public Class frmBurnToCD
                     MCDBurner.VerifyDisc(True, False)
                     lblVerifyMessage.Text = "Verifying data..."
                 Else
-                    tmrProgress.Change(-1, 500)
+                    tmrProgress.Change(Timeout.Infinite, 500)
                     MCDBurner.EjectMedium()
                     cmdBurn.Enabled = False
                     lblMedia.Text = ""

@@ -244,13 +244,13 @@ Public Class frmExportToCD
             Dim fromVal As Short
             Dim toVal As Short
             Dim combineWith As Short
-            Dim OptimumSpeed As Double
+            Dim MaxSpeedSteps As Double
             Dim ValSet As Boolean
             Dim x As Short
             Dim CurrentSpeed As Short
             Dim StrCurrentSpeed As String
             Dim StrPrevSpeed As String
-            Dim AccurateSpeed As Short
+            Dim SavedSpeed As Short
 
             Dim i As Short
             ' MediaCheck calls this every second, and the list is rebuilt only after it has been
@@ -269,8 +269,8 @@ Public Class frmExportToCD
             cmbSpeed.Properties.Items.Clear()
             ' The loop tries 1x up to the drive maximum. For example, a MaxWriteSpeed of 7058
             ' gives 7058 / 176.46 ≈ 40 steps.
-            OptimumSpeed = Math.Round(MCDBurner.MaxWriteSpeed() / 176.46)
-            For i = 1 To OptimumSpeed
+            MaxSpeedSteps = Math.Round(MCDBurner.MaxWriteSpeed() / 176.46)
+            For i = 1 To MaxSpeedSteps
                 ' Each step asks for i× and reads back the speed the drive reports. Consecutive
                 ' requests that give the same label are listed once.
                 MCDBurner.SetDeviceSpeed(Math.Round(i * 176.46), Math.Round(i * 176.46))
@@ -289,22 +289,22 @@ Public Class frmExportToCD
                 Exit Sub
             End If
             If MCDBurner.DiscIs < 5 Then
-                AccurateSpeed = Val(getXml("CDWriteSpeed"))
+                SavedSpeed = Val(getXml("CDWriteSpeed"))
             Else
-                AccurateSpeed = Val(getXml("DVDWriteSpeed"))
+                SavedSpeed = Val(getXml("DVDWriteSpeed"))
             End If
             ValSet = True
             ' Val reads the leading number of an entry, so "16x (2400 KB/s)" gives 16. The nearest
             ' entry to the saved speed is chosen, and ties go to the lower one. For example, with
             ' entries 8 and 16 and a saved 12, entry 8 is chosen. A saved speed below the first
             ' entry gives index 0.
-            If Val(cmbSpeed.Properties.Items(0)) <= AccurateSpeed Then
+            If Val(cmbSpeed.Properties.Items(0)) <= SavedSpeed Then
                 For x = 0 To cmbSpeed.Properties.Items.Count - 1
                     If x <> 0 Then
                         fromVal = Val(cmbSpeed.Properties.Items(x - 1))
                         toVal = Val(cmbSpeed.Properties.Items(x))
-                        If toVal >= AccurateSpeed And fromVal <= AccurateSpeed Then
-                            If (toVal - AccurateSpeed) >= (AccurateSpeed - fromVal) Then
+                        If toVal >= SavedSpeed And fromVal <= SavedSpeed Then
+                            If (toVal - SavedSpeed) >= (SavedSpeed - fromVal) Then
                                 cmbSpeed.SelectedIndex = x - 1
                             Else
                                 cmbSpeed.SelectedIndex = x
@@ -416,35 +416,35 @@ Public Class frmExportToCD
         End Try
     End Sub
 
-    Dim nm As Long
-    Dim fnm As String
+    Dim lngTotalSize As Long
+    Dim strSizeRootPath As String
     ''' <summary>
-    ''' Recursive total of all file lengths under FolderPath. The running total nm and the root
-    ''' marker fnm are form fields, so only one top-level call may run at a time. Only the outermost
-    ''' call returns the sum; the nested calls return 0.
+    ''' Recursive total of all file lengths under FolderPath. The running total lngTotalSize and the
+    ''' root marker strSizeRootPath are form fields, so only one top-level call may run at a time.
+    ''' Only the outermost call returns the sum; the nested calls return 0.
     ''' </summary>
     Private Function GetFolderSize(ByVal FolderPath) As Long
         Try
-            Dim SubfolderNo As DirectoryInfo
+            Dim CurrentFolder As DirectoryInfo
             Dim directories() As DirectoryInfo
             Dim Files() As FileInfo
-            If fnm = "" Then
-                nm = 0
-                fnm = FolderPath
+            If strSizeRootPath = "" Then
+                lngTotalSize = 0
+                strSizeRootPath = FolderPath
             End If
-            SubfolderNo = New DirectoryInfo(FolderPath)
-            directories = SubfolderNo.GetDirectories
-            Files = SubfolderNo.GetFiles
+            CurrentFolder = New DirectoryInfo(FolderPath)
+            directories = CurrentFolder.GetDirectories
+            Files = CurrentFolder.GetFiles
             Dim j As Short
             For j = 0 To Files.Length - 1
-                nm = nm + Files(j).Length
+                lngTotalSize = lngTotalSize + Files(j).Length
             Next
             For j = 0 To directories.Length - 1
                 GetFolderSize(directories(j).FullName)
             Next
-            If FolderPath = fnm Then
-                fnm = ""
-                Return nm
+            If FolderPath = strSizeRootPath Then
+                strSizeRootPath = ""
+                Return lngTotalSize
             End If
         Catch ex As Exception
             If Show_Error Then
@@ -480,8 +480,8 @@ Public Class frmExportToCD
             ' splitsBurnedOnDisk is 1 and Disk2 is measured.
             Dim foldersize As Long = GetFolderSize(TmpDir & "\Melranex\Archive\Disk" & splitsBurnedOnDisk + 1)
             If freesize >= foldersize Then
-                Dim subfolderno As New DirectoryInfo(TmpDir & "\Melranex\Archive\Disk" & splitsBurnedOnDisk + 1)
-                Dim directories() As DirectoryInfo = subfolderno.GetDirectories()
+                Dim diskFolder As New DirectoryInfo(TmpDir & "\Melranex\Archive\Disk" & splitsBurnedOnDisk + 1)
+                Dim directories() As DirectoryInfo = diskFolder.GetDirectories()
 
                 Dim n As Short
                 For n = 0 To directories.Length - 1
@@ -525,8 +525,8 @@ Public Class frmExportToCD
                         Exit Sub
                     End If
                 Loop Until DevExpress.XtraEditors.XtraMessageBox.Show(Message("A153"), strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes
-                ' A due time of -1 stops the System.Threading.Timer.
-                tmrProgress.Change(-1, 500)
+                ' A due time of Timeout.Infinite stops the System.Threading.Timer.
+                tmrProgress.Change(Threading.Timeout.Infinite, 500)
                 strLabelMessage = "Archive aborted by user."
                 Me.Invoke(wl)
                 strButtonCaption = "&Close"
@@ -588,7 +588,7 @@ Public Class frmExportToCD
             End If
             strLabelMessage = "Preparing files for archiving..."
             Me.Invoke(wl)
-            Dim Temp As String = TmpDir & "Melranex\Archive"
+            Dim ArchivePath As String = TmpDir & "Melranex\Archive"
             Dim optimized As New clsOptimize(DocFolderPath)
             optimized.Optimize(True)
 
@@ -610,7 +610,7 @@ Public Class frmExportToCD
             dAdp.Fill(dtContainer)
             tdc(0) = dtContainer.Columns.Item("fileid")
             dtContainer.PrimaryKey = tdc
-            ExportDocs(DocFolderPath, blnSafeInfo, blnSafeInfo, Temp)
+            ExportDocs(DocFolderPath, blnSafeInfo, blnSafeInfo, ArchivePath)
             Me.Invoke(hp)
             If blnCancel Then
                 MakeData = False
@@ -630,7 +630,7 @@ Public Class frmExportToCD
         End Try
     End Function
 
-    Private Sub ExportDocs(ByVal dirName As String, ByVal blnSafeInfo1 As Boolean, ByVal blnSafeInfo2 As Boolean, Optional ByVal spath As String = "")
+    Private Sub ExportDocs(ByVal dirName As String, ByVal blnWriteSafeInfo As Boolean, ByVal blnExportSafeFolder As Boolean, Optional ByVal spath As String = "")
         ' Static, so the current target path survives across the recursive calls. It is set only
         ' on the first call. Each folder appends its name when entered and removes it again when
         ' it returns.
@@ -659,7 +659,7 @@ Public Class frmExportToCD
                 DocsToExport = spath & "\Disk1"
             End If
             If dr IsNot Nothing Then
-                If InStr(dirName, "FD00000001") <> 0 And blnSafeInfo2 = True Then
+                If InStr(dirName, "FD00000001") <> 0 And blnExportSafeFolder = True Then
                     Directory.CreateDirectory(DocsToExport)
                 ElseIf InStr(dirName, "FD00000001") = 0 Then
                     Directory.CreateDirectory(DocsToExport)
@@ -667,7 +667,7 @@ Public Class frmExportToCD
             End If
             ' SafeInfo is written only on the top-level call, because recursive calls pass False.
             ' Its size counts toward the first disc.
-            If blnSafeInfo1 = True Then
+            If blnWriteSafeInfo = True Then
                 Directory.CreateDirectory(DocsToExport & "\SafeInfo")
                 Dim cmdCat As New FirebirdSql.Data.Firebird.FbCommand
                 Dim drCat As FirebirdSql.Data.Firebird.FbDataReader
@@ -678,14 +678,14 @@ Public Class frmExportToCD
                 End While
                 drCat.Close()
                 cmdCat.Dispose()
-                blnSafeInfo1 = False
+                blnWriteSafeInfo = False
                 filesize = filesize + GetFolderSize(DocsToExport & "\SafeInfo")
             End If
             directories = di.GetDirectories
             files = di.GetFiles
             Dim i As Short
             Dim j As Short
-            Dim SearchFileName As String
+            Dim ExportedFileName As String
             For i = 0 To files.Length - 1
                 If blnArchive = True And blnArchiveCancelled = True Then
                     Throw New Exception("Archive Cancelled")
@@ -705,7 +705,7 @@ Public Class frmExportToCD
                         Exit For
                     End If
                     If GetPath(dr.Item("fileid"), dr.Item("filename"), 0, Nothing).StartsWith("FD00000001") Then
-                        If blnSafeInfo2 = True Then
+                        If blnExportSafeFolder = True Then
                             j = i
                             ' Versions of a document sit next to it in the listing and contain its
                             ' base name. The loop walks forward from i while names still match. A
@@ -724,25 +724,25 @@ Public Class frmExportToCD
                                         ' "report.pdf" is written as "report_V3.pdf".
                                         If files(j).Name.IndexOf(".") = 10 Then
                                             File.Copy(files(j).FullName, DocsToExport & "\" & dr.Item("filename"), True)
-                                            SearchFileName = DocsToExport & "\" & dr.Item("filename")
+                                            ExportedFileName = DocsToExport & "\" & dr.Item("filename")
                                         Else
                                             File.Copy(files(j).FullName, DocsToExport & "\" & Path.GetFileNameWithoutExtension(dr.Item("filename")) & "_V" & Val(files(j).Name.Substring(11, 5)) & Path.GetExtension(dr.Item("filename")), True)
-                                            SearchFileName = DocsToExport & "\" & Path.GetFileNameWithoutExtension(dr.Item("filename")) & "_V" & Val(files(j).Name.Substring(11, 5)) & Path.GetExtension(dr.Item("filename"))
+                                            ExportedFileName = DocsToExport & "\" & Path.GetFileNameWithoutExtension(dr.Item("filename")) & "_V" & Val(files(j).Name.Substring(11, 5)) & Path.GetExtension(dr.Item("filename"))
                                         End If
                                     Else
                                         If files(j).Name.Length = 10 Then
                                             File.Copy(files(j).FullName, DocsToExport & "\" & dr.Item("filename"), True)
-                                            SearchFileName = DocsToExport & "\" & dr.Item("filename")
+                                            ExportedFileName = DocsToExport & "\" & dr.Item("filename")
                                         Else
                                             File.Copy(files(j).FullName, DocsToExport & "\" & dr.Item("filename") & "_V" & Val(files(j).Name.Substring(11, 5)), True)
-                                            SearchFileName = DocsToExport & "\" & dr.Item("filename") & "_V" & Val(files(j).Name.Substring(11, 5))
+                                            ExportedFileName = DocsToExport & "\" & dr.Item("filename") & "_V" & Val(files(j).Name.Substring(11, 5))
                                         End If
                                     End If
-                                    SecureFile(SearchFileName, False, "")
+                                    SecureFile(ExportedFileName, False, "")
                                     ' Here the size of the copy is counted, after SecureFile has
                                     ' run on it. The non-SafeInfo branch counts the source file
                                     ' length instead.
-                                    filesize = filesize + FileLen(SearchFileName)
+                                    filesize = filesize + FileLen(ExportedFileName)
                                     ' Once the running total passes splitSize, the copy just made
                                     ' is deleted and written again into the next DiskN folder. A
                                     ' single file larger than a whole disc cannot be split:
@@ -761,11 +761,11 @@ Public Class frmExportToCD
                                             End If
                                             Exit Sub
                                         End If
-                                        File.SetAttributes(SearchFileName, FileAttributes.Normal)
-                                        File.Delete(SearchFileName)
+                                        File.SetAttributes(ExportedFileName, FileAttributes.Normal)
+                                        File.Delete(ExportedFileName)
                                         ' Each split keeps the folder path and only swaps the
                                         ' number after "Disk", so DocsToExport must begin with
-                                        ' TmpDir & "Melranex\Archive\Disk" as built from Temp.
+                                        ' TmpDir & "Melranex\Archive\Disk" as built from ArchivePath.
                                         ' For example, with splits at 9, "...\Disk9\Invoices"
                                         ' becomes "...\Disk10\Invoices": one character is removed
                                         ' and "10" is inserted.
@@ -803,18 +803,18 @@ Public Class frmExportToCD
                                 If files(j).Name.IndexOf(".") > 0 Then
                                     If files(j).Name.IndexOf(".") = 10 Then
                                         File.Copy(files(j).FullName, DocsToExport & "\" & dr.Item("filename"), True)
-                                        SearchFileName = DocsToExport & "\" & dr.Item("filename")
+                                        ExportedFileName = DocsToExport & "\" & dr.Item("filename")
                                     Else
                                         File.Copy(files(j).FullName, DocsToExport & "\" & Path.GetFileNameWithoutExtension(dr.Item("filename")) & "_V" & Val(files(j).Name.Substring(11, 5)) & Path.GetExtension(dr.Item("filename")), True)
-                                        SearchFileName = DocsToExport & "\" & Path.GetFileNameWithoutExtension(dr.Item("filename")) & "_V" & Val(files(j).Name.Substring(11, 5)) & Path.GetExtension(dr.Item("filename"))
+                                        ExportedFileName = DocsToExport & "\" & Path.GetFileNameWithoutExtension(dr.Item("filename")) & "_V" & Val(files(j).Name.Substring(11, 5)) & Path.GetExtension(dr.Item("filename"))
                                     End If
                                 Else
                                     If files(j).Name.Length = 10 Then
                                         File.Copy(files(j).FullName, DocsToExport & "\" & dr.Item("filename"), True)
-                                        SearchFileName = DocsToExport & "\" & dr.Item("filename")
+                                        ExportedFileName = DocsToExport & "\" & dr.Item("filename")
                                     Else
                                         File.Copy(files(j).FullName, DocsToExport & "\" & dr.Item("filename") & "_V" & Val(files(j).Name.Substring(11, 5)), True)
-                                        SearchFileName = DocsToExport & "\" & dr.Item("filename") & "_V" & Val(files(j).Name.Substring(11, 5))
+                                        ExportedFileName = DocsToExport & "\" & dr.Item("filename") & "_V" & Val(files(j).Name.Substring(11, 5))
                                     End If
                                 End If
                                 filesize = filesize + files(j).Length
@@ -831,8 +831,8 @@ Public Class frmExportToCD
                                         End If
                                         Exit Sub
                                     End If
-                                    File.SetAttributes(SearchFileName, FileAttributes.Normal)
-                                    File.Delete(SearchFileName)
+                                    File.SetAttributes(ExportedFileName, FileAttributes.Normal)
+                                    File.Delete(ExportedFileName)
                                     DocsToExport = DocsToExport.Remove((TmpDir & "Melranex\Archive\Disk").Length, CStr(splits).Length)
                                     splits = splits + 1
                                     DocsToExport = DocsToExport.Insert((TmpDir & "Melranex\Archive\Disk").Length, CStr(splits))
@@ -858,12 +858,12 @@ Public Class frmExportToCD
                     Exit Sub
                 End If
                 ' The FD00000001 folder is exported only when SafeInfo was requested.
-                If directories(i).Name = "FD00000001" And blnSafeInfo2 = False Then
+                If directories(i).Name = "FD00000001" And blnExportSafeFolder = False Then
                     Continue For
                 End If
                 ' No spath is passed, because the target path is carried by the Static
                 ' DocsToExport.
-                ExportDocs(directories(i).FullName, False, blnSafeInfo2)
+                ExportDocs(directories(i).FullName, False, blnExportSafeFolder)
             Next
             ' Removes the level added on entry, keeping DocsToExport in step with the recursion.
             ' Folders skipped because they are not in folderstructure neither add nor remove a
@@ -1013,13 +1013,13 @@ Public Class frmExportToCD
                         Exit Sub
                     End If
                 Loop Until DevExpress.XtraEditors.XtraMessageBox.Show(Me, Message("A153"), strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes
-                tmrProgress.Change(-1, 500)
+                tmrProgress.Change(Threading.Timeout.Infinite, 500)
                 picCDBurning.Visible = False
                 lblMessage.Text = "Archive aborted by user."
                 cmdCancel.Text = "&Close"
                 Exit Sub
             End If
-            tmrProgress.Change(-1, 500)
+            tmrProgress.Change(Threading.Timeout.Infinite, 500)
 
             If System.IO.Directory.Exists(TmpDir & "\Melranex\Export") Then
                 DeleteFolder(TmpDir & "\Melranex\Export")
@@ -1047,7 +1047,7 @@ Public Class frmExportToCD
                 MCDBurner.EjectMedium()
                 lblMedia.Text = ""
                 cmdCancel.Text = "&Close"
-                tmrProgress.Change(-1, 500)
+                tmrProgress.Change(Threading.Timeout.Infinite, 500)
                 Exit Sub
             End If
             pbarProgress.EditValue = pbarProgress.Properties.Maximum
@@ -1071,7 +1071,7 @@ Public Class frmExportToCD
                 MCDBurner.EjectMedium()
                 cmdCancel.Text = "&Close"
                 picCDBurning.Visible = False
-                tmrProgress.Change(-1, 500)
+                tmrProgress.Change(Threading.Timeout.Infinite, 500)
                 Exit Sub
             End If
 
@@ -1100,7 +1100,7 @@ Public Class frmExportToCD
                 picCDBurning.Visible = False
                 lblMessage.Text = "Burning failed."
                 cmdCancel.Text = "&Close"
-                tmrProgress.Change(-1, 500)
+                tmrProgress.Change(Threading.Timeout.Infinite, 500)
                 If Show_Error Then
                     MessageBox.Show(ex.ToString)
                 End If

@@ -11,7 +11,7 @@ Partial Public Class frmOpenDesk
         Me.Cursor = Cursors.WaitCursor
 
         Dim subdir As String
-        Dim files As String
+        Dim strFileName As String
         Dim strFileType As String
         Dim flsize As Integer
         'This is decleration section
@@ -22,7 +22,7 @@ Partial Public Class frmOpenDesk
         Dim ilist As ListViewItem
         Dim ilist1 As ListViewItem
         Dim ils As ListViewItem
-        Dim obSIn As String
+        Dim strEntry As String
         'end of the decleration
 
         Try
@@ -40,30 +40,30 @@ Partial Public Class frmOpenDesk
             ' folder and file returned.
             Select Case ShowHiddenFolder
                 Case 2
-                    For Each obSIn In arrayStringdir
+                    For Each strEntry In arrayStringdir
                         ' The filter tests the Hidden bit, so a folder is dropped whenever its
                         ' attributes include Hidden, whatever other attributes it also has.
-                        If (FileSystem.GetAttr(obSIn) And FileAttribute.Hidden) = 0 Then
-                            ilist = New ListViewItem(obSIn.Substring(obSIn.LastIndexOf("\") + 1))
+                        If (FileSystem.GetAttr(strEntry) And FileAttribute.Hidden) = 0 Then
+                            ilist = New ListViewItem(strEntry.Substring(strEntry.LastIndexOf("\") + 1))
                             ilist.ImageIndex = 0
 
-                            ilist.Tag = obSIn
+                            ilist.Tag = strEntry
                             ilist.SubItems.Add("")
                             ilist.SubItems.Add("File Folder")
-                            ilist.SubItems.Add(System.IO.Directory.GetCreationTime(obSIn).ToString)
+                            ilist.SubItems.Add(System.IO.Directory.GetCreationTime(strEntry).ToString)
                             lvdrfl.Items.Add(ilist)
                         End If
                     Next
 
-                    For Each obSIn In arrayStringfile
+                    For Each strEntry In arrayStringfile
                         ' The same rule applies to files: any file whose attributes include
                         ' Hidden is left out.
-                        If (FileSystem.GetAttr(obSIn) And FileAttribute.Hidden) = 0 Then
-                            files = obSIn.Substring(obSIn.LastIndexOf("\") + 1)
-                            ilist1 = New ListViewItem(files)
-                            ilist1.Tag = obSIn
+                        If (FileSystem.GetAttr(strEntry) And FileAttribute.Hidden) = 0 Then
+                            strFileName = strEntry.Substring(strEntry.LastIndexOf("\") + 1)
+                            ilist1 = New ListViewItem(strFileName)
+                            ilist1.Tag = strEntry
 
-                            objfile = New System.IO.FileInfo(obSIn)
+                            objfile = New System.IO.FileInfo(strEntry)
                             ' Assigning the Double quotient to an Integer rounds to nearest, with
                             ' halves going to the even number. For example, 1536 bytes gives 1.5
                             ' and shows 2 KB, 2560 bytes gives 2.5 and shows 2 KB, and 400 bytes
@@ -76,50 +76,50 @@ Partial Public Class frmOpenDesk
                             End If
                             ilist1.SubItems.Add(flsize.ToString + " KB")
 
-                            If (InStr(obSIn, ".") > 0) Then
-                                strFileType = GetExtensionInfo(obSIn.Substring(obSIn.LastIndexOf(".")))
+                            If (InStr(strEntry, ".") > 0) Then
+                                strFileType = GetExtensionInfo(strEntry.Substring(strEntry.LastIndexOf(".")))
                                 ilist1.SubItems.Add(strFileType)
                             Else
                                 ilist1.SubItems.Add("File")
                             End If
                             ilist1.SubItems.Add(objfile.CreationTime.ToString)
-                            filliconitem(ilist1, files)
+                            filliconitem(ilist1, strFileName)
                             lvdrfl.Items.Add(ilist1)
                         End If
                     Next
 
                 Case Else
-                    For Each obSIn In arrayStringdir
-                        ils = New ListViewItem(obSIn.Substring(obSIn.LastIndexOf("\") + 1))
+                    For Each strEntry In arrayStringdir
+                        ils = New ListViewItem(strEntry.Substring(strEntry.LastIndexOf("\") + 1))
                         ils.ImageIndex = 0
 
-                        ils.Tag = obSIn
+                        ils.Tag = strEntry
                         ils.SubItems.Add("")
                         ils.SubItems.Add("File Folder")
-                        ils.SubItems.Add(System.IO.Directory.GetCreationTime(obSIn).ToString)
+                        ils.SubItems.Add(System.IO.Directory.GetCreationTime(strEntry).ToString)
                         lvdrfl.Items.Add(ils)
                     Next
 
-                    For Each obSIn In arrayStringfile
-                        files = obSIn.Substring(obSIn.LastIndexOf("\") + 1)
-                        ilist = New ListViewItem(files)
-                        ilist.Tag = obSIn
+                    For Each strEntry In arrayStringfile
+                        strFileName = strEntry.Substring(strEntry.LastIndexOf("\") + 1)
+                        ilist = New ListViewItem(strFileName)
+                        ilist.Tag = strEntry
 
-                        objfile = New System.IO.FileInfo(obSIn)
+                        objfile = New System.IO.FileInfo(strEntry)
                         flsize = (objfile.Length / 1024)
                         If flsize = 0 Then
                             flsize = 1
                         End If
                         ilist.SubItems.Add(flsize.ToString + " KB")
 
-                        If (InStr(obSIn, ".") > 0) Then
-                            strFileType = GetExtensionInfo(obSIn.Substring(obSIn.LastIndexOf(".")))
+                        If (InStr(strEntry, ".") > 0) Then
+                            strFileType = GetExtensionInfo(strEntry.Substring(strEntry.LastIndexOf(".")))
                             ilist.SubItems.Add(strFileType)
                         Else
                             ilist.SubItems.Add("File")
                         End If
                         ilist.SubItems.Add(objfile.CreationTime.ToString)
-                        filliconitem(ilist, files)
+                        filliconitem(ilist, strFileName)
                         lvdrfl.Items.Add(ilist)
                     Next
             End Select
@@ -147,7 +147,7 @@ Partial Public Class frmOpenDesk
         Try
             Dim objdrives As ManagementObject
             Dim logicaldrivecollection As String()
-            Dim objss As Int16
+            Dim intDrive As Int16
             Dim strdrType As String
             Dim lvittem As ListViewItem
             logicaldrivecollection = System.IO.Directory.GetLogicalDrives()
@@ -156,15 +156,15 @@ Partial Public Class frmOpenDesk
 
             ' Each drive has its own Try, so a failure on one drive does not skip the remaining
             ' drives or the column headers.
-            For objss = 0 To logicaldrivecollection.Length - 1
+            For intDrive = 0 To logicaldrivecollection.Length - 1
                 Try
                 ' Win32_LogicalDisk is keyed by DeviceID in the form "C:", so the trailing
                 ' backslash of "C:\" is cut off.
-                objdrives = New ManagementObject("win32_logicaldisk.deviceid=" & "'" + Strings.Left(logicaldrivecollection(objss), 2) + "'")
+                objdrives = New ManagementObject("win32_logicaldisk.deviceid=" & "'" + Strings.Left(logicaldrivecollection(intDrive), 2) + "'")
                 objdrives.Get()
                 strdrType = objdrives("DriveType").ToString()
 
-                lvittem = New ListViewItem(logicaldrivecollection(objss))
+                lvittem = New ListViewItem(logicaldrivecollection(intDrive))
                 lvittem.ImageIndex = 4
 
                 ' These are the Win32_LogicalDisk DriveType codes; a code outside 2 to 6 adds no
@@ -180,7 +180,7 @@ Partial Public Class frmOpenDesk
                 ElseIf strdrType = 6 Then
                     lvittem.SubItems.Add("RAM Disk")
                 End If
-                lvittem.Tag = logicaldrivecollection(objss)
+                lvittem.Tag = logicaldrivecollection(intDrive)
                 ' Bytes are divided by 2^30 (1,073,741,824) and rounded to two places, so
                 ' 500,107,862,016 bytes shows as 465.76 GB.
                 lvittem.SubItems.Add((Math.Round((CType(CType(objdrives("Size"), ULong).ToString(), Long) / 1.073741824E+09), 2)).ToString + "  GB")
@@ -206,7 +206,7 @@ Partial Public Class frmOpenDesk
     Private Sub fillMycomputerFolder(ByVal strpath As String)
         Dim arrayStringdir As New System.Collections.ArrayList
         Dim ilist1 As ListViewItem
-        Dim obSIn As String
+        Dim strEntry As String
 
         Try
 
@@ -216,10 +216,10 @@ Partial Public Class frmOpenDesk
             arrayStringdir.AddRange(System.IO.Directory.GetFiles(strpath))
 
             lvdrfl.Clear()
-            For Each obSIn In arrayStringdir
-                ilist1 = New ListViewItem(obSIn)
-                ilist1.Tag = obSIn
-                ilist1.SubItems.Add(obSIn)
+            For Each strEntry In arrayStringdir
+                ilist1 = New ListViewItem(strEntry)
+                ilist1.Tag = strEntry
+                ilist1.SubItems.Add(strEntry)
                 lvdrfl.Items.Add(ilist1)
             Next
 
@@ -233,7 +233,7 @@ Partial Public Class frmOpenDesk
     Public Sub IntiDesktopFolder(ByVal dtfnode As TreeListNode)
 
         Try
-            Dim drivearray As String()
+            Dim subfolders As String()
             Dim desktopnode As TreeListNode
             Dim desktopFolder As String
             Dim st As String
@@ -242,13 +242,13 @@ Partial Public Class frmOpenDesk
             If dtfnode.Level = 1 Then
 
                 desktopFolder = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
-                drivearray = System.IO.Directory.GetDirectories(desktopFolder)
+                subfolders = System.IO.Directory.GetDirectories(desktopFolder)
             Else
-                drivearray = System.IO.Directory.GetDirectories(dtfnode(1))
+                subfolders = System.IO.Directory.GetDirectories(dtfnode(1))
             End If
 
             trvFold.BeginUnboundLoad()
-            For Each st In drivearray
+            For Each st In subfolders
                 ' Column 0 shows only the last path segment; Tag and column 1 both keep the full
                 ' path that later expansion reads.
                 desktopnode = trvFold.AppendNode(New Object() {IO.Path.GetFileName(st)}, dtfnode.Id, -1, 0, 0)
@@ -371,7 +371,7 @@ Partial Public Class frmOpenDesk
         Me.Cursor = Cursors.WaitCursor
 
         Dim subdir As String
-        Dim files As String
+        Dim strFileName As String
         Dim strFileType As String
         Dim flsize As Integer
         'This is decleration section
@@ -382,7 +382,7 @@ Partial Public Class frmOpenDesk
         Dim ilist As ListViewItem
         Dim ilist1 As ListViewItem
         Dim ils As ListViewItem
-        Dim obSIn As String
+        Dim strEntry As String
         'end of the decleration
 
         Try
@@ -395,41 +395,41 @@ Partial Public Class frmOpenDesk
 
             Select Case ShowHiddenFolder
                 Case 2
-                    For Each obSIn In arrayStringdir
+                    For Each strEntry In arrayStringdir
                         ' This is the same Hidden-bit rule as in ListFolderContents.
-                        If (FileSystem.GetAttr(obSIn) And FileAttribute.Hidden) = 0 Then
-                            ilist = New ListViewItem(IO.Path.GetFileName(obSIn))
+                        If (FileSystem.GetAttr(strEntry) And FileAttribute.Hidden) = 0 Then
+                            ilist = New ListViewItem(IO.Path.GetFileName(strEntry))
                             ilist.ImageIndex = 0
 
-                            ilist.Tag = obSIn
+                            ilist.Tag = strEntry
                             ilist.SubItems.Add("")
                             ilist.SubItems.Add("File Folder")
-                            ilist.SubItems.Add(System.IO.Directory.GetCreationTime(obSIn).ToString)
+                            ilist.SubItems.Add(System.IO.Directory.GetCreationTime(strEntry).ToString)
                             lvdrfl.Items.Add(ilist)
                         End If
                     Next
 
-                    For Each obSIn In arrayStringfile
-                        If (FileSystem.GetAttr(obSIn) And FileAttribute.Hidden) = 0 Then
-                            files = IO.Path.GetFileName(obSIn)
-                            ilist1 = New ListViewItem(files)
-                            ilist1.Tag = obSIn
+                    For Each strEntry In arrayStringfile
+                        If (FileSystem.GetAttr(strEntry) And FileAttribute.Hidden) = 0 Then
+                            strFileName = IO.Path.GetFileName(strEntry)
+                            ilist1 = New ListViewItem(strFileName)
+                            ilist1.Tag = strEntry
 
-                            objfile = New System.IO.FileInfo(obSIn)
+                            objfile = New System.IO.FileInfo(strEntry)
                             flsize = (objfile.Length / 1024)
                             If flsize = 0 Then
                                 flsize = 1
                             End If
                             ilist1.SubItems.Add(flsize.ToString + " KB")
 
-                            If (InStr(obSIn, ".") > 0) Then
-                                strFileType = GetExtensionInfo(obSIn.Substring(obSIn.LastIndexOf(".")))
+                            If (InStr(strEntry, ".") > 0) Then
+                                strFileType = GetExtensionInfo(strEntry.Substring(strEntry.LastIndexOf(".")))
                                 ilist1.SubItems.Add(strFileType)
                             Else
                                 ilist1.SubItems.Add("File")
                             End If
                             ilist1.SubItems.Add(objfile.CreationTime.ToString)
-                            filliconitem(ilist1, files)
+                            filliconitem(ilist1, strFileName)
                             lvdrfl.Items.Add(ilist1)
                         End If
                     Next
@@ -437,40 +437,40 @@ Partial Public Class frmOpenDesk
                 ' Unlike ListFolderContents, this branch still leaves out folders and files whose
                 ' attributes are exactly one of these hidden combinations.
                 Case Else
-                    For Each obSIn In arrayStringdir
-                        If FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(obSIn) <> &H2416 Then
-                            ils = New ListViewItem(obSIn.Substring(obSIn.LastIndexOf("\") + 1))
+                    For Each strEntry In arrayStringdir
+                        If FileSystem.GetAttr(strEntry) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(strEntry) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Directory And FileSystem.GetAttr(strEntry) <> FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(strEntry) <> &H2416 Then
+                            ils = New ListViewItem(strEntry.Substring(strEntry.LastIndexOf("\") + 1))
                             ils.ImageIndex = 0
 
-                            ils.Tag = obSIn
+                            ils.Tag = strEntry
                             ils.SubItems.Add("")
                             ils.SubItems.Add("File Folder")
-                            ils.SubItems.Add(System.IO.Directory.GetCreationTime(obSIn).ToString)
+                            ils.SubItems.Add(System.IO.Directory.GetCreationTime(strEntry).ToString)
                             lvdrfl.Items.Add(ils)
                         End If
                     Next
 
-                    For Each obSIn In arrayStringfile
-                        If FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(obSIn) <> FileAttribute.Hidden + FileAttribute.System Then
-                            files = obSIn.Substring(obSIn.LastIndexOf("\") + 1)
-                            ilist = New ListViewItem(files)
-                            ilist.Tag = obSIn
+                    For Each strEntry In arrayStringfile
+                        If FileSystem.GetAttr(strEntry) <> FileAttribute.Hidden AndAlso FileSystem.GetAttr(strEntry) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(strEntry) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(strEntry) <> FileAttribute.Hidden + FileAttribute.System Then
+                            strFileName = strEntry.Substring(strEntry.LastIndexOf("\") + 1)
+                            ilist = New ListViewItem(strFileName)
+                            ilist.Tag = strEntry
 
-                            objfile = New System.IO.FileInfo(obSIn)
+                            objfile = New System.IO.FileInfo(strEntry)
                             flsize = (objfile.Length / 1024)
                             If flsize = 0 Then
                                 flsize = 1
                             End If
                             ilist.SubItems.Add(flsize.ToString + " KB")
 
-                            If (InStr(obSIn, ".") > 0) Then
-                                strFileType = GetExtensionInfo(obSIn.Substring(obSIn.LastIndexOf(".")))
+                            If (InStr(strEntry, ".") > 0) Then
+                                strFileType = GetExtensionInfo(strEntry.Substring(strEntry.LastIndexOf(".")))
                                 ilist.SubItems.Add(strFileType)
                             Else
                                 ilist.SubItems.Add("File")
                             End If
                             ilist.SubItems.Add(objfile.CreationTime.ToString)
-                            filliconitem(ilist, files)
+                            filliconitem(ilist, strFileName)
                             lvdrfl.Items.Add(ilist)
                         End If
                     Next

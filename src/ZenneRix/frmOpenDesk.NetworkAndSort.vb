@@ -281,7 +281,7 @@ Partial Public Class frmOpenDesk
             If Show_Error = True Then MessageBox.Show(ex.ToString)
         End Try
     End Sub
-    Private Sub micronet(ByVal listarr As ArrayList, ByVal blnar As Boolean)
+    Private Sub micronet(ByVal listarr As ArrayList, ByVal blnListGroups As Boolean)
         Try
             Dim icnt As Short
             Dim strName As String
@@ -298,7 +298,7 @@ Partial Public Class frmOpenDesk
             ' {"WORKGROUP", "\\PC1", "\\PC2", "OTHER"} and strName "WORKGROUP", the False branch
             ' lists PC1 and PC2 and stops at "OTHER".
             For icnt = 0 To listarr.Count - 1
-                If blnar = True Then
+                If blnListGroups = True Then
 
                     If listarr(icnt).ToString.StartsWith("\\") = False Then
                         lvitems = New ListViewItem(listarr(icnt).ToString)
@@ -373,7 +373,7 @@ Partial Public Class frmOpenDesk
 
         End Try
     End Sub
-    Private Sub setimage(ByVal strname As String, ByVal intic As Short)
+    Private Sub setimage(ByVal strname As String, ByVal intImageIndex As Short)
         Try
             ' Index 0 is kept. The old entry at index 1 is removed and the new one is appended, so
             ' selecting index 1 picks the new entry only when the list held exactly two items.
@@ -381,7 +381,7 @@ Partial Public Class frmOpenDesk
 
             imgCmbdrfl.Properties.Items.AddRange( _
             New Object() _
-            {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(strname, strname, intic) _
+            {New DevExpress.XtraEditors.Controls.ImageComboBoxItem(strname, strname, intImageIndex) _
             })
             imgCmbdrfl.SelectedIndex = 1
         Catch ex As Exception

@@ -32,7 +32,7 @@ Partial Public Class frmOpenDesk
                     Case "DT"
                         node1 = trvFold.FocusedNode
                         deskfolder()
-                        setimage("Desktop", CShort(3))
+                        setimage("Desktop", 3)
                         btnUp.Enabled = False
                         btnNew.Enabled = True
                         btnHome.Enabled = False
@@ -40,7 +40,7 @@ Partial Public Class frmOpenDesk
                         Me.barNew.Enabled = False
                         Me.Cursor = Cursors.WaitCursor
                         fillmycomputer()
-                        setimage("My Computer", CShort(3))
+                        setimage("My Computer", 3)
                         btnUp.Enabled = True
                         btnHome.Enabled = True
                         btnNew.Enabled = False
@@ -59,7 +59,7 @@ Partial Public Class frmOpenDesk
                         node1 = trvFold.FocusedNode
                         Me.Cursor = Cursors.WaitCursor
                         mynetwork("")
-                        setimage("My Network Places", CShort(6))
+                        setimage("My Network Places", 6)
                         trvFold.SetFocusedNode(trvFold.MoveFirst)
                         For b = 0 To trvFold.FocusedNode.Nodes.Count
                             If trvFold.FocusedNode.Nodes(b).Tag = "MN" Then
@@ -79,14 +79,14 @@ Partial Public Class frmOpenDesk
                         ' "C:\Users\name" under the caption "name".
                         If System.Environment.OSVersion.ToString = "Microsoft Windows NT 6.0.6000.0" Then
                             Dim mydoc As String
-                            Dim strfolname2 As String
+                            Dim strPersonalPath As String
                             Me.Cursor = Cursors.WaitCursor
-                            strfolname2 = Environment.GetFolderPath(System.Environment.SpecialFolder.Personal)
-                            mydoc = strfolname2.Substring(0, strfolname2.LastIndexOf("\"))
-                            Childfolder(strfolname2.Substring(0, strfolname2.LastIndexOf("\")))
+                            strPersonalPath = Environment.GetFolderPath(System.Environment.SpecialFolder.Personal)
+                            mydoc = strPersonalPath.Substring(0, strPersonalPath.LastIndexOf("\"))
+                            Childfolder(strPersonalPath.Substring(0, strPersonalPath.LastIndexOf("\")))
                             btnUp.Enabled = True
                             btnHome.Enabled = True
-                            setimage(mydoc.Substring(mydoc.LastIndexOf("\") + 1), CShort(12))
+                            setimage(mydoc.Substring(mydoc.LastIndexOf("\") + 1), 12)
                             trvFold.SetFocusedNode(trvFold.MoveFirst)
                             For b = 0 To trvFold.FocusedNode.Nodes.Count
                                 If trvFold.FocusedNode.Nodes(b).Tag = "MD" Then
@@ -101,7 +101,7 @@ Partial Public Class frmOpenDesk
                             Childfolder(Environment.GetFolderPath(System.Environment.SpecialFolder.Personal))
                             btnUp.Enabled = True
                             btnHome.Enabled = True
-                            setimage("My Documents", CShort(12))
+                            setimage("My Documents", 12)
                             trvFold.SetFocusedNode(trvFold.MoveFirst)
                             For b = 0 To trvFold.FocusedNode.Nodes.Count
                                 If trvFold.FocusedNode.Nodes(b).Tag = "MD" Then
@@ -122,7 +122,7 @@ Partial Public Class frmOpenDesk
                             btnUp.Enabled = True
                             btnHome.Enabled = True
                             Me.Cursor = Cursors.WaitCursor
-                            setimage(lvdrfl.SelectedItems(0).Text, CShort(11))
+                            setimage(lvdrfl.SelectedItems(0).Text, 11)
                             ' The new node is added under the node focused before navigation. Tag
                             ' and column 1 both hold the path, because later lookups compare
                             ' column 1.
@@ -137,7 +137,7 @@ Partial Public Class frmOpenDesk
                             btnNew.Enabled = False
                             btnUp.Enabled = True
                             btnHome.Enabled = True
-                            setimage("Microsoft Windows Network", CShort(9))
+                            setimage("Microsoft Windows Network", 9)
                             Me.Cursor = Cursors.WaitCursor
                             trvFold.FocusedNode = trvFold.AppendNode(New Object() {"Microsoft Windows Network"}, tempnode1.Id, -1, 9, 9)
                             trvFold.FocusedNode.HasChildren = True
@@ -163,7 +163,7 @@ Partial Public Class frmOpenDesk
                             If lvdrfl.SelectedItems(0).Tag = "EN" Then
                                 btnNew.Enabled = False
                                 btnUp.Enabled = True
-                                setimage("Entire Network", CShort(8))
+                                setimage("Entire Network", 8)
                                 trvFold.FocusedNode = trvFold.AppendNode(New Object() {"Entire Network"}, tempnode1.Id, -1, 8, 8)
                                 trvFold.FocusedNode.HasChildren = True
                                 trvFold.FocusedNode.Tag = strnamepath
@@ -316,14 +316,14 @@ Partial Public Class frmOpenDesk
             ' agree, or the list entry and the tree node get different captions and paths.
             If System.Environment.OSVersion.ToString = "Microsoft Windows NT 6.0.6000.0" Then
                 Dim mydoc As String
-                Dim strfolname2 As String
+                Dim strPersonalPath As String
                 mydoc = Environment.GetFolderPath(System.Environment.SpecialFolder.Personal)
-                strfolname2 = Environment.GetFolderPath(System.Environment.SpecialFolder.Personal)
-                mydoc = strfolname2.Substring(0, strfolname2.LastIndexOf("\"))
+                strPersonalPath = Environment.GetFolderPath(System.Environment.SpecialFolder.Personal)
+                mydoc = strPersonalPath.Substring(0, strPersonalPath.LastIndexOf("\"))
                 nd = trvFold.AppendNode(New Object() {mydoc.Substring(mydoc.LastIndexOf("\") + 1)}, Node.Id, -1, 12, 12)
                 nd.Tag = "MD"
                 nd.HasChildren = False
-                nd(1) = strfolname2.Substring(0, strfolname2.LastIndexOf("\"))
+                nd(1) = strPersonalPath.Substring(0, strPersonalPath.LastIndexOf("\"))
                 ndMyDoc = nd
                 IntiDesktopFolder(Node)
                 ' Both branches close the unbound load. Any new branch must also call
@@ -353,11 +353,11 @@ Partial Public Class frmOpenDesk
             lvdrfl.Clear()
             If System.Environment.OSVersion.ToString = "Microsoft Windows NT 6.0.6000.0" Then
                 Dim mydoc As String
-                Dim strfolname2 As String
-                Dim strfolname3 As String
-                strfolname2 = Environment.GetFolderPath(System.Environment.SpecialFolder.Personal)
-                strfolname3 = strfolname2.Substring(0, strfolname2.LastIndexOf("\"))
-                mydoc = strfolname3.Substring(strfolname3.LastIndexOf("\") + 1)
+                Dim strPersonalPath As String
+                Dim strPersonalParent As String
+                strPersonalPath = Environment.GetFolderPath(System.Environment.SpecialFolder.Personal)
+                strPersonalParent = strPersonalPath.Substring(0, strPersonalPath.LastIndexOf("\"))
+                mydoc = strPersonalParent.Substring(strPersonalParent.LastIndexOf("\") + 1)
                 listitems = New ListViewItem(mydoc)
                 listitems.ImageIndex = 12
                 listitems.Tag = "MD"
@@ -366,7 +366,7 @@ Partial Public Class frmOpenDesk
                 listitems.SubItems.Add("")
                 listitems.SubItems.Add("System Folder")
                 listitems.SubItems.Add("")
-                listitems.SubItems.Add(strfolname2.Substring(0, strfolname2.LastIndexOf("\")))
+                listitems.SubItems.Add(strPersonalPath.Substring(0, strPersonalPath.LastIndexOf("\")))
                 lvdrfl.Items.Add(listitems)
             Else
                 listitems = New ListViewItem("My Documents")
@@ -398,7 +398,7 @@ Partial Public Class frmOpenDesk
             dire.AddRange(System.IO.Directory.GetDirectories(strpath))
             Fil.AddRange(System.IO.Directory.GetFiles(strpath))
             Dim subdir As String
-            Dim files As String
+            Dim strFilePath As String
             ' Folders are listed before files. Their Tag is the full path, so opening one reaches
             ' the path handling in setfolders.
             For Each subdir In dire
@@ -410,23 +410,23 @@ Partial Public Class frmOpenDesk
                 listitems.ImageIndex = 0
                 lvdrfl.Items.Add(listitems)
             Next
-            Dim strlen As Integer
-            For Each files In Fil
-                Dim strfilname As String = Path.GetFileName(files)
+            Dim intSizeKB As Integer
+            For Each strFilePath In Fil
+                Dim strfilname As String = Path.GetFileName(strFilePath)
                 listitems = New ListViewItem(strfilname)
-                listitems.Tag = files
-                Dim fileInfo1 As New System.IO.FileInfo(files)
+                listitems.Tag = strFilePath
+                Dim fileInfo1 As New System.IO.FileInfo(strFilePath)
                 ' Size is shown in KB rounded by CInt, which rounds halves to even: 1536 bytes
                 ' gives 1.5, shown as 2 KB, and 2560 bytes gives 2.5, shown as 2 KB. Anything
                 ' under 512 bytes rounds to 0, and the next line turns it into 1 KB. A size too
                 ' large for Integer makes CInt throw, and the outer Catch ends the listing.
-                strlen = CInt(fileInfo1.Length / 1024)
-                If strlen = 0 Then strlen = 1
-                listitems.SubItems.Add(strlen.ToString & " " & "KB")
+                intSizeKB = CInt(fileInfo1.Length / 1024)
+                If intSizeKB = 0 Then intSizeKB = 1
+                listitems.SubItems.Add(intSizeKB.ToString & " " & "KB")
                 ' The extension is taken from the last dot with the dot included, for example
                 ' ".txt". Files with no dot are typed "File".
-                If files.LastIndexOf(".") <> -1 Then
-                    listitems.SubItems.Add(GetExtensionInfo(files.Substring(files.LastIndexOf("."))))
+                If strFilePath.LastIndexOf(".") <> -1 Then
+                    listitems.SubItems.Add(GetExtensionInfo(strFilePath.Substring(strFilePath.LastIndexOf("."))))
                 Else
                     listitems.SubItems.Add("File")
                 End If

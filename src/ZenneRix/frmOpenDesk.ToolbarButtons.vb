@@ -423,10 +423,10 @@ Partial Public Class frmOpenDesk
     Private Sub btnUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUp.Click
         trvFold.Visible = False
         Dim tempnode As TreeListNode
-        Dim strshortname As String
+        Dim strMyDocsPath As String
         Dim drivearray As String()
         Dim strflname As String
-        Dim pointstr As String
+        Dim strCaption As String
         Dim serdrivename As String
         Try
             ' The node is captured before focus moves up, so it can be deleted after the parent is
@@ -488,18 +488,18 @@ Partial Public Class frmOpenDesk
                         End If
 
                     Case "MD"
-                        Dim strshortname1 As String
+                        Dim strMyDocsParent As String
                         ' This is an exact string match on the whole version text, so any other
                         ' build takes the Else branch.
                         If Environment.OSVersion.ToString = "Microsoft Windows NT 6.0.6000.0" Then
-                            strshortname = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+                            strMyDocsPath = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
                             ' Strips the last path segment. If the documents path were
                             ' "C:\Users\Pat\Documents", this would give "C:\Users\Pat", and
-                            ' pointstr would be "Pat".
-                            strshortname1 = strshortname.Substring(0, strshortname.LastIndexOf("\"))
-                            pointstr = strshortname1.Substring(strshortname1.LastIndexOf("\") + 1)
-                            setimage(pointstr, 1)
-                            Childfolder(strshortname.Substring(0, strshortname.LastIndexOf("\")))
+                            ' strCaption would be "Pat".
+                            strMyDocsParent = strMyDocsPath.Substring(0, strMyDocsPath.LastIndexOf("\"))
+                            strCaption = strMyDocsParent.Substring(strMyDocsParent.LastIndexOf("\") + 1)
+                            setimage(strCaption, 1)
+                            Childfolder(strMyDocsPath.Substring(0, strMyDocsPath.LastIndexOf("\")))
                         Else
                             setimage("My Documents", 1)
                             Childfolder(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments))

@@ -497,13 +497,13 @@ Public Class frmOpenVault
         '| +--------------------------------------------------------+
         Try
             ' Tree columns: 0 is the display name, 1 the id path, 2 the name path, and 3 the
-            ' drawer id, which is set only on nodes directly under a root. strdrid, strtitle and
+            ' drawer id, which is set only on nodes directly under a root. strdrid, strIdPath and
             ' strpath read columns 3, 1 and 2. The root tags are "0" for Melranex, "1" for Safe
             ' Docs and "3" for Document Repository.
             Dim strdrid As String = trvFold.FocusedNode.GetValue(3)
             '@Storing the draw id
-            Dim strtitle As String = trvFold.FocusedNode.GetValue(1)
-            '@Storing the title of the folder
+            Dim strIdPath As String = trvFold.FocusedNode.GetValue(1)
+            '@Storing the id path of the folder
             Dim strpath As String = trvFold.FocusedNode.GetValue(2)
             '@Storing the path
             Dim imgindex As Integer = trvFold.FocusedNode.StateImageIndex
@@ -659,15 +659,15 @@ Public Class frmOpenVault
                     trvFold.DeleteNode(trvFold.FocusedNode.Nodes(0))
                 End If
             End If
-            ' strtitle holds the id path from column 1. "0", "1" and "3" are the root values of
-            ' that column and were handled above. When "\" plus strtitle, or strtitle itself,
+            ' strIdPath holds the id path from column 1. "0", "1" and "3" are the root values of
+            ' that column and were handled above. When "\" plus strIdPath, or strIdPath itself,
             ' equals strfolid, the clicked node is the folder already open, so only OK is enabled
             ' and nothing is re-listed.
-            If strtitle = "0" Then
+            If strIdPath = "0" Then
                 '@doing nothing
-            ElseIf strtitle = "1" Then
+            ElseIf strIdPath = "1" Then
                 '@IF title is safedocs then doing nothing 
-            ElseIf strtitle = "3" Then
+            ElseIf strIdPath = "3" Then
                 '@When the selected Node is document repository
                 trvFold.ClearNodes()
                 '@when open document repository is not running
@@ -691,21 +691,21 @@ Public Class frmOpenVault
                 '@storing the name path of the document repository
                 txtPath.Text = "Document Repository"
                 '@fill the text box with the name path
-            ElseIf "\" & strtitle = strfolid Then
+            ElseIf "\" & strIdPath = strfolid Then
                 '@Enableing teh ok button
                 btnOk.Enabled = True
                 '@enabling the ok button as this is the same folder which is open
-            ElseIf strtitle = strfolid Then
+            ElseIf strIdPath = strfolid Then
                 '@Enableing teh ok button
                 btnOk.Enabled = True
                 '@enabling the ok button as this is the same folder which is open
             Else
                 '@When we are clicking on the other folders rather than open folders
-                strfolid = strtitle.Substring(0, Math.Max(strtitle.LastIndexOf("\"), 0))
+                strfolid = strIdPath.Substring(0, Math.Max(strIdPath.LastIndexOf("\"), 0))
                 '@keeping the parent ids of the clicked folder
-                Dim strname As String = strtitle.Substring(strtitle.LastIndexOf("\") + 1)
-                '@Setting the title name of the cicked `folder
-                Dim strpath1 As String = strpath.Substring(strpath.LastIndexOf("\") + 1)
+                Dim strFolderId As String = strIdPath.Substring(strIdPath.LastIndexOf("\") + 1)
+                '@Setting the id of the cicked `folder
+                Dim strFolderName As String = strpath.Substring(strpath.LastIndexOf("\") + 1)
                 '@Setting the title of the path name of the folder
                 If strdrid = Nothing Then
                     '@IF user`s folder is clicked
@@ -715,20 +715,20 @@ Public Class frmOpenVault
                     ' node. strfolid keeps the parent ids (set above), so afterwards it holds the
                     ' clicked node's whole id path, while strnamepath is set to the full name path
                     ' from column 2.
-                    setdrawfold(strname, strpath1)
+                    setdrawfold(strFolderId, strFolderName)
                     blndra = True
                     '@Enntering the folder which is clicked
                     imgCmbdrfl.Properties.Items.RemoveAt(1) '@Removing secod index
                     imgCmbdrfl.Properties.Items.AddRange(New Object() { _
-                        New DevExpress.XtraEditors.Controls.ImageComboBoxItem(strpath1, strpath1, imgindex)})
+                        New DevExpress.XtraEditors.Controls.ImageComboBoxItem(strFolderName, strFolderName, imgindex)})
                     '@Setting the document repository
                     imgCmbdrfl.SelectedIndex = 1
                     '@Setting the index
-                    Dim strFocusedNode As DevExpress.XtraTreeList.Nodes.TreeListNode
-                    strFocusedNode = trvFold.FocusedNode
+                    Dim addedNode As DevExpress.XtraTreeList.Nodes.TreeListNode
+                    addedNode = trvFold.FocusedNode
                     trvFold.DeleteNode(trvFold.FocusedNode)
                     '@deleting the focused node
-                    trvFold.SetFocusedNode(strFocusedNode)
+                    trvFold.SetFocusedNode(addedNode)
                     strnamepath = strpath
                     'Setting the name path variable
                 Else
@@ -737,10 +737,10 @@ Public Class frmOpenVault
                     ' A drawer id marks a cabinet-level node. setdrawfold lists it with @INTID 3
                     ' and the drawer id, and because blndra is True it adds no tree node.
                     strnamepath = "Melranex"
-                    setdrawfold(strname, strpath1, strdrid)
+                    setdrawfold(strFolderId, strFolderName, strdrid)
                     imgCmbdrfl.Properties.Items.RemoveAt(1) '@Removing secod index
                     imgCmbdrfl.Properties.Items.AddRange(New Object() { _
-                        New DevExpress.XtraEditors.Controls.ImageComboBoxItem(strpath1, strpath1, imgindex)})
+                        New DevExpress.XtraEditors.Controls.ImageComboBoxItem(strFolderName, strFolderName, imgindex)})
                     '@Setting the document repository
                     imgCmbdrfl.SelectedIndex = 1
                     '@Setting the index
@@ -1565,39 +1565,39 @@ Public Class frmOpenVault
                 '-> Refresh values and Setting the path
                 Dim strdrid As String = trvFold.FocusedNode(3)
                 '@Storing the draw id
-                Dim strpath As String = trvFold.FocusedNode(1)
-                '@Storing the title of the folder
+                Dim strIdPath As String = trvFold.FocusedNode(1)
+                '@Storing the id path of the folder
                 Dim strpathname As String = trvFold.FocusedNode(2)
                 '@Storing the path
                 lvdrfl.Clear()
                 '@Clearing the list view
-                Dim strtitleName As String = strpath.Substring((strpath.LastIndexOf("\") + 1))
-                '@Getting the title name
-                Dim strtitleTitle As String = strpathname.Substring((strpathname.LastIndexOf("\") + 1))
+                Dim strFolderId As String = strIdPath.Substring((strIdPath.LastIndexOf("\") + 1))
+                '@Getting the folder id
+                Dim strFolderName As String = strpathname.Substring((strpathname.LastIndexOf("\") + 1))
                 '@Getting the title name
 
                 If strdrid = Nothing Then
-                    setdrawfold(strtitleName, strtitleTitle)
+                    setdrawfold(strFolderId, strFolderName)
                     lbxctrl.Items.RemoveAt(0)
-                    lbxctrl.Items.Add(strtitleTitle, 1)
+                    lbxctrl.Items.Add(strFolderName, 1)
                 Else
-                    setdrawfold(strtitleName, strtitleTitle, strdrid)
+                    setdrawfold(strFolderId, strFolderName, strdrid)
                     lbxctrl.Items.RemoveAt(0)
-                    lbxctrl.Items.Add(strtitleTitle, 0)
+                    lbxctrl.Items.Add(strFolderName, 0)
                 End If
                 '@Adding sub item according to the selected item
                 trvFold.ClearNodes()
                 '@Clearing the treeview
                 'Refresing the treeview 
-                Dim folName() As String
+                Dim folIds() As String
+                '@Declaring the variable to store ids
+                Dim folNames() As String
                 '@Declaring the variable to store name
-                Dim folTitle() As String
-                '@Declaring the variable to store name
-                folName = strpath.Split("\")
+                folIds = strIdPath.Split("\")
                 ' Splitting a path that starts with a backslash yields an empty first element, so
                 ' the loop starts at 1. Example: "\A\B" becomes {"", "A", "B"}. The first level
                 ' gets Item(3) = strdrid and image 0, and deeper levels get image 1.
-                folTitle = strpathname.Split("\")
+                folNames = strpathname.Split("\")
                 trvFold.BeginUnboundLoad()
                 Node = trvFold.AppendNode(New Object() {("Melranex Proffessional")}, -1)
                 'adding the node
@@ -1610,19 +1610,19 @@ Public Class frmOpenVault
                 trvFold.EndUnboundLoad()
                 Dim i As Integer
                 '*To show the items in the listview
-                For i = 1 To folName.Length - 1
+                For i = 1 To folIds.Length - 1
                     '@Executing loop for the length of the folder
-                    Node = trvFold.AppendNode(New Object() {folTitle(i)}, trvFold.FocusedNode)
-                    Node.Tag = folName(i)
+                    Node = trvFold.AppendNode(New Object() {folNames(i)}, trvFold.FocusedNode)
+                    Node.Tag = folIds(i)
                     'Setting the id as a tag
                     If StrComp(trvFold.FocusedNode.Tag, 0, CompareMethod.Text) <> 0 Then
                         'If the tag is cabinet then
-                        Node.Item(1) = trvFold.FocusedNode.Item(1) & "\" & folName(i)
-                        Node.Item(2) = trvFold.FocusedNode.Item(2) & "\" & folTitle(i)
+                        Node.Item(1) = trvFold.FocusedNode.Item(1) & "\" & folIds(i)
+                        Node.Item(2) = trvFold.FocusedNode.Item(2) & "\" & folNames(i)
                         Node.StateImageIndex = 1 '@Setting the treetlist icon
                     Else
-                        Node.Item(1) = "\" & folName(i)
-                        Node.Item(2) = "\" & folTitle(i)
+                        Node.Item(1) = "\" & folIds(i)
+                        Node.Item(2) = "\" & folNames(i)
                         Node.Item(3) = strdrid
                         Node.StateImageIndex = 0
                     End If
@@ -1630,7 +1630,7 @@ Public Class frmOpenVault
                 Next
                 trvFold.SetFocusedNode(Node)
                 strnamepath = strpathname
-                strfolid = strpath
+                strfolid = strIdPath
                 txtPath.Text = strnamepath
                 '@Setting the values in variables
             Catch ex As Exception
@@ -2045,15 +2045,15 @@ Public Class frmOpenVault
                 '-> Refresh values and Setting the path
                 Dim strdrid As String = trvFold.FocusedNode(3)
                 '@Storing the draw id
-                Dim strpath As String = trvFold.FocusedNode(1)
-                '@Storing the title of the folder
+                Dim strIdPath As String = trvFold.FocusedNode(1)
+                '@Storing the id path of the folder
                 Dim strpathname As String = trvFold.FocusedNode(2)
                 '@Storing the path
                 lvdrfl.Clear()
                 '@Clearing the list view
-                Dim strtitleName As String = strpath.Substring((strpath.LastIndexOf("\") + 1))
-                '@Getting the title name
-                Dim strtitleTitle As String = strpathname.Substring((strpathname.LastIndexOf("\") + 1))
+                Dim strFolderId As String = strIdPath.Substring((strIdPath.LastIndexOf("\") + 1))
+                '@Getting the folder id
+                Dim strFolderName As String = strpathname.Substring((strpathname.LastIndexOf("\") + 1))
                 '@Getting the title name
                 strfolid = strfolid.Substring(0, strfolid.LastIndexOf("\"))
                 ' The last segment is trimmed before setdrawfold appends it again, so re-listing
@@ -2061,13 +2061,13 @@ Public Class frmOpenVault
                 ' Substring(0, -1) throw, and the outer Catch takes it.
                 strnamepath = strnamepath.Substring(0, strnamepath.LastIndexOf("\"))
                 If strdrid = Nothing Then
-                    setdrawfold(strtitleName, strtitleTitle)
+                    setdrawfold(strFolderId, strFolderName)
                     imgCmbdrfl.Properties.Items.RemoveAt(1) '@Removing secod index
                     imgCmbdrfl.Properties.Items.AddRange(New Object() { _
-                        New DevExpress.XtraEditors.Controls.ImageComboBoxItem(strtitleTitle, strtitleTitle, 1)})
+                        New DevExpress.XtraEditors.Controls.ImageComboBoxItem(strFolderName, strFolderName, 1)})
                     imgCmbdrfl.SelectedIndex = 1
                 Else
-                    setdrawfold(strtitleName, strtitleTitle, strdrid)
+                    setdrawfold(strFolderId, strFolderName, strdrid)
                 End If
                 Exit Sub
                 '-> Adding the sub item in the list according to the path 
@@ -2120,8 +2120,8 @@ Public Class frmOpenVault
             Else
                 Dim strdrid As String = trvFold.FocusedNode(3)
                 '@Storing the draw id
-                Dim strpath As String = trvFold.FocusedNode(1)
-                '@Storing the title of the folder
+                Dim strIdPath As String = trvFold.FocusedNode(1)
+                '@Storing the id path of the folder
                 Dim strpathname As String = trvFold.FocusedNode(2)
                 '@Storing the path
                 Dim subjectfrm As New frmCanbinet_Folder(False, trvFold.FocusedNode)
@@ -2133,12 +2133,12 @@ Public Class frmOpenVault
                 strMaxTag = subjectfrm.strmaxTag
                 subjectfrm.Dispose()
                 lvdrfl.Clear()
-                Dim strName As String = strpath.Substring((strpath.LastIndexOf("\") + 1))
-                '@Getting the title name
-                Dim strTitle As String = strpathname.Substring((strpathname.LastIndexOf("\") + 1))
+                Dim strFolderId As String = strIdPath.Substring((strIdPath.LastIndexOf("\") + 1))
+                '@Getting the folder id
+                Dim strFolderName As String = strpathname.Substring((strpathname.LastIndexOf("\") + 1))
                 '@Getting the title name
                 If strdrid = Nothing Then
-                    setdrawfold(strName, strTitle)
+                    setdrawfold(strFolderId, strFolderName)
                     ' setdrawfold has just appended the current folder a second time, and this
                     ' trim removes the duplicate. Example: "\A\B" becomes "\A\B\B" inside
                     ' setdrawfold and goes back to "\A\B" here.
@@ -2147,12 +2147,12 @@ Public Class frmOpenVault
                     imgCmbdrfl.SelectedIndex = 1
                     '@Setting the index
                 Else
-                    setdrawfold(strName, strTitle, strdrid)
+                    setdrawfold(strFolderId, strFolderName, strdrid)
                     strfolid = strfolid.Substring(0, strfolid.LastIndexOf("\"))
                     strnamepath = strnamepath.Substring(0, strnamepath.LastIndexOf("\"))
                     imgCmbdrfl.Properties.Items.RemoveAt(1) '@Removing secod index
                     imgCmbdrfl.Properties.Items.AddRange(New Object() { _
-                        New DevExpress.XtraEditors.Controls.ImageComboBoxItem(strTitle, strTitle, 0)})
+                        New DevExpress.XtraEditors.Controls.ImageComboBoxItem(strFolderName, strFolderName, 0)})
                     '@Setting the document repository
                     imgCmbdrfl.SelectedIndex = 1
                     '@Setting the index
@@ -2386,9 +2386,9 @@ Public Class frmOpenVault
             ' are set to the given paths.
             trvFold.ClearNodes()
             Dim i As Integer
-            Dim strNode() As String = strid.Split("\")
+            Dim strIdParts() As String = strid.Split("\")
             '@Storing the id in array
-            Dim trvNode() As String = strname.Split("\")
+            Dim strNameParts() As String = strname.Split("\")
             '@Storing the name in array
             trvFold.BeginUnboundLoad()
             '@Disabling the tree
@@ -2403,17 +2403,17 @@ Public Class frmOpenVault
             Node.StateImageIndex = 20
             trvFold.SetFocusedNode(Node)
             trvFold.EndUnboundLoad()
-            For i = 1 To strNode.Length - 1
-                Node = trvFold.AppendNode(New Object() {trvNode(i)}, trvFold.FocusedNode)
-                Node.Tag = strNode(i)
+            For i = 1 To strIdParts.Length - 1
+                Node = trvFold.AppendNode(New Object() {strNameParts(i)}, trvFold.FocusedNode)
+                Node.Tag = strIdParts(i)
                 If StrComp(trvFold.FocusedNode.Tag, 0, CompareMethod.Text) <> 0 Then
                     '@Content is folder so the image is with state
-                    Node.Item(1) = trvFold.FocusedNode.Item(1) & "\" & strNode(i)
-                    Node.Item(2) = trvFold.FocusedNode.Item(2) & "\" & trvNode(i)
+                    Node.Item(1) = trvFold.FocusedNode.Item(1) & "\" & strIdParts(i)
+                    Node.Item(2) = trvFold.FocusedNode.Item(2) & "\" & strNameParts(i)
                     Node.StateImageIndex = 1
                 Else
-                    Node.Item(1) = "\" & strNode(i)
-                    Node.Item(2) = "\" & trvNode(i)
+                    Node.Item(1) = "\" & strIdParts(i)
+                    Node.Item(2) = "\" & strNameParts(i)
                     Node.Item(3) = drid
                     Node.StateImageIndex = 0
                 End If
