@@ -2,7 +2,7 @@ Imports FirebirdSql.Data.Firebird
 Imports DevExpress.XtraEditors
 Partial Public Class frmAddProfile
     Inherits DevExpress.XtraEditors.XtraForm
-    Dim intprofid2 As Integer
+    Dim intNewProfID As Integer
     Dim intSaveMode As Short
     Dim intProfID As Short
     Dim fbdapprop As FbDataAdapter
@@ -454,7 +454,7 @@ Partial Public Class frmAddProfile
             Else
                 ' New profile ID is max(PROFILEID) + 1, or 1 when the table is empty. Example: a
                 ' highest ID of 7 gives 8.
-                intprofid2 = autogenerates()
+                intNewProfID = autogenerates()
                 If namevalidation() = True Then
                     Exit Sub
                 End If
@@ -462,7 +462,7 @@ Partial Public Class frmAddProfile
                     cmdadd = New FbCommand("ADDPROFILE", MainModule.fbcon)     '(@PRID,@PNAME,@PDESC)
                     With cmdadd
                         .CommandType = CommandType.StoredProcedure
-                        .Parameters.Add("@PRID", intprofid2)
+                        .Parameters.Add("@PRID", intNewProfID)
                         .Parameters.Add("@PNAME", Trim(txtProfile.Text))
                         .Parameters.Add("@PDESC", Trim(txtDescr.Text))
 
@@ -476,7 +476,7 @@ Partial Public Class frmAddProfile
                             strdefaultvalue = dgridViewProf.GetRowCellValue(i, dgridViewProf.Columns("Default Value"))
                         End If
                         fbdaprop.InsertCommand = New FbCommand("insert into PROFILEPROPERTIES (PROFILEID,PROPERTYID,DEFAULTVALUE) VALUES(@PROFID,@PROPID,@DEFVAL)", MainModule.fbcon)
-                        fbdaprop.InsertCommand.Parameters.Add("@PROFID", intprofid2)
+                        fbdaprop.InsertCommand.Parameters.Add("@PROFID", intNewProfID)
                         fbdaprop.InsertCommand.Parameters.Add("@PROPID", intpropertyid)
                         fbdaprop.InsertCommand.Parameters.Add("@DEFVAL", strdefaultvalue & "")
                         fbdaprop.InsertCommand.ExecuteNonQuery()

@@ -18,13 +18,13 @@ Public Class frmAddProperties
     ''' False while a list value is being edited, True again once the edit is applied.
     ''' </summary>
     Dim blnflag2 As Boolean = True
-    Dim intpropid2 As Integer
+    Dim intNewPropID As Integer
     Private intSaveMode As Short ' Save Mode 1 - Add , 2 - Edit
     Private intPropID As Short ' Property ID
     ''' <summary>
     ''' Set True by readproperties for a User Defined property; readpropertyvalues reads it.
     ''' </summary>
-    Dim blnflgst As Boolean
+    Dim blnUserDefined As Boolean
 #Region " Constructors/Destructors "
     ''' <summary>
     ''' Mode 2 loads intPropID in Load. Any other mode starts a new property, and intPropID stays 0.
@@ -76,8 +76,8 @@ Public Class frmAddProperties
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         ' Computed on every Save click, including edits and clicks that fail validation. Only the
-        ' add paths read intpropid2.
-        intpropid2 = autogenerates()
+        ' add paths read intNewPropID.
+        intNewPropID = autogenerates()
         Try
             If txtProperty.Text.Trim = "" Then
                 DevExpress.XtraEditors.XtraMessageBox.Show(Message("A18"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -211,10 +211,8 @@ Public Class frmAddProperties
     Private Sub btnDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelete.Click
         Try
             If lbxValue.SelectedIndex <> -1 Then
-                Dim int1 As Integer
-                int1 = lbxValue.SelectedIndex
                 ' After removal, Edit and Delete stay enabled only while items remain.
-                lbxValue.Items.RemoveAt(int1)
+                lbxValue.Items.RemoveAt(lbxValue.SelectedIndex)
                 If lbxValue.ItemCount = 0 Then
                     btnDelete.Enabled = False
                     btnEdit.Enabled = False
@@ -289,35 +287,35 @@ Public Class frmAddProperties
         Try
             Dim fbcmd1 As New FbCommand("select PROPERTYID,PROPERTYNAME,PROPERTYDESC,DATATYPE,MAXLENGTH,PROPERTYFLAG from PROPERTIES WHERE PROPERTYID = @PID", fbcon)
             fbcmd1.Parameters.Add("@PID", intPropID)
-            Dim fbr121 As FbDataReader
-            fbr121 = fbcmd1.ExecuteReader()
-            While fbr121.Read
-                If fbr121("PROPERTYFLAG") = "1" Then
+            Dim fbrProperty As FbDataReader
+            fbrProperty = fbcmd1.ExecuteReader()
+            While fbrProperty.Read
+                If fbrProperty("PROPERTYFLAG") = "1" Then
                     pnlData.Enabled = True
                     rdoUser.Enabled = True
                     pnlStatic.Enabled = False
                     rdoStatic.Enabled = False
                     rdoStatic.SelectedIndex = -1
                     rdoUser.SelectedIndex = 0
-                    txtProperty.Text = fbr121("PROPERTYNAME")
-                    txtDescr.Text = fbr121("PROPERTYDESC")
-                    If fbr121("DATATYPE") = "Text" Then
+                    txtProperty.Text = fbrProperty("PROPERTYNAME")
+                    txtDescr.Text = fbrProperty("PROPERTYDESC")
+                    If fbrProperty("DATATYPE") = "Text" Then
                         cmbData.Text = "Text"
-                    ElseIf fbr121("DATATYPE") = "Date" Then
+                    ElseIf fbrProperty("DATATYPE") = "Date" Then
                         cmbData.Text = "Date"
                     Else
                         cmbData.Text = "Numeric"
                     End If
                     lbxValue.BackColor = txtAdd.BackColor
                     ' Tells readpropertyvalues not to switch the form to the Static layout.
-                    blnflgst = True
+                    blnUserDefined = True
                 Else
-                    txtProperty.Text = fbr121("PROPERTYNAME")
-                    txtDescr.Text = fbr121("PROPERTYDESC")
+                    txtProperty.Text = fbrProperty("PROPERTYNAME")
+                    txtDescr.Text = fbrProperty("PROPERTYDESC")
                     Exit While
                 End If
             End While
-            fbr121.Close()
+            fbrProperty.Close()
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString())
         End Try
@@ -331,11 +329,11 @@ Public Class frmAddProperties
     Private Sub readpropertyvalues()
         Try
             Dim intcnt As Integer
-            Dim fbcmd23 As New FbCommand("select p.propertyid,p.propertyname,p.propertydesc,q.propertyvalue from properties p,propertyvalue q WHERE (p.propertyid=q.propertyid) and p.PROPERTYID = @PID and q.PropertyFlag='0'", fbcon)
-            fbcmd23.Parameters.Add("@PID", intPropID)
-            Dim fbr23 As FbDataReader
-            fbr23 = fbcmd23.ExecuteReader()
-            While fbr23.Read
+            Dim fbcmdValues As New FbCommand("select p.propertyid,p.propertyname,p.propertydesc,q.propertyvalue from properties p,propertyvalue q WHERE (p.propertyid=q.propertyid) and p.PROPERTYID = @PID and q.PropertyFlag='0'", fbcon)
+            fbcmdValues.Parameters.Add("@PID", intPropID)
+            Dim fbrValues As FbDataReader
+            fbrValues = fbcmdValues.ExecuteReader()
+            While fbrValues.Read
                 pnlStatic.Enabled = True
                 rdoStatic.Enabled = True
                 rdoStatic.SelectedIndex = 0
@@ -343,11 +341,11 @@ Public Class frmAddProperties
                 pnlData.Enabled = False
                 rdoUser.Enabled = False
                 cmbData.Text = ""
-                txtProperty.Text = fbr23("PROPERTYNAME")
-                txtDescr.Text = fbr23("PROPERTYDESC")
-                lbxValue.Items.Add(fbr23("PROPERTYVALUE"))
+                txtProperty.Text = fbrValues("PROPERTYNAME")
+                txtDescr.Text = fbrValues("PROPERTYDESC")
+                lbxValue.Items.Add(fbrValues("PROPERTYVALUE"))
             End While
-            If blnflgst = False Then
+            If blnUserDefined = False Then
                 pnlStatic.Enabled = True
                 rdoStatic.Enabled = True
                 cmbData.Text = ""
@@ -358,8 +356,8 @@ Public Class frmAddProperties
             End If
             btnEdit.Enabled = False
             btnDelete.Enabled = False
-            fbr23.Close()
-            fbcmd23.Dispose()
+            fbrValues.Close()
+            fbcmdValues.Dispose()
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString())
         End Try
@@ -397,7 +395,7 @@ Public Class frmAddProperties
             fbcmd = New FbCommand("NEWPROPERTY", fbcon)
             With fbcmd
                 .CommandType = CommandType.StoredProcedure
-                .Parameters.Add("@PID", intpropid2)
+                .Parameters.Add("@PID", intNewPropID)
                 .Parameters.Add("@PNAME", Trim(txtProperty.Text))
                 .Parameters.Add("@PDESC", Trim(txtDescr.Text))
                 .Parameters.Add("@DTYPE", cmbData.Text.Trim)
@@ -457,7 +455,7 @@ Public Class frmAddProperties
 
     ''' <summary>
     ''' Inserts the header with flag "0" and type "Static", then one PROPERTYVALUE row per list item
-    ''' under intpropid2. An empty list stores the header only.
+    ''' under intNewPropID. An empty list stores the header only.
     ''' </summary>
     Private Function addstaticdata()
         Try
@@ -467,7 +465,7 @@ Public Class frmAddProperties
             fbcmd = New FbCommand("NEWPROPERTY", fbcon)
             With fbcmd
                 .CommandType = CommandType.StoredProcedure
-                .Parameters.Add("@PID", intpropid2)
+                .Parameters.Add("@PID", intNewPropID)
                 .Parameters.Add("@PNAME", Trim(txtProperty.Text))
                 .Parameters.Add("@PDESC", Trim(txtDescr.Text))
                 .Parameters.Add("@DTYPE", "Static")
@@ -480,7 +478,7 @@ Public Class frmAddProperties
                 intPropValueID = Max_ID("PID", "PROPERTYVALUE", Nothing)
                 fbadp.InsertCommand = New FbCommand("Insert into PROPERTYVALUE (PID,PROPERTYID,PROPERTYVALUE,PROPERTYFLAG) VALUES(@PID,@PROPID,@PVALUE,'0')", fbcon)
                 fbadp.InsertCommand.Parameters.Add("@PID", intPropValueID)
-                fbadp.InsertCommand.Parameters.Add("@PROPID", intpropid2)
+                fbadp.InsertCommand.Parameters.Add("@PROPID", intNewPropID)
                 fbadp.InsertCommand.Parameters.Add("@PVALUE", Trim(lbxValue.Items.Item(int1).ToString))
                 fbadp.InsertCommand.ExecuteNonQuery()
             Next

@@ -220,14 +220,14 @@ Public Class frmAdd_EditRepository
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         Dim dRow As DataRow
         Dim wait As WaitDialogForm
-        Dim strLoc, strLoc1 As String
+        Dim strOldLoc, strNewLoc As String
         Try
-            ' strLoc1 always ends with a backslash. For example, "D:\Repos" and "D:\Repos\" both
+            ' strNewLoc always ends with a backslash. For example, "D:\Repos" and "D:\Repos\" both
             ' give "D:\Repos\Melranex Data\".
             If txtLoc.Text.EndsWith("\") Then
-                strLoc1 = txtLoc.Text & "Melranex Data\"
+                strNewLoc = txtLoc.Text & "Melranex Data\"
             Else
-                strLoc1 = txtLoc.Text & "\Melranex Data\"
+                strNewLoc = txtLoc.Text & "\Melranex Data\"
             End If
             If txtDesc.Text.Trim = "" Then      ' if repo desc is empty prompt if message
                 XtraMessageBox.Show(Message("A254"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -242,7 +242,7 @@ Public Class frmAdd_EditRepository
                     ' InStr uses a text compare, so the match ignores case. The second test takes
                     ' the parent folder twice: "D:\Repos\Melranex Data\" gives "D:\Repos", and a
                     ' chosen folder whose path contains "Melranex Data" is rejected.
-                    If InStr(strLoc1 & "Melranex Data", dsRep.Tables("tbRep").Rows(i).Item("LOCATION") & "Melranex Data", CompareMethod.Text) <> 0 OrElse InStr(IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(strLoc1)), "Melranex Data", CompareMethod.Text) <> 0 Then
+                    If InStr(strNewLoc & "Melranex Data", dsRep.Tables("tbRep").Rows(i).Item("LOCATION") & "Melranex Data", CompareMethod.Text) <> 0 OrElse InStr(IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(strNewLoc)), "Melranex Data", CompareMethod.Text) <> 0 Then
                         XtraMessageBox.Show(Message("A247"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         ' Setting DialogResult ends a form shown with ShowDialog, so an error here
                         ' closes the dialog instead of letting the user pick again.
@@ -253,7 +253,7 @@ Public Class frmAdd_EditRepository
                 ' This must run before NewRepository. NewRepository deletes an existing
                 ' DVPSDB.FDB, and this check refuses any folder that already holds one or is
                 ' already listed.
-                If CheckExistance(strLoc1) = True Then
+                If CheckExistance(strNewLoc) = True Then
                     XtraMessageBox.Show(Message("A247"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Me.DialogResult = DialogResult.Cancel
                     Exit Sub
@@ -262,10 +262,10 @@ Public Class frmAdd_EditRepository
                     Try
                         ' The three folders are created before the database because NewRepository
                         ' writes into Tab.
-                        Directory.CreateDirectory(strLoc1 & "Docs")
-                        Directory.CreateDirectory(strLoc1 & "Idx Data")
-                        Directory.CreateDirectory(strLoc1 & "Tab")
-                        If NewRepository(strLoc1) Then
+                        Directory.CreateDirectory(strNewLoc & "Docs")
+                        Directory.CreateDirectory(strNewLoc & "Idx Data")
+                        Directory.CreateDirectory(strNewLoc & "Tab")
+                        If NewRepository(strNewLoc) Then
                             wait.Dispose()
                             dRow = dsRep.Tables("tbRep").NewRow
                             ' A new or copied repository is never made the one in use.
@@ -290,15 +290,15 @@ Public Class frmAdd_EditRepository
                     End Try
                 End If
             ElseIf OperMode = 2 Then    ' if action is editing an existing repository
-                strLoc = dtCurrRow.Item("LOCATION")
-                If strLoc.EndsWith("\") Then
-                    strLoc = strLoc & "Melranex Data\"
+                strOldLoc = dtCurrRow.Item("LOCATION")
+                If strOldLoc.EndsWith("\") Then
+                    strOldLoc = strOldLoc & "Melranex Data\"
                 Else
-                    strLoc = strLoc & "\Melranex Data\"
+                    strOldLoc = strOldLoc & "\Melranex Data\"
                 End If
                 ' When the location is unchanged, only the description can change. An unchanged
                 ' description returns Cancel, so the caller sees no change.
-                If strLoc = strLoc1 Then
+                If strOldLoc = strNewLoc Then
                     If dtCurrRow.Item("DESCRIPTION").ToString = txtDesc.Text.Trim Then
                         Me.DialogResult = DialogResult.Cancel
                         Exit Sub
@@ -314,14 +314,14 @@ Public Class frmAdd_EditRepository
 
                     Dim i As Short
                     For i = 0 To dsRep.Tables("tbRep").Rows.Count - 1
-                        If InStr(strLoc1 & "Melranex Data", dsRep.Tables("tbRep").Rows(i).Item("LOCATION") & "Melranex Data", CompareMethod.Text) <> 0 OrElse InStr(IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(strLoc1)), "Melranex Data", CompareMethod.Text) <> 0 Then
+                        If InStr(strNewLoc & "Melranex Data", dsRep.Tables("tbRep").Rows(i).Item("LOCATION") & "Melranex Data", CompareMethod.Text) <> 0 OrElse InStr(IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(strNewLoc)), "Melranex Data", CompareMethod.Text) <> 0 Then
                             XtraMessageBox.Show(Message("A247"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                             Me.DialogResult = DialogResult.Cancel
                             Exit Sub
                         End If
                     Next
                     If XtraMessageBox.Show(Message("A215"), strDPETitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-                        If CheckExistance(strLoc1) = True Then
+                        If CheckExistance(strNewLoc) = True Then
                             XtraMessageBox.Show(Message("A247"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                             Me.DialogResult = DialogResult.Cancel
                             Exit Sub
@@ -341,7 +341,7 @@ Public Class frmAdd_EditRepository
                         wait = New WaitDialogForm("", "Transferring repository..." & vbCrLf & "This may take some time. Please wait...", New Size(300, 80))
                         ' The source is deleted only after the whole copy succeeds. On failure the
                         ' source stays as it was, and fbcon is reopened if it was closed.
-                        If copyDirectory(strLoc, strLoc1) = False Then
+                        If copyDirectory(strOldLoc, strNewLoc) = False Then
                             wait.Dispose()
                             XtraMessageBox.Show(Message("A252"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                             If dsRep.Tables("tbRep").Rows(dtRowIndex).Item("CURR") = 1 Then
@@ -357,7 +357,7 @@ Public Class frmAdd_EditRepository
 
                         ' DeleteFolderRep ignores its own errors, so files that cannot be deleted
                         ' stay at the old location while the row already points to the new one.
-                        DeleteFolderRep(strLoc)
+                        DeleteFolderRep(strOldLoc)
                         wait.Dispose()
                         dsRep.Tables("tbRep").Rows(dtRowIndex).Item("DESCRIPTION") = txtDesc.Text.Trim
                         dsRep.Tables("tbRep").Rows(dtRowIndex).Item("LOCATION") = txtLoc.Text.Trim
@@ -367,8 +367,8 @@ Public Class frmAdd_EditRepository
                             ' When the repository in use moves, the new location is written to the
                             ' dataset, the registry and xmlDocsRepo before restarting. The program
                             ' then launches DVProf.exe with argument "D" and exits.
-                            dsRep.Tables("DVP").Rows(0).Item("docslocation") = strLoc1
-                            Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True).SetValue("DocsLocation", strLoc1)
+                            dsRep.Tables("DVP").Rows(0).Item("docslocation") = strNewLoc
+                            Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True).SetValue("DocsLocation", strNewLoc)
                             dsRep.WriteXml(xmlDocsRepo)
 
                             Try
@@ -394,23 +394,23 @@ Public Class frmAdd_EditRepository
                 End If
   
             ElseIf OperMode = 3 Then
-                strLoc = dtCurrRow.Item("LOCATION")
-                If strLoc.EndsWith("\") Then
-                    strLoc = strLoc & "Melranex Data\"
+                strOldLoc = dtCurrRow.Item("LOCATION")
+                If strOldLoc.EndsWith("\") Then
+                    strOldLoc = strOldLoc & "Melranex Data\"
                 Else
-                    strLoc = strLoc & "\Melranex Data\"
+                    strOldLoc = strOldLoc & "\Melranex Data\"
                 End If
                 If File.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Tab\DVPSDB.FDB") AndAlso Directory.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Docs") AndAlso Directory.Exists(dtCurrRow.Item("LOCATION") & "\Melranex Data\Idx Data") Then
 
                     Dim i As Short
                     For i = 0 To dsRep.Tables("tbRep").Rows.Count - 1
-                        If InStr(strLoc1 & "Melranex Data", dsRep.Tables("tbRep").Rows(i).Item("LOCATION") & "Melranex Data", CompareMethod.Text) <> 0 OrElse InStr(IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(strLoc1)), "Melranex Data", CompareMethod.Text) <> 0 Then
+                        If InStr(strNewLoc & "Melranex Data", dsRep.Tables("tbRep").Rows(i).Item("LOCATION") & "Melranex Data", CompareMethod.Text) <> 0 OrElse InStr(IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(strNewLoc)), "Melranex Data", CompareMethod.Text) <> 0 Then
                             XtraMessageBox.Show(Message("A247"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                             Me.DialogResult = DialogResult.Cancel
                             Exit Sub
                         End If
                     Next
-                    If CheckExistance(strLoc1) = True Then
+                    If CheckExistance(strNewLoc) = True Then
                         XtraMessageBox.Show(Message("A247"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Me.DialogResult = DialogResult.Cancel
                         Exit Sub
@@ -426,7 +426,7 @@ Public Class frmAdd_EditRepository
                         End Try
                     End If
                     wait = New WaitDialogForm("", "Transferring repository..." & vbCrLf & "This may take longer time. Please wait...", New Size(300, 80))
-                    If copyDirectory(strLoc, strLoc1) = False Then
+                    If copyDirectory(strOldLoc, strNewLoc) = False Then
                         wait.Dispose()
                         XtraMessageBox.Show(Message("A252"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         If dsRep.Tables("tbRep").Rows(dtRowIndex).Item("CURR") = 1 Then

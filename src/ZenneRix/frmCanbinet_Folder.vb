@@ -20,7 +20,7 @@ Public Class frmCanbinet_Folder
     Dim myDataRow As DataRow
     Dim myTrans As FbTransaction
     Dim strMaxID, strFDMax As String
-    Dim mycls As New clsAudit_Trail
+    Dim objAuditTrail As New clsAudit_Trail
     Dim fbcmdGroup As FbCommand
     Dim dsFileright As DataSet
     Dim dtRight As New DataTable("Fileright")
@@ -226,7 +226,7 @@ Public Class frmCanbinet_Folder
     ' Default drawer profile as selected and allow add (edit)
     ' of other drawers/cabinets from folder properties screen, 
     ' hence copied from frmNewDrawer and made amendments 
-    Private Sub loaddata(Optional ByVal strtag1 As String = Nothing)
+    Private Sub loaddata(Optional ByVal strParentID As String = Nothing)
         ' Order matters here. createtable binds profTable, which creates the grid columns that
         ' readprofile then assigns editors to. For a new folder, the parent's FOLDERPROFILE
         ' decides the default. A cabinet passes no argument, so every profile is added and row 0
@@ -239,12 +239,12 @@ Public Class frmCanbinet_Folder
             'initialize the datatables and columns
             Call createtable()
             Call readprofile()
-            If strtag1 = Nothing And Me.Tag = "Edit" Then
+            If strParentID = Nothing And Me.Tag = "Edit" Then
                 'Only for folder profile
             ElseIf Me.Tag = "Add New" And Not blnFrm Then
-                ' strtag1 is the parent id here, so this branch needs it to be set.
+                ' This branch needs strParentID to be set.
                 fbcn = New FbCommand("Select PROFILEID,DEFAULTPROFILE FROM FOLDERPROFILE WHERE FOLDERID =@FID", fbcon)
-                fbcn.Parameters.Add("@FID", strtag1.Trim)
+                fbcn.Parameters.Add("@FID", strParentID.Trim)
                 fbread = fbcn.ExecuteReader()
                 If fbread.Read = True Then
                     For i As Integer = 0 To dgridviewprof.RowCount - 1
@@ -570,7 +570,7 @@ Public Class frmCanbinet_Folder
                 End With
                 If blnFrm Then
                     If Me.Tag = "Add New" Then
-                        mycls.Save_AuditTrail(0, "0", strFDMax, GetAuditFlags(), myTrans)
+                        objAuditTrail.Save_AuditTrail(0, "0", strFDMax, GetAuditFlags(), myTrans)
                     End If
                 End If
             Else
@@ -613,7 +613,7 @@ Public Class frmCanbinet_Folder
                 End With
                 If blnFrm = False Then
                     If Me.Tag = "Add New" Then
-                        mycls.Save_AuditTrail(0, "0", strMaxID, GetAuditFlags(), myTrans)
+                        objAuditTrail.Save_AuditTrail(0, "0", strMaxID, GetAuditFlags(), myTrans)
                     End If
                 End If
             End If
@@ -646,7 +646,7 @@ Public Class frmCanbinet_Folder
     ''' </summary>
     Private Sub SaveAuditTrail(ByVal mode As Short, ByVal DrFolId As String)
         Try
-            mycls.Save_AuditTrail(mode, "0", DrFolId, GetAuditFlags(), myTrans)
+            objAuditTrail.Save_AuditTrail(mode, "0", DrFolId, GetAuditFlags(), myTrans)
         Catch ex As Exception
             If Show_Error = True Then
                 MessageBox.Show(ex.ToString)
@@ -782,7 +782,7 @@ Public Class frmCanbinet_Folder
                 CaptureStr = CaptureStr + "0-"
             End If
 
-            If chkSubsettings.Checked Then '**Modified on 19-08-05 for Drawer dialog
+            If chkSubsettings.Checked Then
                 CaptureStr = CaptureStr + "1-"
             Else
                 CaptureStr = CaptureStr + "0-"
@@ -866,10 +866,10 @@ Public Class frmCanbinet_Folder
     Private Sub EditAuditTrail(ByVal fileFolderId As String, ByVal strAuditTrail As String)
         Try
             If fileFolderId.Substring(0, 2).Trim = "FL" Then
-                mycls.Save_AuditTrail(1, 1, fileFolderId, strAuditTrail, Nothing)
+                objAuditTrail.Save_AuditTrail(1, 1, fileFolderId, strAuditTrail, Nothing)
             Else
-                mycls.Save_AuditTrail(1, 0, fileFolderId, strAuditTrail, Nothing)
-                mycls.FindFolder(fileFolderId, strAuditTrail)
+                objAuditTrail.Save_AuditTrail(1, 0, fileFolderId, strAuditTrail, Nothing)
+                objAuditTrail.FindFolder(fileFolderId, strAuditTrail)
             End If
         Catch ex As Exception
             If Show_Error = True Then

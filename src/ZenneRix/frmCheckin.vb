@@ -45,11 +45,9 @@ Public Class frmCheckin
     ''' </summary>
     Private Sub SetOption()
         Try
-            Dim strvalue As String
             ' Only an exact "Y" turns the option on; any other stored value, including empty,
             ' leaves it off.
-            strvalue = getXml("CheckinNewVersion")
-            If strvalue = "Y" Then
+            If getXml("CheckinNewVersion") = "Y" Then
                 chkNewVersion.Checked = True
                 tbxVersion.Enabled = True
                 tbxVersion.Properties.ReadOnly = False

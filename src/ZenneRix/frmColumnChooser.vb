@@ -36,9 +36,9 @@ Public Class frmColumnChooser
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         Try
-            Using catcom As New FbCommand("UPDATECOLUMN")
-            catcom.CommandType = CommandType.StoredProcedure
-            catcom.Connection = fbcon
+            Using cmdColumn As New FbCommand("UPDATECOLUMN")
+            cmdColumn.CommandType = CommandType.StoredProcedure
+            cmdColumn.Connection = fbcon
 
             ' Item indexes follow the designer order Description, Size, Created, Modified,
             ' Accessed, Ver. Reordering that list breaks the mapping here and in createtable. A
@@ -47,55 +47,55 @@ Public Class frmColumnChooser
                 objMain.gvActiveView.Columns("Description").VisibleIndex = -1
                 ' Every branch adds exactly one parameter, so the procedure always receives all
                 ' six flags as "0" or "1".
-                catcom.Parameters.Add("@DES", "0")
+                cmdColumn.Parameters.Add("@DES", "0")
             Else
                 objMain.gvActiveView.Columns("Description").VisibleIndex = 2
-                catcom.Parameters.Add("@DES", "1")
+                cmdColumn.Parameters.Add("@DES", "1")
             End If
 
             If ClboxColumn.Items.Item(1).CheckState = CheckState.Unchecked Then
                 objMain.gvActiveView.Columns("Size1").VisibleIndex = -1
-                catcom.Parameters.Add("@SZE1", "0")
+                cmdColumn.Parameters.Add("@SZE1", "0")
             Else
                 objMain.gvActiveView.Columns("Size1").VisibleIndex = 3
-                catcom.Parameters.Add("@SZE1", "1")
+                cmdColumn.Parameters.Add("@SZE1", "1")
             End If
 
             If ClboxColumn.Items.Item(2).CheckState = CheckState.Unchecked Then
                 objMain.gvActiveView.Columns("Created Date").VisibleIndex = -1
-                catcom.Parameters.Add("@CDATE", "0")
+                cmdColumn.Parameters.Add("@CDATE", "0")
             Else
                 objMain.gvActiveView.Columns("Created Date").VisibleIndex = 4
-                catcom.Parameters.Add("@CDATE", "1")
+                cmdColumn.Parameters.Add("@CDATE", "1")
             End If
 
             If ClboxColumn.Items.Item(3).CheckState = CheckState.Unchecked Then
                 objMain.gvActiveView.Columns("Modified Date").VisibleIndex = -1
-                catcom.Parameters.Add("@MDATE", "0")
+                cmdColumn.Parameters.Add("@MDATE", "0")
             Else
                 objMain.gvActiveView.Columns("Modified Date").VisibleIndex = 5
-                catcom.Parameters.Add("@MDATE", "1")
+                cmdColumn.Parameters.Add("@MDATE", "1")
             End If
 
             If ClboxColumn.Items.Item(4).CheckState = CheckState.Unchecked Then
                 objMain.gvActiveView.Columns("Accessed Date").VisibleIndex = -1
-                catcom.Parameters.Add("@ADATE", "0")
+                cmdColumn.Parameters.Add("@ADATE", "0")
             Else
                 objMain.gvActiveView.Columns("Accessed Date").VisibleIndex = 6
-                catcom.Parameters.Add("@ADATE", "1")
+                cmdColumn.Parameters.Add("@ADATE", "1")
             End If
 
             If ClboxColumn.Items.Item(5).CheckState = CheckState.Unchecked Then
                 objMain.gvActiveView.Columns("Version").VisibleIndex = -1
-                catcom.Parameters.Add("@VER", "0")
+                cmdColumn.Parameters.Add("@VER", "0")
             Else
                 objMain.gvActiveView.Columns("Version").VisibleIndex = 3
-                catcom.Parameters.Add("@VER", "1")
+                cmdColumn.Parameters.Add("@VER", "1")
             End If
 
             ' The grid columns are changed before saving. If this call throws, they stay changed
             ' and the dialog stays open.
-            catcom.ExecuteNonQuery()
+            cmdColumn.ExecuteNonQuery()
             End Using
             Me.Close()
         Catch excep As Exception
@@ -109,9 +109,9 @@ Public Class frmColumnChooser
     Private Sub createtable()
         Try
 
-            Using catcom As New FbCommand("Select Description,size1,createddate,modifieddate,accesseddate,versionno from selcolumn", fbcon)
+            Using cmdColumn As New FbCommand("Select Description,size1,createddate,modifieddate,accesseddate,versionno from selcolumn", fbcon)
             Dim objread As FbDataReader
-            objread = catcom.ExecuteReader
+            objread = cmdColumn.ExecuteReader
             Using objread
             ' With several rows the last one wins. With none, the boxes keep their designer state.
             While objread.Read

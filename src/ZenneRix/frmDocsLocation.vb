@@ -4,10 +4,10 @@ Public Class frmDocsLocation
     Dim blnClose As Boolean
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim X As String, ret As Integer
+        Dim X As String, hwndOwner As Integer
         Try
-            ret = Me.Handle.ToInt32
-            X = BrowseForFolder(ret, strDPETitle, False, False)
+            hwndOwner = Me.Handle.ToInt32
+            X = BrowseForFolder(hwndOwner, strDPETitle, False, False)
             If X <> "" Then
                 X = X.Trim
                 txtPath.Text = X & "\Melranex Data\"

@@ -2,7 +2,7 @@ Imports FirebirdSql.Data.Firebird
 
 Public Class frmEventViewer
     Inherits DevExpress.XtraEditors.XtraForm
-    Dim fileid1 As String
+    Dim strFileID As String
     Dim mode As Short = 0
     Dim fbCmd As FbCommand
     Dim dsEvent As DataSet
@@ -32,7 +32,7 @@ Public Class frmEventViewer
         MyBase.New()
 
         'This call is required by the Windows Form Designer.
-        fileid1 = fileid
+        strFileID = fileid
         mode = 0
         InitializeComponent()
 
@@ -129,7 +129,7 @@ Public Class frmEventViewer
                 sqlStr = "select c.filename,e.eventtime ,case e.event when '0' then 'Created'when '3' then 'Checked In'when '4' then 'Checked Out'when '5' then 'Copied'when '6' then 'Moved'when '7' then 'Moved to Recycle Bin'when '8' then 'Permanently Deleted'when '9' then 'Profile Changed'when '10' then 'Renamed'when '11' then 'Restored from Recycle Bin'when '12' then 'Routed'when '13' then 'Create(Scanned)'when '14' then 'Version Changed' when '15' then 'Viewed'when '16' then 'Change AuditTrail'when '17' then 'Overwritten'end Event from auditevent e,container c where c.fileid = e.fileid and e.fileid= @fileid order by e.eventtime desc"
 
                 fbAdp = New FirebirdSql.Data.Firebird.FbDataAdapter(sqlStr, fbcon)
-                fbAdp.SelectCommand.Parameters.Add("@fileid", fileid1)
+                fbAdp.SelectCommand.Parameters.Add("@fileid", strFileID)
                 dsEvent = New DataSet
                 dsEvent.Clear()
                 fbAdp.Fill(dsEvent, "General")
@@ -223,19 +223,19 @@ Public Class frmEventViewer
                 End If
                 fbAdp.Fill(dsEvent, "Container")
 
-                Dim aryPath1 As New ArrayList()
+                Dim aryFileIDs As New ArrayList()
                 Dim aryRowIndex As New ArrayList()
                 For intI = 0 To dsEvent.Tables("Container").Rows.Count - 1
-                    ' aryPath1 holds each file id seen so far, and aryRowIndex holds the matching
+                    ' aryFileIDs holds each file id seen so far, and aryRowIndex holds the matching
                     ' first row index at the same position. The two lists must stay in step.
-                    intPathIndex = aryPath1.IndexOf(dsEvent.Tables("Container").Rows(intI).Item("Filepath"))
+                    intPathIndex = aryFileIDs.IndexOf(dsEvent.Tables("Container").Rows(intI).Item("Filepath"))
                     If intPathIndex = -1 Then
                         ' GetPath's result is split on ">". The first part begins with the 10
                         ' character drawer id, and the second part is the full path including the
                         ' file name.
                         aryTemp = Split(MainModule.GetPath(dsEvent.Tables("Container").Rows(intI).Item("Filepath"), dsEvent.Tables("Container").Rows(intI).Item("filename"), 0), ">")
                         path = aryTemp(1)
-                        aryPath1.Add(dsEvent.Tables("Container").Rows(intI).Item("Filepath"))
+                        aryFileIDs.Add(dsEvent.Tables("Container").Rows(intI).Item("Filepath"))
                         aryRowIndex.Add(intI)
                         ' Drops the file name and keeps the folder. For example, "a\b\report.doc"
                         ' becomes "a\b".

@@ -96,8 +96,8 @@ Public Class frmLogin
     End Sub
 
     Private Sub txtpasswd_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtpasswd.KeyPress
-        ' Character code 32 is a space, so typed spaces never reach the password.
-        If (Asc(e.KeyChar) = 32) Then
+        ' Typed spaces never reach the password.
+        If (Asc(e.KeyChar) = Keys.Space) Then
             e.Handled = True
         End If
     End Sub

@@ -39,7 +39,7 @@ Partial Public Class frmoptimize
         Dim bakFileSize As Double
         Dim i As Integer
         Dim bkfname As String
-        Dim colg As New Collection
+        Dim colBackupFiles As New Collection
         Dim l As Integer
         Dim bkpath As String
         Dim BufferSize As Long
@@ -87,12 +87,12 @@ Partial Public Class frmoptimize
                 ' the Finally block rebuild the same names from i, so all three must keep this
                 ' naming.
                 bkpath = tmpDirPath & bkFileName & IIf(i > 0, i, "") & ".gbk"
-                colg.Add(New FbBackupFile(bkpath, BufferSize))
+                colBackupFiles.Add(New FbBackupFile(bkpath, BufferSize))
                 bakFileSize -= BufferSize
                 i += 1
             Loop Until bakFileSize <= 0
 
-            fbirdbackup.BackupFiles.AddRange(colg)
+            fbirdbackup.BackupFiles.AddRange(colBackupFiles)
             Application.DoEvents()
             fbirdbackup.Execute()
             optimizeMemory()
@@ -145,11 +145,11 @@ Partial Public Class frmoptimize
 
                 ' An Optmonth digit of 0, 1 or 2 adds 1, 2 or 4 months to the stored date. Any
                 ' other digit leaves the date unchanged.
-                If optmMonth = CStr(0) Then
+                If optmMonth = "0" Then
                     optmDate = DateAdd(DateInterval.Month, 1, optmDate)
-                ElseIf optmMonth = CStr(1) Then
+                ElseIf optmMonth = "1" Then
                     optmDate = DateAdd(DateInterval.Month, 2, optmDate)
-                ElseIf optmMonth = CStr(2) Then
+                ElseIf optmMonth = "2" Then
                     optmDate = DateAdd(DateInterval.Month, 4, optmDate)
                 End If
 
@@ -316,7 +316,7 @@ Partial Public Class frmoptimize
 
         Try
 
-            Dim drivetye As String
+            Dim strDriveType As String
             Dim WMIGet As System.Management.ManagementObject
 
             ' The first two characters, for example "C:", form the WMI device id.
@@ -324,7 +324,7 @@ Partial Public Class frmoptimize
             dbsize = FileLen(Application.StartupPath & "\tab\dvpsdb.fdb")
             Dim Drives() As String = System.IO.Directory.GetLogicalDrives()
             Dim x As Integer
-            Dim sw As Boolean = False
+            Dim blnBackupOnDbDrive As Boolean = False
             WMIGet = New System.Management.ManagementObject("win32_logicaldisk.deviceid='" + curdrive + "'")
             WMIGet.Get()
             ' The database drive needs more free space than the database. With twice as much free,
@@ -332,7 +332,7 @@ Partial Public Class frmoptimize
             If CLng(CULng(WMIGet("FreeSpace")).ToString()) > dbsize Then
                 If CLng(CULng(WMIGet("FreeSpace")).ToString()) > (dbsize + dbsize) Then
                     tmpDirPath = curdrive & "\"
-                    sw = True
+                    blnBackupOnDbDrive = True
                 End If
             Else
                 Windows.Forms.MessageBox.Show(Me, "Not enough disk space to perform the required operation.", "Melranex", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -341,13 +341,13 @@ Partial Public Class frmoptimize
             End If
             ' Otherwise the first other local (3) or network (4) drive with more free space than
             ' the database holds the backup.
-            If sw = False Then
+            If blnBackupOnDbDrive = False Then
                 For x = 0 To Drives.Length - 1
                     If Drives(x).Substring(0, 2) <> curdrive Then
                         WMIGet = New System.Management.ManagementObject("win32_logicaldisk.deviceid='" + Drives(x).Substring(0, 2) + "'")
                         WMIGet.Get()
-                        drivetye = WMIGet("DriveType").ToString
-                        If drivetye = 3 Or drivetye = 4 Then
+                        strDriveType = WMIGet("DriveType").ToString
+                        If strDriveType = 3 Or strDriveType = 4 Then
                             If CLng(CULng(WMIGet("FreeSpace")).ToString()) > dbsize Then
                                 ' Logical drive names end in a backslash, so tmpDirPath always
                                 ' ends in one, as on the database drive.

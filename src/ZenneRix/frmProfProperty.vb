@@ -109,16 +109,16 @@ Public Class frmProfProperty
     Private Sub FillProfile(ByVal intProfID As Integer)
         Try
             Dim dsProfile As New DataSet
-            Dim cmdProfile As FbDataAdapter
-            Dim strProfile As String
+            Dim daProfile As FbDataAdapter
+            Dim strSql As String
             ' Records the selected profile so the rows stored on close carry its id.
             intPFID = intProfID
             ' Other code relies on this column order by index: 0 PROPERTYID, 1 PROPERTYNAME, 2
             ' DEFAULTVALUE, 3 DATATYPE. The Columns(n) calls in this form and in the Closing
             ' handler depend on it.
-            strProfile = "select P.PROPERTYID,P.PROPERTYNAME,S.DEFAULTVALUE,P.DATATYPE  FROM PROPERTIES P, PROFILEPROPERTIES S, PROFILE  PF WHERE P.PROPERTYID=S.PROPERTYID  AND PF.PROFILEID=S.PROFILEID  AND PF.PROFILEID =" & intProfID
-            cmdProfile = New FbDataAdapter(strProfile, fbcon)
-            cmdProfile.Fill(dsProfile, "Profile")
+            strSql = "select P.PROPERTYID,P.PROPERTYNAME,S.DEFAULTVALUE,P.DATATYPE  FROM PROPERTIES P, PROFILEPROPERTIES S, PROFILE  PF WHERE P.PROPERTYID=S.PROPERTYID  AND PF.PROFILEID=S.PROFILEID  AND PF.PROFILEID =" & intProfID
+            daProfile = New FbDataAdapter(strSql, fbcon)
+            daProfile.Fill(dsProfile, "Profile")
             gdProfile.DataSource = dsProfile.Tables(0)
             GridViewProp.Columns(0).Visible = False
             GridViewProp.Columns(3).Visible = False
@@ -131,7 +131,7 @@ Public Class frmProfProperty
             GridViewProp.Columns(2).Caption = "Value"
             GridViewProp.OptionsCustomization.AllowSort = False
             gdProfile.Refresh()
-            cmdProfile.Dispose()
+            daProfile.Dispose()
         Catch ex As Exception
             If Show_Error = True Then
                 MessageBox.Show(ex.ToString)

@@ -411,12 +411,12 @@ Public Class frmRecyclebin
     Private Sub gdRecyclebin_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles gdRecyclebin.MouseMove
         ' Static keeps the last toggled row across calls, so dragging inside one row toggles it
         ' only once. A new press starts it at the pressed row, which the press itself selected.
-        Static bb As Short
+        Static intLastRowHandle As Short
         Dim hitinfo1 As DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo
         Try
             If blnMouseDown = True Then
                 If blnNewDrag = True Then
-                    bb = gViewRecyclebin.CalcHitInfo(HitPoint).RowHandle
+                    intLastRowHandle = gViewRecyclebin.CalcHitInfo(HitPoint).RowHandle
                     blnNewDrag = False
                 End If
                 hitinfo1 = New DevExpress.XtraGrid.Views.Grid.ViewInfo.GridHitInfo
@@ -424,14 +424,14 @@ Public Class frmRecyclebin
                 ' While the button is held, entering a row toggles its selection.
                 If hitinfo1.HitTest.ToString() = "RowCell" Then
 
-                    If bb = hitinfo1.RowHandle Then Exit Sub
+                    If intLastRowHandle = hitinfo1.RowHandle Then Exit Sub
 
                     If gViewRecyclebin.IsRowSelected(hitinfo1.RowHandle) = False Then
                         gViewRecyclebin.SelectRow(hitinfo1.RowHandle)
-                        bb = hitinfo1.RowHandle
+                        intLastRowHandle = hitinfo1.RowHandle
                     Else
                         gViewRecyclebin.UnselectRow(hitinfo1.RowHandle)
-                        bb = hitinfo1.RowHandle
+                        intLastRowHandle = hitinfo1.RowHandle
                     End If
                 End If
                 HitPoint.X = e.X

@@ -63,18 +63,18 @@ Public Class frmTask
         Me.New("Task Out", True, "C"c)
         cbxDocuments.Checked = True
         Dim objdeldir As New clsDeleteFileFolders("")
-        Dim Myarray() As String
-        Dim MyString As String
+        Dim ArrDocID() As String
+        Dim strDocName As String
         ' DocumentsId is a comma-separated list of file ids, each resolved to a name through the
         ' container table.
-        MyArray = DocumentsId.Split(",")
-        For i As Byte = 0 To MyArray.Length - 1
+        ArrDocID = DocumentsId.Split(",")
+        For i As Byte = 0 To ArrDocID.Length - 1
             fbcomTask.CommandText = "select filename from container where fileid=@fileid"
             fbcomTask.Parameters.Clear()
-            fbcomTask.Parameters.Add("@fileid", MyArray(i))
+            fbcomTask.Parameters.Add("@fileid", ArrDocID(i))
             fbcomTask.Connection = fbcon
-            MyString = GetPath(MyArray(i), fbcomTask.ExecuteScalar, 0, Nothing)
-            AddDocs("Melranex\" & MyString.Substring(MyString.IndexOf(">") + 1), MyString.Substring(0, MyString.IndexOf(">")))
+            strDocName = GetPath(ArrDocID(i), fbcomTask.ExecuteScalar, 0, Nothing)
+            AddDocs("Melranex\" & strDocName.Substring(strDocName.IndexOf(">") + 1), strDocName.Substring(0, strDocName.IndexOf(">")))
         Next
     End Sub
 
@@ -512,8 +512,8 @@ Public Class frmTask
     End Sub
 
     Private Sub txtTaskTitle_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtTaskTitle.KeyPress
-        ' Enter (13) and line feed (10) save the task instead of adding a line break to the title.
-        If Asc(e.KeyChar) = 13 Or Asc(e.KeyChar) = 10 Then
+        ' Enter and line feed save the task instead of adding a line break to the title.
+        If Asc(e.KeyChar) = Keys.Enter Or Asc(e.KeyChar) = Keys.LineFeed Then
             e.Handled = True
             cmdSave.PerformClick()
         End If

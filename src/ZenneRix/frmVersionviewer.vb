@@ -839,9 +839,9 @@ Public Class frmVersionviewer
     ''' </summary>
     Private Sub Download_Files(ByVal flag As Boolean)
         Dim dlg As FolderBrowserDialog
-        Dim filepath1 As String
+        Dim strDestFolder As String
         Dim rowCount As Integer
-        Dim filepath2 As String
+        Dim strExportName As String
         Dim dotidx As Integer
         Dim selRowHand() As Integer
         Dim cchkout As clsCheckinCheckout
@@ -865,12 +865,12 @@ Public Class frmVersionviewer
             If dlg.SelectedPath Is Nothing Then
                 Exit Sub
             Else
-                filepath1 = dlg.SelectedPath.ToString
+                strDestFolder = dlg.SelectedPath.ToString
             End If
         Else
             ' Without the folder dialog, the files go to the Melranex\Email folder under the temp
             ' path.
-            filepath1 = Path.GetTempPath + "Melranex\Email"
+            strDestFolder = Path.GetTempPath + "Melranex\Email"
         End If
         Try
             For rowCount = 0 To selRowHand.Length - 1
@@ -882,19 +882,19 @@ Public Class frmVersionviewer
                 Else
                     ext = ""
                 End If
-                filepath2 = gvVersion.GetRowCellValue(selRowHand(rowCount), gvVersion.Columns(1))
+                strExportName = gvVersion.GetRowCellValue(selRowHand(rowCount), gvVersion.Columns(1))
                 ' Exported names get "V" and the version number before the extension, e.g.
                 ' "report.pdf" at version 3 becomes "reportV3.pdf". A name without a dot makes
                 ' Substring throw, and the catch ends the export at that row.
-                filepath2 = filepath2.Substring(0, filepath2.LastIndexOf(".")) + "V" & gvVersion.GetRowCellValue(selRowHand(rowCount), gvVersion.Columns(5)) & ext
-                myArray(0) = filepath2
+                strExportName = strExportName.Substring(0, strExportName.LastIndexOf(".")) + "V" & gvVersion.GetRowCellValue(selRowHand(rowCount), gvVersion.Columns(5)) & ext
+                myArray(0) = strExportName
                 myArray(1) = strPath + VerFileid
                 myArray(2) = gvVersion.GetRowCellValue(selRowHand(rowCount), gvVersion.Columns(3))
                 ' Rows are added in loop order, so Rows(rowCount) is the row just built. myArray
                 ' follows the Name, path, size column order.
                 dtTable.Rows.Add(myArray)
 
-                cchkout.PasteFolderFile(dtTable.Rows(rowCount), filepath1, False, Nothing, False, False)
+                cchkout.PasteFolderFile(dtTable.Rows(rowCount), strDestFolder, False, Nothing, False, False)
 
                 frmScroll.pbcFile.Increment(1)
                 frmScroll.pbcFile.Update()
@@ -919,7 +919,7 @@ Public Class frmVersionviewer
 
     Private Sub mi_Copy_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles mi_Copy.ItemClick
         Dim filename As String
-        Dim fileversionno As String
+        Dim strVersionPath As String
         Dim fileSize As Long
         Dim filesizestr As String
         Dim selRowHand() As Integer
@@ -946,12 +946,12 @@ Public Class frmVersionviewer
                 filename = gvVersion.GetRowCellValue(selRowHand(i), gvVersion.Columns(1))
 
                 If gvVersion.GetRowCellValue(selRowHand(i), gvVersion.Columns("VERSION")) = maxVerNo Then
-                    fileversionno = Filepath
+                    strVersionPath = Filepath
                 Else
                     ' Older versions are addressed as Filepath plus the version padded to 5
                     ' digits, e.g. version 7 gives Filepath & "00007". The current row uses
                     ' Filepath alone.
-                    fileversionno = (Filepath + gvVersion.GetRowCellValue(selRowHand(i), gvVersion.Columns("VERSION")).ToString.PadLeft(5, "0"))
+                    strVersionPath = (Filepath + gvVersion.GetRowCellValue(selRowHand(i), gvVersion.Columns("VERSION")).ToString.PadLeft(5, "0"))
                 End If
 
                 filesizestr = gvVersion.GetRowCellValue(selRowHand(i), gvVersion.Columns(3)).ToString
@@ -960,7 +960,7 @@ Public Class frmVersionviewer
                 fileSize = filesizestr.Substring(0, (filesizestr.Trim.Length - 2))
 
                 fileSize = fileSize * 1024
-                copyVersion(filename, fileversionno, "", fileSize, "T", "0", objMain.trvExplorer.FocusedNode.Tag, "File")
+                copyVersion(filename, strVersionPath, "", fileSize, "T", "0", objMain.trvExplorer.FocusedNode.Tag, "File")
 
             Next
         Catch ex As Exception
@@ -1140,7 +1140,7 @@ Public Class frmVersionviewer
                     drFile(ds.Tables("Container").Columns("ACCESSEDDATE")) = Format(rdr1.Item("FILEACCESSEDDATE"), ("MM/dd/yyyy"))
                     clsFS.strVersionNote = value
                     clsFS.dtFileRow = drFile
-                    clsFS.intAction = 4
+                    clsFS.intAction = clsFileServer.Action.Download
 
 
                     If InStr(rdr1.Item("Filename"), ".") Then
@@ -1177,7 +1177,7 @@ Public Class frmVersionviewer
     ''' </summary>
     Private Sub gdVersion_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles gdVersion.KeyUp
         Dim strxmlpath As String
-        Dim arr12 As System.Array
+        Dim arrPath As System.Array
         ' Enter opens a version only while bolDelete is False. Delete_Data sets it to True.
         If bolDelete = False Then
             If e.KeyData = Keys.Enter Then
@@ -1229,19 +1229,19 @@ Public Class frmVersionviewer
 
                         Else
                             strxmlpath = getXml("CheckoutPath")
-                            arr12 = Split(GetPath(VerFileid, gvVersion.GetRowCellValue(gvVersion.FocusedRowHandle, gvVersion.Columns(1)), 0, Nothing), ">")
-                            If File.Exists(strxmlpath & "\" & arr12(1)) Then
+                            arrPath = Split(GetPath(VerFileid, gvVersion.GetRowCellValue(gvVersion.FocusedRowHandle, gvVersion.Columns(1)), 0, Nothing), ">")
+                            If File.Exists(strxmlpath & "\" & arrPath(1)) Then
                                 If InStr(ext, ".") Then
                                     Try
 
-                                        System.Diagnostics.Process.Start(strxmlpath & "\" & arr12(1))
+                                        System.Diagnostics.Process.Start(strxmlpath & "\" & arrPath(1))
 
                                     Catch ex As Exception
-                                        Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strxmlpath & "\" & arr12(1), AppWinStyle.NormalFocus, True)
+                                        Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strxmlpath & "\" & arrPath(1), AppWinStyle.NormalFocus, True)
                                     End Try
 
                                 Else
-                                    Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strxmlpath & "\" & arr12(1), AppWinStyle.NormalFocus, True)
+                                    Shell("rundll32.exe shell32.dll,OpenAs_RunDLL " & strxmlpath & "\" & arrPath(1), AppWinStyle.NormalFocus, True)
                                 End If
 
                             Else

@@ -1,20 +1,20 @@
 Imports FirebirdSql.Data.Firebird
 Imports DevExpress.XtraEditors
 Public Class frmforget
-    Private strQuesting As String
+    Private strQuestion As String
     Private strAnswer As String
     Private Sub btnok_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnok.Click
         Try
-            Dim strEncanswer As String
+            Dim strPassword As String
             If ChkRecvoery.Checked = True Then
                 Exit Sub
             End If
             Dim cmdAnswer As FbCommand = New FbCommand("select spassword from setting", fbcon)
-            strEncanswer = CStr(cmdAnswer.ExecuteScalar())
+            strPassword = CStr(cmdAnswer.ExecuteScalar())
             cmdAnswer.Dispose()
             strAnswer = Encrypt(txtAnswer.Text.Trim, "<PASS_PHRASE>", "<SALT_VALUE>", "MD5", 9, "<INIT_VECTOR>", 192)
-            strEncanswer = Decrypt(strEncanswer, strAnswer, "<SALT_VALUE>", "MD5", 9, "<INIT_VECTOR>", 192)
-            If strEncanswer Is Nothing Then
+            strPassword = Decrypt(strPassword, strAnswer, "<SALT_VALUE>", "MD5", 9, "<INIT_VECTOR>", 192)
+            If strPassword Is Nothing Then
                 If blnDecrypt = True Then
                     XtraMessageBox.Show(Me, Message("A113"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                     txtAnswer.Text = ""
@@ -27,14 +27,14 @@ Public Class frmforget
                 Dim login As String = CStr(ada.SelectCommand.ExecuteScalar)
                 ada.SelectCommand.Dispose()
                 ada.Dispose()
-                login = Decrypt(login, strEncanswer, "<SALT_VALUE>", "MD5", 2, "<INIT_VECTOR>", 128)
+                login = Decrypt(login, strPassword, "<SALT_VALUE>", "MD5", 2, "<INIT_VECTOR>", 128)
                 If login Is Nothing Then
                     txtAnswer.Text = ""
                     txtAnswer.Focus()
                     Exit Sub
                 End If
                 If StrComp(login, "This is login text to check that user is correct or not.") = 0 Then
-                    XtraMessageBox.Show(Me, Message("A114") & strEncanswer, "Master Password Recovery", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                    XtraMessageBox.Show(Me, Message("A114") & strPassword, "Master Password Recovery", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                     Me.Close()
                 Else
                     XtraMessageBox.Show(Me, Message("A113"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
@@ -55,9 +55,9 @@ Public Class frmforget
             Dim cmdSQ As FbCommand = New FbCommand("select SQUESTION from setting", fbcon)
             Dim objSQ As Object = cmdSQ.ExecuteScalar()
             cmdSQ.Dispose()
-            strQuesting = If(IsDBNull(objSQ), Nothing, CStr(objSQ))
-            If strQuesting IsNot Nothing Then
-                LblQuesting.Text = Decrypt(strQuesting, "<PASS_PHRASE>", "<SALT_VALUE>", "MD5", 9, "<INIT_VECTOR>", 192) & "?"
+            strQuestion = If(IsDBNull(objSQ), Nothing, CStr(objSQ))
+            If strQuestion IsNot Nothing Then
+                LblQuesting.Text = Decrypt(strQuestion, "<PASS_PHRASE>", "<SALT_VALUE>", "MD5", 9, "<INIT_VECTOR>", 192) & "?"
             Else
                 XtraMessageBox.Show(Me, Message("A115"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                 Me.Close()
