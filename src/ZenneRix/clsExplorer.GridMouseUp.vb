@@ -255,7 +255,6 @@ EmptyAreaShow:
                     If trvExplorer.FocusedNode.RootNode.Tag = "SV" Then
                         blnSVRoot = True
                     End If
-                    'Fix for DD issue of thumbimage Menu item 
                     'Case: RowCell
 
                     If info.HitTest.ToString = "RowCell" Or info.HitTest.ToString = "RowIndicator" Then
