@@ -52,8 +52,8 @@ Partial Public Class clsExplorer
                     End Try
                 End If
             ElseIf e.KeyCode = Keys.Enter Then
-                ' Enter reuses the double-click handler and is skipped while blnflren is set.
-                If Not objMain.blnflren Then gdExplorer_DoubleClick(gvExplorer, e)
+                ' Enter reuses the double-click handler and is skipped while blnRenaming is set.
+                If Not objMain.blnRenaming Then gdExplorer_DoubleClick(gvExplorer, e)
             End If
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)

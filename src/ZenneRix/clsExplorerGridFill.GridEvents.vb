@@ -13,23 +13,23 @@ Partial Public Class clsExplorerGridFill
 
     ''' <summary>
     ''' Validates an edited Name cell and applies the rename to a file, folder or cabinet. On
-    ''' rejection the grid goes back to the previous name in objMain.strcolname. Every path that
+    ''' rejection the grid goes back to the previous name in objMain.strOldName. Every path that
     ''' finishes switches editing off again.
     ''' </summary>
     Private Sub gvExplorer_CellValueChanged(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.CellValueChangedEventArgs) Handles gvExplorer.CellValueChanged
         Try
             ' The rename flag is cleared first, so it is reset even when one of the checks below
             ' exits early.
-            objMain.blnflren = False
+            objMain.blnRenaming = False
             Dim strNewName As String
             Dim i, nodenamecount, tbi As Short
-            strNewName = gvActiveView.GetRowCellValue(objMain.renfoccell, "Name")
+            strNewName = gvActiveView.GetRowCellValue(objMain.intRenameRowHandle, "Name")
             Dim pth As String
             ' In thumbnail mode the whole rename is skipped, and neither the database nor the tab
             ' page refresh runs.
             If Not blnthumbnail Then
                 If strNewName.ToString.Trim = "" Then
-                    gvActiveView.SetFocusedValue(objMain.strcolname)
+                    gvActiveView.SetFocusedValue(objMain.strOldName)
                     gvActiveView.OptionsBehavior.Editable = False
                     gvActiveView.OptionsSelection.InvertSelection = False
                     Exit Sub
@@ -37,18 +37,18 @@ Partial Public Class clsExplorerGridFill
                     gvActiveView.OptionsBehavior.Editable = False
                     gvActiveView.OptionsSelection.InvertSelection = False
                     XtraMessageBox.Show(Message("A212"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    gvActiveView.SetFocusedValue(objMain.strcolname)
+                    gvActiveView.SetFocusedValue(objMain.strOldName)
                     Exit Sub
                 End If
                 If (Checkstring(e.Value.ToString, "\/:*?<>|""")) Then
-                    gvActiveView.SetFocusedValue(objMain.strcolname)
+                    gvActiveView.SetFocusedValue(objMain.strOldName)
                     gvActiveView.OptionsBehavior.Editable = False
                     gvActiveView.OptionsSelection.InvertSelection = False
                     XtraMessageBox.Show(".\/:*?<>|"" " & Message("A191"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
 
                 ElseIf strNewName.ToString.Length > 150 Then
-                    gvActiveView.SetFocusedValue(Left(objMain.strcolname, 150))
+                    gvActiveView.SetFocusedValue(Left(objMain.strOldName, 150))
                     gvActiveView.OptionsBehavior.Editable = False
                     gvActiveView.OptionsSelection.InvertSelection = False
                     XtraMessageBox.Show(Message("A33"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -58,21 +58,21 @@ Partial Public Class clsExplorerGridFill
                 ' that will be stored.
                 If strNewName.ToString.Trim.EndsWith(".") Then
                     strNewName = strNewName.ToString.TrimEnd("."c)
-                    gvActiveView.SetRowCellValue(objMain.renfoccell, "Name", Trim(strNewName))
+                    gvActiveView.SetRowCellValue(objMain.intRenameRowHandle, "Name", Trim(strNewName))
                 End If
 
                 ' Keeps the previous extension. If "report.pdf" is renamed to "summary", it
                 ' becomes "summary.pdf". If it is renamed to "summary.txt", it becomes
                 ' "summary.txt.pdf".
-                If Path.GetExtension(strNewName).ToUpper <> Path.GetExtension(objMain.strcolname).ToUpper Then
-                    strNewName = strNewName & Path.GetExtension(objMain.strcolname)
+                If Path.GetExtension(strNewName).ToUpper <> Path.GetExtension(objMain.strOldName).ToUpper Then
+                    strNewName = strNewName & Path.GetExtension(objMain.strOldName)
                 End If
                 ' This is the duplicate check, and it is case-insensitive. The edited row is
                 ' compared to itself by name without extension, so it normally adds 1. Every other
                 ' row is compared by full name, so a clash with another row pushes the count to 2
                 ' or more.
                 For i = 0 To gvActiveView.RowCount - 1
-                    If i = objMain.renfoccell Then
+                    If i = objMain.intRenameRowHandle Then
                         If (Path.GetFileNameWithoutExtension(Trim(gvActiveView.GetRowCellValue(i, "Name")).ToString.ToUpper) = Path.GetFileNameWithoutExtension(Trim(strNewName.ToUpper)).ToUpper) Then
                             nodenamecount = nodenamecount + 1
                         End If
@@ -80,7 +80,7 @@ Partial Public Class clsExplorerGridFill
                         nodenamecount = nodenamecount + 1
                     End If
                 Next
-                pth = gvActiveView.GetRowCellValue(objMain.renfoccell, "Path")
+                pth = gvActiveView.GetRowCellValue(objMain.intRenameRowHandle, "Path")
                 If nodenamecount <= 1 Then
                     Dim OldPath As Object
                     OldPath = pth
@@ -92,7 +92,7 @@ Partial Public Class clsExplorerGridFill
                         If pth.StartsWith("FL") Then
                             ' If the previous file name had no extension, the new name is stored
                             ' exactly as typed.
-                            If objMain.strcolname.LastIndexOf(".") = -1 Then
+                            If objMain.strOldName.LastIndexOf(".") = -1 Then
                                 Dim clsUpd1 As New FbCommand("Update container set Filename=@Filename where Fileid = @Fileid", fbcon)
                                 clsUpd1.Parameters.Add(New FbParameter("@Filename", Trim(strNewName)))
                                 clsUpd1.Parameters.Add(New FbParameter("@Fileid", pth))
@@ -100,7 +100,7 @@ Partial Public Class clsExplorerGridFill
                             Else
                                 If strNewName.LastIndexOf(".") = -1 Then
                                     Dim strextension As String
-                                    strextension = objMain.strcolname.Substring(objMain.strcolname.LastIndexOf("."))
+                                    strextension = objMain.strOldName.Substring(objMain.strOldName.LastIndexOf("."))
                                     strNewName = strNewName & strextension
                                     Dim clsUpd2 As New FbCommand("Update container set Filename=@Filename where Fileid = @Fileid", fbcon)
                                     clsUpd2.Parameters.Add(New FbParameter("@Filename", Trim(strNewName)))
@@ -109,7 +109,7 @@ Partial Public Class clsExplorerGridFill
                                 Else
                                     If Not bolflg Then
                                         Dim strext As String
-                                        strext = objMain.strcolname.Substring(objMain.strcolname.LastIndexOf("."))
+                                        strext = objMain.strOldName.Substring(objMain.strOldName.LastIndexOf("."))
                                         ' The previous extension is appended only when it is
                                         ' missing or sits at position 0. For example, "notes.pdf"
                                         ' with ".pdf" finds it at 5 and stays as it is.
@@ -126,24 +126,24 @@ Partial Public Class clsExplorerGridFill
                             ' Writes the trimmed name back so the grid matches the Filename stored
                             ' in the database.
                             If strNewName.StartsWith(" ") Or strNewName.EndsWith(" ") Then
-                                gvActiveView.SetRowCellValue(objMain.renfoccell, "Name", Trim(strNewName))
+                                gvActiveView.SetRowCellValue(objMain.intRenameRowHandle, "Name", Trim(strNewName))
                             End If
                             ' setindex receives the file id, the full old Path and the previous
                             ' name.
-                            setindex(pth, OldPath, objMain.strcolname)
+                            setindex(pth, OldPath, objMain.strOldName)
                         Else
                             Dim clsUpd4 As New FbCommand("Update Folderstructure set Foldername=@Foldername where Folderid = @Folderid", fbcon)
                             clsUpd4.Parameters.Add(New FbParameter("@Foldername", Trim(strNewName)))
                             clsUpd4.Parameters.Add(New FbParameter("@Folderid", pth))
                             clsUpd4.ExecuteNonQuery()
                             If strNewName.StartsWith(" ") Or strNewName.EndsWith(" ") Then
-                                gvActiveView.SetRowCellValue(objMain.renfoccell, "Name", Trim(strNewName))
+                                gvActiveView.SetRowCellValue(objMain.intRenameRowHandle, "Name", Trim(strNewName))
                             End If
                             ' Only a direct child of the focused tree node whose caption equals
                             ' the previous name is renamed. Tab pages whose Tag holds that node's
                             ' Id get the new name too.
                             For i = 0 To trvExplorer.FocusedNode.Nodes.Count - 1
-                                If (trvExplorer.FocusedNode.Nodes(i).GetValue(0) = Trim(objMain.strcolname)) Then
+                                If (trvExplorer.FocusedNode.Nodes(i).GetValue(0) = Trim(objMain.strOldName)) Then
                                     trvExplorer.FocusedNode.Nodes(i).SetValue(0, Trim(strNewName))
                                     Dim childNode As DevExpress.XtraTreeList.Nodes.TreeListNode
                                     childNode = trvExplorer.FocusedNode.Nodes(i)
@@ -169,12 +169,12 @@ Partial Public Class clsExplorerGridFill
                         clsUpd5.Parameters.Add(New FbParameter("@Folderheader", pth))
                         clsUpd5.ExecuteNonQuery()
                         If strNewName.StartsWith(" ") Or strNewName.EndsWith(" ") Then
-                            gvActiveView.SetRowCellValue(objMain.renfoccell, "Name", Trim(strNewName))
+                            gvActiveView.SetRowCellValue(objMain.intRenameRowHandle, "Name", Trim(strNewName))
                         End If
                         For i = 0 To trvExplorer.FocusedNode.Nodes.Count - 1
                             ' Here the node caption is compared without trimming, unlike the
                             ' folder branch.
-                            If (trvExplorer.FocusedNode.Nodes(i).GetValue(0) = objMain.strcolname) Then
+                            If (trvExplorer.FocusedNode.Nodes(i).GetValue(0) = objMain.strOldName) Then
                                 trvExplorer.FocusedNode.Nodes(i).SetValue(0, Trim(strNewName))
                                 Dim childNode As DevExpress.XtraTreeList.Nodes.TreeListNode
                                 childNode = trvExplorer.FocusedNode.Nodes(i)
@@ -203,7 +203,7 @@ Partial Public Class clsExplorerGridFill
                     End If
                     ' Restores the previous name, so nothing is written to the database for a
                     ' duplicate.
-                    gvActiveView.SetRowCellValue(objMain.renfoccell, "Name", Trim(objMain.strcolname))
+                    gvActiveView.SetRowCellValue(objMain.intRenameRowHandle, "Name", Trim(objMain.strOldName))
                     gvActiveView.OptionsBehavior.Editable = False
                     gvActiveView.OptionsSelection.InvertSelection = False
                 End If
@@ -247,14 +247,14 @@ Partial Public Class clsExplorerGridFill
         Try
             ' Editing is switched off whether or not the rename flag was set. The flag itself is
             ' only cleared when it was set.
-            If objMain.blnflren Then
-                objMain.blnflren = False
+            If objMain.blnRenaming Then
+                objMain.blnRenaming = False
                 If Not gvActiveView Is Nothing Then
                     gvActiveView.OptionsBehavior.Editable = False
                     gvActiveView.OptionsSelection.InvertSelection = False
                 End If
             Else
-                If Not objMain.blnflren Then
+                If Not objMain.blnRenaming Then
                     If gvActiveView IsNot Nothing Then
                         gvActiveView.OptionsBehavior.Editable = False
                         gvActiveView.OptionsSelection.InvertSelection = False
@@ -337,8 +337,8 @@ Partial Public Class clsExplorerGridFill
     End Sub
     Private Sub gvExplorer_FocusedColumnChanged(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.FocusedColumnChangedEventArgs) Handles gvExplorer.FocusedColumnChanged
         Try
-            If objMain.blnflren Then
-                objMain.blnflren = False
+            If objMain.blnRenaming Then
+                objMain.blnRenaming = False
                 If Not gvActiveView Is Nothing Then
                     gvActiveView.OptionsBehavior.Editable = False
                     gvActiveView.OptionsSelection.InvertSelection = False

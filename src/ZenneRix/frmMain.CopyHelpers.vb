@@ -98,8 +98,8 @@ Partial Public Class frmMain
     Private Sub trvExplorer_FocusedNodeChanged(ByVal sender As Object, ByVal e As DevExpress.XtraTreeList.FocusedNodeChangedEventArgs) Handles trvExplorer.FocusedNodeChanged
         Try
             ' Once focus moves after a rename starts, in-place editing is switched off again.
-            If blnflren Then
-                blnflren = False
+            If blnRenaming Then
+                blnRenaming = False
                 trvExplorer.OptionsBehavior.Editable = False
             End If
         Catch ex As Exception

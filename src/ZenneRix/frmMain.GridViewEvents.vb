@@ -378,10 +378,10 @@ Partial Public Class frmMain
         Try
             If blnClickOnGrid = True Then
                 imPopupGV_Rename_ItemClick(sender, e)
-                blnflren = True
+                blnRenaming = True
             Else
                 imPopup_Rename_ItemClick(sender, e)
-                blnflren = True
+                blnRenaming = True
             End If
 
         Catch ex As Exception
@@ -406,7 +406,7 @@ Partial Public Class frmMain
             trvExplorer.Columns(1).OptionsColumn.AllowEdit = False
             trvExplorer.Columns(0).OptionsColumn.AllowEdit = True
             trvExplorer.OptionsSelection.InvertSelection = True
-            blnflren = True
+            blnRenaming = True
 
             SendKeys.Send("{ENTER}")
 

@@ -254,10 +254,10 @@ Partial Public Class frmMain
                 gvActiveView.Columns("Name").OptionsColumn.AllowEdit = True
                 ' The row handle and the current name are kept so that the rename can be matched
                 ' to its row once editing ends.
-                renfoccell = gvActiveView.FocusedRowHandle
-                strcolname = gvActiveView.GetRowCellValue(renfoccell, "Name")
+                intRenameRowHandle = gvActiveView.FocusedRowHandle
+                strOldName = gvActiveView.GetRowCellValue(intRenameRowHandle, "Name")
                 gvActiveView.OptionsSelection.InvertSelection = True
-                blnflren = True
+                blnRenaming = True
 
                 ' Enter is sent to the grid to open the editor on the focused Name cell.
                 SendKeys.Send("{ENTER}")
@@ -279,10 +279,10 @@ Partial Public Class frmMain
                 gvActiveView.Columns(12).OptionsColumn.AllowEdit = False
                 gvActiveView.Columns(1).OptionsColumn.AllowEdit = False
                 gvActiveView.Columns("Name").OptionsColumn.AllowEdit = True
-                renfoccell = gvActiveView.FocusedRowHandle
-                strcolname = gvActiveView.GetRowCellValue(renfoccell, "Name")
+                intRenameRowHandle = gvActiveView.FocusedRowHandle
+                strOldName = gvActiveView.GetRowCellValue(intRenameRowHandle, "Name")
                 gvActiveView.OptionsSelection.InvertSelection = True
-                blnflren = True
+                blnRenaming = True
 
                 SendKeys.Send("{ENTER}")
             End If

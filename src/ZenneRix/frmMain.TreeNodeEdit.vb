@@ -24,7 +24,7 @@ Partial Public Class frmMain
 #Region "Treelist Node Edit"
     Private Sub trvExplorer_CellValueChanged(ByVal sender As Object, ByVal e As DevExpress.XtraTreeList.CellValueChangedEventArgs) Handles trvExplorer.CellValueChanged
         Try
-            blnflren = False
+            blnRenaming = False
             Dim strName As String = tempnode.GetDisplayText(0)
 
             If strName.Trim <> "" Then

@@ -9,7 +9,7 @@ Partial Public Class frmMain
     ''' OverflowException instead of wrapping.
     ''' </summary>
     Public tabPageCount As Short
-    Public renfoccell As Integer
+    Public intRenameRowHandle As Integer
     ''' <summary>
     ''' String fields start as Nothing. VB's = and &lt;&gt; treat Nothing and an empty string as
     ''' equal, but calling a member such as Length or Trim on Nothing throws.
@@ -64,7 +64,7 @@ Partial Public Class frmMain
     Public SafeInfoNode As DevExpress.XtraTreeList.Nodes.TreeListNode
     Public blnThread As Boolean
 
-    Public strcolname As String
+    Public strOldName As String
 #End Region
 
     Dim tempnode As DevExpress.XtraTreeList.Nodes.TreeListNode
@@ -94,7 +94,7 @@ Partial Public Class frmMain
 
     Public preNode As DevExpress.XtraTreeList.Nodes.TreeListNode
     Public blnExit As Boolean
-    Public blnflren As Boolean
+    Public blnRenaming As Boolean
     ''' <summary>
     ''' This is Short while fixmaxwidth is Integer. Assigning a width above 32767 from one to the
     ''' other throws OverflowException.
