@@ -269,15 +269,15 @@ Imports Lucene.Net.Search
     End If
   End Sub
   ''' <summary>
-  ''' With blnflag True, adds a Melranex button to the explorer's Standard toolbar. With False,
+  ''' With blnToolbar True, adds a Melranex button to the explorer's Standard toolbar. With False,
   ''' adds a Save to Melranex item to a built-in menu found by control id. Errors are shown in a
   ''' message box.
   ''' </summary>
-  Private Sub OutlookToolBar(ByVal oOurBar As Microsoft.Office.Core.CommandBar, ByVal blnflag As Boolean)
+  Private Sub OutlookToolBar(ByVal oOurBar As Microsoft.Office.Core.CommandBar, ByVal blnToolbar As Boolean)
     Try
 
       If IsNothing(applicationObject.ActiveExplorer) Then Exit Sub
-      If blnflag = True Then
+      If blnToolbar = True Then
 
 
         For Each oOurBar In applicationObject.ActiveExplorer.CommandBars

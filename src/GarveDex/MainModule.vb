@@ -199,10 +199,9 @@ Module MainModule
 
     Public Sub optimizeMemory()
         Try
-            Dim pid As System.Diagnostics.Process = System.Diagnostics.Process.GetCurrentProcess
             ' Passing -1 for both sizes asks Windows to trim the working set. Trimmed pages come
             ' back on their next access.
-            SetProcessWorkingSetSize(pid.Handle, -1, -1)
+            SetProcessWorkingSetSize(System.Diagnostics.Process.GetCurrentProcess.Handle, -1, -1)
         Catch ex As Exception
 
         End Try
