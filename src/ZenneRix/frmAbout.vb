@@ -4,7 +4,7 @@ Imports Microsoft.Win32.Registry
 Public Class frmAbout
 
 #Region " Variables "
-    Dim Clear As Double
+    Dim dblOpacity As Double
     Dim Max_Opacity As Integer = 1
     Dim i As Integer
 #End Region
@@ -18,12 +18,12 @@ Public Class frmAbout
 
     End Sub
     Private Sub lblAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblAbout.Click
-        Clear = 1
-        ' From 1 down by 0.005 this sets about 200 opacity values before Clear drops below 0 and
+        dblOpacity = 1
+        ' From 1 down by 0.005 this sets about 200 opacity values before dblOpacity drops below 0 and
         ' the form closes.
-        Do Until Clear < 0
-            Me.Opacity = Clear
-            Clear = Clear - 0.005
+        Do Until dblOpacity < 0
+            Me.Opacity = dblOpacity
+            dblOpacity = dblOpacity - 0.005
         Loop
         Me.Close()
     End Sub
@@ -57,21 +57,21 @@ Public Class frmAbout
             Max_Opacity = 1
         End If
 
-        ' Clear is a Double stepping by the default 1, so this runs only for 0 and 1; the fade-in
+        ' dblOpacity is a Double stepping by the default 1, so this runs only for 0 and 1; the fade-in
         ' is two steps with a 400001-pass wait between.
-        For Clear = 0 To Max_Opacity
+        For dblOpacity = 0 To Max_Opacity
             For i = 0 To 400000
             Next
-            Me.Opacity = Clear
+            Me.Opacity = dblOpacity
             Me.Refresh()
-        Next Clear
+        Next dblOpacity
 
     End Sub
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
-        Clear = 1
-        Do Until Clear < 0
-            Me.Opacity = Clear
-            Clear = Clear - 0.005
+        dblOpacity = 1
+        Do Until dblOpacity < 0
+            Me.Opacity = dblOpacity
+            dblOpacity = dblOpacity - 0.005
         Loop
         Me.Close()
     End Sub

@@ -60,14 +60,14 @@ Public Class frmAddFileFolder
         Dim fbDr As FbDataReader
         Dim fbDr1 As FbDataReader
         Dim strPname As String
-        Dim strPID As Integer
+        Dim intPID As Integer
         Try
             fbCmd = New FbCommand("select PF.profileid,PF.profilename from PROFILE PF, FOLDERPROFILE FP where PF.profileid = FP.PROFILEID AND FP.FOLDERID =@FOLDERID ORDER BY  FP.DEFAULTPROFILE ", fbcon)
             fbCmd.Parameters.Add("@FOLDERID", strParentpath.Substring(strParentpath.LastIndexOf("\") + 1))
             fbDr = fbCmd.ExecuteReader
             While fbDr.Read = True
                 strPname = fbDr.Item("PROFILENAME")
-                strPID = fbDr.Item("PROFILEID")
+                intPID = fbDr.Item("PROFILEID")
             End While
             fbCmd = New FbCommand
             fbCmd.Connection = fbcon
@@ -79,8 +79,8 @@ Public Class frmAddFileFolder
             End While
 
             cmbProfile.Text = strPname
-            intPFID = strPID
-            FillProfile(strPID)
+            intPFID = intPID
+            FillProfile(intPID)
             fbCmd.Dispose()
             fbDr.Close()
             fbDr1.Close()
@@ -210,11 +210,11 @@ Public Class frmAddFileFolder
         End If
     End Function
 
-    Public Sub AddFiileFolderForPaste(ByVal strPath As DataSet)
+    Public Sub AddFiileFolderForPaste(ByVal dsPaste As DataSet)
         Dim count As Int16
         Try
 
-            For count = 1 To strPath.Tables("Container").Rows.Count - 1
+            For count = 1 To dsPaste.Tables("Container").Rows.Count - 1
                 Me.lbxFile.Items.Add(collFolder(count))
                 Me.firstFileCount += 1
                 filessize += dsCutCopy.Tables("Container").Rows(count).Item("Size").ToString
@@ -752,15 +752,15 @@ Public Class frmAddFileFolder
     Public Function DuplicteCheck(ByVal strFnm As String, ByVal intSize As Integer) As Boolean
         Dim fbcmd, fbcmd1 As FbCommand
         Dim fbDr, fbDr1 As FbDataReader
-        Dim strfid As String
+        Dim strFolderID As String
         Dim arDate As String
         Dim newFrm As frmCopy
         Try
 
             If strMsg = "" Then
-                strfid = strParentpath.Substring(strParentpath.LastIndexOf("\") + 1)
+                strFolderID = strParentpath.Substring(strParentpath.LastIndexOf("\") + 1)
                 fbcmd = New FbCommand("select FILEID,FILENAME,FILESIZE,FILECREATEDDATE from CONTAINER where FOLDERID =@FOLDERID AND FILENAME =@FILENAME", fbcon)
-                fbcmd.Parameters.Add("@FOLDERID", strfid)
+                fbcmd.Parameters.Add("@FOLDERID", strFolderID)
                 fbcmd.Parameters.Add("@FILENAME", strFnm)
                 fbDr = fbcmd.ExecuteReader
                 fbDr.Read()

@@ -121,7 +121,7 @@ Public Class frmAdd_EditRepository
         Dim dr As DataRow
         Dim bytData() As Byte
         Dim fStream As FileStream
-        Dim Str As Stream
+        Dim stmScript As Stream
         Dim objFbScript As FbScript
         Dim strScript As String
         Dim strStatement As String
@@ -141,13 +141,13 @@ Public Class frmAdd_EditRepository
             If File.Exists(strScript & "NewDataScript.sql") Then
                 objFbScript = New FbScript(strScript & "NewDataScript.sql")
             Else
-                Str = Assembly.GetExecutingAssembly().GetManifestResourceStream(GetType(MainModule), "NewDataScript.sql")
+                stmScript = Assembly.GetExecutingAssembly().GetManifestResourceStream(GetType(MainModule), "NewDataScript.sql")
                 ' ReDim gives Length + 1 elements, and UBound is Length, so exactly Length bytes
                 ' are written. For example, a 100-byte resource gives an array of 101 and writes
                 ' 100 bytes.
-                ReDim bytData(Str.Length)
-                Str.Read(bytData, 0, CInt(Str.Length))
-                Str.Close()
+                ReDim bytData(stmScript.Length)
+                stmScript.Read(bytData, 0, CInt(stmScript.Length))
+                stmScript.Close()
                 Application.DoEvents()
                 fStream = New FileStream(strScript & "NewDataScript.sql", FileMode.Create, FileAccess.Write)
                 fStream.Write(bytData, 0, UBound(bytData))
@@ -538,14 +538,14 @@ Public Class frmAdd_EditRepository
     End Function
 
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
-        Dim ss As Integer
+        Dim hwndOwner As Integer
         Try
             ' The form handle is passed as the owner window of the folder browser.
-            ss = Me.Handle.ToInt32
+            hwndOwner = Me.Handle.ToInt32
 
             If OperMode = 1 OrElse OperMode = 3 Then
 
-                txtLoc.Text = modBrowseFolder.BrowseForFolder(ss, strDPETitle, False, True) ' getting the selected folder in string variable
+                txtLoc.Text = modBrowseFolder.BrowseForFolder(hwndOwner, strDPETitle, False, True) ' getting the selected folder in string variable
                 txtLoc.ToolTip = txtLoc.Text
                 If txtLoc.Text.Trim = "" Then   ' if no folder selected nothing to do
                     btnOk.Enabled = False
@@ -555,7 +555,7 @@ Public Class frmAdd_EditRepository
             ElseIf OperMode = 2 Then
                 Dim temPath As New TextBox
 
-                temPath.Text = modBrowseFolder.BrowseForFolder(ss, strDPETitle, False, True)
+                temPath.Text = modBrowseFolder.BrowseForFolder(hwndOwner, strDPETitle, False, True)
                 If temPath.Text.Trim <> "" Then
                     txtLoc.Text = temPath.Text.Trim
                     txtLoc.ToolTip = txtLoc.Text

@@ -4,13 +4,13 @@ Public Class frmDocsLocation
     Dim blnClose As Boolean
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim X As String, hwndOwner As Integer
+        Dim strFolder As String, hwndOwner As Integer
         Try
             hwndOwner = Me.Handle.ToInt32
-            X = BrowseForFolder(hwndOwner, strDPETitle, False, False)
-            If X <> "" Then
-                X = X.Trim
-                txtPath.Text = X & "\Melranex Data\"
+            strFolder = BrowseForFolder(hwndOwner, strDPETitle, False, False)
+            If strFolder <> "" Then
+                strFolder = strFolder.Trim
+                txtPath.Text = strFolder & "\Melranex Data\"
             End If
 
             Application.DoEvents()

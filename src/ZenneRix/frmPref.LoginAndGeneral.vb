@@ -508,8 +508,8 @@ Partial Public Class frmPref
     ''' </summary>
     Private Sub ChkAddins_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChkAddins.Click
         Try
-            Dim i As Boolean = ChkAddins.Checked
-            Select Case i.ToString
+            Dim blnChecked As Boolean = ChkAddins.Checked
+            Select Case blnChecked.ToString
                 Case "False"
                     ' Turning add-ins off saves the current Normal.dot as Normal_DVPost and
                     ' restores Normal_DVPre. Turning them on does the reverse. Each backup is

@@ -582,13 +582,13 @@ Partial Public Class frmPref
     Private Sub txtCheckOutLoc_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles txtCheckOutLoc.ButtonClick
         Try
 
-            Dim strPath As New FolderBrowserDialog
-            If strPath.ShowDialog = Windows.Forms.DialogResult.OK Then
+            Dim dlgFolder As New FolderBrowserDialog
+            If dlgFolder.ShowDialog = Windows.Forms.DialogResult.OK Then
                 ' Checked-out files go into a fixed subfolder of the chosen folder.
-                Me.txtCheckOutLoc.Text = strPath.SelectedPath & "\Melranex Checked Out Files"
+                Me.txtCheckOutLoc.Text = dlgFolder.SelectedPath & "\Melranex Checked Out Files"
 
             End If
-            strPath.Dispose()
+            dlgFolder.Dispose()
         Catch ex As Exception
 
         End Try

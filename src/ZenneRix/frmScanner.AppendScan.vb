@@ -199,7 +199,7 @@ Partial Public Class frmScanner
                         If blnchkSkipBlnkPg = True Then
 
                             If EZTwain.DIB_IsBlank(Hdib, dblInkCoverage) = False Then
-                                Err = EZTwain.DibWritePage(Hdib)
+                                WritePageResult = EZTwain.DibWritePage(Hdib)
 
                                 ' The counter counts only pages written to the file.
                                 intPageCount += 1
@@ -236,7 +236,7 @@ Partial Public Class frmScanner
                             End If
                         Else
 
-                            Err = EZTwain.DibWritePage(Hdib)
+                            WritePageResult = EZTwain.DibWritePage(Hdib)
                             intPageCount += 1
                             BarbtnPagecount.Caption = "Total Page" + "(s)" + " " + intPageCount.ToString
                             Dim hdibdisp As System.IntPtr = EZTwain.DIB_ToDibSection(Hdib)

@@ -299,7 +299,7 @@ Partial Public Class frmScanner
                                 If Not pbxImagePreview.Image Is Nothing Then pbxImagePreview.Image.Dispose()
                                 If blnchkSkipBlnkPg = True Then
                                     If EZTwain.DIB_IsBlank(Hdib, dblInkCoverage) = False Then
-                                        Err = EZTwain.DibWritePage(Hdib)
+                                        WritePageResult = EZTwain.DibWritePage(Hdib)
                                         ' Only written pages advance intCount, so blank pages that
                                         ' are skipped do not count toward the split size.
                                         intCount = intCount + 1
@@ -328,7 +328,7 @@ Partial Public Class frmScanner
                                         DeleteObject(Hdib)
                                     End If
                                 Else
-                                    Err = EZTwain.DibWritePage(Hdib)
+                                    WritePageResult = EZTwain.DibWritePage(Hdib)
                                     intCount = intCount + 1
                                     intPageCount = intPageCount + 1
                                     barbtnpagecount.Caption = "Total Page(s) " & intPageCount.ToString
@@ -495,7 +495,7 @@ Partial Public Class frmScanner
                                 If Not pbxImagePreview.Image Is Nothing Then pbxImagePreview.Image.Dispose()
                                 If blnchkSkipBlnkPg = True Then
                                     If EZTwain.DIB_IsBlank(Hdib, dblInkCoverage) = False Then
-                                        Err = EZTwain.DibWritePage(Hdib)
+                                        WritePageResult = EZTwain.DibWritePage(Hdib)
                                         intPageCount = intPageCount + 1
                                         barbtnpagecount.Caption = "Total Page(s) " & intPageCount.ToString
                                         Dim Hbmp2 As IntPtr = EZTwain.DIB_ToDibSection(Hdib)
@@ -522,7 +522,7 @@ Partial Public Class frmScanner
                                         End Try
                                     End If
                                 Else
-                                    Err = EZTwain.DibWritePage(Hdib)
+                                    WritePageResult = EZTwain.DibWritePage(Hdib)
                                     intPageCount = intPageCount + 1
                                     barbtnpagecount.Caption = "Total Page(s) " & intPageCount.ToString
                                     Dim Hbmp2 As IntPtr = EZTwain.DIB_ToDibSection(Hdib)

@@ -152,10 +152,9 @@ Partial Public Class frmScanner
     Private Hdib As System.IntPtr
     Private nScanState As Short
     ''' <summary>
-    ''' Inside this class the name Err refers to this field, so the Visual Basic Err object has to
-    ''' be fully qualified here.
+    ''' The result of the last DibWritePage.
     ''' </summary>
-    Private Err As System.IntPtr
+    Private WritePageResult As System.IntPtr
 
     Public strPTag As String = ""
     Private strptag_org As String = ""

@@ -297,7 +297,7 @@ Partial Public Class frmSearch
     ''' or an error occurs.
     ''' </summary>
     Private Function checkDate(ByVal strFileID As String, Optional ByVal dtRow As DataRow = Nothing) As Boolean
-        Dim dt As FbCommand = Nothing
+        Dim cmdDate As FbCommand = Nothing
         Dim cnt As Int16
         Try
             ' strDateCon names the CONTAINER column compared below; strDateConFld is set to the
@@ -312,15 +312,15 @@ Partial Public Class frmSearch
                 strDateCon = "FILECREATEDDATE"
                 strDateConFld = "FOLDERCREATEDATE"
             End If
-            dt = New FbCommand
-            dt.Connection = fbcon
+            cmdDate = New FbCommand
+            cmdDate.Connection = fbcon
             If rbtnDate.SelectedIndex = 0 Then
                 If dtRow Is Nothing Then
                     ' The range covers whole days, from midnight of From to 23:59 of Through.
-                    dt.CommandText = "SELECT count(*) FROM CONTAINER where " & strDateCon & ">= '" & Format(CDate(dtpFrom.Text.Trim), "MM/dd/yyyy 00:00:00") & "' AND " & strDateCon & " <=' " & Format(CDate(dtpThrough.Text), "MM/dd/yyyy 23:59:00") & "' and FileID = @FileID"
+                    cmdDate.CommandText = "SELECT count(*) FROM CONTAINER where " & strDateCon & ">= '" & Format(CDate(dtpFrom.Text.Trim), "MM/dd/yyyy 00:00:00") & "' AND " & strDateCon & " <=' " & Format(CDate(dtpThrough.Text), "MM/dd/yyyy 23:59:00") & "' and FileID = @FileID"
                     ' A missing FileID is sent as an empty string.
-                    dt.Parameters.Add("@FileID", If(strFileID, ""))
-                    cnt = dt.ExecuteScalar()
+                    cmdDate.Parameters.Add("@FileID", If(strFileID, ""))
+                    cnt = cmdDate.ExecuteScalar()
                     If cnt > 0 Then
                         Return True
                     Else
@@ -337,9 +337,9 @@ Partial Public Class frmSearch
                 If dtRow Is Nothing Then
                     ' The window runs from spnDays days before today up to today at midnight; with
                     ' 7 it starts a week back.
-                    dt.CommandText = "SELECT count(*) FROM CONTAINER where " & strDateCon & ">= '" & Format(Microsoft.VisualBasic.DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "'  AND " & strDateCon & " <=' " & Format(Today.Date, "MM/dd/yyyy HH:mm:ss") & "' and FileID = @FileID"
-                    dt.Parameters.Add("@FileID", If(strFileID, ""))
-                    cnt = dt.ExecuteScalar()
+                    cmdDate.CommandText = "SELECT count(*) FROM CONTAINER where " & strDateCon & ">= '" & Format(Microsoft.VisualBasic.DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "'  AND " & strDateCon & " <=' " & Format(Today.Date, "MM/dd/yyyy HH:mm:ss") & "' and FileID = @FileID"
+                    cmdDate.Parameters.Add("@FileID", If(strFileID, ""))
+                    cnt = cmdDate.ExecuteScalar()
                     If cnt > 0 Then
                         Return True
                     Else
@@ -353,12 +353,12 @@ Partial Public Class frmSearch
                     End If
                 End If
             Else
-                dt.Cancel()
+                cmdDate.Cancel()
             End If
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)
         Finally
-            If dt IsNot Nothing Then dt.Dispose()
+            If cmdDate IsNot Nothing Then cmdDate.Dispose()
         End Try
     End Function
 

@@ -111,7 +111,7 @@ Partial Public Class frmSearch
         Dim objcommand As FbCommand
         Dim drsearch As FbDataReader
         Dim blnCheckOut As Boolean
-        Dim strpath As String
+        Dim strExt As String
         Try
             Dim Arr(), subArr(), strPathArr() As String
             Try
@@ -162,11 +162,11 @@ Partial Public Class frmSearch
                                 End If
                                 ext = drsearch.Item("FILENAME")
                                 If InStr(ext, ".") > 0 Then
-                                    strpath = ext.Substring(ext.LastIndexOf("."))
+                                    strExt = ext.Substring(ext.LastIndexOf("."))
                                     ext = ext.Substring(ext.LastIndexOf("."))
                                 Else
                                     ext = "Dirgh"
-                                    strpath = "Dirgh"
+                                    strExt = "Dirgh"
                                 End If
                                 blnCheckOut = objmyimg.IsCheckOutbyMe(dtRow(9))
                                 If blnDocument Then
@@ -180,17 +180,17 @@ Partial Public Class frmSearch
                                 If nidx = -1 Then
                                     If blnDocument Then
                                         If blnCheckOut Then
-                                            iconList.Images.Add(objmyimg.GetDefaultIcon(strpath, 2, True))
-                                            IconArray.Add(strpath & "me")
+                                            iconList.Images.Add(objmyimg.GetDefaultIcon(strExt, 2, True))
+                                            IconArray.Add(strExt & "me")
                                         Else
-                                            iconList.Images.Add(objmyimg.GetDefaultIcon(strpath, 1, True))
-                                            IconArray.Add(strpath & "OutOthers")
+                                            iconList.Images.Add(objmyimg.GetDefaultIcon(strExt, 1, True))
+                                            IconArray.Add(strExt & "OutOthers")
                                         End If
                                         iconList.ColorDepth = ColorDepth.Depth32Bit
                                     Else
-                                        iconList.Images.Add(objmyimg.GetDefaultIcon(strpath, IconType.select_file, True))
+                                        iconList.Images.Add(objmyimg.GetDefaultIcon(strExt, IconType.select_file, True))
                                         iconList.ColorDepth = ColorDepth.Depth32Bit
-                                        IconArray.Add(strpath)
+                                        IconArray.Add(strExt)
                                     End If
                                     objMain.iconCombo.SmallImages = iconList
                                     objMain.iconCombo.Items.AddRange(New Object() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", iconList.Images.Count - 1, iconList.Images.Count - 1)})

@@ -924,21 +924,21 @@ Public Class frmVersionviewer
         Dim filesizestr As String
         Dim selRowHand() As Integer
         Dim i As Integer
-        Dim x As DataObject
-        x = New DataObject
+        Dim objClipboard As DataObject
+        objClipboard = New DataObject
         Try
 
             selRowHand = gvVersion.GetSelectedRows()
-            x = ClipboardData()
+            objClipboard = ClipboardData()
 
 
-            x.SetData("")
+            objClipboard.SetData("")
 
             ' Any file-drop data on the clipboard is replaced by an empty string before dsCutCopy
             ' is refilled.
-            If x.GetDataPresent(DataFormats.FileDrop) = True Then
+            If objClipboard.GetDataPresent(DataFormats.FileDrop) = True Then
                 Clipboard.SetDataObject("")
-                x.SetData("")
+                objClipboard.SetData("")
             End If
             objMain.cutCopyFlag = "Copy"
             dsCutCopy.Clear()
@@ -968,7 +968,7 @@ Public Class frmVersionviewer
                 MessageBox.Show(ex.ToString)
             End If
         Finally
-            x = Nothing
+            objClipboard = Nothing
             selRowHand = Nothing
         End Try
 
