@@ -1349,6 +1349,7 @@ Imports Lucene.Net.Search
                 Else
 
                   System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+                  blnSave = True
                   SaveToMelranex(FolderId, SavePath & strFileName & ".msg", strDesc, strVerNote)
                   AddEvent(FileId, AuditEvent.Add)
                 End If
@@ -1402,6 +1403,7 @@ Imports Lucene.Net.Search
                   End If
                 Else
                   System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+                  blnSave = True
                   SaveToMelranex(FolderId, SavePath & strFileName & ".msg", strDesc, strVerNote)
                   AddEvent(FileId, AuditEvent.Add)
                 End If
@@ -1455,6 +1457,7 @@ Imports Lucene.Net.Search
                   End If
                 Else
                   System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+                  blnSave = True
                   SaveToMelranex(FolderId, SavePath & strFileName & ".msg", strDesc, strVerNote)
                   AddEvent(FileId, AuditEvent.Add)
                 End If
@@ -1508,6 +1511,7 @@ Imports Lucene.Net.Search
                   End If
                 Else
                   System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+                  blnSave = True
                   SaveToMelranex(FolderId, SavePath & strFileName & ".msg", strDesc, strVerNote)
                   AddEvent(FileId, AuditEvent.Add)
                 End If
@@ -1561,6 +1565,7 @@ Imports Lucene.Net.Search
                   End If
                 Else
                   System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+                  blnSave = True
                   SaveToMelranex(FolderId, SavePath & strFileName & ".msg", strDesc, strVerNote)
                   AddEvent(FileId, AuditEvent.Add)
                 End If
@@ -1611,6 +1616,7 @@ Imports Lucene.Net.Search
                   End If
                 Else
                   System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
+                  blnSave = True
                   SaveToMelranex(FolderId, SavePath & strFileName & ".msg", strDesc, strVerNote)
                   AddEvent(FileId, AuditEvent.Add)
                 End If

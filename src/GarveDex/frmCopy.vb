@@ -21,10 +21,8 @@ Public Class frmCopy
             dr = cmd.ExecuteReader
             While dr.Read
                 lblTitle.Text = "This folder already contains a file named '" & dr.Item("filename") & "'."
-                ' The icon is looked up by the text from the last "." onward. A name with no dot
-                ' makes Substring throw, and the empty Catch then leaves the rest of the form
-                ' unfilled.
-                imlImage.Images.Add(objIcon.GetDefaultIcon(dr.Item("filename").Substring(dr.Item("filename").LastIndexOf(".")), 0, False))
+                ' The icon is looked up by the name's extension; a name with no dot has none.
+                imlImage.Images.Add(objIcon.GetDefaultIcon(IO.Path.GetExtension(dr.Item("filename")), 0, False))
                 objBytes = dr.Item("filesize")
 
                 ' 1048576 is 1024 * 1024. For example, 2621440 bytes shows "2.50 MB", and 5000

@@ -294,6 +294,8 @@ Public Class SaveFromOfficeTests
 
         Dim fileId = CStr(vault.Scalar("select fileid from container where filename = @p0 and folderid = @p1", "Budget for May.msg", "FD00000002"))
         Assert.Contains("See the figures.", File.ReadAllText(vault.Folder & "Docs/FD00000002/" & fileId & ".msg"))
+        ' The save is audited against the new file.
+        Assert.Equal(1, CInt(vault.Scalar("select count(*) from auditevent where fileid = @p0 and event = 0", fileId)))
         connect.OnBeginShutdown(custom)
     End Sub
 End Class
