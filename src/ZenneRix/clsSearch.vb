@@ -309,7 +309,7 @@ Public Class clsSearch
                                     ObjCheckCheckout.EditFile(gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, gvSearch.Columns("Path")).ToString, gvSearch.GetRowCellValue(gvSearch.FocusedRowHandle, gvSearch.Columns("Name")).ToString, False)
                                 End If
                                 Change_Icon()
-                                gdSearch.DataSource = (objMain.dtSearch.Tables(0))
+                                gdSearch.RefreshDataSource()
                                 ObjCheckCheckout = Nothing
                             Else
                                 If InStr(filename, ".") <> 0 Then
@@ -1068,7 +1068,7 @@ Public Class clsSearch
                 Next
                 ObjProgress.Dispose()
                 Change_Icon()
-                gdSearch.DataSource = (objMain.dtSearch.Tables(0))
+                gdSearch.RefreshDataSource()
                 ObjCheckCheckout = Nothing
             End If
         Catch ex As Exception
@@ -1182,7 +1182,7 @@ Public Class clsSearch
 
                 ' Icons are refreshed even when the dialog is cancelled.
                 Change_Icon()
-                gdSearch.DataSource = (objMain.dtSearch.Tables(0))
+                gdSearch.RefreshDataSource()
                 frmChkin.Dispose()
             End If
         Catch ex As Exception
@@ -1193,7 +1193,7 @@ Public Class clsSearch
     End Sub
 
     ''' <summary>
-    ''' Recomputes the Icon column (index 10) of every row in the shared search table from the
+    ''' Recomputes the Icon column (index 10) of every row in this tab's search table from the
     ''' current checkout state. A row is treated as a folder or a file when "FD" or "FL" appears
     ''' anywhere in its FileID; rows with neither keep their icon.
     ''' </summary>
@@ -1205,22 +1205,24 @@ Public Class clsSearch
         Dim indx As Integer
         Dim f_chkout As Boolean
         Dim idx_NEWLIST As Integer
+        ' This tab's own table: objMain.dtSearch holds only the newest search's.
+        Dim dtResults As DataTable = gdSearch.DataSource
         indx = 0
-        For v As Integer = indx To objMain.dtSearch.Tables(0).Rows.Count - 1
-            strFileID = objMain.dtSearch.Tables(0).Rows(v)("FileID")
+        For v As Integer = indx To dtResults.Rows.Count - 1
+            strFileID = dtResults.Rows(v)("FileID")
             ' Folder rows get fixed icon values: 18 when IsCheckOut returns True, 14 when it
             ' returns False with f set, and 0 otherwise.
             If InStr(strFileID, "FD") > 0 Then
                 If IsCheckOut(strFileID, f) Then
-                    objMain.dtSearch.Tables(0).Rows(v).Item(10) = 18
+                    dtResults.Rows(v).Item(10) = 18
                 ElseIf f Then
-                    objMain.dtSearch.Tables(0).Rows(v).Item(10) = 14
+                    dtResults.Rows(v).Item(10) = 14
                 Else
-                    objMain.dtSearch.Tables(0).Rows(v).Item(10) = 0
+                    dtResults.Rows(v).Item(10) = 0
                 End If
             ElseIf InStr(strFileID, "FL") > 0 Then
                 f_chkout = objmyimg.IsCheckOut(strFileID)
-                strIconKey = objMain.dtSearch.Tables(0).Rows(v)("Name")
+                strIconKey = dtResults.Rows(v)("Name")
                 If InStr(strIconKey, ".") > 0 Then
                     strExtension = strIconKey.Substring(strIconKey.LastIndexOf("."))
                     strIconKey = strIconKey.Substring(strIconKey.LastIndexOf("."))
@@ -1266,7 +1268,7 @@ Public Class clsSearch
                     objMain.iconCombo.Items.AddRange(New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("", iconList.Images.Count - 1, (iconList.Images.Count - 1))})
                     nidx = IconArray.Count - 1
                 End If
-                objMain.dtSearch.Tables(0).Rows(v).Item(10) = nidx
+                dtResults.Rows(v).Item(10) = nidx
                 ' idx here is the class field, which nothing in this class assigns, so nidx goes
                 ' back to -1 and the next row repeats the IconArray lookup.
                 nidx = idx
@@ -1290,7 +1292,7 @@ Public Class clsSearch
                     ObjCheckCheckout.UndoCheckout(gvSearch.GetDataRow(aRowsSelected(idx)))
                 Next
                 Change_Icon()
-                gdSearch.DataSource = (objMain.dtSearch.Tables(0))
+                gdSearch.RefreshDataSource()
             End If
         Catch ex As Exception
             If Err.Number = 91 Then

@@ -113,6 +113,22 @@ Public Class AuditSearchTests
         Dim id = CStr(Scalar("select fileid from container where filename='invoice-march.txt'"))
         DoubleClickRow(main, 0)
         Assert.Equal(1, CInt(Scalar("select count(*) from auditevent where fileid=@p0 and event=15", id)))
+        ' A check-out from this tab after a newer search in a new tab keeps this tab's own results.
+        Dim first = main.tabcMain.SelectedTabPage
+        main.tabcMain.SelectedTabPage = main.tabcMain.TabPages.Cast(Of DevExpress.XtraTab.XtraTabPage)().First(Function(p) CStr(p.Tag) = "<New Tab>")
+        Application.DoEvents()
+        Assert.Equal({"letter.txt"}, Search(main, Sub(f)
+                                                      f.tbxSearchText.Text = "letter"
+                                                      f.cbkFileName.Checked = True
+                                                  End Sub))
+        main.tabcMain.SelectedTabPage = first
+        Application.DoEvents()
+        editXml("CheckoutPath", Vault.DataFolder & "-out")
+        Directory.CreateDirectory(Vault.DataFolder & "-out")
+        SelectRow(main, "invoice-march.txt")
+        Click(main.miCheckout_Search)
+        Assert.Equal("1", CStr(Scalar("select checkoutflg from container where fileid=@p0", id)))
+        Assert.Equal({"invoice-march.txt"}, ResultNames(main))
         Vault.Stop()
     End Sub
 
