@@ -434,45 +434,39 @@ Partial Public Class frmOpenDesk
                         End If
                     Next
 
-                ' Unlike ListFolderContents, this branch still leaves out folders and files whose
-                ' attributes are exactly one of these hidden combinations.
                 Case Else
                     For Each strEntry In arrayStringdir
-                        If FileSystem.GetAttr(strEntry) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(strEntry) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Directory And FileSystem.GetAttr(strEntry) <> FileAttribute.Hidden + FileAttribute.Directory And FileSystem.GetAttr(strEntry) <> &H2416 Then
-                            ils = New ListViewItem(strEntry.Substring(strEntry.LastIndexOf("\") + 1))
-                            ils.ImageIndex = 0
+                        ils = New ListViewItem(strEntry.Substring(strEntry.LastIndexOf("\") + 1))
+                        ils.ImageIndex = 0
 
-                            ils.Tag = strEntry
-                            ils.SubItems.Add("")
-                            ils.SubItems.Add("File Folder")
-                            ils.SubItems.Add(System.IO.Directory.GetCreationTime(strEntry).ToString)
-                            lvdrfl.Items.Add(ils)
-                        End If
+                        ils.Tag = strEntry
+                        ils.SubItems.Add("")
+                        ils.SubItems.Add("File Folder")
+                        ils.SubItems.Add(System.IO.Directory.GetCreationTime(strEntry).ToString)
+                        lvdrfl.Items.Add(ils)
                     Next
 
                     For Each strEntry In arrayStringfile
-                        If FileSystem.GetAttr(strEntry) <> FileAttribute.Hidden AndAlso FileSystem.GetAttr(strEntry) <> FileAttribute.ReadOnly + FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(strEntry) <> FileAttribute.Hidden + FileAttribute.System + FileAttribute.Archive AndAlso FileSystem.GetAttr(strEntry) <> FileAttribute.Hidden + FileAttribute.System Then
-                            strFileName = strEntry.Substring(strEntry.LastIndexOf("\") + 1)
-                            ilist = New ListViewItem(strFileName)
-                            ilist.Tag = strEntry
+                        strFileName = strEntry.Substring(strEntry.LastIndexOf("\") + 1)
+                        ilist = New ListViewItem(strFileName)
+                        ilist.Tag = strEntry
 
-                            objfile = New System.IO.FileInfo(strEntry)
-                            flsize = (objfile.Length / 1024)
-                            If flsize = 0 Then
-                                flsize = 1
-                            End If
-                            ilist.SubItems.Add(flsize.ToString + " KB")
-
-                            If (InStr(strEntry, ".") > 0) Then
-                                strFileType = GetExtensionInfo(strEntry.Substring(strEntry.LastIndexOf(".")))
-                                ilist.SubItems.Add(strFileType)
-                            Else
-                                ilist.SubItems.Add("File")
-                            End If
-                            ilist.SubItems.Add(objfile.CreationTime.ToString)
-                            filliconitem(ilist, strFileName)
-                            lvdrfl.Items.Add(ilist)
+                        objfile = New System.IO.FileInfo(strEntry)
+                        flsize = (objfile.Length / 1024)
+                        If flsize = 0 Then
+                            flsize = 1
                         End If
+                        ilist.SubItems.Add(flsize.ToString + " KB")
+
+                        If (InStr(strEntry, ".") > 0) Then
+                            strFileType = GetExtensionInfo(strEntry.Substring(strEntry.LastIndexOf(".")))
+                            ilist.SubItems.Add(strFileType)
+                        Else
+                            ilist.SubItems.Add("File")
+                        End If
+                        ilist.SubItems.Add(objfile.CreationTime.ToString)
+                        filliconitem(ilist, strFileName)
+                        lvdrfl.Items.Add(ilist)
                     Next
             End Select
 

@@ -511,13 +511,22 @@ Public Class BrowseJobsTests
     <Fact>
     Public Sub ImportReopensAtTheLastFolderAndFilesFromIt()
         Dim main = Start()
-        Dim dir = DesktopFolder(), listed As String() = Nothing
+        Dim dir = DesktopFolder(), listed As String() = Nothing, opened As String() = Nothing
+        ' With hidden items shown, as the user's Explorer setting says, the opened folder lists its hidden one.
+        Directory.CreateDirectory(Path.Combine(dir, ".notes"))
         Dim pick = Sub(d As frmOpenDesk, name As String)
                        d.lvdrfl.Items.Cast(Of ListViewItem)().Where(Function(i) i.Text = name).ToList().ForEach(Sub(i) i.Selected = True)
                        d.btnOk.PerformClick()
                        d.Close() ' OK with nothing picked leaves the dialog open
                    End Sub
         Try
+            ShowHiddenFolder = 1
+            ImportDialog(main, Sub(d)
+                                   DoubleClickItem(d, Path.GetFileName(dir))
+                                   opened = d.lvdrfl.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
+                                   d.Close()
+                               End Sub)
+            ShowHiddenFolder = 2
             ImportDialog(main, Sub(d)
                                    DoubleClickItem(d, Path.GetFileName(dir))
                                    pick(d, "a.txt")
@@ -528,8 +537,10 @@ Public Class BrowseJobsTests
                                    pick(d, "b.txt")
                                End Sub)
         Finally
+            ShowHiddenFolder = 2
             Directory.Delete(dir, True)
         End Try
+        Assert.Contains(opened, Function(n) n.EndsWith(".notes"))
         Assert.Equal({"a.txt", "b.txt", "sub"}, listed.OrderBy(Function(n) n))
         Assert.Equal(1, CInt(Scalar("select count(*) from container where filename='b.txt'")))
         Assert.Empty(boxes)
