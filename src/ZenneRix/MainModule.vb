@@ -387,7 +387,7 @@ Partial Module MainModule
             'It will create Default cabinet while installing
             Dim cabinetCon As New FirebirdSql.Data.Firebird.FbConnection
             cabinetCon.ConnectionString = "Local Server=" & Environment.MachineName & _
-            ";Database=" + databasePath + "\Tab\DVPSDB.FDB;User=SYSDBA;Password=masterkey"
+            ";Database=" + databasePath + "\Tab\DVPSDB.FDB;User=SYSDBA;Password=" & dbPwd
             cabinetCon.Open()
             Dim FbCom As New FbCommand
             ' CREATE THE COMMAND
