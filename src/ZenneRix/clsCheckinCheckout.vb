@@ -219,6 +219,8 @@ Public Class clsCheckinCheckout
                     filesize = FileLen(strCheckinPath & "\" & inp(1))
                     objFileServer.strVersionNote = strVNote
                     If Not objFileServer.DoAction(clsFileServer.Action.Xcopy, strCheckinPath & "\" & inp(1), strMainPath & "\" & inp(0) & strExtn, drcont) Then
+                        ' The server file takes its own name back, so the record still finds it.
+                        objFileServer.DoAction(clsFileServer.Action.Rename, FilePath.Substring(0, FilePath.LastIndexOf("\") + 1) & newver & strExtn, FilePath, drcont)
                         Trans.Rollback()
                         Trans.Dispose()
                         Exit Sub
