@@ -151,10 +151,10 @@ Partial Public Class clsExplorerGridFill
     ''' </summary>
     Sub InitDocsDrFFGV(ByVal node As TreeListNode, Optional ByVal blnParentNode As Boolean = False)
         Dim dtb As DataRow
-        Dim fbcmd As FbCommand, fbcmdFiles As FbCommand
-        Dim fbRdr As FbDataReader, fbRdrFiles As FbDataReader
+        Dim fbcmd As FbCommand = Nothing, fbcmdFiles As FbCommand = Nothing
+        Dim fbRdr As FbDataReader = Nothing, fbRdrFiles As FbDataReader = Nothing
         Dim dst As DataSet = New DataSet
-        Dim dt As DataTable
+        Dim dt As DataTable = Nothing
         Dim strFile As String, strPrimFile As String
         Dim blnCheckOut As Boolean
         Dim strFileExt As String, blnUseSafeIcon As Boolean
@@ -360,11 +360,11 @@ Partial Public Class clsExplorerGridFill
                 MessageBox.Show(ex.ToString)
             End If
         Finally
-            fbRdr.Close()
-            fbcmd.Dispose()
-            fbRdrFiles.Close()
-            fbcmdFiles.Dispose()
-            dt.Dispose()
+            If fbRdr IsNot Nothing Then fbRdr.Close()
+            If fbcmd IsNot Nothing Then fbcmd.Dispose()
+            If fbRdrFiles IsNot Nothing Then fbRdrFiles.Close()
+            If fbcmdFiles IsNot Nothing Then fbcmdFiles.Dispose()
+            If dt IsNot Nothing Then dt.Dispose()
             dst.Dispose()
 
         End Try

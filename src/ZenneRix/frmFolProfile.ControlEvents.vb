@@ -180,7 +180,7 @@ Partial Public Class frmFolProfile
                     imglist.Images.Add(Image.FromStream(MyStream))
                     ' imglist2 is filled in the same order as imglist, so a combo index also picks
                     ' the matching image in imglist2 for pictFolfil.
-                    imglist2.Images.Add(Image.FromStream(MyStream))
+                    imglist2.Images.Add(Image.FromStream(New MemoryStream(MyData)))
                 End If
             Next
             cmbIcon.Properties.LargeImages = imglist

@@ -347,6 +347,7 @@ Partial Public Class frmMain
             Dim strRootTag As String = Mid(trvExplorer.FocusedNode.RootNode.Tag, 1, 2)
             If strRootTag = "LC" Then
 
+                ReDim copyStr(0)
                 copyStr(0) = trvExplorer.FocusedNode.Item(1)
                 ' The second argument True keeps the file list on the clipboard after the
                 ' application exits.
@@ -455,6 +456,7 @@ Partial Public Class frmMain
             cutCopyFlag = "Cut"
             Dim strRootTag As String = Mid(trvExplorer.FocusedNode.RootNode.Tag, 1, 2)
             If strRootTag = "LC" Then
+                ReDim copyStr(0)
                 copyStr(0) = trvExplorer.FocusedNode.Item(1)
                 System.Windows.Forms.Clipboard.SetDataObject(New System.Windows.Forms.DataObject(System.Windows.Forms.DataFormats.FileDrop, copyStr), True)
             ElseIf strRootTag = "DV" Or strRootTag = "SV" Then

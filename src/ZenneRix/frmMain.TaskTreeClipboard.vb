@@ -367,6 +367,7 @@ Partial Public Class frmMain
                 Else
                     ' When no grid rows are reported selected, the focused tree node's path is
                     ' used instead.
+                    ReDim copyStr(0)
                     copyStr(0) = trvExplorer.FocusedNode.Item(1)
                 End If
                 ' Passing True keeps the data on the clipboard after the application exits.
@@ -410,6 +411,7 @@ Partial Public Class frmMain
                         Next
                     End If
                 Else
+                    ReDim copyStr(0)
                     copyStr(0) = trvExplorer.FocusedNode.Item(1)
                 End If
                 Clipboard.SetDataObject(New DataObject(DataFormats.FileDrop, copyStr), True)

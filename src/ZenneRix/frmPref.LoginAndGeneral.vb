@@ -252,7 +252,7 @@ Partial Public Class frmPref
                 Dim rReg1 As RegistryKey
                 ' The Alluser value decides whether the Run entry goes under LocalMachine (all
                 ' users) or CurrentUser.
-                rReg1 = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True)
+                rReg1 = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser")
                 Dim strAllUser As String = rReg1.GetValue("AllUser")
                 If strAllUser = "True" Then
                     Dim rReg As RegistryKey
@@ -269,7 +269,7 @@ Partial Public Class frmPref
                 editXml("Startdocs", True)
             Else
                 Dim rReg1 As RegistryKey
-                rReg1 = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser", True)
+                rReg1 = Registry.LocalMachine.OpenSubKey("Software\Melranex\DVSingleUser")
                 Dim strAllUser As String = rReg1.GetValue("AllUser")
                 If strAllUser = "True" Then
                     Dim rReg As RegistryKey

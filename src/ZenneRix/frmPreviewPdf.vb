@@ -135,7 +135,7 @@ Public Class frmPreviewPdf
                         End If
                         strFileId = objMain.gvActiveView.GetRowCellValue(objMain.gvActiveView.FocusedRowHandle, objMain.gvActiveView.Columns("Path"))
 
-                        strfladrs = Path.GetTempPath + "Melranex\" + strFileId.Substring(strFileId.LastIndexOf("\") + 1) + ext.ToLower
+                        strfladrs = Path.GetTempPath + "Melranex\" + strFileId.Substring(strFileId.LastIndexOf("\") + 1) + Path.GetExtension(strflname).ToLower
                     Else
                         strFileId = ""
                         strfladrs = objMain.gvActiveView.GetRowCellValue(objMain.gvActiveView.FocusedRowHandle, objMain.gvActiveView.Columns("Path"))
