@@ -126,6 +126,25 @@ Public Class BrowseJobsTests
             Directory.Delete(b, True)
         End Try
     End Sub
+
+    ''' <summary>Two local items copied from the grid, then their folder copied from the tree: the clipboard holds the folder alone.</summary>
+    <Fact>
+    Public Sub ALocalFolderCopiedFromTheTreeAfterTwoItemsIsCopiedAlone()
+        Dim main = Start()
+        Dim dir = DesktopFolder()
+        Try
+            Focus(main, Node(main, "LC", "Desktop", Path.GetFileName(dir)))
+            SelectRow(main, "a.txt")
+            main.gvActiveView.SelectRow(Array.IndexOf(Names(main), "sub"))
+            Click(main.miCopy)
+            Assert.Equal(2, CType(Clipboard.GetDataObject().GetData(DataFormats.FileDrop), String()).Length)
+            blnClickOnGrid = False
+            Click(main.miCopy)
+            Assert.Equal({dir}, CType(Clipboard.GetDataObject().GetData(DataFormats.FileDrop), String()))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
 #End Region
 
 #Region "Vault items"
