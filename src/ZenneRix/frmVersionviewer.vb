@@ -261,6 +261,8 @@ Public Class frmVersionviewer
                 If Show_Error = True Then
                     DevExpress.XtraEditors.XtraMessageBox.Show(ex.ToString)
                 End If
+                ' The restore stops here; the outer handler rolls the transaction back.
+                Throw
             End Try
             'Send the selected version into version table and delete from Fileversion table.
             myCmd = New FbCommand("select filesize from fileversion where fileid=@fileid", fbcon, myTrans)
@@ -279,9 +281,10 @@ Public Class frmVersionviewer
             frmNotes.AcceptButton = frmNotes.btnOK
             frmNotes.tbxSavesearch.Properties.MaxLength = 250
             frmNotes.tbxSavesearch.Focus()
-            ' Cancelling returns without Commit and the Finally block only disposes the
-            ' transaction. By this point the rename and copy have already run.
+            ' Cancelling returns without Commit and the Finally block disposes the transaction.
+            ' The rename and copy have already run, so the current file takes its own name back.
             If frmNotes.ShowDialog() = DialogResult.Cancel Then
+                clsFS.DoAction(clsFileServer.Action.Rename, strPath & strFileMaxVer & ext, Filepath & ext, drFile)
                 Me.Cursor = Cursr
                 Exit Sub
             Else

@@ -198,6 +198,17 @@ Public Class VaultJobsTests
         Assert.Equal("second", File.ReadAllText(Path.Combine(folder, id & ".txt")))
         Assert.Equal(1, Count("select count(*) from fileversion where fileid starting with @p0", id))
         Assert.Equal("first", File.ReadAllText(Path.Combine(folder, id & "00001.txt")))
+        ' Making the old version current, cancelled at the notes prompt, leaves the files as they were.
+        SelectRow(main, "plan.txt")
+        WhenShown(Of frmVersionviewer)(Sub(v)
+                                           v.gvVersion.FocusedRowHandle = Enumerable.Range(0, v.gvVersion.RowCount).First(Function(h) CStr(v.gvVersion.GetRowCellValue(h, "FILEID")) = id & "00001")
+                                           WhenShown(Of frmSaveSearch)(Sub(n) n.DialogResult = DialogResult.Cancel)
+                                           v.btnOk.PerformClick()
+                                           v.Close()
+                                       End Sub)
+        Click(main.miVersionHistory)
+        Assert.Equal({"first", "second"}, Directory.GetFiles(folder, id & "*").Select(Function(f) File.ReadAllText(f)).OrderBy(Function(t) t))
+        Assert.Equal("second", File.ReadAllText(Path.Combine(folder, id & ".txt")))
         Vault.Stop()
     End Sub
 
