@@ -126,7 +126,7 @@ Public Class clsSearch
     ''' The popup menu and its items belong to objMain and are shared by every search tab. The
     ''' fields are WithEvents, so each clsSearch instance attaches its own Handles methods to the
     ''' same items, and one click runs the handler of every open instance. That is why the handlers
-    ''' first compare intSelTagPage (or intInxno) with the selected tab before acting.
+    ''' first compare intSelTagPage with the selected tab before acting.
     ''' </summary>
     Private Sub SetPopupMen()
         Try
@@ -582,13 +582,12 @@ Public Class clsSearch
 
     ''' <summary>
     ''' Sets which items of the shared popup are visible for the focused row. It runs only when the
-    ''' selected tab's Name equals intInxno, the value that the latest constructor wrote. A row with
-    ''' an empty Name leaves the menu as it was.
+    ''' selected tab is this search's own tab. A row with an empty Name leaves the menu as it was.
     ''' </summary>
     Private Sub SetPopMenu()
         Try
             Dim Checkout_status As Boolean
-            If intInxno = CDbl(objMain.tabcMain.SelectedTabPage.Name) Then
+            If Me.intSelTagPage = objMain.tabcMain.SelectedTabPageIndex Then
                 If Not (gvSearch.GetDataRow(gvSearch.FocusedRowHandle)("Name").ToString = "") Then
                     If gvSearch.GetDataRow(gvSearch.FocusedRowHandle).Item("path").ToString.Substring(gvSearch.GetDataRow(gvSearch.FocusedRowHandle).Item("Path").ToString.LastIndexOf("\") + 1, 2) = "FD" Then
                         miOpen.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
@@ -1878,7 +1877,7 @@ Public Class clsSearch
             ElseIf e.KeyCode = Keys.Delete Then
                 Try
                     Dim idx As Short
-                    If intInxno = CDbl(objMain.tabcMain.SelectedTabPage.Name) Then
+                    If Me.intSelTagPage = objMain.tabcMain.SelectedTabPageIndex Then
                         If Not objMain.blnSearchTreeGrid Then
 
 

@@ -24,9 +24,9 @@ Partial Public Class frmSearch
                         End If
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         End If
                     End If
                 ElseIf blnOwner = True And blnChkby = True And blnDate = True And blnSize = True And blnVer = True Then
@@ -53,21 +53,21 @@ Partial Public Class frmSearch
 
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
                         End If
@@ -76,7 +76,7 @@ Partial Public Class frmSearch
                     If rbtnDate.SelectedIndex = 0 Then
                         strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <= '" & Me.dtpThrough.Text & "'"
                     ElseIf rbtnDays.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' "
                     End If
                 ElseIf blnOwner = True And blnChkby = True And blnDate = True And blnSize = False And blnVer = True Then
                     If rbtnDate.SelectedIndex = 0 Then
@@ -90,12 +90,12 @@ Partial Public Class frmSearch
                         End If
 
                     ElseIf rbtnDays.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' "
                         If strDateCon = "FILECREATEDDATE" Then
                             If strOption <> "VERSIONNOTE" Then
-                                strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
+                                strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' "
                             Else
-                                strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
+                                strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' "
                             End If
                         End If
 
@@ -141,9 +141,9 @@ Partial Public Class frmSearch
                         End If
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         End If
                     End If
                 ElseIf blnOwner = True And blnChkby = False And blnDate = True And blnSize = True And blnVer = True Then
@@ -170,21 +170,21 @@ Partial Public Class frmSearch
 
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') And " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') And " & " substrlen(fileid,1,10)='" & strFOLID & "' and " & " USERID ='" & strUID.Trim & "' AND FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
                         End If
@@ -193,7 +193,7 @@ Partial Public Class frmSearch
                     If rbtnDate.SelectedIndex = 0 Then
                         strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <= '" & Me.dtpThrough.Text & "'"
                     ElseIf rbtnDays.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' "
                     End If
                 ElseIf blnOwner = True And blnChkby = False And blnDate = True And blnSize = False And blnVer = True Then
                     If rbtnDate.SelectedIndex = 0 Then
@@ -203,9 +203,9 @@ Partial Public Class frmSearch
                         End If
 
                     ElseIf rbtnDays.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' "
                         If strDateCon = "FILECREATEDDATE" Then
-                            strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and  USERID='" & strUID.Trim & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
+                            strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and  USERID='" & strUID.Trim & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' "
                         End If
 
                     End If
@@ -213,7 +213,7 @@ Partial Public Class frmSearch
                     If rbtnDate.SelectedIndex = 0 Then
                         strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <= '" & Me.dtpThrough.Text & "'"
                     ElseIf rbtnDays.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' "
                     End If
                 ElseIf blnOwner = False And blnChkby = False And blnDate = True And blnSize = False And blnVer = True Then
                     If rbtnDate.SelectedIndex = 0 Then
@@ -226,7 +226,7 @@ Partial Public Class frmSearch
                             End If
                         End If
                     ElseIf rbtnDays.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' "
                         If strDateCon = "FILECREATEDDATE" Then
                             If strOption <> "VERSIONNOTE" Then
                                 strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Me.dtpFrom.Text & "' AND FILECREATEDATE <= '" & Me.dtpThrough.Text & "'"
@@ -293,9 +293,9 @@ Partial Public Class frmSearch
                         End If
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         End If
                     End If
                 ElseIf blnOwner = False And blnChkby = True And blnDate = True And blnSize = True And blnVer = True Then
@@ -322,23 +322,23 @@ Partial Public Class frmSearch
                         End If
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
 
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
 
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
                         End If
@@ -352,9 +352,9 @@ Partial Public Class frmSearch
                         End If
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                         End If
                     End If
                 ElseIf blnOwner = False And blnChkby = False And blnDate = True And blnSize = True And blnVer = True Then
@@ -380,21 +380,21 @@ Partial Public Class frmSearch
                         End If
                     ElseIf rbtnDays.SelectedIndex = 0 Then
                         If cmbSize.Text = "At least" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE >= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
                         ElseIf cmbSize.Text = "At most" Then
-                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                            strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                             If strDateCon = "FILECREATEDDATE" Then
                                 If strOption <> "VERSIONNOTE" Then
-                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 Else
-                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
+                                    strSqlAllVer = "select * from fileversion where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and " & " substrlen(fileid,1,10)='" & strFOLID & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' and  FILESIZE <= '" & CStr(Me.spnSize.Text * 1024) & "'"
                                 End If
                             End If
                         End If
@@ -425,7 +425,7 @@ Partial Public Class frmSearch
                     If rbtnDate.SelectedIndex = 0 Then
                         strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "' and CHECKOUTFLG='1' and  " & strDateCon & ">= '" & Me.dtpFrom.Text & "' AND " & strDateCon & " <= '" & Me.dtpThrough.Text & "'"
                     ElseIf rbtnDays.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' "
                     End If
                 ElseIf blnOwner = False And blnChkby = True And blnDate = True And blnSize = False And blnVer = True Then
                     If rbtnDate.SelectedIndex = 0 Then
@@ -439,12 +439,12 @@ Partial Public Class frmSearch
                         End If
 
                     ElseIf rbtnDays.SelectedIndex = 0 Then
-                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
+                        strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  CHECKOUTBY ='" & strCkby.Trim & "'and CHECKOUTFLG='1' and " & strDateCon & ">= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND " & strDateCon & " <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' "
                         If strDateCon = "FILECREATEDDATE" Then
                             If strOption <> "VERSIONNOTE" Then
-                                strSqlAllVer = "SELECT * FROM FILEVERSION WHERE  SUBSTRLEN(FILEID,1,10) ='" & strFOLID & "' and USERID ='" & strUID.Trim & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
+                                strSqlAllVer = "SELECT * FROM FILEVERSION WHERE  SUBSTRLEN(FILEID,1,10) ='" & strFOLID & "' and USERID ='" & strUID.Trim & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' "
                             Else
-                                strSqlAllVer = "SELECT * FROM FILEVERSION WHERE  (upper(" & strOption & ") like '%" & strSearch & "%') and  SUBSTRLEN(FILEID,1,10) ='" & strFOLID & "' and USERID ='" & strUID.Trim & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy hh:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy hh:mm:ss") & "' "
+                                strSqlAllVer = "SELECT * FROM FILEVERSION WHERE  (upper(" & strOption & ") like '%" & strSearch & "%') and  SUBSTRLEN(FILEID,1,10) ='" & strFOLID & "' and USERID ='" & strUID.Trim & "' and FILECREATEDATE>= '" & Format(DateAdd(DateInterval.Day, -spnDays.Value, Today.Date), "MM/dd/yyyy HH:mm:ss") & "' AND FILECREATEDATE <= '" & Format(Today.Date, "MM/dd/yyyy 23:59:59") & "' "
                             End If
                         End If
                     End If

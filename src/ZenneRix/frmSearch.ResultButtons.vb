@@ -45,6 +45,7 @@ Partial Public Class frmSearch
                             fbCmd.Parameters.Add("@FID", fbdrSearch("FILEID").ToString.Substring(0, 10))
                             Dim strFileName As String
                             strFileName = fbCmd.ExecuteScalar
+                            strPathAr = Split(GetPath(fbdrSearch("FILEID"), strFileName, 0, Nothing), ">")
                             If Not strFileName Is Nothing Then
                                 dtRow(0) = strFileName.ToString
                                 dtRow(1) = ""

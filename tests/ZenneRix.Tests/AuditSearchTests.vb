@@ -129,6 +129,10 @@ Public Class AuditSearchTests
         Click(main.miCheckout_Search)
         Assert.Equal("1", CStr(Scalar("select checkoutflg from container where fileid=@p0", id)))
         Assert.Equal({"invoice-march.txt"}, ResultNames(main))
+        ' The Delete key in this older tab deletes its file too.
+        Dim older = main.gvActiveView
+        older.GetType().GetMethod("RaiseKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(older, {New KeyEventArgs(Keys.Delete)})
+        Assert.Equal(0, CInt(Scalar("select count(*) from container where fileid=@p0", id)))
         Vault.Stop()
     End Sub
 
