@@ -295,12 +295,12 @@ Partial Public Class clsExplorer
                                                 Dim cmdAudittr As New FbCommand
                                                 cmdAudittr.Connection = fbcon
                                                 ' The timestamp comes from the server, not the
-                                                ' client clock. In a .NET custom format, "/" and ":"
-                                                ' become the current culture's separators, so the
-                                                ' literal follows the client's regional settings.
+                                                ' client clock. It is written with the invariant
+                                                ' culture's separators, whatever the client's
+                                                ' regional settings.
                                                 ' Both FILENAME and FILEID must match, otherwise no
                                                 ' row is updated.
-                                                cmdAudittr.CommandText = "update container set FILEACCESSEDDATE = '" & Format(GetServerDateTime(Nothing), "MM/dd/yyyy H:mm:ss") & "' where FILENAME = @FILENAME AND FILEID = @FILEID"
+                                                cmdAudittr.CommandText = "update container set FILEACCESSEDDATE = '" & GetServerDateTime(Nothing).ToString("MM/dd/yyyy H:mm:ss", InvariantCulture) & "' where FILENAME = @FILENAME AND FILEID = @FILEID"
                                                 cmdAudittr.Parameters.Add(New FbParameter("@FILENAME", CStr(Me.gvExplorer.GetDataRow(gvExplorer.FocusedRowHandle)("Name"))))
                                                 cmdAudittr.Parameters.Add(New FbParameter("@FILEID", strFlPath.Substring(strFlPath.LastIndexOf("\") + 1)))
                                                 cmdAudittr.ExecuteNonQuery()
@@ -352,7 +352,7 @@ Partial Public Class clsExplorer
                                                     AddEvent(strFlPath.Substring(strFlPath.LastIndexOf("\") + 1), AuditEvent.FileExport, Nothing, False)
                                                     Dim cmdAudittr As New FbCommand
                                                     cmdAudittr.Connection = fbcon
-                                                    cmdAudittr.CommandText = "update container set FILEACCESSEDDATE = '" & Format(GetServerDateTime(Nothing), "MM/dd/yyyy H:mm:ss") & "' where FILENAME = @FILENAME AND FILEID = @FILEID"
+                                                    cmdAudittr.CommandText = "update container set FILEACCESSEDDATE = '" & GetServerDateTime(Nothing).ToString("MM/dd/yyyy H:mm:ss", InvariantCulture) & "' where FILENAME = @FILENAME AND FILEID = @FILEID"
                                                     cmdAudittr.Parameters.Add(New FbParameter("@FILENAME", CStr(Me.gvExplorer.GetDataRow(gvExplorer.FocusedRowHandle)("Name"))))
                                                     cmdAudittr.Parameters.Add(New FbParameter("@FILEID", strFlPath.Substring(strFlPath.LastIndexOf("\") + 1)))
                                                     cmdAudittr.ExecuteNonQuery()
@@ -483,18 +483,20 @@ Partial Public Class clsExplorer
     ''' </summary>
     Public Function CheckoutFileCheck(ByVal strFlID As String) As Boolean
         Try
-            Dim cmdCheck As New FbCommand("select CHECKOUTFLG from CONTAINER where FILEID = @FILEID", fbcon)
-            cmdCheck.Parameters.Add(New FbParameter("@FILEID", strFlID))
-            Dim dr As FbDataReader = cmdCheck.ExecuteReader
-            While dr.Read
-                ' The first row holding "0" or "1" decides the result, and rows with other values
-                ' are skipped.
-                If dr("CHECKOUTFLG") = "0" Then
-                    Return False
-                ElseIf dr("CHECKOUTFLG") = "1" Then
-                    Return True
-                End If
-            End While
+            Using cmdCheck As New FbCommand("select CHECKOUTFLG from CONTAINER where FILEID = @FILEID", fbcon)
+                cmdCheck.Parameters.Add(New FbParameter("@FILEID", strFlID))
+                Using dr As FbDataReader = cmdCheck.ExecuteReader
+                    While dr.Read
+                        ' The first row holding "0" or "1" decides the result, and rows with other values
+                        ' are skipped.
+                        If dr("CHECKOUTFLG") = "0" Then
+                            Return False
+                        ElseIf dr("CHECKOUTFLG") = "1" Then
+                            Return True
+                        End If
+                    End While
+                End Using
+            End Using
         Catch ex As Exception
             If Show_Error Then MessageBox.Show(ex.ToString)
         End Try

@@ -216,8 +216,10 @@ Public Class BrowseJobsTests
         Diagnostics.Process.Start("chmod", "+x """ & Path.Combine(desktop, "xdg-open") & """").WaitForExit()
         Environment.SetEnvironmentVariable("PATH", desktop & ":" & savedPath)
         ' The program finds the rundll32.exe stand-in beside it, in the folder it is started from.
-        Dim savedFolder = Environment.CurrentDirectory
+        Dim savedFolder = Environment.CurrentDirectory, savedCulture = Threading.Thread.CurrentThread.CurrentCulture
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        ' Regional settings that write dates as 17.12.2026 and times with dots.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
         Try
             Focus(main, Node(main, "DV", "My Cabinet"))
             DoubleClickRow(main, "letter.txt")
@@ -228,6 +230,7 @@ Public Class BrowseJobsTests
         Finally
             Environment.SetEnvironmentVariable("PATH", savedPath)
             Environment.CurrentDirectory = savedFolder
+            Threading.Thread.CurrentThread.CurrentCulture = savedCulture
         End Try
         Dim stored = Path.Combine(strMainPath, "FD00000002", id & ".txt")
         Assert.Equal({stored}, File.ReadAllLines(opened))
