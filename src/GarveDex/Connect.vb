@@ -1625,7 +1625,8 @@ Imports Lucene.Net.Search
 
             Catch ex As Exception
             End Try
-            MyCommand.Dispose()
+            ' An item of a type not saved here, such as a meeting request, makes no command.
+            If MyCommand IsNot Nothing Then MyCommand.Dispose()
           Next ' For Every File in the selected Outlook Items
           ' Cleared after the loop so that Yes All does not carry into the next run.
           strMsg = String.Empty

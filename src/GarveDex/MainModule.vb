@@ -106,7 +106,7 @@ Module MainModule
             xdoc = New XmlDocument
             xdoc.XmlResolver = Nothing
 
-            xdoc.Load(Registry.CurrentUser.OpenSubKey("Software\Melranex", False).GetValue("ApplicationPath") & "\DVP Docs\DVP.xml")
+            xdoc.Load(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\DVP.xml")
 
             xml = xdoc.DocumentElement
             xe = xdoc.CreateElement(tagname.ToLower)
@@ -114,7 +114,7 @@ Module MainModule
             ' This always appends, even when the tag already exists. getXml returns the first
             ' match, so adding a tag again does not change the value read back.
             xml.AppendChild(xe)
-            xdoc.Save(Registry.CurrentUser.OpenSubKey("Software\Melranex", False).GetValue("ApplicationPath") & "\DVP Docs\DVP.xml")
+            xdoc.Save(System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Melranex\DVP.xml")
         Catch ex As Exception
 
         End Try

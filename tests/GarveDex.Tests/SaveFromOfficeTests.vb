@@ -296,6 +296,10 @@ Public Class SaveFromOfficeTests
         Assert.Contains("See the figures.", File.ReadAllText(vault.Folder & "Docs/FD00000002/" & fileId & ".msg"))
         ' The save is audited against the new file.
         Assert.Equal(1, CInt(vault.Scalar("select count(*) from auditevent where fileid = @p0 and event = 0", fileId)))
+        ' An item of a type not saved (a meeting request) comes first: the mail after it is still saved.
+        host.Explorer.Selection = New Outlook.Selection(New Object(), New Outlook.MailItem With {.Subject = "Minutes", .Body = "Agreed."})
+        ClickAndAnswer(save, Sub(f) PickCabinet(f, "My Cabinet"), Sub(f) Find(Of Button)(f, "btnOk").PerformClick())
+        Assert.Equal(1, CInt(vault.Scalar("select count(*) from container where filename = @p0", "Minutes.msg")))
         connect.OnBeginShutdown(custom)
     End Sub
 End Class
