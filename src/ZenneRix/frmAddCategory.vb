@@ -401,10 +401,11 @@ Public Class frmAddCategory
                 Next i
             End If
             cmd.Dispose()
-            ' Reached only when every statement succeeded. Any exception is swallowed and the
-            ' dialog stays open.
+            ' Reached only when every statement succeeded. On an exception the error is shown and
+            ' the dialog stays open.
             Me.DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
         End Try
     End Sub

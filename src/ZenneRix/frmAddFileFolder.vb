@@ -615,7 +615,8 @@ Public Class frmAddFileFolder
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
-
+            ' The OK handler does not close the dialog as if the import had succeeded.
+            Throw
         Finally
 
         End Try

@@ -492,7 +492,7 @@ Partial Public Class frmFolProfile
     ''' <summary>
     ''' One NEWFOLDERPROFILE call is made per row whose Add cell is "1", passing the folder tag, the
     ''' profile id and "1" or "0" for Default. Rows not marked as added send nothing. The command is
-    ''' created on myTrans, and nothing here commits it.
+    ''' created on myTrans, and nothing here commits it; an error is passed on to the caller.
     ''' </summary>
     Private Sub savedata()
         Try
@@ -527,6 +527,8 @@ Partial Public Class frmFolProfile
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
+            ' The caller's save stops and its transaction is rolled back.
+            Throw
         End Try
     End Sub
 End Class

@@ -31,7 +31,7 @@ Public Class frmTemp
     End Sub
 
     Private Sub btnYes_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnYes.Click
-        ' Any exception skips the OK result and leaves this dialog open, with no message shown.
+        ' Any exception skips the OK result; the error is shown and the dialog closes.
         Try
             Select Case DeleteMode
                 Case "D"
@@ -69,6 +69,8 @@ Public Class frmTemp
             Me.DialogResult = DialogResult.OK
             Me.Close()
         Catch ex As Exception
+            If Show_Error Then MessageBox.Show(ex.ToString)
+            Me.Close()
         End Try
     End Sub
 
