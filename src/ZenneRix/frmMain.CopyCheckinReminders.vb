@@ -45,7 +45,7 @@ Partial Public Class frmMain
             intSel = gvActiveView.GetSelectedRows
 
             Dim strploc As String
-            strploc = trvExplorer.FocusedNode.ParentNode.Id
+            strploc = trvExplorer.FocusedNode.ParentNode?.Id.ToString
             Try
                 intCountFld = 0
                 'Loop through each row selected on datagrid

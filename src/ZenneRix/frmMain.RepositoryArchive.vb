@@ -175,9 +175,10 @@ Partial Public Class frmMain
             tmpPkeyArr(0) = dtContainer.Columns("fileid")
             dtContainer.PrimaryKey = tmpPkeyArr
 
-            ExportDocs(DocFolderPath, blnSafeLogin, blnSafeInfo, blnSafeInfo, strFolder)
             ' blnExport is set to True by ExportDocs when an exception is caught at any depth of
-            ' the recursion.
+            ' the recursion; each run starts it afresh.
+            blnExport = False
+            ExportDocs(DocFolderPath, blnSafeLogin, blnSafeInfo, blnSafeInfo, strFolder)
             If blnExport = False Then
                 dlgWaiting.Dispose()
                 XtraMessageBox.Show(Message("A225"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Information)

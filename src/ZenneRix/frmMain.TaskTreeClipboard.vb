@@ -180,8 +180,9 @@ Partial Public Class frmMain
             ' Resetting bolnode lets RefreshTree1 reload the starting node once. Expanded
             ' descendants are reloaded by the recursion itself.
             bolnode = False
-            ' The "SV" node itself is never refreshed from here.
-            If trvnode.Tag = "SV" Then
+            ' The "SV" node itself, and nodes outside the vault such as the local computer's, are
+            ' never refreshed from here.
+            If trvnode.Tag = "SV" OrElse Not (trvnode.RootNode.Tag = "DV" OrElse trvnode.RootNode.Tag = "SV") Then
                 Exit Sub
             End If
             RefreshTree1(trvnode)

@@ -1184,8 +1184,8 @@ Public Class frmPreviewPdf
         Try
             If icntr < ipgcnt And icntr >= 0 Then
                 EZTwain.DIB_SelectPageToLoad(icntr)
-                Hdib1 = EZTwain.DIB_LoadFromFilename(strfladrs)
-                Return Hdib1
+                ' The caller frees the handle, so it is not kept for the close.
+                Return EZTwain.DIB_LoadFromFilename(strfladrs)
 
             End If
         Catch ex As Exception

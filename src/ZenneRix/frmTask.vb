@@ -60,7 +60,7 @@ Public Class frmTask
         AddHandler cmdSave.Click, AddressOf cmdSave_Click
     End Sub
     Public Sub New(ByVal DocumentsId As String)
-        Me.New("Task Out", True, "C"c)
+        Me.New(True, Nothing, "C"c)
         cbxDocuments.Checked = True
         Dim objdeldir As New clsDeleteFileFolders("")
         Dim ArrDocID() As String
