@@ -301,7 +301,8 @@ Partial Public Class frmPref
             End If
 
             ' A changed checkout folder is copied to the new location before the old one is
-            ' deleted with everything in it. The new path is only saved after the move.
+            ' deleted with everything in it, unless the new one lies inside it. The new path is
+            ' only saved after the move.
             If strCheckoutPath.Trim <> txtCheckOutLoc.Text.Trim Then
                 'if path not exist then create path and copy data in those directory
                 If System.IO.Directory.Exists(txtCheckOutLoc.Text.Trim) = False Then
@@ -309,13 +310,13 @@ Partial Public Class frmPref
                     Dim strOldCheckoutPath As String = strCheckoutPath.Trim
                     If System.IO.Directory.Exists(strOldCheckoutPath) = True Then
                         copyDirectory(strOldCheckoutPath, txtCheckOutLoc.Text.Trim)
-                        System.IO.Directory.Delete(strOldCheckoutPath, True)
+                        If Not (txtCheckOutLoc.Text.Trim & "\").Replace("\", System.IO.Path.DirectorySeparatorChar).StartsWith((strOldCheckoutPath & "\").Replace("\", System.IO.Path.DirectorySeparatorChar)) Then System.IO.Directory.Delete(strOldCheckoutPath, True)
                     End If
                 Else
                     Dim strOldCheckoutPath As String = strCheckoutPath.Trim
                     If System.IO.Directory.Exists(strOldCheckoutPath) = True Then
                         copyDirectory(strOldCheckoutPath, txtCheckOutLoc.Text.Trim)
-                        System.IO.Directory.Delete(strOldCheckoutPath, True)
+                        If Not (txtCheckOutLoc.Text.Trim & "\").Replace("\", System.IO.Path.DirectorySeparatorChar).StartsWith((strOldCheckoutPath & "\").Replace("\", System.IO.Path.DirectorySeparatorChar)) Then System.IO.Directory.Delete(strOldCheckoutPath, True)
                     End If
                 End If
                 editXml("CheckoutPath", txtCheckOutLoc.Text.Trim)

@@ -272,6 +272,8 @@ Partial Public Class frmPref
             If Not Directory.Exists(Dst) Then Directory.CreateDirectory(Dst)
             Dim Folders As String() = Directory.GetFileSystemEntries(Src)
             For Each Folder As String In Folders
+                ' A destination inside the source is not copied into itself.
+                If (Folder & Path.DirectorySeparatorChar).Replace("\", Path.DirectorySeparatorChar) = Dst.Replace("\", Path.DirectorySeparatorChar) Then Continue For
                 If Directory.Exists(Folder) Then
                     Call copyDirectory(Folder, Dst + Path.GetFileName(Folder))
                     Continue For
@@ -460,6 +462,7 @@ Partial Public Class frmPref
                         xPath = xPath.Substring(0, xPath.LastIndexOf("."))
                     End If
                     reader.Delete(New Lucene.Net.Index.Term("path", xPath))
+                    reader.Close()
                 Catch ex As Exception
                     reader.Close()
                 End Try
@@ -476,7 +479,8 @@ Partial Public Class frmPref
     End Sub
     ''' <summary>
     ''' Builds one Lucene document for the file. Files whose name without extension is longer than
-    ''' ten characters are skipped, because the name is taken as the file ID.
+    ''' ten characters are skipped, because the name is taken as the file ID. Either way the writer
+    ''' that CreateIndexing left open is closed.
     ''' </summary>
     Private Sub addOfficeDocument(ByVal path As String)
         Dim doc As New Lucene.Net.Documents.Document
@@ -492,10 +496,12 @@ Partial Public Class frmPref
             fname = path.ToString.Substring(path.ToString.LastIndexOf("\") + 1)
             If InStr(fname, ".", CompareMethod.Binary) Then
                 If fname.Substring(0, fname.LastIndexOf(".")).Length > 10 Then
+                    writer.Close()
                     Exit Sub
                 End If
             Else
                 If fname.ToString.Length > 10 Then
+                    writer.Close()
                     Exit Sub
                 End If
             End If
@@ -554,7 +560,9 @@ Partial Public Class frmPref
                 writer.Close()
                 reader.Close()
             Catch ex As Exception
-
+                writer.Close()
+                reader.Close()
+                If Show_Error = True Then MessageBox.Show(ex.ToString)
             End Try
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)

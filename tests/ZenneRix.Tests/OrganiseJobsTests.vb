@@ -213,7 +213,19 @@ Public Class OrganiseJobsTests
                                   f.btnok.PerformClick()
                               End Sub)
         main.miPreferences.PerformClick()
+        ' A check-out folder chosen inside the old one keeps the checked-out files.
+        Dim old = Vault.DataFolder & "-out"
+        Directory.CreateDirectory(old)
+        File.WriteAllText(Path.Combine(old, "plan.txt"), "mine")
+        editXml("CheckoutPath", old)
+        WhenShown(Of frmPref)(Sub(f)
+                                  OpenPage(f, "General")
+                                  f.txtCheckOutLoc.Text = old & "\Melranex Checked Out Files"
+                                  f.btnok.PerformClick()
+                              End Sub)
+        main.miPreferences.PerformClick()
         watch.Stop()
+        Assert.Equal("mine", File.ReadAllText(Path.Combine(old, "Melranex Checked Out Files", "plan.txt")))
         Assert.Equal(If(before.ToLower = "false", "True", "False"), getXml("ShowProfile"))
         Assert.Empty(texts) ' OK sets the Office add-in's LoadBehavior under the keys the installer made
         Vault.Stop()
