@@ -251,7 +251,7 @@ Partial Public Class frmSearch
                     If strOption <> "VERSIONNOTE" Then
                         strSqlAllVer = "SELECT * FROM FILEVERSION WHERE  SUBSTRLEN(FILEID,1,10) ='" & strFOLID & "'"
                     Else
-                        strSqlAllVer = "SELECT * FROM FILEVERSION WHERE  SUBSTRLEN(FILEID,1,10) ='" & strFOLID & "'"
+                        strSqlAllVer = "SELECT * FROM FILEVERSION WHERE  (upper(" & strOption & ") like '%" & strSearch & "%') and  SUBSTRLEN(FILEID,1,10) ='" & strFOLID & "'"
                     End If
                 ElseIf blnOwner = True And blnChkby = False And blnDate = False And blnSize = False And blnVer = False Then
                     strSqlCon = "SELECT * FROM CONTAINER where " & " (upper(" & strOption & ") like '%" & strSearch & "%') and FILEID ='" & strFOLID & "' and  OWNERID='" & strUID.Trim & "'"

@@ -227,7 +227,7 @@ Partial Public Class frmSearch
                     For j = 0 To strttsearch.Length - 1
 
                         If j = 0 Then
-                            strMul = "UPPER(fileversion.VersionNote) like '" & UCase(Replace(strttsearch(j), "'", "''")) & "%'"
+                            strMul = "UPPER(fileversion.VersionNote) like '%" & UCase(Replace(strttsearch(j), "'", "''")) & "%'"
                         Else
                             strMul = strMul + " AND UPPER(fileversion.VersionNote) like '%" & UCase(Replace(strttsearch(j), "'", "''")) & "%'"
                         End If

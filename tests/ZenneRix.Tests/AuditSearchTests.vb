@@ -153,6 +153,34 @@ Public Class AuditSearchTests
         Vault.Stop()
     End Sub
 
+    ''' <summary>All words in version notes: the words are found anywhere in an older version's note.</summary>
+    <Fact>
+    Public Sub VersionNoteSearchFindsAllWordsInAnOlderVersionsNote()
+        AnswerMessageBoxes()
+        Dim main = Vault.Start()
+        Show_Error = True
+        Dim id = AddFile(main, "plan.txt", "first", Sub(f) f.txtVersionnote.Text = "draft for the client")
+        editXml("CheckoutPath", Vault.DataFolder & "-out")
+        Directory.CreateDirectory(Vault.DataFolder & "-out")
+        Focus(main, Cabinet(main))
+        SelectRow(main, "plan.txt")
+        main.miCheckOutFile.PerformClick()
+        SelectRow(main, "plan.txt")
+        WhenShown(Of frmCheckin)(Sub(f)
+                                     f.chkNewVersion.Checked = True
+                                     f.btnOk.PerformClick()
+                                 End Sub)
+        main.miCheckInFile.PerformClick()
+        RunSearch(main, Sub(f)
+                            f.tbxSearchText.Text = "client draft"
+                            f.cbkVersionNote.Checked = True
+                            f.rbtnOpt.SelectedIndex = 1
+                            f.rbtnVersion.SelectedIndex = 1
+                        End Sub)
+        Assert.Contains(id & "00001", main.dtSearch.Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r(9))))
+        Vault.Stop()
+    End Sub
+
     ''' <summary>Picks the combo's item shown as name, as the user does.</summary>
     Private Shared Sub Pick(combo As DevExpress.XtraEditors.ComboBoxEdit, name As String)
         combo.SelectedItem = combo.Properties.Items.Cast(Of Object)().First(Function(i) i.ToString() = name)
