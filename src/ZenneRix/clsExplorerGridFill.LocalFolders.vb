@@ -527,6 +527,10 @@ Partial Public Class clsExplorerGridFill
             If Show_Error Then
                 MessageBox.Show(ex.ToString)
             End If
+            ' As in gdfillMycomputerFolder: the folder that cannot be listed is left for its parent.
+            XtraMessageBox.Show(Message("A56"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            objMain.trvExplorer.FocusedNode = objMain.trvExplorer.FocusedNode.ParentNode
+            treeClickEvent()
         End Try
     End Sub
 #End Region

@@ -64,10 +64,16 @@ Public Class BrowseJobsTests
             DoubleClickRow(main, Path.GetFileName(dir))
             Assert.Equal(Path.GetFileName(dir), CStr(main.trvExplorer.FocusedNode.GetValue(0)))
             Assert.Equal({"..", "sub", "a.txt"}, Names(main))
+            Assert.Empty(Boxes)
+            ' A folder gone since the tree listed it is told, and its parent is shown again.
+            Dim gone = Node(main, "LC", "Desktop", Path.GetFileName(dir), "sub")
+            Directory.Delete(Path.Combine(dir, "sub"))
+            Focus(main, gone)
+            Assert.Contains(Message("A56"), Boxes)
+            Assert.Equal({"..", "a.txt"}, Names(main))
         Finally
             Directory.Delete(dir, True)
         End Try
-        Assert.Empty(boxes)
     End Sub
 
     <Fact>
