@@ -447,6 +447,8 @@ NextLoop:
                         hBitmap = IntPtr.Zero
                         Exit Sub
                     End If
+                    ' The page was loaded only to see that it can be read.
+                    EZTwain.DIB_Free(hBitmap)
                     ' The view is audited and the access date stored only after the file has
                     ' loaded.
                     AddEvent((strPath.Substring(strPath.LastIndexOf("\") + 1)), AuditEvent.View, Nothing, False)

@@ -523,11 +523,17 @@ Public Class frmPreviewPdf
 
                 If introtate > 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    objimage = Image.FromHbitmap(EZTwain.DIB_ToDibSection(EZTwain.DIB_Rotate90(hdibPage, introtate)))
+                    Dim hdibRotated As IntPtr = EZTwain.DIB_Rotate90(hdibPage, introtate)
+                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibRotated)
+                    objimage = Image.FromHbitmap(hDibSection)
+                    EZTwain.DIB_Free(hDibSection)
+                    EZTwain.DIB_Free(hdibRotated)
                     EZTwain.DIB_Free(hdibPage)
                 ElseIf introtate = 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    objimage = Image.FromHbitmap(EZTwain.DIB_ToDibSection(hdibPage))
+                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
+                    objimage = Image.FromHbitmap(hDibSection)
+                    EZTwain.DIB_Free(hDibSection)
                     EZTwain.DIB_Free(hdibPage)
                 End If
             Else
@@ -639,11 +645,17 @@ Public Class frmPreviewPdf
 
                 If introtate > 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    objimage = Image.FromHbitmap(EZTwain.DIB_ToDibSection(EZTwain.DIB_Rotate90(hdibPage, introtate)))
+                    Dim hdibRotated As IntPtr = EZTwain.DIB_Rotate90(hdibPage, introtate)
+                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibRotated)
+                    objimage = Image.FromHbitmap(hDibSection)
+                    EZTwain.DIB_Free(hDibSection)
+                    EZTwain.DIB_Free(hdibRotated)
                     EZTwain.DIB_Free(hdibPage)
                 ElseIf introtate = 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    objimage = Image.FromHbitmap(EZTwain.DIB_ToDibSection(hdibPage))
+                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
+                    objimage = Image.FromHbitmap(hDibSection)
+                    EZTwain.DIB_Free(hDibSection)
                     EZTwain.DIB_Free(hdibPage)
                 End If
             Else
@@ -785,12 +797,18 @@ Public Class frmPreviewPdf
 
                 If introtate > 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    objimage = Image.FromHbitmap(EZTwain.DIB_ToDibSection(EZTwain.DIB_Rotate90(hdibPage, introtate)))
-                    DeleteObject(hdibPage)
+                    Dim hdibRotated As IntPtr = EZTwain.DIB_Rotate90(hdibPage, introtate)
+                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibRotated)
+                    objimage = Image.FromHbitmap(hDibSection)
+                    EZTwain.DIB_Free(hDibSection)
+                    EZTwain.DIB_Free(hdibRotated)
+                    EZTwain.DIB_Free(hdibPage)
                 ElseIf introtate = 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    objimage = Image.FromHbitmap(EZTwain.DIB_ToDibSection(hdibPage))
-                    DeleteObject(hdibPage)
+                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
+                    objimage = Image.FromHbitmap(hDibSection)
+                    EZTwain.DIB_Free(hDibSection)
+                    EZTwain.DIB_Free(hdibPage)
                 End If
             Else
                 If ext.ToLower = ".ico" Then
@@ -948,12 +966,18 @@ Public Class frmPreviewPdf
 
                 If introtate > 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    objimage = Image.FromHbitmap(EZTwain.DIB_ToDibSection(EZTwain.DIB_Rotate90(hdibPage, introtate)))
-                    DeleteObject(hdibPage)
+                    Dim hdibRotated As IntPtr = EZTwain.DIB_Rotate90(hdibPage, introtate)
+                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibRotated)
+                    objimage = Image.FromHbitmap(hDibSection)
+                    EZTwain.DIB_Free(hDibSection)
+                    EZTwain.DIB_Free(hdibRotated)
+                    EZTwain.DIB_Free(hdibPage)
                 ElseIf introtate = 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    objimage = Image.FromHbitmap(EZTwain.DIB_ToDibSection(hdibPage))
-                    DeleteObject(hdibPage)
+                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
+                    objimage = Image.FromHbitmap(hDibSection)
+                    EZTwain.DIB_Free(hDibSection)
+                    EZTwain.DIB_Free(hdibPage)
                 End If
             Else
                 If ext.ToLower = ".ico" Then
@@ -1207,7 +1231,7 @@ Public Class frmPreviewPdf
 
                     Dim HDibsection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
                     img = Image.FromHbitmap(HDibsection)
-                    DeleteObject(hdibPage)
+                    EZTwain.DIB_Free(hdibPage)
                     DeleteObject(HDibsection)
                 Else
                     If (ext.ToLower = ".ico") Then
@@ -1278,12 +1302,18 @@ Public Class frmPreviewPdf
 
                 If introtate > 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    objimage = Image.FromHbitmap(EZTwain.DIB_ToDibSection(EZTwain.DIB_Rotate90(hdibPage, introtate)))
-                    DeleteObject(hdibPage)
+                    Dim hdibRotated As IntPtr = EZTwain.DIB_Rotate90(hdibPage, introtate)
+                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibRotated)
+                    objimage = Image.FromHbitmap(hDibSection)
+                    EZTwain.DIB_Free(hDibSection)
+                    EZTwain.DIB_Free(hdibRotated)
+                    EZTwain.DIB_Free(hdibPage)
                 ElseIf introtate = 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    objimage = Image.FromHbitmap(EZTwain.DIB_ToDibSection(hdibPage))
-                    DeleteObject(hdibPage)
+                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
+                    objimage = Image.FromHbitmap(hDibSection)
+                    EZTwain.DIB_Free(hDibSection)
+                    EZTwain.DIB_Free(hdibPage)
                 End If
             Else
                 If ext.ToLower = ".ico" Then
@@ -1390,12 +1420,18 @@ Public Class frmPreviewPdf
 
                     If introtate > 0 Then
                         Dim hdibPage As IntPtr = getimage()
-                        objimage = Image.FromHbitmap(EZTwain.DIB_ToDibSection(EZTwain.DIB_Rotate90(hdibPage, introtate)))
-                        DeleteObject(hdibPage)
+                        Dim hdibRotated As IntPtr = EZTwain.DIB_Rotate90(hdibPage, introtate)
+                        Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibRotated)
+                        objimage = Image.FromHbitmap(hDibSection)
+                        EZTwain.DIB_Free(hDibSection)
+                        EZTwain.DIB_Free(hdibRotated)
+                        EZTwain.DIB_Free(hdibPage)
                     ElseIf introtate = 0 Then
                         Dim hdibPage As IntPtr = getimage()
-                        objimage = Image.FromHbitmap(EZTwain.DIB_ToDibSection(hdibPage))
-                        DeleteObject(hdibPage)
+                        Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
+                        objimage = Image.FromHbitmap(hDibSection)
+                        EZTwain.DIB_Free(hDibSection)
+                        EZTwain.DIB_Free(hdibPage)
                     End If
                 Else
                     If (ext.ToLower = ".ico") Then
@@ -1728,12 +1764,18 @@ Public Class frmPreviewPdf
             If ext = ".pdf" Or ext = ".tif" Or ext = ".tiff" Then
                 If introtate > 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    objimage = Image.FromHbitmap(EZTwain.DIB_ToDibSection(EZTwain.DIB_Rotate90(hdibPage, introtate)))
-                    DeleteObject(hdibPage)
+                    Dim hdibRotated As IntPtr = EZTwain.DIB_Rotate90(hdibPage, introtate)
+                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibRotated)
+                    objimage = Image.FromHbitmap(hDibSection)
+                    EZTwain.DIB_Free(hDibSection)
+                    EZTwain.DIB_Free(hdibRotated)
+                    EZTwain.DIB_Free(hdibPage)
                 ElseIf introtate = 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    objimage = Image.FromHbitmap(EZTwain.DIB_ToDibSection(hdibPage))
-                    DeleteObject(hdibPage)
+                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
+                    objimage = Image.FromHbitmap(hDibSection)
+                    EZTwain.DIB_Free(hDibSection)
+                    EZTwain.DIB_Free(hdibPage)
                 End If
             Else
                 If ext.ToLower = ".ico" Then
