@@ -240,6 +240,7 @@ Public Class clsCheckinCheckout
                 Catch ex As Exception
                     Trans.Rollback()
                     Trans.Dispose()
+                    Throw
                 End Try
             Else
                 ' Without versioning, the server file is overwritten in place and the stored
@@ -271,10 +272,10 @@ Public Class clsCheckinCheckout
                 Comm.ExecuteNonQuery()
             End If
 
-            ' The outer handler swallows every exception, so a failed check-in shows nothing
-            ' unless a message was shown earlier.
+            ' A failed check-in is shown by the outer handler and logs no check-in event.
             AddEvent(FilePath.Substring(FilePath.LastIndexOf("\") + 1, 10), AuditEvent.Checkin, Nothing, False)
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

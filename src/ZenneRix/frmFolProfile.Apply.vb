@@ -266,7 +266,7 @@ Partial Public Class frmFolProfile
 
         Catch ex As Exception
 
-            If Show_Error Then MessageBox.Show(ex.ToString)
+            If Show_Error Then MessageBox.Show(ex.ToString) Else XtraMessageBox.Show(Me, ex.Message, strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             If blnInTrans Then myTrans.Rollback()
 
         Finally

@@ -544,6 +544,8 @@ Partial Public Class frmMain
             End With
         Catch ex As Exception
             If Show_Error = True Then MessageBox.Show(ex.ToString)
+            ' The cut stops before the stored files are deleted.
+            Throw
         Finally
             If fbcToDel IsNot Nothing Then fbcToDel.Dispose()
         End Try
