@@ -349,9 +349,9 @@ Partial Public Class frmMain
                         dsCutCopy.Tables("Container").Rows(intTagCount)("parentTag") = strPCFileTag
                         ' The source type is read from the two characters after the source's last
                         ' backslash. A folder is refused when the destination path contains the
-                        ' source's path up to that backslash.
+                        ' source's path (the folder itself or one below it) or is its parent's path.
                         If dsCutCopy.Tables("Container").Rows(intTagCount)("SFilepath").ToString.Substring(dsCutCopy.Tables("Container").Rows(intTagCount)("SFilepath").ToString.LastIndexOf("\") + 1, 2) = "FD" Then
-                            If InStr(dsCutCopy.Tables("Container").Rows(intTagCount)("Dfilepath"), dsCutCopy.Tables("Container").Rows(intTagCount)("Sfilepath").ToString.Substring(0, dsCutCopy.Tables("Container").Rows(intTagCount)("Sfilepath").ToString.LastIndexOf("\"))) <> 0 Then
+                            If InStr(dsCutCopy.Tables("Container").Rows(intTagCount)("Dfilepath"), dsCutCopy.Tables("Container").Rows(intTagCount)("Sfilepath").ToString) <> 0 OrElse dsCutCopy.Tables("Container").Rows(intTagCount)("Dfilepath").ToString = dsCutCopy.Tables("Container").Rows(intTagCount)("Sfilepath").ToString.Substring(0, dsCutCopy.Tables("Container").Rows(intTagCount)("Sfilepath").ToString.LastIndexOf("\")) Then
                                 XtraMessageBox.Show(Message("A59"), strDPETitle, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                                 Exit Sub
                             End If

@@ -184,7 +184,7 @@ Partial Public Class frmMain
                                         Exit Sub
                                     End If
                                     Select Case UCase(Mid(nodFolder.Tag, 1, 2))
-                                        Case "DV", "MN", "MWN", "LC"
+                                        Case "DV", "MN", "MW", "LC"
                                             e.Effect = DragDropEffects.None
                                         Case "MC"
                                             If nodFolder.Level = 1 Then
@@ -222,7 +222,7 @@ Partial Public Class frmMain
                                     End Select
                                 Else
                                     Select Case UCase(Mid(nodFolder.Tag, 1, 2))
-                                        Case "DV", "MN", "MWN", "LC"
+                                        Case "DV", "MN", "MW", "LC"
                                             e.Effect = DragDropEffects.None
                                         Case "MC"
                                             If nodFolder.Level = 1 Then
@@ -275,7 +275,7 @@ Partial Public Class frmMain
                             ' prefix test.
                             Case Else
                                 Select Case UCase(Mid(nodFolder.Tag, 1, 2))
-                                    Case "DV", "MN", "MWN", "LC"
+                                    Case "DV", "MN", "MW", "LC"
                                         e.Effect = DragDropEffects.None
                                     Case "MC"
                                         If nodFolder.Level = 1 Then
@@ -319,7 +319,7 @@ Partial Public Class frmMain
                     If Not nodFolder Is Nothing Then
                         strParentTag = UCase(Mid(nodFolder.Tag, 1, 2))
                         Select Case strParentTag
-                            Case "DV", "MN", "MWN", "LC", "SV", "MI"
+                            Case "DV", "MN", "MW", "LC", "SV", "MI"
                                 e.Effect = DragDropEffects.None
                             Case "MC"
                                 If nodFolder.Level = 1 Then
@@ -348,7 +348,7 @@ Partial Public Class frmMain
                     ' items come from.
                     dragRootFolder = Me.trvExplorer.FocusedNode
                     Select Case trvExplorer.FocusedNode.Tag
-                        Case "DV", "MN", "MNW", "LC"
+                        Case "DV", "MN", "MWN", "LC"
                             e.Effect = DragDropEffects.None
                         Case Else
                             ' The My Computer node is recognised by its display text, not by its
@@ -361,7 +361,7 @@ Partial Public Class frmMain
                                 If Not (gvActiveView.SelectedRowsCount = 1 And gvActiveView.GetRowCellValue(gvActiveView.FocusedRowHandle, gvActiveView.Columns("Path")) Is System.DBNull.Value) Then
                                     strParentTag = UCase(Mid(nodFolder.Tag, 1, 2))
                                     Select Case strParentTag
-                                        Case "DV", "MN", "MWN", "LC", "MI", "SV"
+                                        Case "DV", "MN", "MW", "LC", "MI", "SV"
                                             ' Blk1 sets the effect to None, the same result as a
                                             ' refusal.
                                             GoTo Blk1
