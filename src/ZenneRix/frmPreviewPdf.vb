@@ -524,16 +524,12 @@ Public Class frmPreviewPdf
                 If introtate > 0 Then
                     Dim hdibPage As IntPtr = getimage()
                     Dim hdibRotated As IntPtr = EZTwain.DIB_Rotate90(hdibPage, introtate)
-                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibRotated)
-                    objimage = Image.FromHbitmap(hDibSection)
-                    EZTwain.DIB_Free(hDibSection)
+                    objimage = EZTwain.DibToImage(hdibRotated)
                     EZTwain.DIB_Free(hdibRotated)
                     EZTwain.DIB_Free(hdibPage)
                 ElseIf introtate = 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
-                    objimage = Image.FromHbitmap(hDibSection)
-                    EZTwain.DIB_Free(hDibSection)
+                    objimage = EZTwain.DibToImage(hdibPage)
                     EZTwain.DIB_Free(hdibPage)
                 End If
             Else
@@ -646,16 +642,12 @@ Public Class frmPreviewPdf
                 If introtate > 0 Then
                     Dim hdibPage As IntPtr = getimage()
                     Dim hdibRotated As IntPtr = EZTwain.DIB_Rotate90(hdibPage, introtate)
-                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibRotated)
-                    objimage = Image.FromHbitmap(hDibSection)
-                    EZTwain.DIB_Free(hDibSection)
+                    objimage = EZTwain.DibToImage(hdibRotated)
                     EZTwain.DIB_Free(hdibRotated)
                     EZTwain.DIB_Free(hdibPage)
                 ElseIf introtate = 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
-                    objimage = Image.FromHbitmap(hDibSection)
-                    EZTwain.DIB_Free(hDibSection)
+                    objimage = EZTwain.DibToImage(hdibPage)
                     EZTwain.DIB_Free(hdibPage)
                 End If
             Else
@@ -798,16 +790,12 @@ Public Class frmPreviewPdf
                 If introtate > 0 Then
                     Dim hdibPage As IntPtr = getimage()
                     Dim hdibRotated As IntPtr = EZTwain.DIB_Rotate90(hdibPage, introtate)
-                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibRotated)
-                    objimage = Image.FromHbitmap(hDibSection)
-                    EZTwain.DIB_Free(hDibSection)
+                    objimage = EZTwain.DibToImage(hdibRotated)
                     EZTwain.DIB_Free(hdibRotated)
                     EZTwain.DIB_Free(hdibPage)
                 ElseIf introtate = 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
-                    objimage = Image.FromHbitmap(hDibSection)
-                    EZTwain.DIB_Free(hDibSection)
+                    objimage = EZTwain.DibToImage(hdibPage)
                     EZTwain.DIB_Free(hdibPage)
                 End If
             Else
@@ -967,16 +955,12 @@ Public Class frmPreviewPdf
                 If introtate > 0 Then
                     Dim hdibPage As IntPtr = getimage()
                     Dim hdibRotated As IntPtr = EZTwain.DIB_Rotate90(hdibPage, introtate)
-                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibRotated)
-                    objimage = Image.FromHbitmap(hDibSection)
-                    EZTwain.DIB_Free(hDibSection)
+                    objimage = EZTwain.DibToImage(hdibRotated)
                     EZTwain.DIB_Free(hdibRotated)
                     EZTwain.DIB_Free(hdibPage)
                 ElseIf introtate = 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
-                    objimage = Image.FromHbitmap(hDibSection)
-                    EZTwain.DIB_Free(hDibSection)
+                    objimage = EZTwain.DibToImage(hdibPage)
                     EZTwain.DIB_Free(hdibPage)
                 End If
             Else
@@ -1303,16 +1287,12 @@ Public Class frmPreviewPdf
                 If introtate > 0 Then
                     Dim hdibPage As IntPtr = getimage()
                     Dim hdibRotated As IntPtr = EZTwain.DIB_Rotate90(hdibPage, introtate)
-                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibRotated)
-                    objimage = Image.FromHbitmap(hDibSection)
-                    EZTwain.DIB_Free(hDibSection)
+                    objimage = EZTwain.DibToImage(hdibRotated)
                     EZTwain.DIB_Free(hdibRotated)
                     EZTwain.DIB_Free(hdibPage)
                 ElseIf introtate = 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
-                    objimage = Image.FromHbitmap(hDibSection)
-                    EZTwain.DIB_Free(hDibSection)
+                    objimage = EZTwain.DibToImage(hdibPage)
                     EZTwain.DIB_Free(hdibPage)
                 End If
             Else
@@ -1421,16 +1401,12 @@ Public Class frmPreviewPdf
                     If introtate > 0 Then
                         Dim hdibPage As IntPtr = getimage()
                         Dim hdibRotated As IntPtr = EZTwain.DIB_Rotate90(hdibPage, introtate)
-                        Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibRotated)
-                        objimage = Image.FromHbitmap(hDibSection)
-                        EZTwain.DIB_Free(hDibSection)
+                        objimage = EZTwain.DibToImage(hdibRotated)
                         EZTwain.DIB_Free(hdibRotated)
                         EZTwain.DIB_Free(hdibPage)
                     ElseIf introtate = 0 Then
                         Dim hdibPage As IntPtr = getimage()
-                        Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
-                        objimage = Image.FromHbitmap(hDibSection)
-                        EZTwain.DIB_Free(hDibSection)
+                        objimage = EZTwain.DibToImage(hdibPage)
                         EZTwain.DIB_Free(hdibPage)
                     End If
                 Else
@@ -1765,16 +1741,12 @@ Public Class frmPreviewPdf
                 If introtate > 0 Then
                     Dim hdibPage As IntPtr = getimage()
                     Dim hdibRotated As IntPtr = EZTwain.DIB_Rotate90(hdibPage, introtate)
-                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibRotated)
-                    objimage = Image.FromHbitmap(hDibSection)
-                    EZTwain.DIB_Free(hDibSection)
+                    objimage = EZTwain.DibToImage(hdibRotated)
                     EZTwain.DIB_Free(hdibRotated)
                     EZTwain.DIB_Free(hdibPage)
                 ElseIf introtate = 0 Then
                     Dim hdibPage As IntPtr = getimage()
-                    Dim hDibSection As IntPtr = EZTwain.DIB_ToDibSection(hdibPage)
-                    objimage = Image.FromHbitmap(hDibSection)
-                    EZTwain.DIB_Free(hDibSection)
+                    objimage = EZTwain.DibToImage(hdibPage)
                     EZTwain.DIB_Free(hdibPage)
                 End If
             Else
