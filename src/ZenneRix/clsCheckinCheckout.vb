@@ -551,7 +551,7 @@ Public Class clsCheckinCheckout
     ''' "C:\Out\..\Other\a.txt" resolves to "C:\Other\a.txt" and returns False. The comparison
     ''' ignores case.
     ''' </summary>
-    Private Function IsInsideFolder(ByVal strBase As String, ByVal strTarget As String) As Boolean
+    Friend Shared Function IsInsideFolder(ByVal strBase As String, ByVal strTarget As String) As Boolean
         Dim strFullBase As String = System.IO.Path.GetFullPath((strBase & "\").Replace("\", System.IO.Path.DirectorySeparatorChar))
         If Not strFullBase.EndsWith(System.IO.Path.DirectorySeparatorChar) Then strFullBase &= System.IO.Path.DirectorySeparatorChar
         Return System.IO.Path.GetFullPath(strTarget.Replace("\", System.IO.Path.DirectorySeparatorChar)).StartsWith(strFullBase, StringComparison.OrdinalIgnoreCase)

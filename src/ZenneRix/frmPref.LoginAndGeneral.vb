@@ -310,13 +310,13 @@ Partial Public Class frmPref
                     Dim strOldCheckoutPath As String = strCheckoutPath.Trim
                     If System.IO.Directory.Exists(strOldCheckoutPath) = True Then
                         copyDirectory(strOldCheckoutPath, txtCheckOutLoc.Text.Trim)
-                        If Not (txtCheckOutLoc.Text.Trim & "\").Replace("\", System.IO.Path.DirectorySeparatorChar).StartsWith((strOldCheckoutPath & "\").Replace("\", System.IO.Path.DirectorySeparatorChar)) Then System.IO.Directory.Delete(strOldCheckoutPath, True)
+                        If Not clsCheckinCheckout.IsInsideFolder(strOldCheckoutPath, txtCheckOutLoc.Text.Trim) Then System.IO.Directory.Delete(strOldCheckoutPath, True)
                     End If
                 Else
                     Dim strOldCheckoutPath As String = strCheckoutPath.Trim
                     If System.IO.Directory.Exists(strOldCheckoutPath) = True Then
                         copyDirectory(strOldCheckoutPath, txtCheckOutLoc.Text.Trim)
-                        If Not (txtCheckOutLoc.Text.Trim & "\").Replace("\", System.IO.Path.DirectorySeparatorChar).StartsWith((strOldCheckoutPath & "\").Replace("\", System.IO.Path.DirectorySeparatorChar)) Then System.IO.Directory.Delete(strOldCheckoutPath, True)
+                        If Not clsCheckinCheckout.IsInsideFolder(strOldCheckoutPath, txtCheckOutLoc.Text.Trim) Then System.IO.Directory.Delete(strOldCheckoutPath, True)
                     End If
                 End If
                 editXml("CheckoutPath", txtCheckOutLoc.Text.Trim)
